@@ -1,0 +1,306 @@
+Imports System
+Imports System.IO
+Imports System.Xml.Serialization
+Imports System.Collections
+Imports System.text
+Imports System.runtime.serialization
+Imports System.Runtime.serialization.Formatters.Binary
+Public Class MIVEZOFilePackager
+    Private sFileName As String
+    Private coll As New MIVEZOFilePieceCollection
+    Public LastError As String
+
+    Sub New(ByVal PackageFileName As String)
+        sFileName = PackageFileName
+    End Sub
+
+    ' Property routine to give access to the packaging array
+    Public Property FileCollection() As MIVEZOFilePieceCollection
+        Get
+            Return coll
+        End Get
+        Set(ByVal Value As MIVEZOFilePieceCollection)
+            coll = Value
+        End Set
+    End Property
+
+    ' Routine to add a file to the package
+    Public Function AddFile(ByVal piece As MemoryStream, _
+        ByVal OriginalFileName As String, _
+        ByVal OriginalDomain As String, _
+        ByVal JobName As String, _
+        ByVal PieceType As MIVEZOFilePiece.FilePieceTypes) _
+        As Boolean
+
+        Dim bReturn As Boolean = True
+        Dim vfp As MIVEZOFilePiece
+
+        Try
+
+            vfp = New MIVEZOFilePiece
+            vfp.Piece = piece           ' Add a file to the file piece collection
+            vfp.OriginalFileName = OriginalFileName
+            vfp.OriginalDomain = OriginalDomain
+            vfp.JobName = JobName
+            vfp.PieceType = PieceType
+
+            If coll Is Nothing Then
+                coll = New MIVEZOFilePieceCollection
+            End If
+
+            coll.Add(vfp)
+
+        Catch ex As Exception
+            LastError = ex.Message
+            bReturn = False
+        Finally
+        End Try
+        Return bReturn
+    End Function
+
+
+    ' Routine to write the piece collection into a serialized file
+    Public Function WriteCollection() As Boolean
+        Dim bReturn As Boolean = True
+        Dim fs As FileStream
+        Dim bnf As BinaryFormatter
+        Try
+            fs = New FileStream(sFileName, FileMode.Create)
+            bnf = New BinaryFormatter()
+            bnf.Serialize(fs, coll)
+        Catch ex As Exception
+            LastError = ex.Message
+            bReturn = False
+        Finally
+            If Not fs Is Nothing Then
+                fs.Close()
+            End If
+        End Try
+        Return bReturn
+    End Function
+
+    ' Routine to read a serialized file of pieces into the piece collection
+    Public Function ReadCollection() As Boolean
+        Dim bReturn As Boolean = True
+        Dim fs As FileStream
+        Dim bnf As BinaryFormatter
+        Try
+            fs = New FileStream(sFileName, FileMode.Open)
+            bnf = New BinaryFormatter()
+            coll = CType(bnf.Deserialize(fs), MIVEZOFilePieceCollection)
+            fs.Close()
+        Catch ex As Exception
+            LastError = ex.Message
+            bReturn = False
+        Finally
+            If Not fs Is Nothing Then
+                fs.Close()
+            End If
+        End Try
+        Return bReturn
+    End Function
+
+    ' Routine to Read a file into a memory stream
+    Public Function ReadFileIntoMemoryStream(ByVal FilePath As String) _
+            As MemoryStream
+        If Not File.Exists(FilePath) Then Return Nothing
+        Dim buffer() As Byte
+        Dim fs As FileStream
+        Dim ms As MemoryStream
+        Try
+            fs = New FileStream(FilePath, FileMode.Open, FileAccess.Read)
+            ReDim buffer(CInt(fs.Length - 1))
+            fs.Read(buffer, 0, buffer.Length)
+            ms = New MemoryStream(buffer)
+            fs.Close()
+        Catch ex As Exception
+            LastError = ex.Message
+            If Not fs Is Nothing Then
+                fs.Close()
+            End If
+            ms = Nothing
+        Finally
+        End Try
+        Return ms
+    End Function
+
+    ' Routine to save memory stream to file
+    Public Sub DumpMemoryStreamToFile _
+        (ByVal sFullPath As String, _
+         ByVal ms As MemoryStream)
+        Dim fs As FileStream
+        Try
+
+            If Not (ms Is Nothing) Then
+                If System.IO.File.Exists(sFullPath) Then
+                    Try
+                        System.IO.File.Delete(sFullPath)
+                    Catch ex As Exception
+                    End Try
+                End If
+                fs = New FileStream(sFullPath, FileMode.Create)
+                ms.WriteTo(fs)
+                If Not fs Is Nothing Then
+                    fs.Flush()
+                    fs.Close()
+                    fs = Nothing
+                End If
+            Else
+            End If
+        Catch ex As Exception
+            LastError = ex.Message
+            If Not fs Is Nothing Then
+                fs.Close()
+            End If
+        Finally
+        End Try
+    End Sub
+
+    ' Routine to extract the job name from the passed job path-name string
+    Public Function ExtractJobName _
+        (ByVal FullJobPathAndName As String) As String
+
+        Dim sTemp As String
+        Dim sPeriodIndex As String
+        Dim iSlashIndex As Integer
+
+        If FullJobPathAndName Is Nothing Then Return ""
+        If FullJobPathAndName = "" Then Return ""
+
+        Try
+
+            sTemp = FullJobPathAndName
+            For i As Integer = sTemp.Length - 1 To 0 Step -1
+                If sTemp.Chars(i) = "." Then
+                    sPeriodIndex = CStr(i)
+                    Exit For
+                End If
+            Next
+
+            sTemp = FullJobPathAndName
+            For i As Integer = sTemp.Length - 1 To 0 Step -1
+                If sTemp.Chars(i) = "\" Then
+                    iSlashIndex = i
+                    Exit For
+                End If
+            Next
+
+            sTemp = FullJobPathAndName.Substring(iSlashIndex + 1, _
+                    CInt(CDbl(sPeriodIndex) - (iSlashIndex + 1)))
+
+            Return sTemp
+
+        Catch ex As Exception
+            Return ""
+        Finally
+        End Try
+
+    End Function
+
+    ' Routine to extract the file name from the passed file path string
+    Public Function ExtractFileName _
+        (ByVal FullJobPathAndName As String) As String
+
+        Dim sTemp As String
+        Dim iSlashIndex As Integer
+
+        If FullJobPathAndName Is Nothing Then Return ""
+        If FullJobPathAndName = "" Then Return ""
+
+        Try
+            sTemp = FullJobPathAndName
+            For i As Integer = sTemp.Length - 1 To 0 Step -1
+                If sTemp.Chars(i) = "\" Then
+                    iSlashIndex = i
+                    Exit For
+                End If
+            Next
+
+            sTemp = FullJobPathAndName.Substring((iSlashIndex + 1))
+            Return sTemp
+
+        Catch ex As Exception
+            Return ""
+        Finally
+        End Try
+
+    End Function
+
+End Class
+
+' Transport class for packages
+
+<Serializable()> Public Class MIVEZOFilePackageTransport
+    Public ms As MemoryStream = Nothing
+    Public SelectedJobPath As String
+    Public SelectedAppDomain As String
+    Public SelectedJobName As String
+End Class
+
+' Class that defines the information needed in the serialized packaging array
+<Serializable()> Public Class MIVEZOFilePiece
+    Public Enum FilePieceTypes
+        JobFile                         ' A File that encompasses the basic job information
+        ReferencedFile                  ' A Reference File such as .dll with custom info for job
+        ParameterFile                   ' MIVEZOFact .mivezo file  (For ver 3.x and above of MIVEZOFact
+        ControlFile                     ' The control file for this task
+        StatusFile                      ' The status file for this task (finished/crashed)
+        LogFile                         ' The Task Error Log File 
+        JobExecutable
+    End Enum
+    Public Piece As MemoryStream = Nothing
+    Public OriginalFileName As String = ""
+    Public OriginalDomain As String = ""
+    Public JobName As String = ""
+    Public PieceType As FilePieceTypes
+End Class
+
+' Serializable class to hold the MIVEZOFilePieceCollection
+<Serializable(), XmlInclude(GetType(MIVEZOFilePiece))> _
+Public Class MIVEZOFilePieceCollection
+    Inherits CollectionBase
+
+    Public Sub Add(ByVal Value As Object)
+        Me.InnerList.Add(CType(Value, MIVEZOFilePiece))
+    End Sub
+
+    Public Function Add(ByVal Value As MIVEZOFilePiece) As MIVEZOFilePiece
+        Me.InnerList.Add(Value)
+        Return Value
+    End Function
+
+    Public Function PieceCount() As Integer
+        Return Me.InnerList.Count
+    End Function
+
+    Default Public Property Item(ByVal idx As Integer) As MIVEZOFilePiece
+        Get
+            Return CType(Me.InnerList.Item(idx), MIVEZOFilePiece)
+        End Get
+        Set(ByVal Value As MIVEZOFilePiece)
+            Me.InnerList.Item(idx) = Value
+        End Set
+    End Property
+
+    Public Function ItemData(ByVal fp As MIVEZOFilePiece) As MIVEZOFilePiece
+        Dim lIdx As Integer
+        lIdx = Me.InnerList.IndexOf(fp)
+        Return CType(Me.InnerList.Item(lIdx), MIVEZOFilePiece)
+    End Function
+    Public Function IndexOf(ByVal fp As MIVEZOFilePiece) As Integer
+        Dim Idx As Integer = Me.InnerList.IndexOf(fp)
+        Return Idx
+    End Function
+    Public Sub Remove(ByVal fp As MIVEZOFilePiece)
+        Me.InnerList.Remove(fp)
+    End Sub
+
+    Public Sub Remove(ByVal Index As Integer)
+        Dim fp As MIVEZOFilePiece
+        fp = CType(Me.InnerList.Item(Index), MIVEZOFilePiece)
+        If Not fp Is Nothing Then
+            Me.InnerList.Remove(fp)
+        End If
+    End Sub
+
+End Class
