@@ -490,6 +490,7 @@ Public NotInheritable Class CRHashTableBinder
         Dim theString() As String, aString As String
         Dim sType As String = Nothing
         For Each assem In curAssembly
+            If assem.IsDynamic Then Continue For
             For Each t In assem.GetTypes
                 If InStr(t.FullName, sLike) > 0 Then
                     myString = t.FullName.Split(".".ToCharArray)

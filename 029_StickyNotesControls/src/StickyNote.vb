@@ -356,10 +356,18 @@ Imports System.ComponentModel
         End Set
     End Property
 
-    Public Declare Auto Function HideCaret Lib "user32.dll" _
+    Private Declare Auto Function HideCaretWin Lib "user32.dll" Alias "HideCaret" _
         (ByVal hwnd As IntPtr) As Integer
-    Public Declare Auto Function ShowCaret Lib "user32.dll" _
+    Private Declare Auto Function ShowCaretWin Lib "user32.dll" Alias "ShowCaret" _
         (ByVal hwnd As IntPtr) As Integer
+
+    ' Where user32 is missing (Mono on Linux) the caret is left as it is.
+    Public Shared Function HideCaret(ByVal hwnd As IntPtr) As Integer
+        Try : Return HideCaretWin(hwnd) : Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException : Return 0 : End Try
+    End Function
+    Public Shared Function ShowCaret(ByVal hwnd As IntPtr) As Integer
+        Try : Return ShowCaretWin(hwnd) : Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException : Return 0 : End Try
+    End Function
 
 #End Region
 
