@@ -1,0 +1,13 @@
+Imports ValviNor.ValviNorTools
+
+Public Class SystemInfoTests
+    <Fact>
+    Public Sub SystemInfoObjectHoldsThisMachinesProcesses()
+        Dim info As CRSystemInfoObject = New ValviNorFunctions().BuildSystemInfoObject()
+        Dim own As CRProcessInfo = info.ProcessInformation.ItemData(Process.GetCurrentProcess().Id.ToString())
+        Assert.NotNull(own)
+        Assert.True(own.processBytes > 0)
+        Assert.Contains("Computer Name: " & Environment.MachineName, info.SystemInformation)
+        Assert.Equal("Server Processes", CType(info.ActiveProcessDataTable, DataTable).Rows(0)("Processes"))
+    End Sub
+End Class
