@@ -3,7 +3,7 @@ Imports System.Text
 Imports System.IO
 Imports CREncryption
 
-Public Class LicenseChecker
+Public Class CRxj91001001
 
     Public Input1 As String
     Public Input2 As String

@@ -647,12 +647,25 @@ End Class
 
 End Class
 
+''' <summary>OnOff value of a switched-off scheme, as VISScheme.OnOffModes.Off.</summary>
+Public Enum SchemeOnOff
+	OFFX = 0
+End Enum
+
 <Serializable()> Public Class VISScheme
 	Implements ISerializable
 
 	Public KeyName As String
 	Public KeyID As String
 	Public OnOff As Integer
+
+	''' <summary>Value of OnOff for a switched-off feature; other code tests OnOff = 0.</summary>
+	Public Enum FeatureStatus
+		CR_Disabled = 0
+	End Enum
+	Public Enum OnOffModes
+		Off = 0
+	End Enum
 
 	Public Sub New()
 		MyBase.New()

@@ -355,8 +355,9 @@ Public Class LicenseWizard
 
 #Region "Internet Connect & Web Activate"
     ''' <summary>
-    ''' Returns True only when a GET to the fixed check page gives a response stream. Any exception
-    ''' means False, including a timeout or a WebException for an HTTP error status.
+    ''' Returns True only when a GET to the check page (appSettings key
+    ''' VISSysComp.VISSys.LicenseWizard.WebCheck, else a fixed address) gives a response stream.
+    ''' Any exception means False, including a timeout or a WebException for an HTTP error status.
     ''' </summary>
     Public Function IsWebConnection() As Boolean
         IsWebConnection = False
@@ -367,7 +368,9 @@ Public Class LicenseWizard
 
         Try
 
-            Dim Uri As Uri = New Uri("http://203.0.113.10/sitename.html")
+            Dim sCheckUrl As String = System.Configuration.ConfigurationSettings.AppSettings("VISSysComp.VISSys.LicenseWizard.WebCheck")
+            If sCheckUrl Is Nothing Then sCheckUrl = "http://203.0.113.10/sitename.html"
+            Dim Uri As Uri = New Uri(sCheckUrl)
 
             ' ***** Create the request object *****
             request = HttpWebRequest.Create(Uri)

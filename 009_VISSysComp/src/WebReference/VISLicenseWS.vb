@@ -20,11 +20,18 @@ Namespace WebReference
     Public Class VISLicenseWS
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
         
+        ' An appSettings entry under this key replaces the default service address, so the
+        ' endpoint can be changed without a rebuild. It is read before the SOAP base class is
+        ' built: under Mono, in an AppDomain with its own configuration file (as test runners
+        ' make), building it swaps the configuration system and appSettings read back empty.
+        Private Shared ReadOnly s_UrlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("VISSysComp.WebReference.VISLicenseWS")
+
+        Shared Sub New()
+        End Sub
+
         Public Sub New()
             MyBase.New
-            ' An appSettings entry under this key replaces the default service address, so the
-            ' endpoint can be changed without a rebuild.
-            Dim urlSetting As String = System.Configuration.ConfigurationSettings.AppSettings("VISSysComp.WebReference.VISLicenseWS")
+            Dim urlSetting As String = s_UrlSetting
             If (Not (urlSetting) Is Nothing) Then
                 Me.Url = (urlSetting & "")
             Else
