@@ -85,7 +85,7 @@ Partial Public Class MainForm
             If (TypeOf obj Is CRConnObject) Then
                 MyUserRoles = CType(obj, CRConnObject).UserRoles
 
-                bValidUser = MyUserRoles.Users.ValidateUser(CurrentUsername, CurrentPassword, "<REGISTRATION-KEY>")
+                bValidUser = MyUserRoles.Users.ValidateUser(CurrentUsername, CurrentPassword, DralaVio.LanraTor.DranoZoFunctions.eValidateMe)
 
                 If bValidUser Then
                     MyCurrentRoles = MyUserRoles.UserRoles.GetRoles(CurrentUsername)

@@ -526,6 +526,20 @@ Imports System.Data
         End If
         Return strCreateTable
     End Function
+    ''' <summary>
+    ''' As GetCreateTableDefinition, with the brackets of a bracketed column name left out
+    ''' (for parameter declarations such as "@Name VARCHAR(10)").
+    ''' </summary>
+    Function GetCreateTableDefinitionNoBrackets(ByVal dbTypesList As CRFs.CRStructure.DBTypeMappingCollection) As String
+        Return GetCreateTableDefinition(dbTypesList).Replace("[", "").Replace("]", "")
+    End Function
+    ''' <summary>
+    ''' The database type alone, without size (for procedure parameters).
+    ''' </summary>
+    Function GetBasicDBType(ByVal dbTypesList As CRFs.CRStructure.DBTypeMappingCollection) As String
+        Dim bInclSizing As Boolean
+        Return MapDataTypeToANSISQL(dbTypesList, bInclSizing)
+    End Function
     Function ParseColumnDef(ByVal ColumnDef As String) As String
         'test for the existence of "."
         '   Reason for this duble is that ColumnDef might be "Table.Field"

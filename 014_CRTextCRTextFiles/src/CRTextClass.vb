@@ -56,19 +56,26 @@ Public Class CRTextClass
         Space
         Comma
         Other
+        ' The job log (018 CRLogEventFunctions) names its comma delimiter None.
+        None = Comma
     End Enum
     Public Enum LayoutTypes
         Delimited
         FixedWidth
+        Normal = Delimited
     End Enum
     Public Enum EOFMarkers
         DOS
         UNIX
+        ' Lines end with LF, as with UNIX.
+        None
     End Enum
     Public Enum InitTypes
         ForRead
         ForWrite
         ForWriteAppend
+        [ReadOnly] = ForRead
+        Append = ForWriteAppend
     End Enum
 
     '*********************************************************************

@@ -176,6 +176,11 @@ Public Class CRConfig
   Public Key5 As String
   Public ShowStartup As Boolean
   Public JobEncoding As String
+  Public ObjectDblClickOpensColumnLayout As Boolean
+  Public LastPromoServer As String
+  Public LastPromoUser As String
+  Public LastPromoPort As String
+  Public FavoriteAppDomain As String
 
   Public Sub New()
     LastUser = ""
@@ -189,6 +194,11 @@ Public Class CRConfig
     Key5 = ""
     ShowStartup = True
     JobEncoding = ""
+    ObjectDblClickOpensColumnLayout = False
+    LastPromoServer = ""
+    LastPromoUser = ""
+    LastPromoPort = CStr(7570)
+    FavoriteAppDomain = ""
   End Sub
 
   ''' <summary>
@@ -263,6 +273,36 @@ Public Class CRConfig
       JobEncoding = ""
     End Try
 
+    Try
+      ObjectDblClickOpensColumnLayout = CType(info.GetValue("ObjectDblClickOpensColumnLayout", GetType(Boolean)), Boolean)
+    Catch ex As Exception
+      ObjectDblClickOpensColumnLayout = False
+    End Try
+
+    Try
+      LastPromoServer = CType(info.GetValue("LastPromoServer", GetType(String)), String)
+    Catch ex As Exception
+      LastPromoServer = ""
+    End Try
+
+    Try
+      LastPromoUser = CType(info.GetValue("LastPromoUser", GetType(String)), String)
+    Catch ex As Exception
+      LastPromoUser = ""
+    End Try
+
+    Try
+      LastPromoPort = CType(info.GetValue("LastPromoPort", GetType(String)), String)
+    Catch ex As Exception
+      LastPromoPort = CStr(7570)
+    End Try
+
+    Try
+      FavoriteAppDomain = CType(info.GetValue("FavoriteAppDomain", GetType(String)), String)
+    Catch ex As Exception
+      FavoriteAppDomain = ""
+    End Try
+
   End Sub
 
   Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
@@ -278,6 +318,11 @@ Public Class CRConfig
     info.AddValue("Key5", Key5)
     info.AddValue("ShowStartup", ShowStartup)
     info.AddValue("JobEncoding", JobEncoding)
+    info.AddValue("ObjectDblClickOpensColumnLayout", ObjectDblClickOpensColumnLayout)
+    info.AddValue("LastPromoServer", LastPromoServer)
+    info.AddValue("LastPromoUser", LastPromoUser)
+    info.AddValue("LastPromoPort", LastPromoPort)
+    info.AddValue("FavoriteAppDomain", FavoriteAppDomain)
 
   End Sub
 

@@ -17,6 +17,8 @@ Public Class CRJobStatusFunctions
     UpdateFrom = 0
     UpdateTo = 1
     UpdateBoth = 2
+    From = UpdateFrom
+    OnlyUpdateTo = UpdateTo
   End Enum
 
   Public Sub New(ByVal filename As String, ByVal FileTimeout As Integer)

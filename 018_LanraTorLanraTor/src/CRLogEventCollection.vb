@@ -14,6 +14,11 @@ Public Class CRLogEvent : Implements ISerializable
     Warning         ' 1
     [Error]         ' 2
     Fatal           ' 3
+    ' Names the viewers use for the same kinds.
+    Information = Informational
+    FatalError = Fatal
+    Exception = [Error]
+    Error_Renamed = [Error]
   End Enum
 
   <XmlAttribute("LogEventPID")> Public LogEventPID As Long

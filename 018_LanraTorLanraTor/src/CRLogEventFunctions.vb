@@ -491,11 +491,11 @@ Public Class CRLogEventFunctions
                     ' A type text not listed below leaves leType as set for the previous row.
                     If tRow("LogEventType") IsNot Nothing Then
                         Select Case tRow("LogEventType")
-                            Case "Error"
+                            Case "Error", "Exception", "Error_Renamed"
                                 leType = CRLogEvent.LogEventTypes.Error
-                            Case "Fatal"
+                            Case "Fatal", "FatalError"
                                 leType = CRLogEvent.LogEventTypes.Fatal
-                            Case "Informational"
+                            Case "Informational", "Information"
                                 leType = CRLogEvent.LogEventTypes.Informational
                             Case "Warning"
                                 leType = CRLogEvent.LogEventTypes.Warning
@@ -627,11 +627,11 @@ Public Class CRLogEventFunctions
                         tmpCRLogEvent.LogEventDateTime = tRow.Column("LogEventDateTime")
                         If tRow.Column("LogEventType") IsNot Nothing Then
                             Select Case tRow.Column("LogEventType")
-                                Case "Error"
+                                Case "Error", "Exception", "Error_Renamed"
                                     tmpCRLogEvent.LogEventType = CRLogEvent.LogEventTypes.Error
-                                Case "Fatal"
+                                Case "Fatal", "FatalError"
                                     tmpCRLogEvent.LogEventType = CRLogEvent.LogEventTypes.Fatal
-                                Case "Informational"
+                                Case "Informational", "Information"
                                     tmpCRLogEvent.LogEventType = CRLogEvent.LogEventTypes.Informational
                                 Case "Warning"
                                     tmpCRLogEvent.LogEventType = CRLogEvent.LogEventTypes.Warning

@@ -8,6 +8,11 @@ Public Class CRJobStatus
     Enum JobTypes
         Job = 0
         Batch = 1
+        ' Names other parts use: a sequence is a batch; normal and scheduled runs are jobs.
+        Sequence = Batch
+        Normal = Job
+        Schedule = Job
+        TriggerJob = 2
     End Enum
 
     Enum StatusTypes
@@ -17,6 +22,21 @@ Public Class CRJobStatus
         Stopped = 3
         Ready = 4
         NotCompiled = 5
+        ' Names other parts use for the same states. ToString gives one of the names of a value;
+        ' in this order it gives "Running" for Running (job validation compares that text).
+        Canceled = Stopped
+        Active = Running
+        Failed = Aborted
+        Complete = Finished
+        Never_Started = NotCompiled
+        NotRun = NotCompiled
+        Initializing = 7
+        JOB_RUNNING = Running
+        Idle = Ready
+        Processing = Running
+        Queued = Ready
+        Stalled = 6
+        [Error] = Aborted
     End Enum
 
     <XmlAttribute("JobName")> Public JobName As String
@@ -63,6 +83,8 @@ Public Class CRJobStatus
                     JobType = JobTypes.Job
                 Case JobTypes.Batch
                     JobType = JobTypes.Batch
+                Case JobTypes.TriggerJob
+                    JobType = JobTypes.TriggerJob
                 Case Else
                     JobType = JobTypes.Job
             End Select
@@ -648,6 +670,10 @@ Public Class CRJobStatistics
         Stopped = 3
         Ready = 4
         NotCompiled = 5
+        ' Names the job monitor uses.
+        notstarted = Ready
+        errored = Aborted
+        completed = Finished
     End Enum
 
     <XmlAttribute("JobName")> Public JobName As String

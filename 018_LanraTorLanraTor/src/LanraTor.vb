@@ -4,6 +4,23 @@ Imports System.Xml.Serialization
 Imports System.Runtime.Serialization
 
 Public Class TreeHelpers
+	''' <summary>
+	''' Sets the images of a tree made by GetDirectoryTreeNodes[AndFiles] again (they are lost when
+	''' the tree travels from the server): folders (a String tag) 0 and 1, job files 2.
+	''' </summary>
+	Public Sub BuildTreeNodeImageIndexes(ByVal Node As TreeNode)
+		If Node Is Nothing Then Return
+		If TypeOf Node.Tag Is String Then
+			Node.ImageIndex = 0
+			Node.SelectedImageIndex = 1
+		Else
+			Node.ImageIndex = 2
+			Node.SelectedImageIndex = 2
+		End If
+		For Each child As TreeNode In Node.Nodes
+			BuildTreeNodeImageIndexes(child)
+		Next
+	End Sub
 Public Function GetDirectoryTreeNodes(ByVal StartingDirectory As String)
 Dim StartingNode As TreeNode
            Try
@@ -482,6 +499,24 @@ Public Class CRProcess
 		End Try
 
 		Return RetVal
+	End Function
+
+	''' <summary>
+	''' As RunNoWait, with the started program's window shown (e.g. to open a file in its
+	''' program).
+	''' </summary>
+	Public Function RunNoWaitNotHidden() As Boolean
+		Dim cmd As New Process
+		cmd.StartInfo.FileName = m_Command
+		cmd.StartInfo.Arguments = m_CommandLineArgs
+		cmd.StartInfo.UseShellExecute = True
+		cmd.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+		Try
+			cmd.Start()
+		Catch Ex As Exception
+			Throw New Exception("An error occurred running " + m_Command + " " + m_CommandLineArgs, Ex)
+		End Try
+		Return True
 	End Function
 #End Region
 
@@ -1040,6 +1075,19 @@ Public Class CRParametersCollection
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Replaces every &lt;CRP&gt;name&lt;/CRP&gt; token with the parameter's value, as
+    ''' CRParameterFunctions.Replace does with the parameter file.
+    ''' </summary>
+    Public Function Replace(ByVal sText As String) As String
+        If sText Is Nothing OrElse sText = "" Then Return sText
+        Dim RetVal As String = sText
+        For Each p As CRParameter In InnerList
+            RetVal = RetVal.Replace("<CRP>" + p.pName.Trim + "</CRP>", p.pValue)
+        Next
+        Return RetVal
+    End Function
 #End Region
 
 

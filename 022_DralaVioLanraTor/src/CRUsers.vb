@@ -7,7 +7,7 @@ Imports System.Threading
 
 Public Class DranoZoFunctions
 
-    Private Const eValidateMe As String = "ENCRYPTION_KEY_PLACEHOLDER"
+    Public Const eValidateMe As String = "ENCRYPTION_KEY_PLACEHOLDER"
 
     Public Enum ErrorTypes as Integer
         InvalidEncryptionKey
@@ -858,6 +858,9 @@ Public Class CRSecurityCheck
     Enum SecurityAnswers As Integer
         Yes
         No
+        NO_ACCESS = No
+        aOK = Yes
+        CanDesignIn = Yes
     End Enum
 
     Public urData As ArrayList

@@ -397,7 +397,7 @@ Partial Public Class JobPromo
 
                 l_SignOnState = SignonStates.OK ' start with good state
 
-                bResult = UserRoles.Users.ValidateUser(l_User, l_Pwd, "YOUR_VALIDATION_KEY")
+                bResult = UserRoles.Users.ValidateUser(l_User, l_Pwd, DralaVio.LanraTor.DranoZoFunctions.eValidateMe)
 
                 If bResult = False Then
                     l_SignOnState = SignonStates.Invalid

@@ -135,7 +135,7 @@ Partial Public Class JobPromo
             If TypeOf obj Is CRConnObject Then
                 UserRolesData = CType(obj, CRConnObject).UserRoles
                 r_SignOnState = SignonStates.OK
-                valid = UserRolesData.Users.ValidateUser(r_User, r_Pwd, "YOUR_USER_VALIDATION_KEY")
+                valid = UserRolesData.Users.ValidateUser(r_User, r_Pwd, DralaVio.LanraTor.DranoZoFunctions.eValidateMe)
                 If Not valid Then
                     r_SignOnState = SignonStates.Invalid
                     MsgBox("Invalid username / password", MsgBoxStyle.Exclamation, "Error")

@@ -1,0 +1,36 @@
+Imports LanraTor.LanraTor
+
+Public Class DomainTests
+    ' The register and the server's default files lie beside the library, under names that
+    ' start with its folder name (the code joins paths with "\").
+    Private Shared Sub RemoveServerFiles()
+        Dim serverDir As New DirectoryInfo(Path.GetDirectoryName(GetType(Server_ApplicationDomainFunctions).Assembly.Location))
+        For Each entry As String In Directory.GetFileSystemEntries(serverDir.Parent.FullName, serverDir.Name & "\*")
+            If Directory.Exists(entry) Then Directory.Delete(entry, True) Else File.Delete(entry)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ApplicationDomainListIsSavedAndRead()
+        Dim dataDir As String = Path.Combine(Path.GetTempPath(), "crdomains_" & Guid.NewGuid.ToString("N")) & "/"
+        RemoveServerFiles()
+        Try
+            Dim fns As New Server_ApplicationDomainFunctions
+            Assert.True(fns.CreateNew("Sales", "tester", dataDir))
+            Assert.False(fns.CreateNew("Sales", "tester", dataDir))
+            Assert.True(Directory.Exists(dataDir & "Sales"))
+
+            Dim reader As New Server_ApplicationDomainFunctions
+            reader.ReadAppDomainFile()
+            Assert.Equal({"SharedDomain", "Sales"}, reader.AppDomains.Select(Function(d) d.m_ApplicationDomainName).ToArray())
+            Assert.Equal("tester", reader.GetAppDomain("Sales").m_UserWhoCreated)
+
+            Assert.True(CBool(fns.DeleteApplicationDomain("Sales")))
+            reader.ReadAppDomainFile()
+            Assert.Equal({"SharedDomain"}, reader.AppDomains.Select(Function(d) d.m_ApplicationDomainName).ToArray())
+        Finally
+            RemoveServerFiles()
+            If Directory.Exists(dataDir) Then Directory.Delete(dataDir, True)
+        End Try
+    End Sub
+End Class

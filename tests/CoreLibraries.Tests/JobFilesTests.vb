@@ -1,0 +1,69 @@
+Imports LanraTor.LanraTor
+
+Public Class JobFilesTests
+    <Fact>
+    Public Sub JobStatusIsWrittenAndReadBack()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "CRJobStatus_" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            Dim fns As New CRJobStatusFunctions(path, 30)
+            Assert.Equal("OK", fns.CreateNew())
+            ' As the server does: the first call makes the record, the next ones set its state.
+            Assert.True(fns.AddOrUpdateStatus("Load", CRJobStatus.StatusTypes.Running, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", "Sales"))
+            Assert.True(fns.AddOrUpdateStatus("Load", CRJobStatus.StatusTypes.Complete, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.OnlyUpdateTo, "2026-01-02", "10:30", "4711", "Sales"))
+
+            Dim js As CRJobStatus = New CRJobStatusFunctions(path, 30).GetJobStatus("Load")
+            Assert.Equal(CRJobStatus.StatusTypes.Finished, js.JobStatus)
+            Assert.Equal("2026-01-02", js.RunToDate)
+            Assert.Equal("4711", js.ProcessID)
+            ' Files keep the state names the readers of older files know.
+            Assert.Contains("""Finished""", File.ReadAllText(path))
+            ' The server sends the state as text and job validation looks for "RUNNING".
+            Assert.Equal("Running", CRJobStatus.StatusTypes.Running.ToString())
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogEventsAreWrittenAndReadBack()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Log_" & Guid.NewGuid.ToString("N") & ".crf")
+        Try
+            Dim log As New CRLogEventFunctions(path, 30)
+            log.AddLogEvent("Load", CRLogEvent.LogEventTypes.Information, "started")
+            log.AddLogEvent("Load", CRLogEvent.LogEventTypes.Error_Renamed, "bad value, row 7" & vbNewLine & "stopped")
+            log.Cleanup()
+
+            Dim reader As New CRLogEventFunctions(path, True)
+            Assert.True(reader.LoadLogEventList())
+            Dim events As CRLogEventCollection = reader.LogEvents
+            reader.Cleanup()
+            Assert.Equal(2, events.LogEventCount())
+            Assert.Equal(CRLogEvent.LogEventTypes.Informational, events(0).LogEventType)
+            Assert.Equal(CRLogEvent.LogEventTypes.Error, events(1).LogEventType)
+            Assert.Equal("bad value, row 7" & vbNewLine & "stopped", events(1).LogEventMessage)
+            Assert.Equal("Load", events(1).LogEventJobName)
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PagingStaysWithinTheRows()
+        Dim pm As New CRPagingMath(1000, 100)
+        pm.PageForward()
+        Assert.Equal(101L, pm.Start)
+        Assert.Equal(200L, pm.End)
+        pm.PageBack()
+        pm.PageBack()
+        Assert.Equal(1L, pm.Start)
+        Assert.Equal(100L, pm.End)
+        pm.PageEnd()
+        Assert.Equal(1000L, pm.End)
+
+        ' A total that is at most one and a half pages is shown whole.
+        Dim small As New CRPagingMath(140, 100)
+        small.PageForward()
+        Assert.Equal(1L, small.Start)
+        Assert.Equal(140L, small.End)
+    End Sub
+End Class
