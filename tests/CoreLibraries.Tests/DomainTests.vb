@@ -1,12 +1,18 @@
 Imports LanraTor.LanraTor
 
 Public Class DomainTests
-    ' The register and the server's default files lie beside the library, under names that
-    ' start with its folder name (the code joins paths with "\").
+    ' The register and the server's default files lie beside the library; the code joins paths
+    ' with "\", which Mono without MONO_IOMAP turns into names in the parent folder.
     Private Shared Sub RemoveServerFiles()
-        Dim serverDir As New DirectoryInfo(Path.GetDirectoryName(GetType(Server_ApplicationDomainFunctions).Assembly.Location))
-        For Each entry As String In Directory.GetFileSystemEntries(serverDir.Parent.FullName, serverDir.Name & "\*")
-            If Directory.Exists(entry) Then Directory.Delete(entry, True) Else File.Delete(entry)
+        Dim serverDir As String = Path.GetDirectoryName(GetType(Server_ApplicationDomainFunctions).Assembly.Location)
+        For Each name As String In {"AppDomains.xml", "conf", "SharedDomain"}
+            For Each entry As String In {Path.Combine(serverDir, name), serverDir & "\" & name}
+                If Directory.Exists(entry) Then
+                    Directory.Delete(entry, True)
+                ElseIf File.Exists(entry) Then
+                    File.Delete(entry)
+                End If
+            Next
         Next
     End Sub
 
