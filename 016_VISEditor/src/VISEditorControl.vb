@@ -571,14 +571,14 @@ Partial Public Class VISEditorControl
         If curPos > 0 Then
             ' A line feed just before curPos is stepped over so a word ending a line can still be
             ' found.
-            If fullString.Chars.Item(curPos - 1) = Chr(10) Then
+            If fullString.Chars(curPos - 1) = Chr(10) Then
                 curPos -= 1
             End If
         End If
 
         ' Only one separator before curPos is skipped, such as the "(" just typed. If curPos is 0
         ' at this point, Chars(-1) throws; both callers in puKeyPress are inside Try blocks.
-        If InStr(New [String](wordSeparators), fullString.Chars.Item(curPos - 1)) > 0 Then
+        If InStr(New [String](wordSeparators), fullString.Chars(curPos - 1)) > 0 Then
             curPos -= 1
         End If
 
@@ -591,11 +591,11 @@ Partial Public Class VISEditorControl
                 Exit While
             End If
 
-            If InStr(New [String](wordSeparators), fullString.Chars.Item(curPos)) > 0 Then
+            If InStr(New [String](wordSeparators), fullString.Chars(curPos)) > 0 Then
                 bFound = True
                 Exit While
             Else
-                lastWord(lwCount) = fullString.Chars.Item(curPos)
+                lastWord(lwCount) = fullString.Chars(curPos)
                 lwCount += 1
             End If
         End While

@@ -25,6 +25,7 @@ Namespace PrideTec
         Enum SyntaxLanguages
             VisualBasic = 0
             CSharp = 1
+            VB = VisualBasic
         End Enum
 
         Private MethodList As Methods

@@ -309,7 +309,12 @@ Namespace ValteTia
 #Region "API"
 
         Private Const WM_SETREDRAW As Integer = &HB
-        Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Long
+        Private Declare Function SendMessageWin Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Long
+
+        ' Where user32 is missing (Mono on Linux) painting is not frozen.
+        Private Shared Function SendMessageAPI(ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Long
+            Try : Return SendMessageWin(hWnd, wMsg, wParam, lParam) : Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException : Return 0 : End Try
+        End Function
 
 #End Region
 
