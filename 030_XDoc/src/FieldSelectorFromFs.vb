@@ -138,7 +138,7 @@ Public Class FieldSelectorFromFs
           m_SelectedFileStructure = Nothing
           m_SelectedFileStructure = New CRFs.CRStructure.CRFileStructure
           For Each fs In sl.Values
-            m_SelectedFileStructure.Add(fs.Clone)
+            m_SelectedFileStructure.Add(fs.Duplicate)
           Next fs
         End If
 

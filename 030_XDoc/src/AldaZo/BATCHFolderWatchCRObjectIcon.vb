@@ -279,7 +279,7 @@ Public Class BATCHFolderWatchCRObjectIcon
 	Public Sub SetExternalMembers(ByRef pDoc As XDocument, ByVal pContainer As System.Windows.Forms.UserControl, ByRef ptrConn As SmartConnection, ByVal WaitTime As Integer, _
 																														ByVal LargeImageList As System.Windows.Forms.ImageList, _
 																														ByVal SmallImageList As System.Windows.Forms.ImageList)
-		SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
+		MyBase.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
 		MyConnection = ptrConn
 		ServerWaitTime = WaitTime
 	End Sub

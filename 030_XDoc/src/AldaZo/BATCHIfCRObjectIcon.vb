@@ -187,7 +187,7 @@ Namespace AldaZo
     Public Sub SetExternalMembers(ByRef pDoc As XDocument, ByVal pContainer As System.Windows.Forms.UserControl, ByRef ptrConn As SmartConnection, ByVal WaitTime As Integer, ByVal LargeImageList As ImageList, ByVal SmallImageList As ImageList)
         ' The base overload sets the document, container and images. This overload also refreshes
         ' the connection and wait time that the code editor uses.
-        SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
+        MyBase.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
         MyConnection = ptrConn
         ServerWaitTime = WaitTime
     End Sub

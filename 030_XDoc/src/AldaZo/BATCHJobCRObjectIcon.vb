@@ -47,6 +47,7 @@ Namespace AldaZo
     End Enum
     'Code Store Events
     Public Event CodeStoreClick()
+    Public Event OpenDesign(ByVal sender As BATCHJobCRObjectIcon)
 #Region " Constructors and Initializers "
     Public Sub New(ByRef pDoc As XDocument, ByVal pContainer As System.Windows.Forms.UserControl, ByVal CRObjectType As String, ByRef ptrConn As PelreTo.PririRia.SmartConnection, ByVal WaitTime As Integer)
         MyBase.New(pDoc, pContainer, CRObjectType)

@@ -292,7 +292,7 @@ Public Class BSDBCRObjectIcon
                                   ByVal LargeImageList As System.Windows.Forms.ImageList, _
                                   ByVal SmallImageList As System.Windows.Forms.ImageList)
 
-        Call Me.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
+        Call MyBase.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
         Me.MyConnection = ptrConn
         Me.m_ServerWaitTime = WaitTime
         Call Me.UpdateDMLExists()

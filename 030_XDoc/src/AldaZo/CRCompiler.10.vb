@@ -1,7 +1,7 @@
 Imports System.Text
 Imports XDoc.CRFs.CRStructure
 Imports XDoc.CRFs.CRDataType
-Imports XDoc.LanraTor.LanraTor
+Imports LanraTor.LanraTor
 Imports System.Web.HttpUtility
 Imports XDoc.CoreXDoc
 Imports XDoc.RSI.RSIDataControls

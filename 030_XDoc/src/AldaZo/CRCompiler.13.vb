@@ -64,7 +64,7 @@ Partial Public Class CRCompiler
             ' Expression fields get a companion String member named from the trimmed alias plus
             ' "AsExpression". For example, alias " Amount" gives " Amount" and
             ' "AmountAsExpression", because the base name is not trimmed.
-            If CurrentField.AsExpression() = True Then
+            If CurrentField.AsExpression = True Then
                 CurrentParameter.Clear()
                 pf.Parameters = Nothing
                 ThisCode = cs.ItemData("GenericFieldDeclaration")
@@ -291,7 +291,7 @@ Partial Public Class CRCompiler
             pf.Parameters = CurrentParameter
             RetVal = pf.Replace(ThisCode.GetCode())
             CodeBuilder.Append(RetVal & LineFeed)
-            If CurrentField.AsExpression() = True Then
+            If CurrentField.AsExpression = True Then
                 CurrentParameter.Clear()
                 pf.Parameters = Nothing
                 ThisCode = cs.ItemData("GenericFieldProperties")
@@ -316,7 +316,7 @@ Partial Public Class CRCompiler
             pf.Parameters = CurrentParameter
             RetVal = pf.Replace(ThisCode.GetCode())
             CodeBuilder.Append(RetVal & LineFeed)
-            If CurrentField.AsExpression() = True Then
+            If CurrentField.AsExpression = True Then
                 CurrentParameter.Clear()
                 pf.Parameters = Nothing
                 ThisCode = cs.ItemData("GenericFieldInitialize")

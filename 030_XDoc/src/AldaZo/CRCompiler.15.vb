@@ -2,7 +2,7 @@ Imports System
 Imports System.Text 
 Imports XDoc.CRFs.CRStructure
 Imports XDoc.PelreTo.PelreToDataObjects
-Imports XDoc.LanraTor.LanraTor
+Imports LanraTor.LanraTor
 Imports XDoc.CRWizard.CRWizard
 Imports Infragistics.Win.UltraWinGrid
 Imports XDoc.CRHash.CRHash

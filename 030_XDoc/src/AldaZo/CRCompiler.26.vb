@@ -16,6 +16,11 @@ Namespace AldaZo
             Server = 1
         End Enum
 
+        'The index that CRFs FileStructure.MapDataTypeToIndex gives to text columns.
+        Public Enum eDataTypeIndex As Int32
+            iStringDataType = 0
+        End Enum
+
         '##########################################################################
         Public Function ReadTextFile(ByVal sFile As String) As String
 

@@ -1,4 +1,4 @@
-Imports XDoc.LanraTor.LanraTor
+Imports LanraTor.LanraTor
 Imports XDoc.CRFs.clsParseCRFileStructure
 Imports XDoc.CRFs
 Imports XDoc.LanraTor
@@ -36,8 +36,8 @@ Namespace AldaZo
             Dim tmpItemData As CRCodeItem 'Item from XDoc Library
             Dim CodeBlock As New StringBuilder 'Holds XDoc Code Snippet
             Dim FieldIndex As Integer 'Field Array Index
-            Dim FldItem As XDoc.CRFs.CRStructure.FileStructure 'Field structure
-            Dim FldItems As XDoc.CRFs.CRStructure.CRFileStructure 'Field structures
+            Dim FldItem As CRFs.CRStructure.FileStructure 'Field structure
+            Dim FldItems As CRFs.CRStructure.CRFileStructure 'Field structures
             Dim Is_DeleteOnKeyMatch As Boolean = False
             Dim NewLine As String = vbNewLine
             Dim SQLMain As New SQLBuilder(s)

@@ -1,6 +1,6 @@
 Imports XDoc.CRFs.CRStructure
 Imports XDoc.CRFs.CRData
-Imports XDoc.LanraTor.LanraTor
+Imports LanraTor.LanraTor
 Imports XDoc.PelreTo.PelreTo
 Imports XDoc.AldaZo.AldaZo
 

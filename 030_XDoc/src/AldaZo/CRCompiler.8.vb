@@ -3,7 +3,7 @@
 Imports XDoc.CRFs
 Imports XDoc.CRFs.CRStructure
 Imports XDoc.DralaVio
-Imports XDoc.LanraTor.LanraTor
+Imports LanraTor.LanraTor
 Imports XDoc.CRText
 Imports XDoc.CREvaluator
 Imports XDoc.CRHash

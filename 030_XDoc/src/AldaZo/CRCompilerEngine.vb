@@ -1,5 +1,5 @@
 Imports XDoc.AldaZo
-Imports XDoc.LanraTor.LanraTor
+Imports LanraTor.LanraTor
 Imports System.Text
 Imports ICSharpCode.SharpZipLib
 Imports ICSharpCode.SharpZipLib.Zip

@@ -46,7 +46,7 @@ Public Class Connections
             Me.ToCRObject = Nothing
         End Try
         Try
-            Me.IOType = info.GetValue("connIOType", GetType(XDoc.AldaZo.cLine.cIOTypes))
+            Me.IOType = info.GetValue("connIOType", GetType(Integer))
             Me.LineIOType = Me.IOType
         Catch exc As Exception
             Me.IOType = XDoc.AldaZo.cLine.cIOTypes.PrimaryInput

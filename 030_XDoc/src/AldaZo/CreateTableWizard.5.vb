@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports System.ComponentModel.IComponent
 Imports ActiproSoftware.SyntaxEditor
 
 Imports XDoc.CRFs
@@ -136,7 +135,7 @@ Partial Public Class CreateTableWizard
 
     Private Sub btnColumnOrdering_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnColumnOrdering.Click
         Dim DistCO As ColumnOrder
-		Dim fs As XDoc.CRFs.CRStructure.CRFileStructure
+		Dim fs As CRFs.CRStructure.CRFileStructure
 
 		' Nothing is shown when there is no file structure. The grid is updated only when the
 		' dialog reports Status True, so cancelling keeps the current column order.

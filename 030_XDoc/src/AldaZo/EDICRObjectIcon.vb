@@ -527,7 +527,7 @@ Namespace AldaZo
     End Property
 
     <Editor(GetType(UITypeSelectEDISchema), GetType(System.Drawing.Design.UITypeEditor)), _
-        XmlIgnore(), NotifyParentProperty(True), RefreshProperties(RefreshProperties.Repaint), _
+        XmlIgnore(), NotifyParentProperty(True), RefreshProperties(System.ComponentModel.RefreshProperties.Repaint), _
         Category("Data Settings"), Description("The full path to the EDI Schema file")> _
     Public Property EDISchema() As String
         Get

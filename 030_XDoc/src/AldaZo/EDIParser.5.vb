@@ -60,43 +60,6 @@ Namespace AldaZo
 Partial Public Class EDIParser
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-    Friend WithEvents txtEDIFilePath As System.Windows.Forms.TextBox
-    Friend WithEvents cboDelimiters As System.Windows.Forms.ComboBox
-    Friend WithEvents txtDelimiterOther As System.Windows.Forms.TextBox
-    Friend WithEvents txtEOLMarkerOther As System.Windows.Forms.TextBox
-    Friend WithEvents cboEOLMarker As System.Windows.Forms.ComboBox
-    Friend WithEvents sTree As System.Windows.Forms.TreeView
-    Friend WithEvents txtTextFile As System.Windows.Forms.TextBox
-    Friend WithEvents cboTextEOLMarker As System.Windows.Forms.ComboBox
-    Friend WithEvents cboTextDelimiter As System.Windows.Forms.ComboBox
-    Friend WithEvents txtTextDelimiterOther As System.Windows.Forms.TextBox
-    Friend WithEvents txtOutputFile As System.Windows.Forms.TextBox
-    Friend WithEvents txtSchemaFile As System.Windows.Forms.TextBox
-    Friend WithEvents lblWriteLine As System.Windows.Forms.Label
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
-    Friend WithEvents grdTextOutput As System.Windows.Forms.DataGrid
-#End Region
-
-    Private _message As EvmeLio.PelroDor.EvmeLio.Message
-    Private _currentSchemaPath As String
-
-    Private clickedNode As TreeNode
-
-    Private _AppName As String
-
-    Private m_Conn As PelreTo.PririRia.SmartConnection
-    Private m_ServerWaitTime As Integer
-
-    Private m_EDIInstance As EDICRObjectIcon
-
-    Private _jobPath As String
-    Private _appDomain As String
-    Private _jobName As String
-    Private _ediSchema As String
-
-    Public RunEngineAs As RunAsTypes
 
     Private Sub btnExecuteConversion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExecuteConversion.Click
         Dim bErr As Boolean = False
@@ -160,13 +123,13 @@ Partial Public Class EDIParser
 
             Select Case cboDelimiters.Text
                 Case "Tab"
-                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Tab
+                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Tab
                 Case "Space"
-                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Space
+                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Space
                 Case "Comma"
-                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Comma
+                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Comma
                 Case "Star"
-                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Star
+                    mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Star
                 Case "Other"
                     mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Other
                     mt.EDIDelimiterOther = CInt(txtDelimiterOther.Text)
@@ -183,11 +146,11 @@ Partial Public Class EDIParser
 
             Select Case cboTextDelimiter.Text
                 Case "Tab"
-                    mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes._Tab
+                    mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Tab
                 Case "Space"
-                    mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes._Space
+                    mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Space
                 Case "Comma"
-                    mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes._Comma
+                    mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Comma
                 Case "Other"
                     mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Other
                     mt.TextDelimiterOther = CInt(txtTextDelimiterOther.Text)
@@ -288,13 +251,13 @@ Partial Public Class EDIParser
 
                 Select Case cboDelimiters.Text
                     Case "Tab"
-                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Tab
+                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Tab
                     Case "Space"
-                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Space
+                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Space
                     Case "Comma"
-                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Comma
+                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Comma
                     Case "Star"
-                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes._Star
+                        mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Star
                     Case "Other"
                         mt.EDIDelimiter = EvmeLio.PelroDor.EvmeLio.EDITextParser.DelimiterTypes.Other
                         mt.EDIDelimiterOther = CInt(txtDelimiterOther.Text)
@@ -310,11 +273,11 @@ Partial Public Class EDIParser
 
                 Select Case cboTextDelimiter.Text
                     Case "Tab"
-                        mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes._Tab
+                        mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Tab
                     Case "Space"
-                        mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes._Space
+                        mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Space
                     Case "Comma"
-                        mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes._Comma
+                        mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Comma
                     Case "Other"
                         mt.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Other
                         mt.TextDelimiterOther = CInt(txtTextDelimiterOther.Text)

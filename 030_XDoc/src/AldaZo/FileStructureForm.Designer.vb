@@ -21,7 +21,6 @@ Partial Public Class FileStructureForm
   Private HelpPath As String
   Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
   Private VBKeywords As Hashtable
-  Private Const ISDISABLED As Integer = &H46
   Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
   Friend WithEvents tpColumnLayout As System.Windows.Forms.TabPage
   Friend WithEvents MainPanel As System.Windows.Forms.Panel

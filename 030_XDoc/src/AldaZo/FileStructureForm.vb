@@ -10,19 +10,7 @@ Namespace AldaZo
 Partial Public Class FileStructureForm
     Inherits System.Windows.Forms.Form
 
-#Region " Private Variables"
-    Private m_FsGrid As FsGrid
-    Private ptrCRObjectIcon As CRObjectIcon
-    ''' <summary>
-    ''' This field is shared by both paths in LoadTextBestGuess and holds the last structure
-    ''' assigned to the grid from there.
-    ''' </summary>
-    Private tmpFs As CRFs.CRStructure.CRFileStructure
-    Private LeavingViaButtons As Boolean
-#End Region
-
 #Region " Windows Form Designer generated code "
-    Private m_Return As Boolean
 
 
     ''' <summary>
@@ -36,8 +24,6 @@ Partial Public Class FileStructureForm
     End Property
 
 #End Region
-
-    Private m_RepositorySelectedItem As String
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim myFs As CRFs.CRStructure.CRFileStructure = Nothing
@@ -289,10 +275,6 @@ Partial Public Class FileStructureForm
         Me.Close()
     End Sub
 
-
-    Private MyConnection As PelreTo.PririRia.SmartConnection
-    Private ServerWaitTime As Integer
-    Private m_CurrentRoles As ArrayList
 
     Private Sub LoadFromRepository()
         Dim myDialog As FSMetaData = New FSMetaData(MyConnection, ServerWaitTime, Me.m_CurrentRoles, True)

@@ -392,13 +392,13 @@ Public Class MappingForm
 
                             For Each CCr In DirectCast(iJoin.Join.FileStructure, CRFileStructure)
 
-                                AList.Add(New LanraTor.TriggerListItem(CCr.AliasColumnName, CCr.MapDataTypeToIndex))
+                                AList.Add(New VISEditor.ValteTia.PopUpTypesList.TriggerListItem(CCr.AliasColumnName, CCr.MapDataTypeToIndex))
                             Next
 
                             ' Only inputs that show a join icon, meaning not the primary input,
                             ' offer the extra "Found" entry.
                             If iJoin.Join.HideJoin = False Then
-                                AList.Add(New LanraTor.TriggerListItem("Found", 3))
+                                AList.Add(New VISEditor.ValteTia.PopUpTypesList.TriggerListItem("Found", 3))
                             End If
 
 

@@ -875,7 +875,7 @@ Public Class RunSQLCRObjectIcon
     ''' </summary>
     Public Sub SetExternalMembers(ByRef pDoc As XDocument, ByVal pContainer As UserControl, ByRef ptrConn As PririRia.SmartConnection, ByVal WaitTime As Integer, _
                     ByVal LargeImageList As ImageList, ByVal SmallImageList As ImageList)
-        SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
+        MyBase.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
         MyConnection = ptrConn
         ServerWaitTime = WaitTime
     End Sub

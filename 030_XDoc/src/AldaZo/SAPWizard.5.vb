@@ -12,11 +12,6 @@ Namespace AldaZo
 Partial Public Class SAPWizard
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Shown with an information icon when an object has no selection parameters.
-    ''' </summary>
-    Public Const NoParamMsg As String = "This object does not contain any parameters." _
-    & ControlChars.NewLine & ControlChars.NewLine & "Note: This is not an error, just informational."
 
 
     ''' <summary>

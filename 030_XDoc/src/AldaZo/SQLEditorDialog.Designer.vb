@@ -2,7 +2,7 @@ Imports ActiproSoftware.SyntaxEditor
 Imports System.IO
 Namespace AldaZo
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Public Class SQLEditorDialog
+Partial Public Class SQLEditorDialog
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.

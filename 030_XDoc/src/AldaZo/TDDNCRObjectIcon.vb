@@ -227,7 +227,7 @@ Namespace AldaZo
                                     ByVal LargeImageList As System.Windows.Forms.ImageList, _
                                     ByVal SmallImageList As System.Windows.Forms.ImageList)
             '--Called when a new object is added to the canvas after "Paste" from the object bar
-            SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
+            MyBase.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
             ' The base overload runs first to attach document, container and images. The
             ' connection and wait time are then set, and the DML graphic is refreshed.
             MyConnection = ptrConn

@@ -1,4 +1,4 @@
-Imports XDoc.PelreTo.PririRia, System.IO, System.Xml, System.Xml.Serialization
+Imports PelreTo.PririRia, System.IO, System.Xml, System.Xml.Serialization
 Imports System.Drawing.Design, System.ComponentModel
 Imports System.Runtime.Serialization
 Imports System.Windows.Forms

@@ -320,7 +320,7 @@ Namespace AldaZo
                        ByVal LargeImageList As ImageList, ByVal SmallImageList As ImageList)
         ' UpdateDMLExists runs last because PreDML and PostDML may already hold values loaded from
         ' the document.
-        SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
+        MyBase.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
         MyConnection = (ptrConn)
         m_ServerWaitTime = (WaitTime)
         UpdateDMLExists()

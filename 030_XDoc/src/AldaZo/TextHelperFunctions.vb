@@ -67,7 +67,7 @@ Namespace AldaZo
                 Next
 
                 tmpTF.FileStructure = ctfs
-                tmpTF.Initialize(CRText.CRTextFiles.CRTextClass.InitTypes.Delimited)
+                tmpTF.Initialize(CRText.CRTextFiles.CRTextClass.InitTypes.ForRead)
 
 
                 dt = tmpTF.GetDataTable(WrapStrings)

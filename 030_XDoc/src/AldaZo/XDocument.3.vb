@@ -18,7 +18,6 @@ Partial Public Class XDocument
 
 #Region "declarations"
 
-    <XmlIgnore()> Private m_AdditionalIncludes As String
 
 #End Region
 
@@ -33,7 +32,7 @@ Partial Public Class XDocument
     ''' xmlCRDesign and its CRObjectArray, ConnectionArray and StickyNoteDefs must all be assigned
     ''' before this runs. For Each over Nothing throws NullReferenceException.
     ''' </summary>
-    Public Sub InitializeSerializedMembers() Implements System.Runtime.Serialization.ISerializable.InitializeSerializedMembers
+    Public Sub InitializeSerializedMembers()
 
         ' These collections are created only when missing. If they already exist, loaded items are
         ' appended to what they hold, so loading twice into the same document duplicates icons and

@@ -28,8 +28,6 @@ Namespace AldaZo
         '********************************************************
         '* Private member variable to flag document as modified
         '* or not modified.
-        <XmlIgnore()> _
-        Public m_DocChanged As Boolean
 
 #End Region
 

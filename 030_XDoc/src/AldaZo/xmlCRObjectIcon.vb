@@ -123,7 +123,7 @@ Namespace AldaZo
             ' without this key therefore opens with large icons.
             Try
                 m_ViewIconSize = New CRObjectIcon.CRObjectIconSize
-                m_ViewIconSize = CType(info.GetValue("m_ViewIconSize", GetType(CRObjectIcon.CRObjectIconSize)), CRObjectIcon.CRObjectIconSize)
+                m_ViewIconSize = CType(info.GetValue("m_ViewIconSize", GetType(Integer)), CRObjectIcon.CRObjectIconSize)
             Catch ex As Exception
                 m_ViewIconSize = CRObjectIcon.CRObjectIconSize.LargeIcons
             End Try
@@ -176,7 +176,7 @@ Namespace AldaZo
             ' document is therefore treated as a primary input until it is changed.
             Try
                 m_IOType = New CRObjectIcon.IOTypes
-                m_IOType = CType(info.GetValue("m_IOType", GetType(CRObjectIcon.IOTypes)), CRObjectIcon.IOTypes)
+                m_IOType = CType(info.GetValue("m_IOType", GetType(Integer)), CRObjectIcon.IOTypes)
             Catch ex As Exception
                 m_IOType = CRObjectIcon.IOTypes.PrimaryInput
             End Try
@@ -199,7 +199,7 @@ Namespace AldaZo
             ' value.
             Try
                 m_DataType = New CRObjectIcon.DataTypes
-                m_DataType = CType(info.GetValue("m_DataType", GetType(CRObjectIcon.DataTypes)), CRObjectIcon.DataTypes)
+                m_DataType = CType(info.GetValue("m_DataType", GetType(Integer)), CRObjectIcon.DataTypes)
             Catch ex As Exception
                 m_DataType = CRObjectIcon.DataTypes.PROV
             End Try

@@ -15,9 +15,9 @@ Namespace AldaZo
         Implements ISerializable
 
         Public m_Timeout As Integer
-        Public m_Runtime As XDoc.CRBase.RunSQLCRObjectIcon.RunSQLRuntimes
+        Public m_Runtime As XDoc.AldaZo.RunSQLCRObjectIcon.RunSQLRuntimes
         Public m_ExecutionOrder As Integer
-        Public m_DBType As XDoc.CRBase.RunSQLCRObjectIcon.RunSQLDBTypes
+        Public m_DBType As XDoc.AldaZo.RunSQLCRObjectIcon.RunSQLDBTypes
         Public m_DSNName As String
         Public m_UserName As String
         Public m_Password As String
@@ -26,7 +26,7 @@ Namespace AldaZo
         Public m_Catalog As String
         Public m_ConnectString As String
         Public m_OtherConnectStringParams As String
-        Public m_SQL As CRBase.SQLStatementCollection
+        Public m_SQL As XDoc.SQLStatementCollection
 
         ''' <summary>
         ''' Leaves every field at its type default, so m_SQL stays Nothing until assigned.
@@ -51,10 +51,10 @@ Namespace AldaZo
 
 
             Try
-                m_Runtime = info.GetValue("m_Runtime", GetType(XDoc.CRBase.RunSQLCRObjectIcon.RunSQLRuntimes))
+                m_Runtime = info.GetValue("m_Runtime", GetType(XDoc.AldaZo.RunSQLCRObjectIcon.RunSQLRuntimes))
             Catch ex As Exception
                 ' Without a saved value, the step runs before the job.
-                m_Runtime = CRBase.RunSQLCRObjectIcon.RunSQLRuntimes.BeforeJob
+                m_Runtime = AldaZo.RunSQLCRObjectIcon.RunSQLRuntimes.BeforeJob
             End Try
 
             Try
@@ -64,10 +64,10 @@ Namespace AldaZo
             End Try
 
             Try
-                m_DBType = info.GetValue("m_DBType", GetType(XDoc.CRBase.RunSQLCRObjectIcon.RunSQLDBTypes))
+                m_DBType = info.GetValue("m_DBType", GetType(XDoc.AldaZo.RunSQLCRObjectIcon.RunSQLDBTypes))
             Catch ex As Exception
                 ' Without a saved value, the step connects through ODBC.
-                m_DBType = CRBase.RunSQLCRObjectIcon.RunSQLDBTypes.Odbc
+                m_DBType = AldaZo.RunSQLCRObjectIcon.RunSQLDBTypes.Odbc
             End Try
 
             Try
@@ -121,12 +121,12 @@ Namespace AldaZo
             End Try
 
             Try
-                m_SQL = New XDoc.CRBase.SQLStatementCollection()
-                m_SQL = info.GetValue("m_SQL", GetType(XDoc.CRBase.SQLStatementCollection))
+                m_SQL = New XDoc.SQLStatementCollection()
+                m_SQL = info.GetValue("m_SQL", GetType(XDoc.SQLStatementCollection))
 
             Catch ex As Exception
                 ' A missing or unreadable entry gives an empty collection rather than Nothing.
-                m_SQL = New XDoc.CRBase.SQLStatementCollection()
+                m_SQL = New XDoc.SQLStatementCollection()
             End Try
 
 

@@ -3,7 +3,7 @@ Option Strict On
 
 Imports System.Runtime.Serialization
 
-Imports TextCRObjectIcon
+Imports XDoc.AldaZo.TextCRObjectIcon
 
 Namespace AldaZo
 

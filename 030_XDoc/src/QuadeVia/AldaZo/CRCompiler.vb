@@ -1,5 +1,5 @@
 Imports XDoc
-Namespace Global.QuadeVia.AldaZo
+Namespace AldaZo
 
 Partial Public Class CRCompiler
 
