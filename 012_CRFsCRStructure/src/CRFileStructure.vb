@@ -164,6 +164,7 @@ Public Class CRFileStructure
                 oFsClone.ShouldRead = oItem.ShouldRead
                 oFsClone.ShouldWrite = oItem.ShouldWrite
                 oFsClone.Tag = oItem.Tag
+                oFsClone.Ordinal = oItem.Ordinal
                 ' Inside the function, Clone names the result variable, so this adds to the
                 ' new collection, not to this one.
                 Clone.Add(oFsClone)
@@ -405,6 +406,46 @@ Public Class CRFileStructure
         Catch ex As Exception
 
         End Try
+
+    End Sub
+    ''' <summary>
+    ''' Upper-cases ActualColumnName, the name in the file or database, of every column. Aliases,
+    ''' which mappings and code refer to, stay as they are. A Nothing name is left Nothing.
+    ''' </summary>
+    Public Sub UpperCaseColumns()
+
+        For Each oItem As FileStructure In InnerList
+            If oItem.ActualColumnName IsNot Nothing Then
+                oItem.ActualColumnName = oItem.ActualColumnName.ToUpper
+            End If
+        Next
+
+    End Sub
+    ''' <summary>
+    ''' Lower-cases ActualColumnName of every column, as UpperCaseColumns does.
+    ''' </summary>
+    Public Sub LowerCaseColumns()
+
+        For Each oItem As FileStructure In InnerList
+            If oItem.ActualColumnName IsNot Nothing Then
+                oItem.ActualColumnName = oItem.ActualColumnName.ToLower
+            End If
+        Next
+
+    End Sub
+    ''' <summary>
+    ''' Sets FixSingleQuote ("Refactor Single Quote(s)" in the layout grid) on every text column
+    ''' (Char, String, Varchar), so the SQL written for them allows for embedded single quotes. Other
+    ''' columns keep their setting.
+    ''' </summary>
+    Public Sub RefactorAllStrings()
+
+        For Each oItem As FileStructure In InnerList
+            Select Case oItem.Datatype
+                Case "Char", "String", "Varchar"
+                    oItem.FixSingleQuote = True
+            End Select
+        Next
 
     End Sub
     ''' <summary>

@@ -25,6 +25,12 @@ Imports System.Data
     ''' </summary>
     Public FixSingleQuote As Boolean = False
 
+    ''' <summary>
+    ''' Place of the column in its source layout, counted from 1 by the field selector, which sorts
+    ''' the chosen columns back into source order with it. 0 when never numbered.
+    ''' </summary>
+    Public Ordinal As Integer = 0
+
     Sub New()
     End Sub
 
@@ -126,6 +132,12 @@ Imports System.Data
         Catch ex As System.Exception
             FixSingleQuote = False
         End Try
+
+        Try
+            Ordinal = info.GetInt32("Ordinal")
+        Catch ex As System.Exception
+            Ordinal = 0
+        End Try
     End Sub
 
 #Region " ISerializable methods & supporting mthdes "
@@ -220,6 +232,8 @@ Imports System.Data
             info.AddValue("FixSingleQuote", FixSingleQuote)
         End If
 
+        info.AddValue("Ordinal", Ordinal)
+
     End Sub
 
     ''' <summary>
@@ -242,6 +256,7 @@ Imports System.Data
         tmp.ShouldWrite = Me.ShouldWrite
         tmp.Tag = Me.Tag
         tmp.FixSingleQuote = Me.FixSingleQuote
+        tmp.Ordinal = Me.Ordinal
         Duplicate = tmp
     End Function
 
@@ -595,6 +610,35 @@ Imports System.Data
                 ret = "Binary"
             Case "System.Single"
                 ret = "Double"
+        End Select
+        Return ret
+    End Function
+
+    ''' <summary>
+    ''' SapType is an SAP type as the connector names it: an RFC type (CHAR, INT, BCD, ...), a
+    ''' dictionary type (NUMC, DATS, CURR, ...) or an ABAP type letter (C, I, P, ...), matched
+    ''' after trimming and without regard to case. Numeric text (NUM, NUMC, N) keeps its leading
+    ''' zeros as String, and TIME, which no layout type holds, is String too. Unlisted types,
+    ''' tables and structures give String, the type the other SAP values are read as.
+    ''' </summary>
+    Function MapDataTypeFromSAP(ByVal SapType As String) As String
+        Dim ret As String = "String"
+        If SapType Is Nothing Then Return ret
+        Select Case SapType.Trim.ToUpper()
+            Case "CHAR", "C", "LANG", "UNIT", "CUKY", "CLNT"
+                ret = "Char"
+            Case "DATE", "DATS", "D"
+                ret = "DateTime"
+            Case "BCD", "P", "DEC", "CURR", "QUAN"
+                ret = "Decimal"
+            Case "FLOAT", "F", "FLTP"
+                ret = "Double"
+            Case "INT", "I", "INT4"
+                ret = "Integer"
+            Case "INT1", "INT2"
+                ret = "SmallInt"
+            Case "BYTE", "X", "XSTRING", "RAW", "RAWSTRING"
+                ret = "Binary"
         End Select
         Return ret
     End Function

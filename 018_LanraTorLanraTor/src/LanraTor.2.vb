@@ -674,6 +674,7 @@ Public Class CRJobStatistics
         notstarted = Ready
         errored = Aborted
         completed = Finished
+        [partial] = Stopped
     End Enum
 
     <XmlAttribute("JobName")> Public JobName As String

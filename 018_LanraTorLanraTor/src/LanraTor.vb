@@ -1088,6 +1088,29 @@ Public Class CRParametersCollection
         Next
         Return RetVal
     End Function
+
+    ''' <summary>
+    ''' Swaps the named parameter (as IndexOf(pName) finds it) with the one before it. An unknown
+    ''' name or the first parameter leaves the order as it is.
+    ''' </summary>
+    Public Sub MoveUp(ByVal pName As String)
+        Dim idx As Integer = IndexOf(pName)
+        If idx < 1 Then Exit Sub
+        Dim p As Object = InnerList.Item(idx)
+        InnerList.Item(idx) = InnerList.Item(idx - 1)
+        InnerList.Item(idx - 1) = p
+    End Sub
+    ''' <summary>
+    ''' Swaps the named parameter with the one after it. An unknown name or the last parameter
+    ''' leaves the order as it is.
+    ''' </summary>
+    Public Sub MoveDown(ByVal pName As String)
+        Dim idx As Integer = IndexOf(pName)
+        If idx < 0 OrElse idx >= InnerList.Count - 1 Then Exit Sub
+        Dim p As Object = InnerList.Item(idx)
+        InnerList.Item(idx) = InnerList.Item(idx + 1)
+        InnerList.Item(idx + 1) = p
+    End Sub
 #End Region
 
 

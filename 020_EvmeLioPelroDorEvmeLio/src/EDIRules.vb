@@ -131,8 +131,12 @@
 
 
         For Each e As Element In Me.Elements
-            retVal.Elements.Add(New Element(e.name, e.elementID, e.position, e.mappedColumnName, _
-            e.lineNumber, e.dataType, e.size, e.writeflag, e.clearvalue, e.clearonsegment))
+            Dim ne As New Element(e.name, e.elementID, e.position, e.mappedColumnName, _
+            e.lineNumber, e.dataType, e.size, e.writeflag, e.clearvalue, e.clearonsegment)
+            ne.OutputIfFlag = e.OutputIfFlag
+            ne.IfPosition = e.IfPosition
+            ne.IfEquals = e.IfEquals
+            retVal.Elements.Add(ne)
         Next
 
         Return retVal
@@ -373,6 +377,13 @@ End Class
     <System.Xml.Serialization.XmlAttribute("clearvalue")> Public clearvalue As Boolean = False
     <System.Xml.Serialization.XmlAttribute("clearonsegment")> Public clearonsegment As String = ""
     ''' <summary>
+    ''' When set, the element's value is mapped to its column only if the token at IfPosition of the
+    ''' same line equals IfEquals (see MessageTransformer).
+    ''' </summary>
+    <System.Xml.Serialization.XmlAttribute("OutputIfFlag")> Public OutputIfFlag As Boolean = False
+    <System.Xml.Serialization.XmlAttribute("IfPosition")> Public IfPosition As Integer = 0
+    <System.Xml.Serialization.XmlAttribute("IfEquals")> Public IfEquals As String = ""
+    ''' <summary>
     ''' Parsed data for the current segment; never saved.
     ''' </summary>
     <System.Xml.Serialization.XmlIgnore()> Public value As String
@@ -477,6 +488,21 @@ End Class
         Catch e As Exception
             Me.clearonsegment = ""
         End Try
+        Try
+            Me.OutputIfFlag = info.GetValue("OutputIfFlag", GetType(Boolean))
+        Catch e As Exception
+            Me.OutputIfFlag = False
+        End Try
+        Try
+            Me.IfPosition = info.GetValue("IfPosition", GetType(Integer))
+        Catch e As Exception
+            Me.IfPosition = 0
+        End Try
+        Try
+            Me.IfEquals = info.GetString("IfEquals")
+        Catch e As Exception
+            Me.IfEquals = ""
+        End Try
     End Sub
 
     Public Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
@@ -490,6 +516,9 @@ End Class
         info.AddValue("writeflag", Me.writeflag)
         info.AddValue("clearvalue", Me.clearvalue)
         info.AddValue("clearonsegment", Me.clearonsegment)
+        info.AddValue("OutputIfFlag", Me.OutputIfFlag)
+        info.AddValue("IfPosition", Me.IfPosition)
+        info.AddValue("IfEquals", Me.IfEquals)
 
     End Sub
 #End Region

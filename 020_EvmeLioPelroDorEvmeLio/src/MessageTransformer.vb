@@ -400,8 +400,14 @@ Public Class MessageTransformer
                         ' short segment that lacks its write element therefore produces no output
                         ' line.
                         If telt.position <= lastinput.GetUpperBound(0) Then
+                            ' With OutputIfFlag set, the value is mapped only when the token at
+                            ' IfPosition equals IfEquals; a line too short for IfPosition maps
+                            ' nothing. The writeflag below is not affected.
                             If Not telt.mappedColumnName Is Nothing _
-                            AndAlso (telt.mappedColumnName.Trim <> "") Then
+                            AndAlso (telt.mappedColumnName.Trim <> "") _
+                            AndAlso (Not telt.OutputIfFlag _
+                                OrElse (telt.IfPosition >= 0 AndAlso telt.IfPosition <= lastinput.GetUpperBound(0) _
+                                    AndAlso lastinput(telt.IfPosition) = telt.IfEquals)) Then
                                 tr.SetValue(telt.mappedColumnName, ValidateValue(telt.dataType, lastinput(telt.position)))
                             End If
                             ' The row is written after this element's value is set, so the line
@@ -898,4 +904,28 @@ Public Class Segments
     Public Sub Remove(ByVal Item As Segment)
         MyBase.InnerList.Remove(Item)
     End Sub
+
+    ''' <summary>
+    ''' Swaps the segment with the one before it. False, with nothing moved, when it is the first
+    ''' or not in this collection.
+    ''' </summary>
+    Public Function MoveUp(ByVal Item As Segment) As Boolean
+        Dim i As Integer = MyBase.InnerList.IndexOf(Item)
+        If i < 1 Then Return False
+        MyBase.InnerList.Item(i) = MyBase.InnerList.Item(i - 1)
+        MyBase.InnerList.Item(i - 1) = Item
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Swaps the segment with the one after it. False, with nothing moved, when it is the last or
+    ''' not in this collection.
+    ''' </summary>
+    Public Function MoveDown(ByVal Item As Segment) As Boolean
+        Dim i As Integer = MyBase.InnerList.IndexOf(Item)
+        If i < 0 OrElse i >= MyBase.InnerList.Count - 1 Then Return False
+        MyBase.InnerList.Item(i) = MyBase.InnerList.Item(i + 1)
+        MyBase.InnerList.Item(i + 1) = Item
+        Return True
+    End Function
 End Class

@@ -861,6 +861,8 @@ Public Class CRSecurityCheck
         NO_ACCESS = No
         aOK = Yes
         CanDesignIn = Yes
+        HasAccess = Yes
+        AccessDenied = No
     End Enum
 
     Public urData As ArrayList

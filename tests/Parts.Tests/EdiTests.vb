@@ -32,6 +32,47 @@ Public Class EdiTests
     End Sub
 
     <Fact>
+    Public Sub ConditionalElementIsMappedOnlyWhenItsTokenMatches()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "edi" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim msg As New Message With {.name = "Order"}
+        Dim party As New Segment("Party", "N1")
+        Dim shipTo As New Element("Name", "N102", 2, "ShipTo", 0, "String", 10, True, False, "")
+        shipTo.OutputIfFlag = True
+        shipTo.IfPosition = 1
+        shipTo.IfEquals = "ST"
+        party.Elements.Add(shipTo)
+        msg.Segments.Add(party)
+        msg.Serialize(IO.Path.Combine(dir, "schema.xml"))
+        File.WriteAllText(IO.Path.Combine(dir, "in.edi"), "N1*ST*Acme~N1*BT*Bills~")
+
+        Dim t As New MessageTransformer(IO.Path.Combine(dir, "schema.xml"), IO.Path.Combine(dir, "in.edi"), IO.Path.Combine(dir, "out.txt"))
+        t.EDIDelimiter = EDITextParser.DelimiterTypes.Star
+        t.EDIEOLMarker = EDITextParser.EOLMarkers.Other
+        t.EDIEOLMarkerOther = AscW("~"c)
+        Assert.True(t.RunConversion(), t.LastError)
+        Dim lines As String() = File.ReadAllLines(IO.Path.Combine(dir, "out.txt"))
+        Directory.Delete(dir, True)
+        Assert.Equal(2, lines.Length)
+        Assert.Contains("Acme", lines(1))
+        Assert.DoesNotContain("Bills", lines(1))
+    End Sub
+
+    <Fact>
+    Public Sub SegmentsMoveWithinTheirListButNotPastItsEnds()
+        Dim segs As New Segments
+        Dim a As New Segment("A", "AA"), b As New Segment("B", "BB")
+        segs.Add(a)
+        segs.Add(b)
+        Assert.False(segs.MoveUp(a))
+        Assert.False(segs.MoveDown(b))
+        Assert.True(segs.MoveUp(b))
+        Assert.Same(b, segs(0))
+        Assert.True(segs.MoveDown(b))
+        Assert.Same(a, segs(0))
+    End Sub
+
+    <Fact>
     Public Sub MissingEdiFileIsReported()
         Dim t As New MessageTransformer(IO.Path.GetTempFileName(), "/nonexistent/in.edi", IO.Path.GetTempFileName())
         Assert.False(t.RunConversion())
