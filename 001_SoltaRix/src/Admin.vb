@@ -213,7 +213,6 @@ Public Class Admin
             End If
 
             dlg = New XDoc.AldaZo.CodeStoreAdmin(Globals.MyConnection, timeout, Globals.MyCurrentRoles)
-            dlg.SetCorLib(Globals.corlib)
             dlg.ShowDialog()
         Catch e As Exception
         End Try

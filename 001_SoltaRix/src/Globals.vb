@@ -28,6 +28,16 @@ Public Module Globals
   Public Const EXPIRED_VERSION As Int16 = 50
   Public Const INVALID_VERSION As Int16 = 60
   Public Const HOME_VERSION As Int16 = 70
+  ' The serial-key dialog's names for the codes above; a trial key reads as InvalidSerialNumber.
+  Public Enum CoreClientCaps As Int16
+    soltaRixCapEnterprise = ENT_VERSION
+    soltaRixCapProfessional = PRO_VERSION
+    soltaRixCapPersonal = PERS_VERSION
+    soltaRixCapInvalidSerialNumber = TRIAL_VERSION
+    soltaRixCapEvalExpired = EXPIRED_VERSION
+    soltaRixCapInvalid = INVALID_VERSION
+    soltaRixCapHome = HOME_VERSION
+  End Enum
 
   ''' <summary>
   ''' No two of the menu and toolbar ids below share a value. The free values in this range are 9,
@@ -445,13 +455,13 @@ Public Module Globals
               ' ioInput objects go into KeyObjColl, which is documented under "Input" further
               ' down. Connections with any other IOType are ignored.
               Select Case cn.IOType
-                Case cLine.cIOTypes.ioOutput
+                Case cLine.cIOTypes.Output
                   'Add this to the output list
                   OutputObjColl.Add(FromCRObj)
-                Case cLine.cIOTypes.ioInput
+                Case cLine.cIOTypes.PrimaryInput
                   'Add this to the input list
                   KeyObjColl.Add(FromCRObj)
-                Case cLine.cIOTypes.ioReference
+                Case cLine.cIOTypes.Reference
                   'Add this to the reference list
                   ReferenceObjColl.Add(FromCRObj)
               End Select
@@ -737,15 +747,15 @@ Public Module Globals
     ' Database-like types share one block. It holds comments, connection details, the extras for
     ' inputs and outputs, DML code, BCP options, FTP details and the column layout, in that order.
     If ((s.DataType = CRObjectIcon.DataTypes.ACCESS) _
-    Or (s.DataType = CRObjectIcon.DataTypes.DB2) _
-    Or (s.DataType = CRObjectIcon.DataTypes.SQLSERVER) _
+    Or (s.DataType = CRObjectIcon.DataTypes.DB2DOTNET) _
+    Or (s.DataType = CRObjectIcon.DataTypes.MSSQLBulk) _
     Or (s.DataType = CRObjectIcon.DataTypes.OLEDB) _
-    Or (s.DataType = CRObjectIcon.DataTypes.ORACLE) _
+    Or (s.DataType = CRObjectIcon.DataTypes.OraBulk) _
     Or (s.DataType = CRObjectIcon.DataTypes.ODBC) _
     Or (s.DataType = CRObjectIcon.DataTypes.DBSWITCH) _
     Or (s.DataType = CRObjectIcon.DataTypes.ODPNET) _
-    Or (s.DataType = CRObjectIcon.DataTypes.SQLSERVER) _
-    Or (s.DataType = CRObjectIcon.DataTypes.BCP)) Then
+    Or (s.DataType = CRObjectIcon.DataTypes.MSSQLBulk) _
+    Or (s.DataType = CRObjectIcon.DataTypes.SQLBULK)) Then
       ' Comments must not be Nothing here. The same applies to every Trim call on a late-bound
       ' property in this function that is not guarded by a Nothing test.
       If objDBSwitch.Comments.Trim <> "" Then
@@ -860,7 +870,7 @@ Public Module Globals
         ToReturn = ToReturn & "    <td><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" & _
             objDBSwitch.Action.ToString & "</font></td>" & sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
-        If s.DataType <> CRObjectIcon.DataTypes.BCP Then
+        If s.DataType <> CRObjectIcon.DataTypes.SQLBULK Then
           ToReturn = ToReturn & "  <tr> "
           ToReturn = ToReturn & "    <td><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">RowsPerTransaction: </font></td>" & sEOL
           ToReturn = ToReturn & "    <td><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" & _
@@ -888,7 +898,7 @@ Public Module Globals
 
       ' Inputs show their select statement. BCP inputs have none.
       If ObjectType = "Input" Then
-        If s.DataType <> CRObjectIcon.DataTypes.BCP Then
+        If s.DataType <> CRObjectIcon.DataTypes.SQLBULK Then
           Dim sSQLSelect As String
           sSQLSelect = objDBSwitch.SQLSelect
           ToReturn = ToReturn & "  <tr> " & sEOL
@@ -901,7 +911,7 @@ Public Module Globals
 
       ' Pre-DML and post-DML code is shown for every non-BCP object, whatever role it has in the
       ' join.
-      If s.DataType <> CRObjectIcon.DataTypes.BCP Then
+      If s.DataType <> CRObjectIcon.DataTypes.SQLBULK Then
         If objDBSwitch.PreDML.Trim <> "" Then
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn & "    <td colspan=""2""><font color=""#000000"" size=""3"" face=""Arial, Helvetica, sans-serif"">" & _
@@ -928,7 +938,7 @@ Public Module Globals
 
       ' BCP objects always write every bulk option listed below, so each of these properties must
       ' exist on the BCP icon class.
-      If s.DataType = CRObjectIcon.DataTypes.BCP Then
+      If s.DataType = CRObjectIcon.DataTypes.SQLBULK Then
 
 
         ToReturn = ToReturn & "  <tr> " & sEOL
@@ -1053,7 +1063,7 @@ Public Module Globals
 
     ' For FILE objects, Filename and Path are tested for Nothing before Trim is called. Comments
     ' is not tested.
-    If s.DataType = CRObjectIcon.DataTypes.FILE Then
+    If s.DataType = CRObjectIcon.DataTypes.Text Then
       If objDBSwitch.Comments.Trim <> "" Then
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn & "    <td colspan=""2""><font color=""#000000"" size=""3"" face=""Arial, Helvetica, sans-serif"">" & _
@@ -1134,7 +1144,7 @@ Public Module Globals
 
     ' Comments, Description and DescriptiveName are each shown as a block when they are not blank.
     ' After them come the owner and path settings, then FTP details, then the layout.
-    If s.DataType = CRObjectIcon.DataTypes.PERFORMANCEBOOK Then
+    If s.DataType = CRObjectIcon.DataTypes.PERFBOOK Then
       If objDBSwitch.Comments.Trim <> "" Then
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn & "    <td colspan=""2""><font color=""#000000"" size=""3"" face=""Arial, Helvetica, sans-serif"">" & _
@@ -1254,7 +1264,7 @@ Public Module Globals
     End If
 
     'JOB
-    If s.DataType = CRObjectIcon.DataTypes.JOB Then
+    If s.DataType = CRObjectIcon.DataTypes.BATCHJOB Then
       If objDBSwitch.Comments.Trim <> "" Then
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn & "    <td colspan=""2""><font color=""#000000"" size=""3"" face=""Arial, Helvetica, sans-serif"">" & _
@@ -1299,7 +1309,7 @@ Public Module Globals
     End If
 
     'EXTERNAL
-    If s.DataType = CRObjectIcon.DataTypes.EXTERNAL Then
+    If s.DataType = CRObjectIcon.DataTypes.BATCH Then
       If objDBSwitch.Comments.Trim <> "" Then
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn & "    <td colspan=""2""><font color=""#000000"" size=""3"" face=""Arial, Helvetica, sans-serif"">" & _
@@ -1424,7 +1434,7 @@ Public Module Globals
 
     ' Execution objects show the wait type, command, arguments, execute flag, execution order and
     ' timeout.
-    If s.DataType = CRObjectIcon.DataTypes.EXECUTE Then
+    If s.DataType = CRObjectIcon.DataTypes.PrePostJob Then
 
       If objDBSwitch.Comments.Trim <> "" Then
         ToReturn = ToReturn & "  <tr> " & sEOL
@@ -1843,7 +1853,7 @@ Public Module Globals
     bToReturn = False
 
     Try
-      uriQ = New Uri("http://www.vendor.example/sitename.html")
+      uriQ = New Uri(If(System.Configuration.ConfigurationSettings.AppSettings("SoltaRix.Globals.WebCheck"), "http://www.vendor.example/sitename.html"))
       r_Quest = CType(HttpWebRequest.Create(uriQ), HttpWebRequest)
       r_Quest.AllowAutoRedirect = True
       r_Quest.MaximumAutomaticRedirections = 10

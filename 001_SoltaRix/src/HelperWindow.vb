@@ -74,7 +74,7 @@ Public Class HelperWindow
 
             Dim TheNode As TreeNode
             Dim TheBaseNode As TreeNode
-            Dim MRU As LanraTor.LanraTor.VISMRU
+            Dim MRU As VISMRU
             MRU = VISMRU.MRUObject
             If Not (MRU Is Nothing) Then
                 ' Nodes(0) is the "Last 5 job designs" branch. The designer's Job1 to Job5
@@ -183,15 +183,8 @@ Public Class HelperWindow
             If theTreeNode.ImageIndex = 2 Then
                 Dim TheProc As LanraTor.LanraTor.CRProcess
                 If theTreeNode.Text = "Help System" Then
-                    Try
-                        ' A missing or unopenable VISHelp.chm is ignored by the empty Catch.
-                        Dim aForm As New Form
-                        aForm.CreateControl()
-                        aForm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
-
-                        Help.ShowHelp(aForm, ThePath & "VISHelp.chm", HelpNavigator.TableOfContents)
-                    Catch ex As Exception
-                    End Try
+                    ' A missing or unopenable VISHelp.chm is ignored by llHelp_Click's empty Catch.
+                    llHelp_Click(sender, e)
                 End If
                 If theTreeNode.Text = "Vendor Website" Then
                     'open HTML references

@@ -145,7 +145,7 @@ Public Class LogViewer
                         ColorIndex = 0
                 End Select
 
-                Dim NewRow As New ListViewItem(RowData.LogEventID, ColorIndex)
+                Dim NewRow As New ListViewItem(CStr(RowData.LogEventID), ColorIndex)
                 ' Without this, the row's own style overrides the per-column colours set below and
                 ' the Type column loses its severity colour.
                 NewRow.UseItemStyleForSubItems = False

@@ -36,14 +36,14 @@ Partial Public Class MainForm
             If ValidateDesigner() = False Then Exit Sub
 
             ' Validate and Activate ToolBars to Active Designer's states
-            If Me.fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.ETL Then
+            If Me.fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.ETLJob Then
                 ' Whichever order these run in, if group 0 was selected then group 2 ends up
                 ' selected.
                 TurnOffSequenceObjects()
                 TurnOnETLObjects()
                 SystemConfiguration()
             End If
-            If Me.fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.Sequence Then
+            If Me.fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                 TurnOnSequenceObjects()
                 TurnOffETLObjects()
                 SystemConfiguration()

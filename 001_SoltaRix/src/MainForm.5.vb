@@ -178,17 +178,16 @@ Partial Public Class MainForm
 
                 Me.fDesigner_Activated(Me.fDesigner)
 
-                If Not corlib Is Nothing Then Me.fDesigner.XDoc.SetCorLib(corlib)
 
                 ' Licensed features: a scheme that is Off clears the flag and any other state
                 ' sets it. Without ClientSchemes or the scheme, the document keeps its own
                 ' value.
-                If Not (Me.ClientSchemes Is Nothing) Then
+                If Not (ClientSchemes Is Nothing) Then
                     Dim myScheme As VISScheme
                     myScheme = Nothing
-                    myScheme = Me.ClientSchemes.GetScheme("METADATA")
+                    myScheme = ClientSchemes.GetScheme("METADATA")
                     If Not (myScheme Is Nothing) Then
-                        If myScheme.OnOff = XDocument.SchemeStates.Off Then
+                        If myScheme.OnOff = VISScheme.OnOffModes.Off Then
                             Me.fDesigner.XDoc.HasMetadataCapability = False
                         Else
                             Me.fDesigner.XDoc.HasMetadataCapability = True
@@ -196,12 +195,12 @@ Partial Public Class MainForm
                     End If
                 End If
 
-                If Not (Me.ClientSchemes Is Nothing) Then
+                If Not (ClientSchemes Is Nothing) Then
                     Dim myScheme As VISScheme
                     myScheme = Nothing
-                    myScheme = Me.ClientSchemes.GetScheme("BATCHSQL")
+                    myScheme = ClientSchemes.GetScheme("BATCHSQL")
                     If Not (myScheme Is Nothing) Then
-                        If myScheme.OnOff = XDocument.SchemeStates.Off Then
+                        If myScheme.OnOff = VISScheme.OnOffModes.Off Then
                             Me.fDesigner.XDoc.HasBatchSQLCapability = False
                         Else
                             Me.fDesigner.XDoc.HasBatchSQLCapability = True
@@ -406,9 +405,9 @@ Partial Public Class MainForm
 
                 ' Any job type other than JobSequence is labelled as an ETL job design.
                 Select Case fDesigner.XDoc.JobType
-                    Case XDoc.AldaZo.XDocument.JobTypes.DesignJob
+                    Case XDoc.AldaZo.XDocument.JobTypes.ETLJob
                         ajobtype = " [ETL Job Design]"
-                    Case XDoc.AldaZo.XDocument.JobTypes.JobSequence
+                    Case XDoc.AldaZo.XDocument.JobTypes.BatchProcess
                         ajobtype = " [Job Sequence]"
                     Case Else
                         ajobtype = " [ETL Job Design]"
@@ -428,15 +427,14 @@ Partial Public Class MainForm
                 fDesigner.XDoc.CurrentDBBuilderLocation = CurrentDBBuilderLocation
                 fDesigner.XDoc.CurrentDBWatermarkLocation = CurrentDBWatermarkLocation
 
-                If Not corlib Is Nothing Then Me.fDesigner.XDoc.SetCorLib(corlib)
 
                 ' Same licensing rule as when opening from a file.
-                If Not (Me.ClientSchemes Is Nothing) Then
+                If Not (ClientSchemes Is Nothing) Then
                     Dim myScheme As VISScheme
                     myScheme = Nothing
-                    myScheme = Me.ClientSchemes.GetScheme("METADATA")
+                    myScheme = ClientSchemes.GetScheme("METADATA")
                     If Not (myScheme Is Nothing) Then
-                        If myScheme.OnOff = XDocument.SchemeStates.Off Then
+                        If myScheme.OnOff = VISScheme.OnOffModes.Off Then
                             Me.fDesigner.XDoc.HasMetadataCapability = False
                         Else
                             Me.fDesigner.XDoc.HasMetadataCapability = True
@@ -444,12 +442,12 @@ Partial Public Class MainForm
                     End If
                 End If
 
-                If Not (Me.ClientSchemes Is Nothing) Then
+                If Not (ClientSchemes Is Nothing) Then
                     Dim myScheme As VISScheme
                     myScheme = Nothing
-                    myScheme = Me.ClientSchemes.GetScheme("BATCHSQL")
+                    myScheme = ClientSchemes.GetScheme("BATCHSQL")
                     If Not (myScheme Is Nothing) Then
-                        If myScheme.OnOff = XDocument.SchemeStates.Off Then
+                        If myScheme.OnOff = VISScheme.OnOffModes.Off Then
                             Me.fDesigner.XDoc.HasBatchSQLCapability = False
                         Else
                             Me.fDesigner.XDoc.HasBatchSQLCapability = True
@@ -496,9 +494,9 @@ Partial Public Class MainForm
                 fDesigner.xDoc.Filename = sFileName
                 Dim ajobtype As String
                 Select Case fDesigner.XDoc.JobType
-                    Case XDoc.AldaZo.XDocument.JobTypes.DesignJob
+                    Case XDoc.AldaZo.XDocument.JobTypes.ETLJob
                         ajobtype = " [ETL Job Design]"
-                    Case XDoc.AldaZo.XDocument.JobTypes.JobSequence
+                    Case XDoc.AldaZo.XDocument.JobTypes.BatchProcess
                         ajobtype = " [Job Sequence]"
                     Case Else
                         ajobtype = " [ETL Job Design]"
@@ -550,26 +548,25 @@ Partial Public Class MainForm
                 fDesigner.xDoc.JobType = eJobType
                 Me.fDesigner_Activated(Me.fDesigner)
                 Select Case fDesigner.XDoc.JobType
-                    Case XDoc.AldaZo.XDocument.JobTypes.DesignJob
+                    Case XDoc.AldaZo.XDocument.JobTypes.ETLJob
                         ajobtype = " [ETL Job Design]"
-                    Case XDoc.AldaZo.XDocument.JobTypes.JobSequence
+                    Case XDoc.AldaZo.XDocument.JobTypes.BatchProcess
                         ajobtype = " [Job Sequence]"
                     Case Else
                         ajobtype = " [ETL Job Design]"
                 End Select
                 Me.fDesigner.Text = "Untitled" & ajobtype
 
-                If Not corlib Is Nothing Then Me.fDesigner.XDoc.SetCorLib(corlib)
 
                 SetupGridMenu(Me.fDesigner.XDoc.GridSize)
 
                 ' Same licensing rule as when opening a document.
-                If Not (Me.ClientSchemes Is Nothing) Then
+                If Not (ClientSchemes Is Nothing) Then
                     Dim myScheme As VISScheme
                     myScheme = Nothing
-                    myScheme = Me.ClientSchemes.GetScheme("METADATA")
+                    myScheme = ClientSchemes.GetScheme("METADATA")
                     If Not (myScheme Is Nothing) Then
-                        If myScheme.OnOff = XDocument.SchemeStates.Off Then
+                        If myScheme.OnOff = VISScheme.OnOffModes.Off Then
                             Me.fDesigner.XDoc.HasMetadataCapability = False
                         Else
                             Me.fDesigner.XDoc.HasMetadataCapability = True
@@ -577,12 +574,12 @@ Partial Public Class MainForm
                     End If
                 End If
 
-                If Not (Me.ClientSchemes Is Nothing) Then
+                If Not (ClientSchemes Is Nothing) Then
                     Dim myScheme As VISScheme
                     myScheme = Nothing
-                    myScheme = Me.ClientSchemes.GetScheme("BATCHSQL")
+                    myScheme = ClientSchemes.GetScheme("BATCHSQL")
                     If Not (myScheme Is Nothing) Then
-                        If myScheme.OnOff = XDocument.SchemeStates.Off Then
+                        If myScheme.OnOff = VISScheme.OnOffModes.Off Then
                             Me.fDesigner.XDoc.HasBatchSQLCapability = False
                         Else
                             Me.fDesigner.XDoc.HasBatchSQLCapability = True

@@ -22,7 +22,6 @@ Imports VIS.VISUtils
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Property fDesigner As XFormDoc
 
     ''' <summary>
     ''' Sends the active design to the server without blocking. The reply is handled later in
@@ -76,7 +75,7 @@ Partial Public Class MainForm
                     XMLPath = fDesigner.xDoc.Filename
                     appdomain = fDesigner.xDoc.AppDomain
                     designname = fDesigner.xDoc.DesignName
-                    If fDesigner.xDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.Batch Then
+                    If fDesigner.xDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                         sJobType = "Batch"
                     Else
                         sJobType = "Job"
@@ -98,7 +97,7 @@ Partial Public Class MainForm
                         SaveAsDesignName = fDesigner.xDoc.DesignName
                         SaveAsAppDomain = fDesigner.xDoc.AppDomain
                     End If
-                    oServer.DialogType = ServerFileOpenSave.ServerFileDialogTypes.Saving
+                    oServer.DialogType = ServerFileOpenSave.ServerFileDialogTypes.Save
                     oServer.ShowDialog()
                     If oServer.Status Then
                         XMLPath = oServer.SelectedPath
@@ -303,7 +302,7 @@ Partial Public Class MainForm
                     XMLPath = fDesigner.xDoc.Filename
                     appdomain = fDesigner.xDoc.AppDomain
                     designname = fDesigner.xDoc.DesignName
-                    If fDesigner.xDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.Batch Then
+                    If fDesigner.xDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                         sJobType = "Batch"
                     Else
                         sJobType = "Job"
@@ -315,7 +314,7 @@ Partial Public Class MainForm
                 If designname = "Untitled" Or appdomain = "" Or _
                                            designname = "" Or sType = SaveType.SaveAs Then
 
-                    oServer.DialogType = ServerFileOpenSave.ServerFileDialogTypes.Saving
+                    oServer.DialogType = ServerFileOpenSave.ServerFileDialogTypes.Save
                     oServer.ShowDialog()
                     If oServer.Status Then
                         XMLPath = oServer.SelectedPath
@@ -573,7 +572,7 @@ Partial Public Class MainForm
             oFileDialog = New XDoc.AldaZo.ServerFileOpenSave(MyConnection, MyCurrentRoles)
             isLoaded = False
 
-            oFileDialog.DialogType = XDoc.AldaZo.ServerFileOpenSave.ServerFileDialogTypes.Opening
+            oFileDialog.DialogType = XDoc.AldaZo.ServerFileOpenSave.ServerFileDialogTypes.Open
             If DesignPath Is Nothing Then
                 DesignPath = ""
             End If

@@ -109,8 +109,6 @@ Partial Public Class MainForm
   Private Sub PreCompileValidation()
 
     Dim form As PelreTo.PririRia.CRSendAndWaitForm
-    Dim BCF As XDoc.AldaZo.AldaZoControl.BlockingConstraint_FormData
-    Dim JobInfo As LanraTor.LanraTor.JobInfo
     Dim ConditionResult As Boolean
     Dim cv As XDoc.AldaZo.CompilerValidation = Nothing
 
@@ -121,7 +119,7 @@ Partial Public Class MainForm
         MsgBox(NO_CONNECTION_MESSAGE, vbOKOnly + vbInformation, "ValtaTec Integration Studio")
       Else
         If ValidateDesigner() Then
-          cv = New XDoc.AldaZo.CompilerValidation(CompilerValidation.ValidationTypes.Run_All, fDesigner.XDoc, AppDomains, MyConnection, ServerWaitTime)
+          cv = New XDoc.AldaZo.CompilerValidation(CompilerValidation.ValidationTypes.PreCompile, fDesigner.XDoc, AppDomains, MyConnection, ServerWaitTime)
           ' This method only shows the validation dialog; nothing is generated or uploaded here.
           cv.PreValidateOnly = True
           cv.ShowDialog()
@@ -204,7 +202,7 @@ Partial Public Class MainForm
       ' False when there is no designer.
       If ValidateDesigner() Then
         fDesigner.Activate()
-        If fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.SEQUENCE Then
+        If fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
           MsgBox("Sequence jobs cannot be compiled to a Component because they are dependent on the ValtaTec Integration Studio Server being available.", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, "Compiler Message")
           Exit Sub
         End If
@@ -321,15 +319,10 @@ Partial Public Class MainForm
   Private Function CompileCode(ByVal AsEXE As Boolean, ByRef ReturnJobWorld As CRJobWorld) As Boolean
 
     Dim form As CRSendAndWaitForm
-    Dim BCF As BlockingConstraint_FormData
-    Dim JobInfo As JobInfo
     Dim ConditionResult As Boolean
     Dim Compiler As CRCompiler
     Dim Code As String
     Dim VBFileName As String
-    Dim ColumnMap As XDocColumnMap
-    Dim Combine As CombineMail
-    Dim EL As DesignerEventArguments
     Dim Cancel As Boolean
     Dim fp As New ForTestingOutput
     Dim TempPath As String
@@ -419,7 +412,7 @@ Partial Public Class MainForm
 
         Cursor = Cursors.Default
 
-        cv = New CompilerValidation(CompilerValidation.ValidationTypes.Run_All, fDesigner.XDoc, AppDomains, MyConnection, ServerWaitTime)
+        cv = New CompilerValidation(CompilerValidation.ValidationTypes.PreCompile, fDesigner.XDoc, AppDomains, MyConnection, ServerWaitTime)
         cv.ShowDialog()
 
         If Not cv.Status Then
@@ -455,9 +448,9 @@ Partial Public Class MainForm
         End If
 
         If AsEXE Then
-          Status = Compiler.GenerateCode(TempPath & fDesigner.XDoc.DesignName & ".vb", cipath & "CRCodeStore.xml", CRCompiler.CodeTypes.Exe, adPath)
+          Status = Compiler.GenerateCode(TempPath & fDesigner.XDoc.DesignName & ".vb", cipath & "CRCodeStore.xml", CRCompiler.CodeTypes.AsEXE, adPath)
         Else
-          Status = Compiler.GenerateCode(TempPath & fDesigner.XDoc.DesignName & ".vb", cipath & "CRCodeStore.xml", CRCompiler.CodeTypes.Dll, adPath)
+          Status = Compiler.GenerateCode(TempPath & fDesigner.XDoc.DesignName & ".vb", cipath & "CRCodeStore.xml", CRCompiler.CodeTypes.AsDLL, adPath)
         End If
 
         ' The Feedback handler is removed on both the failure path and the success path below.
@@ -504,7 +497,7 @@ Partial Public Class MainForm
           UCO.FilePath = jw.VBFileName
           UCO.CompileAsEXE = AsEXE
           ' Sequence jobs are uploaded with JobType "Batch", all others as "Job".
-          If fDesigner.XDoc.JobType = XDocument.JobTypes.SEQUENCE Then
+          If fDesigner.XDoc.JobType = XDocument.JobTypes.BatchProcess Then
             UCO.JobType = "Batch"
           Else
             UCO.JobType = "Job"
@@ -645,9 +638,6 @@ Partial Public Class MainForm
     Dim Compiler As CRCompiler
     Dim Code As String
     Dim VBFileName As String
-    Dim ColumnMap As XDocColumnMap
-    Dim Combine As CombineMail
-    Dim EL As DesignerEventArguments
     Dim Cancel As Boolean
     Dim TempPath As String
     Dim CompiledFilePath As String
@@ -729,7 +719,7 @@ Partial Public Class MainForm
 
           Cursor = Cursors.Default
 
-          cv = New CompilerValidation(CompilerValidation.ValidationTypes.Run_All, fDesigner.XDoc, AppDomains, MyConnection, ServerWaitTime)
+          cv = New CompilerValidation(CompilerValidation.ValidationTypes.PreCompile, fDesigner.XDoc, AppDomains, MyConnection, ServerWaitTime)
           cv.ShowDialog()
 
           If Not cv.Status Then
@@ -759,7 +749,7 @@ Partial Public Class MainForm
 
           ' Output is written straight to the chosen file, not through the Temp folder, so nothing
           ' is uploaded or deleted afterwards.
-          Status = Compiler.GenerateCode(sfd.FileName, CompilerPath & "CRCodeStore.xml", CRCompiler.CodeTypes.Dll, adPath)
+          Status = Compiler.GenerateCode(sfd.FileName, CompilerPath & "CRCodeStore.xml", CRCompiler.CodeTypes.AsDLL, adPath)
           If Not Status Then
             MsgBox(Compiler.ErrorString)
           Else

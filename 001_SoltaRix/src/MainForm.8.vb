@@ -27,7 +27,7 @@ Partial Public Class MainForm
                     ' busy.
                     Application.DoEvents()
                 Else
-                    m_Progress = New XDoc.AldaZo.CoolProgressHost
+                    m_Progress = New ProgressHost
                     m_Progress.TopMost = True
                     m_Progress.TopLevel = False
                     ' TopLevel is False so the host can be added as a child control of the active
@@ -86,7 +86,7 @@ Partial Public Class MainForm
                 ' Sequence jobs return icon objects directly, plus an error list that is appended
                 ' after a blank line. Standard jobs return tags that must be matched back to
                 ' icons.
-                If fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.Sequence Then
+                If fDesigner.XDoc.JobType = XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                     errorList = New ArrayList
                     pathList = compiler.BuildExecutionPathForSequence(errorList)
                     msg = "Execution Path will be: " & crlf
@@ -159,8 +159,6 @@ Partial Public Class MainForm
         Dim addImports As XDoc.AldaZo.AdditionalImports
         Try
             addImports = New XDoc.AldaZo.AdditionalImports(MyConnection, ServerWaitTime)
-            ' The core library must be set before the dialog is shown so the dialog can use it.
-            addImports.SetCorLib(corlib)
             addImports.ShowDialog()
         Catch ex As Exception
             MsgBox(ProcessException(ex, "Designer->BuildImports"), MsgBoxStyle.Exclamation, "Unexpected Error")
@@ -192,9 +190,9 @@ Partial Public Class MainForm
             ' no Case, including WindowWindows, does nothing.
             Select Case e.Tool.Key
                 Case "FileNew", "tbNew"
-                    NewDesign(XDoc.AldaZo.XDocument.JobTypes.Standard)
+                    NewDesign(XDoc.AldaZo.XDocument.JobTypes.ETLJob)
                 Case "FileNewSequenceJob"
-                    NewDesign(XDoc.AldaZo.XDocument.JobTypes.Sequence)
+                    NewDesign(XDoc.AldaZo.XDocument.JobTypes.BatchProcess)
                 Case "FileOpen", "tbOpen"
                     OpenDesign("")
                 Case "FileSave", "tbSave"
@@ -218,7 +216,7 @@ Partial Public Class MainForm
                 Case "EDISchemaBuilder"
                     ViewEDISchemaBuilder()
                 Case "ViewProperties", "tbProperties"
-                    ShowProperties()
+                    mnuProperties_Click(sender, e)
                 Case "StartupWindow"
                     ViewHelperWindow()
                 Case "ViewToolbar", "tbShowToolbar"
@@ -473,7 +471,7 @@ Partial Public Class MainForm
         End If
         Try
             Dim doc As Object = Nothing
-            frmEDIParser = New EDIParser(doc, XDoc.AldaZo.EDIParser.RunAsTypes.Client, MyConnection, ServerWaitTime)
+            frmEDIParser = New EDIParser(doc, XDoc.AldaZo.EDIParser.RunAsTypes.AsLocal, MyConnection, ServerWaitTime)
 
             ' The last-used file paths round-trip through the dialog so the next opening starts
             ' where the user left off.

@@ -196,7 +196,7 @@ Partial Public Class MainForm
             ' that HelperWindow. Any exception here is discarded without a message.
             Select Case retSel
                 Case 1  'Make new design
-                    NewDesign(XDoc.AldaZo.XDocument.JobTypes.mUser)
+                    NewDesign(XDoc.AldaZo.XDocument.JobTypes.ETLJob)
                 Case 2  'Open design
                     OpenDesign("")
                 Case 3  'view meta data
@@ -415,7 +415,7 @@ Partial Public Class MainForm
             End If
 
             f = New ServerFileOpenSave(MyConnection, MyCurrentRoles)
-            f.DialogType = ServerFileOpenSave.ServerFileDialogTypes.SelectDirectory
+            f.DialogType = ServerFileOpenSave.ServerFileDialogTypes.Open
             f.HeaderText = "Packages all files for a selected Job into a single file for transport to another computer"
             f.ShowDialog()
             If f.Status Then
@@ -543,7 +543,7 @@ Partial Public Class MainForm
                 myStream = filePackager.ReadFileIntoMemoryStream(openFileDialog.FileName)
                 If Not myStream Is Nothing Then
                     f = New ServerFileOpenSave(MyConnection, MyCurrentRoles)
-                    f.DialogType = ServerFileOpenSave.ServerFileDialogTypes.WriteFile
+                    f.DialogType = ServerFileOpenSave.ServerFileDialogTypes.Save
                     f.HeaderText = "Select or enter a job name and location to save this package to"
 
                     ' When the package names its job, that name is locked in the save dialog, so

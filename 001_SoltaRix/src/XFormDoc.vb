@@ -147,7 +147,7 @@ Public Class XFormDoc
             bFont = New Font(Font.FontFamily, 16, FontStyle.Bold)
             myBrush = New SolidBrush(Color.LightGray)
 
-            If Me.XDoc.JobType = Global.XDoc.AldaZo.XDocument.JobTypes.JobSequence Then
+            If Me.XDoc.JobType = Global.XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                 Me.offScreenDC.DrawString("Job Sequence", bFont, myBrush, 5, 5)
             Else
                 Me.offScreenDC.DrawString("ETL Job Design", bFont, myBrush, 5, 5)
@@ -230,7 +230,6 @@ Public Class XFormDoc
                 End If
             End If
             Dim frm As New XDoc.AldaZo.CodeStoreAdmin(Globals.MyConnection, Globals.ServerWaitTime, Globals.MyCurrentRoles)
-            frm.SetCorLib(XDoc.GetCorLib)
             frm.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.Message, 0, "Error")
@@ -306,16 +305,16 @@ Public Class XFormDoc
                 If myLine.InHotSpot(mx, my) Then
                     myLine.ShowGrabHandles = True
                     If XDoc.JobType = 1 Then
-                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.JobSequencerStrategy)
+                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForBatch)
                     Else
-                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ETLStrategy)
+                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForJob)
                     End If
                 Else
                     myLine.ShowGrabHandles = False
                     If XDoc.JobType = 1 Then
-                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.JobSequencerStrategy)
+                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForBatch)
                     Else
-                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ETLStrategy)
+                        myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForJob)
                     End If
                 End If
             Next
@@ -503,7 +502,7 @@ Public Class XFormDoc
                                     ' A join-input connector also registered a join file structure
                                     ' on its source icon. That structure is dropped here before
                                     ' the connector goes.
-                                    If connType = Global.XDoc.AldaZo.cLine.cIOTypes.cJoinInput Then
+                                    If connType = Global.XDoc.AldaZo.cLine.cIOTypes.Reference Then
                                         Dim item As XDoc.AldaZo.CRObjectIcon = Me.XDoc.CRObjectArray.ItemData(FromObj)
                                         If Not item Is Nothing Then
                                             item.RemoveJoinFileStructure(ToObj)
@@ -531,10 +530,10 @@ Public Class XFormDoc
                                 Try
                                     ' In a job sequence, a Batch, Exec, FTP, Mail or DataBeacon
                                     ' icon at either end that is no longer connected has its run
-                                    ' condition reset to Failure. For each type only one icon is
+                                    ' condition reset to a stand-alone one (Mail: when the job aborts; the others: before the job). For each type only one icon is
                                     ' checked, and the source end wins when both ends are of that
                                     ' type.
-                                    If XDoc.JobType = Global.XDoc.AldaZo.XDocument.JobTypes.JobSequence Then
+                                    If XDoc.JobType = Global.XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                                         toObjIcon = Me.XDoc.CRObjectArray.ItemData(ToObj)
                                         fromObjIcon = Me.XDoc.CRObjectArray.ItemData(FromObj)
                                         If TypeOf fromObjIcon Is XDoc.AldaZo.BatchCRObjectIcon _
@@ -550,7 +549,7 @@ Public Class XFormDoc
                                                 Dim bIsConnected As Boolean = False
                                                 bIsConnected = icon.IsConnected
                                                 If bIsConnected = False Then
-                                                    CType(icon, XDoc.AldaZo.BatchCRObjectIcon).RunWhen = Global.XDoc.AldaZo.BatchCRObjectIcon.BatchSendWhenTypes.Failure
+                                                    CType(icon, XDoc.AldaZo.BatchCRObjectIcon).RunWhen = Global.XDoc.AldaZo.BatchCRObjectIcon.BatchSendWhenTypes.JobStarts
                                                 End If
                                             End If
                                         End If
@@ -567,7 +566,7 @@ Public Class XFormDoc
                                                 Dim bIsConnected As Boolean = False
                                                 bIsConnected = icon.IsConnected
                                                 If bIsConnected = False Then
-                                                    CType(icon, XDoc.AldaZo.ExecCRObjectIcon).Execute = Global.XDoc.AldaZo.ExecCRObjectIcon.ExecRuntimes.Failure
+                                                    CType(icon, XDoc.AldaZo.ExecCRObjectIcon).Execute = Global.XDoc.AldaZo.ExecCRObjectIcon.ExecRuntimes.BeforeJob
                                                 End If
                                             End If
                                         End If
@@ -584,7 +583,7 @@ Public Class XFormDoc
                                                 Dim bIsConnected As Boolean = False
                                                 bIsConnected = icon.IsConnected
                                                 If bIsConnected = False Then
-                                                    CType(icon, XDoc.AldaZo.FTPCRObjectIcon).Execute = Global.XDoc.AldaZo.FTPCRObjectIcon.FTPRuntimes.Failure
+                                                    CType(icon, XDoc.AldaZo.FTPCRObjectIcon).Execute = Global.XDoc.AldaZo.FTPCRObjectIcon.FTPRuntimes.BeforeJob
                                                 End If
                                             End If
                                         End If
@@ -601,7 +600,7 @@ Public Class XFormDoc
                                                 Dim bIsConnected As Boolean = False
                                                 bIsConnected = icon.IsConnected
                                                 If bIsConnected = False Then
-                                                    CType(icon, XDoc.AldaZo.MailCRObjectIcon).SendWhen = Global.XDoc.AldaZo.MailCRObjectIcon.MailSendWhenTypes.Failure
+                                                    CType(icon, XDoc.AldaZo.MailCRObjectIcon).SendWhen = Global.XDoc.AldaZo.MailCRObjectIcon.MailSendWhenTypes.JobAborts
                                                 End If
                                             End If
                                         End If
@@ -618,7 +617,7 @@ Public Class XFormDoc
                                                 Dim bIsConnected As Boolean = False
                                                 bIsConnected = icon.IsConnected
                                                 If bIsConnected = False Then
-                                                    CType(icon, XDoc.AldaZo.DataBeaconCRObjectIcon).Execute = Global.XDoc.AldaZo.DataBeaconCRObjectIcon.DataBeaconRuntimes.Failure
+                                                    CType(icon, XDoc.AldaZo.DataBeaconCRObjectIcon).Execute = Global.XDoc.AldaZo.DataBeaconCRObjectIcon.DataBeaconRuntimes.BeforeJob
                                                 End If
                                             End If
                                         End If
