@@ -298,7 +298,7 @@ Partial Public Class MainForm
 
 
             ' Cancelling the logon dialog ends the whole process with End, not just this method.
-            Dim fLoginForm As New Logon(ServerIPAddress, CurrentUsername, ServerPort, ServerWaitTime)
+            Dim fLoginForm As New XDoc.Logon(ServerIPAddress, CurrentUsername, ServerPort, ServerWaitTime)
 
             fLoginForm.ShowDialog()
             If fLoginForm.ReturnValue = False Then

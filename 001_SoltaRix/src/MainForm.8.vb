@@ -27,7 +27,7 @@ Partial Public Class MainForm
                     ' busy.
                     Application.DoEvents()
                 Else
-                    m_Progress = New ProgressHost
+                    m_Progress = New XDoc.AldaZo.CoolProgressHost
                     m_Progress.TopMost = True
                     m_Progress.TopLevel = False
                     ' TopLevel is False so the host can be added as a child control of the active

@@ -104,7 +104,7 @@ Partial Public Class MainForm
     Private m_Reconnecting As Boolean
     Private m_CurrentItem As String
 
-    Private m_Progress As ProgressHost
+    Private m_Progress As XDoc.AldaZo.CoolProgressHost
     Private fJobControl As JobControlForm
     Private m_ForceReconnect As Boolean
     Private m_NumSignonTries As Short

@@ -78,7 +78,7 @@ Namespace AldaZo
 		End Try
 		
 		Try
-			m_OleDbEncoding = CType(info.GetValue("m_OleDbEncoding", GetType(OLEDBCRObjectIcon.OleDbEncodingTypes)), OLEDBCRObjectIcon.OleDbEncodingTypes)
+			m_OleDbEncoding = CType(info.GetValue("m_OleDbEncoding", GetType(Integer)), OLEDBCRObjectIcon.OleDbEncodingTypes)
 		Catch ex As Exception
 			m_OleDbEncoding = OLEDBCRObjectIcon.OleDbEncodingTypes.Default
 		End Try
@@ -127,13 +127,13 @@ Namespace AldaZo
 		End Try
 		
 		Try
-			m_Action = CType(info.GetValue("m_Action", GetType(OLEDBCRObjectIcon.OleDbActions)), OLEDBCRObjectIcon.OleDbActions)
+			m_Action = CType(info.GetValue("m_Action", GetType(Integer)), OLEDBCRObjectIcon.OleDbActions)
 		Catch ex As Exception
 			m_Action = OLEDBCRObjectIcon.OleDbActions.None
 		End Try
 		
 		Try
-			m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(OLEDBCRObjectIcon.OleDbSQLGenerate)), OLEDBCRObjectIcon.OleDbSQLGenerate)
+			m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(Integer)), OLEDBCRObjectIcon.OleDbSQLGenerate)
 		Catch ex As Exception
 			m_GenerateSQL = OLEDBCRObjectIcon.OleDbSQLGenerate.Yes
 		End Try
@@ -183,13 +183,13 @@ Namespace AldaZo
 		End Try
 		
 		Try
-			m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(OLEDBCRObjectIcon.OleDbPrePostActions)), OLEDBCRObjectIcon.OleDbPrePostActions)
+			m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), OLEDBCRObjectIcon.OleDbPrePostActions)
 		Catch ex As Exception
 			m_OnPreDMLFailure = OLEDBCRObjectIcon.OleDbPrePostActions.AbortJob
 		End Try
 		
 		Try
-			m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(OLEDBCRObjectIcon.OleDbPrePostActions)), OLEDBCRObjectIcon.OleDbPrePostActions)
+			m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), OLEDBCRObjectIcon.OleDbPrePostActions)
 		Catch ex As Exception
 			m_OnPostDMLFailure = OLEDBCRObjectIcon.OleDbPrePostActions.AbortJob
 		End Try

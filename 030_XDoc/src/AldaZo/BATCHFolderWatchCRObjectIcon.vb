@@ -581,13 +581,13 @@ End Class
 			m_DeleteFileAfterProcessed = False
 		End Try
 		Try
-			m_LoopUntil = CType(info.GetValue("m_LoopUntil", GetType(BATCHFolderWatchCRObjectIcon.LoopControlOptions)), BATCHFolderWatchCRObjectIcon.LoopControlOptions)
+			m_LoopUntil = CType(info.GetValue("m_LoopUntil", GetType(Integer)), BATCHFolderWatchCRObjectIcon.LoopControlOptions)
 		Catch ex As Exception
 			m_LoopUntil = BATCHFolderWatchCRObjectIcon.LoopControlOptions.FileIsFound
 		End Try
 
 		Try
-			m_IncludeSubFolders = CType(info.GetValue("m_IncludeSubFolders", GetType(BATCHFolderWatchCRObjectIcon.SearchSubFolderOptions)), BATCHFolderWatchCRObjectIcon.SearchSubFolderOptions)
+			m_IncludeSubFolders = CType(info.GetValue("m_IncludeSubFolders", GetType(Integer)), BATCHFolderWatchCRObjectIcon.SearchSubFolderOptions)
 		Catch ex As Exception
 			m_IncludeSubFolders = BATCHFolderWatchCRObjectIcon.SearchSubFolderOptions.No
 		End Try

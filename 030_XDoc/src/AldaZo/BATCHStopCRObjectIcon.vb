@@ -223,7 +223,7 @@ Public Class xmlStopCRObject
 
 	Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
 		Try
-			m_StopStatusAs = CType(info.GetValue("m_StopStatusAs", GetType(BATCHStopCRObjectIcon.StopStatusTypes)), BATCHStopCRObjectIcon.StopStatusTypes)
+			m_StopStatusAs = CType(info.GetValue("m_StopStatusAs", GetType(Integer)), BATCHStopCRObjectIcon.StopStatusTypes)
 		Catch ex As Exception
 			' A missing or unreadable entry falls back to CurrentStatus, matching the icon
 			' default.

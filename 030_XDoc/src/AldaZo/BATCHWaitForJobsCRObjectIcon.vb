@@ -331,7 +331,7 @@ Public Class xmlWaitForJobsCRObject
 			m_SelectedJobs = Nothing
 		End Try
 		Try
-			m_OnAbortEvent = CType(info.GetValue("m_OnAbortEvent", GetType(BATCHWaitForJobsCRObjectIcon.WaitForJobsOnAbortTypes)), BATCHWaitForJobsCRObjectIcon.WaitForJobsOnAbortTypes)
+			m_OnAbortEvent = CType(info.GetValue("m_OnAbortEvent", GetType(Integer)), BATCHWaitForJobsCRObjectIcon.WaitForJobsOnAbortTypes)
 		Catch ex As Exception
 			m_OnAbortEvent = BATCHWaitForJobsCRObjectIcon.WaitForJobsOnAbortTypes.AbortJob
 		End Try

@@ -9,6 +9,8 @@ Namespace AldaZo
         Public Enum CodeTypes As Int32
             AsEXE = 0
             AsDLL = 1
+            Exe = AsEXE
+            Dll = AsDLL
         End Enum
 
         Public Enum InstanceLocations As Int32

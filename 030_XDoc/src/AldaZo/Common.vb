@@ -48,12 +48,12 @@ Namespace AldaZo
                 m_AppDomainPath = ""
             End Try
             Try
-                m_WaitType = CType(info.GetValue("m_WaitType", GetType(BATCHJobCRObjectIcon.BatchJobWaitTypes)), BATCHJobCRObjectIcon.BatchJobWaitTypes)
+                m_WaitType = CType(info.GetValue("m_WaitType", GetType(Integer)), BATCHJobCRObjectIcon.BatchJobWaitTypes)
             Catch ex As Exception
                 m_WaitType = BATCHJobCRObjectIcon.BatchJobWaitTypes.RunWait
             End Try
             Try
-                m_OnAbortEvent = CType(info.GetValue("m_OnAbortEvent", GetType(BATCHJobCRObjectIcon.BatchJobOnAbortTypes)), BATCHJobCRObjectIcon.BatchJobOnAbortTypes)
+                m_OnAbortEvent = CType(info.GetValue("m_OnAbortEvent", GetType(Integer)), BATCHJobCRObjectIcon.BatchJobOnAbortTypes)
             Catch ex As Exception
                 m_OnAbortEvent = BATCHJobCRObjectIcon.BatchJobOnAbortTypes.AbortJob
             End Try

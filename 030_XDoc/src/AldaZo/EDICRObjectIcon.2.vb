@@ -103,7 +103,7 @@ Public Class xmlEDICRObjectIcon : Implements ISerializable
             m_TextOutputPath = Nothing
         End Try
         Try
-            m_EDIEOLMarker = CType(info.GetValue("m_EDIEOLMarker", GetType(EDICRObjectIcon.EDIEOLMarkers)), EDICRObjectIcon.EDIEOLMarkers)
+            m_EDIEOLMarker = CType(info.GetValue("m_EDIEOLMarker", GetType(Integer)), EDICRObjectIcon.EDIEOLMarkers)
         Catch ex As Exception
             m_EDIEOLMarker = EDICRObjectIcon.EDIEOLMarkers.DOS
         End Try
@@ -114,7 +114,7 @@ Public Class xmlEDICRObjectIcon : Implements ISerializable
         End Try
 
         Try
-            m_EDIDelimiterType = CType(info.GetValue("m_EDIDelimiterType", GetType(EDICRObjectIcon.EDIDelimiterTypes)), EDICRObjectIcon.EDIDelimiterTypes)
+            m_EDIDelimiterType = CType(info.GetValue("m_EDIDelimiterType", GetType(Integer)), EDICRObjectIcon.EDIDelimiterTypes)
         Catch ex As Exception
             m_EDIDelimiterType = EDICRObjectIcon.EDIDelimiterTypes.Star
         End Try
@@ -124,12 +124,12 @@ Public Class xmlEDICRObjectIcon : Implements ISerializable
             m_EDIDelimiterTypeOther = 0
         End Try
         Try
-            m_TextEOLMarker = CType(info.GetValue("m_TextEOLMarker", GetType(EDICRObjectIcon.TextEOLMarkers)), EDICRObjectIcon.TextEOLMarkers)
+            m_TextEOLMarker = CType(info.GetValue("m_TextEOLMarker", GetType(Integer)), EDICRObjectIcon.TextEOLMarkers)
         Catch ex As Exception
             m_TextEOLMarker = EDICRObjectIcon.TextEOLMarkers.DOS
         End Try
         Try
-            m_TextDelimiterType = CType(info.GetValue("m_TextDelimiterType", GetType(EDICRObjectIcon.TextDelimiterTypes)), EDICRObjectIcon.TextDelimiterTypes)
+            m_TextDelimiterType = CType(info.GetValue("m_TextDelimiterType", GetType(Integer)), EDICRObjectIcon.TextDelimiterTypes)
         Catch ex As Exception
             ' A missing value falls back to Tab, while a new EDICRObjectIcon starts with Comma.
             m_TextDelimiterType = EDICRObjectIcon.TextDelimiterTypes.Tab

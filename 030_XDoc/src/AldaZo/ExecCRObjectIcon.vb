@@ -521,7 +521,7 @@ Public Class xmlExecCRObject
         End Try
 
         Try
-            m_Runtime = CType(info.GetValue("m_Runtime", GetType(ExecCRObjectIcon.ExecRuntimes)), ExecCRObjectIcon.ExecRuntimes)
+            m_Runtime = CType(info.GetValue("m_Runtime", GetType(Integer)), ExecCRObjectIcon.ExecRuntimes)
         Catch Exc As Exception
             m_Runtime = ExecCRObjectIcon.ExecRuntimes.BeforeJob
         End Try

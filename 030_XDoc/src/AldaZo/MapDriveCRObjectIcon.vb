@@ -407,13 +407,13 @@ Namespace AldaZo
             End Try
 
             Try
-                m_OnFailureAction = info.GetValue("m_OnFailureAction", GetType(MapDriveCRObjectIcon.OnFailureActions))
+                m_OnFailureAction = info.GetValue("m_OnFailureAction", GetType(Integer))
             Catch ex As Exception
                 m_OnFailureAction = MapDriveCRObjectIcon.OnFailureActions.AbortJob
             End Try
 
             Try
-                m_OnDriveAlreadyMapped = info.GetValue("m_OnDriveAlreadyMapped", GetType(MapDriveCRObjectIcon.OnFailureActions))
+                m_OnDriveAlreadyMapped = info.GetValue("m_OnDriveAlreadyMapped", GetType(Integer))
             Catch ex As Exception
                 m_OnDriveAlreadyMapped = MapDriveCRObjectIcon.OnFailureActions.AbortJob
             End Try

@@ -805,7 +805,7 @@ End Class
         End Try
 
         Try
-            m_LoadType = CType(info.GetValue("m_LoadType", GetType(ORCLCRObjectIcon.ORCLLoadTypes)), ORCLCRObjectIcon.ORCLLoadTypes)
+            m_LoadType = CType(info.GetValue("m_LoadType", GetType(Integer)), ORCLCRObjectIcon.ORCLLoadTypes)
         Catch ex As Exception
             m_LoadType = ORCLCRObjectIcon.ORCLLoadTypes.APPEND
         End Try
@@ -823,7 +823,7 @@ End Class
         End Try
 
         Try
-            m_TerminatedBy = CType(info.GetValue("m_TerminatedBy", GetType(ORCLCRObjectIcon.ORCLDelimiters)), ORCLCRObjectIcon.ORCLDelimiters)
+            m_TerminatedBy = CType(info.GetValue("m_TerminatedBy", GetType(Integer)), ORCLCRObjectIcon.ORCLDelimiters)
         Catch ex As Exception
             m_TerminatedBy = ORCLCRObjectIcon.ORCLDelimiters.Comma
         End Try
@@ -853,7 +853,7 @@ End Class
         End Try
 
         Try
-            m_EOLMarker = CType(info.GetValue("m_EOLMarker", GetType(ORCLCRObjectIcon.ORCLEOLMarkers)), ORCLCRObjectIcon.ORCLEOLMarkers)
+            m_EOLMarker = CType(info.GetValue("m_EOLMarker", GetType(Integer)), ORCLCRObjectIcon.ORCLEOLMarkers)
         Catch ex As Exception
             m_EOLMarker = ORCLCRObjectIcon.ORCLEOLMarkers.DOS
         End Try

@@ -834,7 +834,7 @@ Public Class xmlPerfBookCRObjectIcon
         Try
             ' The action is written as an Integer. If reading it back as the enum fails, the catch
             ' sets ClearThenInsert, which is the only value the enum has.
-            m_Action = CType(info.GetValue("m_Action", GetType(PerfBookCRObjectIcon.PERFBOOKActions)), PerfBookCRObjectIcon.PERFBOOKActions)
+            m_Action = CType(info.GetValue("m_Action", GetType(Integer)), PerfBookCRObjectIcon.PERFBOOKActions)
         Catch ex As Exception
             m_Action = PerfBookCRObjectIcon.PERFBOOKActions.ClearThenInsert
         End Try

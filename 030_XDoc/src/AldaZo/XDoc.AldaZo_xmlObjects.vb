@@ -116,13 +116,13 @@ Namespace AldaZo
         End Try
         Try
             ' If this entry cannot be read, the step aborts the job on a pre-DML failure.
-            m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(DB2SPCRObjectIcon.DB2SPPrePostActions)), DB2SPCRObjectIcon.DB2SPPrePostActions)
+            m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), DB2SPCRObjectIcon.DB2SPPrePostActions)
         Catch ex As Exception
             m_OnPreDMLFailure = DB2SPCRObjectIcon.DB2SPPrePostActions.AbortJob
         End Try
         Try
             ' If this entry cannot be read, the step aborts the job on a post-DML failure.
-            m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(DB2SPCRObjectIcon.DB2SPPrePostActions)), DB2SPCRObjectIcon.DB2SPPrePostActions)
+            m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), DB2SPCRObjectIcon.DB2SPPrePostActions)
         Catch ex As Exception
             m_OnPostDMLFailure = DB2SPCRObjectIcon.DB2SPPrePostActions.AbortJob
         End Try
@@ -132,7 +132,7 @@ Namespace AldaZo
             m_CommandTimeout = 0
         End Try
         Try
-            m_Execute = CType(info.GetValue("m_Execute", GetType(DB2SPCRObjectIcon.DB2SPExecute)), DB2SPCRObjectIcon.DB2SPExecute)
+            m_Execute = CType(info.GetValue("m_Execute", GetType(Integer)), DB2SPCRObjectIcon.DB2SPExecute)
         Catch ex As Exception
             ' If this entry cannot be read, the step runs before the job.
             m_Execute = DB2SPCRObjectIcon.DB2SPExecute.BeforeJob

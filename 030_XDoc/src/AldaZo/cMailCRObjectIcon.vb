@@ -788,13 +788,13 @@ Public Class xmlMailCRObject
         End Try
 
         Try
-            m_MemoType = CType(CInt(info.GetValue("m_MemoType", GetType(MailFormat))), MailFormat)
+            m_MemoType = CType(CInt(info.GetValue("m_MemoType", GetType(Integer))), MailFormat)
         Catch ex As Exception
             m_MemoType = MailFormat.Text
         End Try
 
         Try
-            m_Priority = CType(CInt(info.GetValue("m_Priority", GetType(MailPriority))), MailPriority)
+            m_Priority = CType(CInt(info.GetValue("m_Priority", GetType(Integer))), MailPriority)
         Catch ex As Exception
             m_Priority = MailPriority.Normal
         End Try

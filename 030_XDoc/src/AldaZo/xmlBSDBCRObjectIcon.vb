@@ -68,7 +68,7 @@ Namespace AldaZo
         Try
             ' Enums are written as Integer in GetObjectData. Any read failure falls back to the
             ' default named in the Catch.
-            m_BSDBEncoding = CType(info.GetValue("m_BSDBEncoding", GetType(BSDBCRObjectIcon.BSDBEncodingTypes)), BSDBCRObjectIcon.BSDBEncodingTypes)
+            m_BSDBEncoding = CType(info.GetValue("m_BSDBEncoding", GetType(Integer)), BSDBCRObjectIcon.BSDBEncodingTypes)
         Catch ex As Exception
             m_BSDBEncoding = BSDBCRObjectIcon.BSDBEncodingTypes.Default
         End Try
@@ -110,12 +110,12 @@ Namespace AldaZo
             m_Catalog = Nothing
         End Try
         Try
-            m_Action = CType(info.GetValue("m_Action", GetType(BSDBCRObjectIcon.BSDBActions)), BSDBCRObjectIcon.BSDBActions)
+            m_Action = CType(info.GetValue("m_Action", GetType(Integer)), BSDBCRObjectIcon.BSDBActions)
         Catch ex As Exception
             m_Action = BSDBCRObjectIcon.BSDBActions.None
         End Try
         Try
-            m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(BSDBCRObjectIcon.BSDBSQLGenerate)), BSDBCRObjectIcon.BSDBSQLGenerate)
+            m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(Integer)), BSDBCRObjectIcon.BSDBSQLGenerate)
         Catch ex As Exception
             ' A missing entry defaults to Yes, not to the enum's zero value.
             m_GenerateSQL = BSDBCRObjectIcon.BSDBSQLGenerate.Yes
@@ -156,13 +156,13 @@ Namespace AldaZo
             m_PostDML = ""
         End Try
         Try
-            m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(BSDBCRObjectIcon.BSDBPrePostActions)), BSDBCRObjectIcon.BSDBPrePostActions)
+            m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), BSDBCRObjectIcon.BSDBPrePostActions)
         Catch ex As Exception
             ' Without a stored choice, a failing pre or post statement aborts the job.
             m_OnPreDMLFailure = BSDBCRObjectIcon.BSDBPrePostActions.AbortJob
         End Try
         Try
-            m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(BSDBCRObjectIcon.BSDBPrePostActions)), BSDBCRObjectIcon.BSDBPrePostActions)
+            m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), BSDBCRObjectIcon.BSDBPrePostActions)
         Catch ex As Exception
             m_OnPostDMLFailure = BSDBCRObjectIcon.BSDBPrePostActions.AbortJob
         End Try
@@ -233,7 +233,7 @@ Namespace AldaZo
             m_CacheObject = New CacheObject
         End Try
         Try
-            m_RunningAs = CType(info.GetValue("m_RunningAs", GetType(BSDBCRObjectIcon.BSDBRunningAs)), BSDBCRObjectIcon.BSDBRunningAs)
+            m_RunningAs = CType(info.GetValue("m_RunningAs", GetType(Integer)), BSDBCRObjectIcon.BSDBRunningAs)
         Catch ex As Exception
             m_RunningAs = BSDBCRObjectIcon.BSDBRunningAs.ValtaTecDatabase
         End Try

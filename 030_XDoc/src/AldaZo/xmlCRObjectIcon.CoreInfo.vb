@@ -76,7 +76,7 @@ Namespace AldaZo
             Try : Me.m_ServerWaitTime = info.GetValue("m_ServerWaitTime", GetType(System.Int32)) : Catch ex As Exception : Me.m_ServerWaitTime = Nothing : End Try
             ' Assigning Nothing to a numeric field stores 0.
             Try : Me.m_ReadAmount = info.GetValue("m_ReadAmount", GetType(System.Int64)) : Catch ex As Exception : Me.m_ReadAmount = Nothing : End Try
-            Try : Me.m_DBSwitcherEncoding = info.GetValue("m_DBSwitcherEncoding", GetType(DBSwitcherCRObjectIcon.DBSwitcherEncodingTypes)) : Catch ex As Exception : Me.m_DBSwitcherEncoding = DBSwitcherCRObjectIcon.DBSwitcherEncodingTypes.Default : End Try
+            Try : Me.m_DBSwitcherEncoding = info.GetValue("m_DBSwitcherEncoding", GetType(Integer)) : Catch ex As Exception : Me.m_DBSwitcherEncoding = DBSwitcherCRObjectIcon.DBSwitcherEncodingTypes.Default : End Try
             Try : Me.m_DNSName = info.GetValue("m_DNSName", GetType(System.String)) : Catch ex As Exception : Me.m_DNSName = Nothing : End Try
             Try : Me.m_UserName = info.GetValue("m_UserName", GetType(System.String)) : Catch ex As Exception : Me.m_UserName = Nothing : End Try
             Try : Me.m_Password = info.GetValue("m_Password", GetType(System.String)) : Catch ex As Exception : Me.m_Password = Nothing : End Try
@@ -84,9 +84,9 @@ Namespace AldaZo
             Try : Me.m_TableName = info.GetValue("m_TableName", GetType(System.String)) : Catch ex As Exception : Me.m_TableName = Nothing : End Try
             Try : Me.m_Server = info.GetValue("m_Server", GetType(System.String)) : Catch ex As Exception : Me.m_Server = Nothing : End Try
             Try : Me.m_Catalog = info.GetValue("m_Catalog", GetType(System.String)) : Catch ex As Exception : Me.m_Catalog = Nothing : End Try
-            Try : Me.m_Action = info.GetValue("m_Action", GetType(DBSwitcherCRObjectIcon.DBSwitcherActions)) : Catch ex As Exception : Me.m_Action = DBSwitcherCRObjectIcon.DBSwitcherActions.None : End Try
+            Try : Me.m_Action = info.GetValue("m_Action", GetType(Integer)) : Catch ex As Exception : Me.m_Action = DBSwitcherCRObjectIcon.DBSwitcherActions.None : End Try
             ' Older files without this key get generated SQL.
-            Try : Me.m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(DBSwitcherCRObjectIcon.DBSwitcherSQLGenerate)) : Catch ex As Exception : Me.m_GenerateSQL = DBSwitcherCRObjectIcon.DBSwitcherSQLGenerate.Yes : End Try
+            Try : Me.m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(Integer)) : Catch ex As Exception : Me.m_GenerateSQL = DBSwitcherCRObjectIcon.DBSwitcherSQLGenerate.Yes : End Try
             Try : Me.m_SQL = info.GetValue("m_SQL", GetType(System.String)) : Catch ex As Exception : Me.m_SQL = Nothing : End Try
             Try : Me.m_WHERE = info.GetValue("m_WHERE", GetType(System.String)) : Catch ex As Exception : Me.m_WHERE = Nothing : End Try
             Try : Me.m_HAVING = info.GetValue("m_HAVING", GetType(System.String)) : Catch ex As Exception : Me.m_HAVING = Nothing : End Try
@@ -95,8 +95,8 @@ Namespace AldaZo
             Try : Me.m_PreDML = info.GetValue("m_PreDML", GetType(System.String)) : Catch ex As Exception : Me.m_PreDML = "" : End Try
             Try : Me.m_PostDML = info.GetValue("m_PostDML", GetType(System.String)) : Catch ex As Exception : Me.m_PostDML = "" : End Try
             ' Older files without these keys abort the job when the pre or post statement fails.
-            Try : Me.m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(DBSwitcherCRObjectIcon.DBSwitcherPrePostActions)) : Catch ex As Exception : Me.m_OnPreDMLFailure = DBSwitcherCRObjectIcon.DBSwitcherPrePostActions.AbortJob : End Try
-            Try : Me.m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(DBSwitcherCRObjectIcon.DBSwitcherPrePostActions)) : Catch ex As Exception : Me.m_OnPostDMLFailure = DBSwitcherCRObjectIcon.DBSwitcherPrePostActions.AbortJob : End Try
+            Try : Me.m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer)) : Catch ex As Exception : Me.m_OnPreDMLFailure = DBSwitcherCRObjectIcon.DBSwitcherPrePostActions.AbortJob : End Try
+            Try : Me.m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer)) : Catch ex As Exception : Me.m_OnPostDMLFailure = DBSwitcherCRObjectIcon.DBSwitcherPrePostActions.AbortJob : End Try
             Try : Me.m_DateTimeFormat = info.GetValue("m_DateTimeFormat", GetType(System.String)) : Catch ex As Exception : Me.m_DateTimeFormat = "" : End Try
             Try : Me.m_DateTimeFormatOracle = info.GetValue("m_DateTimeFormatOracle", GetType(System.String)) : Catch ex As Exception : Me.m_DateTimeFormatOracle = "DD-MON-YYYY" : End Try
             Try : Me.m_SQLOutputFile = info.GetValue("m_SQLOutputFile", GetType(System.String)) : Catch ex As Exception : Me.m_SQLOutputFile = "" : End Try

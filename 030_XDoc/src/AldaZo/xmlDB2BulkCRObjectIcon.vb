@@ -165,7 +165,7 @@ Namespace AldaZo
             ' This fallback is InsertOnly, not the ClearThenInsert initializer, so older data
             ' without this entry restores with a different action than a new object.
             Try
-                Me.m_Action = Ctype(info.GetValue("m_Action", GetType(DB2BulkCRObjectIcon.DB2BulkActions)), DB2BulkCRObjectIcon.DB2BulkActions)
+                Me.m_Action = Ctype(info.GetValue("m_Action", GetType(Integer)), DB2BulkCRObjectIcon.DB2BulkActions)
             Catch ex As Exception
                 Me.m_Action = DB2BulkCRObjectIcon.DB2BulkActions.InsertOnly
             End Try
@@ -197,13 +197,13 @@ Namespace AldaZo
             ' Both pre- and post-load failure actions fall back to AbortJob, the same as their
             ' initializers.
             Try
-                Me.m_OnPreDMLFailure = Ctype(info.GetValue("m_OnPreDMLFailure", GetType(DB2BulkCRObjectIcon.DB2BulkPrePostActions)), DB2BulkCRObjectIcon.DB2BulkPrePostActions)
+                Me.m_OnPreDMLFailure = Ctype(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), DB2BulkCRObjectIcon.DB2BulkPrePostActions)
             Catch ex As Exception
                 Me.m_OnPreDMLFailure = DB2BulkCRObjectIcon.DB2BulkPrePostActions.AbortJob
             End Try
 
             Try
-                Me.m_OnPostDMLFailure = Ctype(info.GetValue("m_OnPostDMLFailure", GetType(DB2BulkCRObjectIcon.DB2BulkPrePostActions)), DB2BulkCRObjectIcon.DB2BulkPrePostActions)
+                Me.m_OnPostDMLFailure = Ctype(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), DB2BulkCRObjectIcon.DB2BulkPrePostActions)
             Catch ex As Exception
                 Me.m_OnPostDMLFailure = DB2BulkCRObjectIcon.DB2BulkPrePostActions.AbortJob
             End Try
@@ -289,25 +289,25 @@ Namespace AldaZo
             ' The enum fallbacks from here to m_DecimalCharacter repeat the field initializers
             ' (On, Comma, DoubleQuote, Period). Keep the two in step when changing a default.
             Try
-                Me.m_AutoTerminateOnError = Ctype(info.GetValue("m_AutoTerminateOnError", GetType(DB2BulkCRObjectIcon.DB2BulkAutoTerminateOnError)), DB2BulkCRObjectIcon.DB2BulkAutoTerminateOnError)
+                Me.m_AutoTerminateOnError = Ctype(info.GetValue("m_AutoTerminateOnError", GetType(Integer)), DB2BulkCRObjectIcon.DB2BulkAutoTerminateOnError)
             Catch ex As Exception
                 Me.m_AutoTerminateOnError = DB2BulkCRObjectIcon.DB2BulkAutoTerminateOnError.On
             End Try
 
             Try
-                Me.m_ColumnDelimiter = Ctype(info.GetValue("m_ColumnDelimiter", GetType(DB2BulkCRObjectIcon.DB2BulkColumnDelimiters)), DB2BulkCRObjectIcon.DB2BulkColumnDelimiters)
+                Me.m_ColumnDelimiter = Ctype(info.GetValue("m_ColumnDelimiter", GetType(Integer)), DB2BulkCRObjectIcon.DB2BulkColumnDelimiters)
             Catch ex As Exception
                 Me.m_ColumnDelimiter = DB2BulkCRObjectIcon.DB2BulkColumnDelimiters.Comma
             End Try
 
             Try
-                Me.m_FieldDelimiter = Ctype(info.GetValue("m_FieldDelimiter", GetType(DB2BulkCRObjectIcon.DB2BulkStringFieldDelimiters)), DB2BulkCRObjectIcon.DB2BulkStringFieldDelimiters)
+                Me.m_FieldDelimiter = Ctype(info.GetValue("m_FieldDelimiter", GetType(Integer)), DB2BulkCRObjectIcon.DB2BulkStringFieldDelimiters)
             Catch ex As Exception
                 Me.m_FieldDelimiter = DB2BulkCRObjectIcon.DB2BulkStringFieldDelimiters.DoubleQuote
             End Try
 
             Try
-                Me.m_DecimalCharacter = Ctype(info.GetValue("m_DecimalCharacter", GetType(DB2BulkCRObjectIcon.DB2BulkDecimalCharacters)), DB2BulkCRObjectIcon.DB2BulkDecimalCharacters)
+                Me.m_DecimalCharacter = Ctype(info.GetValue("m_DecimalCharacter", GetType(Integer)), DB2BulkCRObjectIcon.DB2BulkDecimalCharacters)
             Catch ex As Exception
                 Me.m_DecimalCharacter = DB2BulkCRObjectIcon.DB2BulkDecimalCharacters.Period
             End Try

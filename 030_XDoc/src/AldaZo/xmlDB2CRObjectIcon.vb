@@ -65,7 +65,7 @@ Public Class xmlDB2CRObjectIcon
             m_ReadAmount = Nothing
         End Try
         Try
-            m_DB2Encoding = info.GetValue("m_DB2Encoding", GetType(DB2CRObjectIcon.DB2EncodingTypes))
+            m_DB2Encoding = info.GetValue("m_DB2Encoding", GetType(Integer))
         Catch ex As Exception
             m_DB2Encoding = DB2CRObjectIcon.DB2EncodingTypes.Default
         End Try
@@ -107,12 +107,12 @@ Public Class xmlDB2CRObjectIcon
         End Try
 
         Try
-            m_Action = info.GetValue("m_Action", GetType(DB2CRObjectIcon.DB2Actions))
+            m_Action = info.GetValue("m_Action", GetType(Integer))
         Catch ex As Exception
             m_Action = DB2CRObjectIcon.DB2Actions.None
         End Try
         Try
-            m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(DB2CRObjectIcon.DB2SQLGenerate))
+            m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(Integer))
         Catch ex As Exception
             m_GenerateSQL = DB2CRObjectIcon.DB2SQLGenerate.Yes
         End Try
@@ -157,13 +157,13 @@ Public Class xmlDB2CRObjectIcon
             m_PostDML = ""
         End Try
         Try
-            m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(DB2CRObjectIcon.DB2PrePostActions))
+            m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer))
         Catch ex As Exception
             ' A missing failure action means the job aborts when the pre statement fails.
             m_OnPreDMLFailure = DB2CRObjectIcon.DB2PrePostActions.AbortJob
         End Try
         Try
-            m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(DB2CRObjectIcon.DB2PrePostActions))
+            m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer))
         Catch ex As Exception
             m_OnPostDMLFailure = DB2CRObjectIcon.DB2PrePostActions.AbortJob
         End Try

@@ -79,7 +79,7 @@ Namespace AldaZo
         End Try
 
         Try
-            Me.m_DBSwitchEncoding = CType(info.GetValue("m_DBSwitchEncoding", GetType(DBSwitchCRObjectIcon.DBSwitchEncodingTypes)), DBSwitchCRObjectIcon.DBSwitchEncodingTypes)
+            Me.m_DBSwitchEncoding = CType(info.GetValue("m_DBSwitchEncoding", GetType(Integer)), DBSwitchCRObjectIcon.DBSwitchEncodingTypes)
         Catch ex As Exception
             m_DBSwitchEncoding = DBSwitchCRObjectIcon.DBSwitchEncodingTypes.Default
         End Try
@@ -128,14 +128,14 @@ Namespace AldaZo
 
 
         Try
-            Me.m_Action = CType(info.GetValue("m_Action", GetType(DBSwitchCRObjectIcon.DBSwitchActions)), DBSwitchCRObjectIcon.DBSwitchActions)
+            Me.m_Action = CType(info.GetValue("m_Action", GetType(Integer)), DBSwitchCRObjectIcon.DBSwitchActions)
         Catch ex As Exception
             m_Action = DBSwitchCRObjectIcon.DBSwitchActions.None
         End Try
 
 
         Try
-            Me.m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(DBSwitchCRObjectIcon.DBSwitchSQLGenerate)), DBSwitchCRObjectIcon.DBSwitchSQLGenerate)
+            Me.m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(Integer)), DBSwitchCRObjectIcon.DBSwitchSQLGenerate)
         Catch ex As Exception
             ' A missing key means SQL is generated (Yes) rather than taken from m_SQL.
             m_GenerateSQL = DBSwitchCRObjectIcon.DBSwitchSQLGenerate.Yes
@@ -180,13 +180,13 @@ Namespace AldaZo
             m_PostDML = ""
         End Try
         Try
-            Me.m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(DBSwitchCRObjectIcon.DBSwitchPrePostActions)), DBSwitchCRObjectIcon.DBSwitchPrePostActions)
+            Me.m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), DBSwitchCRObjectIcon.DBSwitchPrePostActions)
         Catch ex As Exception
             ' Pre- and post-DML failure actions both default to AbortJob when absent.
             m_OnPreDMLFailure = DBSwitchCRObjectIcon.DBSwitchPrePostActions.AbortJob
         End Try
         Try
-            Me.m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(DBSwitchCRObjectIcon.DBSwitchPrePostActions)), DBSwitchCRObjectIcon.DBSwitchPrePostActions)
+            Me.m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), DBSwitchCRObjectIcon.DBSwitchPrePostActions)
         Catch ex As Exception
             m_OnPostDMLFailure = DBSwitchCRObjectIcon.DBSwitchPrePostActions.AbortJob
         End Try

@@ -45,7 +45,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_Runtime = CType(info.GetValue("m_Runtime", GetType(DataBeaconRuntimes)), DataBeaconRuntimes)
+                m_Runtime = CType(info.GetValue("m_Runtime", GetType(Integer)), DataBeaconRuntimes)
             Catch ex As Exception
                 ' Jobs that never stored a run timing load as running after the job.
                 m_Runtime = DataBeaconRuntimes.AfterJob

@@ -88,7 +88,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_OleDbEncoding = info.GetValue("m_OleDbEncoding", GetType(OLEDBCRObjectIcon.OleDbEncodingTypes))
+                m_OleDbEncoding = info.GetValue("m_OleDbEncoding", GetType(Integer))
             Catch e As Exception
                 m_OleDbEncoding = OLEDBCRObjectIcon.OleDbEncodingTypes.Default
             End Try
@@ -137,13 +137,13 @@ Namespace AldaZo
             End Try
 
             Try
-                m_Action = info.GetValue("m_Action", GetType(OLEDBCRObjectIcon.OleDbActions))
+                m_Action = info.GetValue("m_Action", GetType(Integer))
             Catch e As Exception
                 m_Action = OLEDBCRObjectIcon.OleDbActions.None
             End Try
 
             Try
-                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(OLEDBCRObjectIcon.OleDbSQLGenerate))
+                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(Integer))
             Catch e As Exception
                 m_GenerateSQL = OLEDBCRObjectIcon.OleDbSQLGenerate.Yes
             End Try
@@ -195,13 +195,13 @@ Namespace AldaZo
 
 
             Try
-                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(OLEDBCRObjectIcon.OleDbPrePostActions))
+                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer))
             Catch e As Exception
                 m_OnPreDMLFailure = OLEDBCRObjectIcon.OleDbPrePostActions.AbortJob
             End Try
 
             Try
-                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(OLEDBCRObjectIcon.OleDbPrePostActions))
+                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer))
             Catch e As Exception
                 m_OnPostDMLFailure = OLEDBCRObjectIcon.OleDbPrePostActions.AbortJob
             End Try
@@ -277,13 +277,13 @@ Namespace AldaZo
             ' When the key is missing, the first row is taken as column headers and mixed-type
             ' columns are not read as text.
             Try
-                m_ContainsColumnHeaders = info.GetValue("m_ContainsColumnHeaders", GetType(ExcelCRObjectIcon.ExcelHeaderValues))
+                m_ContainsColumnHeaders = info.GetValue("m_ContainsColumnHeaders", GetType(Integer))
             Catch e As Exception
                 m_ContainsColumnHeaders = ExcelCRObjectIcon.ExcelHeaderValues.Yes
             End Try
 
             Try
-                m_ReadIntermixedColsAsText = info.GetValue("m_ReadIntermixedColsAsText", GetType(ExcelCRObjectIcon.ExcelIMEXValues))
+                m_ReadIntermixedColsAsText = info.GetValue("m_ReadIntermixedColsAsText", GetType(Integer))
             Catch e As Exception
                 m_ReadIntermixedColsAsText = ExcelCRObjectIcon.ExcelIMEXValues.No
             End Try

@@ -62,19 +62,19 @@ Namespace AldaZo
                 m_ReadAmount = 0
             End Try
             Try
-                m_HashEncoding = CType(info.GetValue("m_HashEncoding", GetType(HashCRObjectIcon.HashEncodingTypes)), HashCRObjectIcon.HashEncodingTypes)
+                m_HashEncoding = CType(info.GetValue("m_HashEncoding", GetType(Integer)), HashCRObjectIcon.HashEncodingTypes)
             Catch
                 ' Nothing assigned to an enum is its zero value, not a null. The same applies to
                 ' m_CaseType and m_Action.
                 m_HashEncoding = Nothing
             End Try
             Try
-                m_CaseType = CType(info.GetValue("m_CaseType", GetType(CRHashTable.HashTypes)), CRHashTable.HashTypes)
+                m_CaseType = CType(info.GetValue("m_CaseType", GetType(Integer)), CRHashTable.HashTypes)
             Catch
                 m_CaseType = Nothing
             End Try
             Try
-                m_Action = CType(info.GetValue("m_Action", GetType(HashCRObjectIcon.HASHActions)), HashCRObjectIcon.HASHActions)
+                m_Action = CType(info.GetValue("m_Action", GetType(Integer)), HashCRObjectIcon.HASHActions)
             Catch
                 m_Action = Nothing
             End Try

@@ -41,7 +41,7 @@ Namespace AldaZo
       Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
 
          Try
-            m_Direction = info.GetValue("m_Direction", GetType(FTPCRObjectIcon.FTPDirections))
+            m_Direction = info.GetValue("m_Direction", GetType(Integer))
          Catch ex As Exception
             m_Direction = FTPCRObjectIcon.FTPDirections.get
          End Try
@@ -89,7 +89,7 @@ Namespace AldaZo
          End Try
 
          Try
-            m_Generate = info.GetValue("m_Generate", GetType(FTPCRObjectIcon.FTPGenerate))
+            m_Generate = info.GetValue("m_Generate", GetType(Integer))
          Catch ex As Exception
             m_Generate = FTPCRObjectIcon.FTPGenerate.Yes
          End Try
@@ -107,7 +107,7 @@ Namespace AldaZo
          End Try
 
          Try
-            m_TransferType = info.GetValue("m_TransferType", GetType(FTPCRObjectIcon.FTPTypes))
+            m_TransferType = info.GetValue("m_TransferType", GetType(Integer))
          Catch ex As Exception
             m_TransferType = FTPCRObjectIcon.FTPTypes.ascii
          End Try
@@ -119,7 +119,7 @@ Namespace AldaZo
          End Try
 
          Try
-            m_Runtime = info.GetValue("m_Runtime", GetType(FTPCRObjectIcon.FTPRuntimes))
+            m_Runtime = info.GetValue("m_Runtime", GetType(Integer))
          Catch ex As Exception
             m_Runtime = FTPCRObjectIcon.FTPRuntimes.BeforeJob
          End Try

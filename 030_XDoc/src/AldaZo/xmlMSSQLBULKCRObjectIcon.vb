@@ -141,7 +141,7 @@ Public Class xmlMSSQLBULKCRObjectIcon
         End Try
 
         Try
-            m_Action = info.GetValue("m_Action", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKActions))
+            m_Action = info.GetValue("m_Action", GetType(Integer))
         Catch ex As Exception ''Add new version
             m_Action = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKActions.ClearThenInsert
         End Try
@@ -173,13 +173,13 @@ Public Class xmlMSSQLBULKCRObjectIcon
         End Try
         Try
             m_OnPreDMLFailure = _
-                info.GetValue("m_OnPreDMLFailure", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKPrePostActions))
+                info.GetValue("m_OnPreDMLFailure", GetType(Integer))
         Catch ex As Exception ' Add new version
             m_OnPreDMLFailure = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKPrePostActions.AbortJob
         End Try
         Try
             m_OnPostDMLFailure = _
-            info.GetValue("m_OnPostDMLFailure", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKPrePostActions))
+            info.GetValue("m_OnPostDMLFailure", GetType(Integer))
         Catch ex As Exception ' Add new version
             m_OnPostDMLFailure = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKPrePostActions.AbortJob
         End Try
@@ -216,7 +216,7 @@ Public Class xmlMSSQLBULKCRObjectIcon
             m_BATCHSIZE = ""
         End Try
         Try
-            m_CHECK_CONSTRAINTS = info.GetValue("m_CHECK_CONSTRAINTS", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff))
+            m_CHECK_CONSTRAINTS = info.GetValue("m_CHECK_CONSTRAINTS", GetType(Integer))
         Catch ex As Exception   ' Add new version
             m_CHECK_CONSTRAINTS = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff.Off
         End Try
@@ -243,17 +243,17 @@ Public Class xmlMSSQLBULKCRObjectIcon
             m_FIRSTROW = "1"
         End Try
         Try
-            m_FIRE_TRIGGERS = info.GetValue("m_FIRE_TRIGGERS", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff))
+            m_FIRE_TRIGGERS = info.GetValue("m_FIRE_TRIGGERS", GetType(Integer))
         Catch ex As Exception   ' Add new version
             m_FIRE_TRIGGERS = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff.Off
         End Try
         Try
-            m_KEEPIDENTITY = info.GetValue("m_KEEPIDENTITY", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff))
+            m_KEEPIDENTITY = info.GetValue("m_KEEPIDENTITY", GetType(Integer))
         Catch ex As Exception   ' Add new version
             m_KEEPIDENTITY = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff.Off
         End Try
         Try
-            m_KEEPNULLS = info.GetValue("m_KEEPNULLS", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff))
+            m_KEEPNULLS = info.GetValue("m_KEEPNULLS", GetType(Integer))
         Catch ex As Exception   ' Add new version
             m_KEEPNULLS = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff.On
         End Try
@@ -268,12 +268,12 @@ Public Class xmlMSSQLBULKCRObjectIcon
             m_ROWS_PER_BATCH = ""
         End Try
         Try
-            m_ROWTERMINATOR = info.GetValue("m_ROWTERMINATOR", GetType(AldaZo.MSSQLBULKCRObjectIcon.EOLMarkers))
+            m_ROWTERMINATOR = info.GetValue("m_ROWTERMINATOR", GetType(Integer))
         Catch ex As Exception   ' Add new version
             m_ROWTERMINATOR = AldaZo.MSSQLBULKCRObjectIcon.EOLMarkers.DOS
         End Try
         Try
-            m_TABLOCK = info.GetValue("m_TABLOCK", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff))
+            m_TABLOCK = info.GetValue("m_TABLOCK", GetType(Integer))
         Catch ex As Exception   ' Add new version
             m_TABLOCK = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff.Off
         End Try
@@ -287,7 +287,7 @@ Public Class xmlMSSQLBULKCRObjectIcon
             If m_buf.Trim = "" Then
                 m_USEINTERNALTRANSACTION = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff.Off  ' Add new version btided off
             Else
-                m_USEINTERNALTRANSACTION = info.GetValue("m_USEINTERNALTRANSACTION", GetType(AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff))
+                m_USEINTERNALTRANSACTION = info.GetValue("m_USEINTERNALTRANSACTION", GetType(Integer))
             End If
         Catch ex As Exception
             m_USEINTERNALTRANSACTION = AldaZo.MSSQLBULKCRObjectIcon.MSSQLBULKOnOff.Off  ' Add new version btided off

@@ -37,7 +37,7 @@ Namespace AldaZo
                 m_ReadAmount = 0
             End Try
             Try
-                m_MSSQLEncoding = CType(info.GetValue("m_MSSQLEncoding", GetType(MSSQLCRObjectIcon.MSSQLEncodingTypes)), MSSQLCRObjectIcon.MSSQLEncodingTypes)
+                m_MSSQLEncoding = CType(info.GetValue("m_MSSQLEncoding", GetType(Integer)), MSSQLCRObjectIcon.MSSQLEncodingTypes)
             Catch ex As Exception
                 m_MSSQLEncoding = MSSQLCRObjectIcon.MSSQLEncodingTypes.Default
             End Try
@@ -77,12 +77,12 @@ Namespace AldaZo
                 m_Catalog = Nothing
             End Try
             Try
-                m_Action = CType(info.GetValue("m_Action", GetType(MSSQLCRObjectIcon.MSSQLActions)), MSSQLCRObjectIcon.MSSQLActions)
+                m_Action = CType(info.GetValue("m_Action", GetType(Integer)), MSSQLCRObjectIcon.MSSQLActions)
             Catch ex As Exception
                 m_Action = MSSQLCRObjectIcon.MSSQLActions.None
             End Try
             Try
-                m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(MSSQLCRObjectIcon.MSSQLSQLGenerate)), MSSQLCRObjectIcon.MSSQLSQLGenerate)
+                m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(Integer)), MSSQLCRObjectIcon.MSSQLSQLGenerate)
             Catch ex As Exception
                 m_GenerateSQL = MSSQLCRObjectIcon.MSSQLSQLGenerate.Yes
             End Try
@@ -123,12 +123,12 @@ Namespace AldaZo
                 m_PostDML = ""
             End Try
             Try
-                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(MSSQLCRObjectIcon.MSSQLPrePostActions)), MSSQLCRObjectIcon.MSSQLPrePostActions)
+                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), MSSQLCRObjectIcon.MSSQLPrePostActions)
             Catch ex As Exception
                 m_OnPreDMLFailure = MSSQLCRObjectIcon.MSSQLPrePostActions.AbortJob
             End Try
             Try
-                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(MSSQLCRObjectIcon.MSSQLPrePostActions)), MSSQLCRObjectIcon.MSSQLPrePostActions)
+                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), MSSQLCRObjectIcon.MSSQLPrePostActions)
             Catch ex As Exception
                 m_OnPostDMLFailure = MSSQLCRObjectIcon.MSSQLPrePostActions.AbortJob
             End Try

@@ -70,7 +70,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_CaseType = info.GetValue("m_CaseType", GetType(CRHash.CRHashTables.CRHashTable.HashTypes))
+                m_CaseType = info.GetValue("m_CaseType", GetType(Integer))
             Catch ex As Exception
                 ' Falls back to whichever HashTypes member has the value 0.
                 m_CaseType = CType(0, CRHash.CRHashTables.CRHashTable.HashTypes)

@@ -65,7 +65,7 @@ Namespace AldaZo
         Try : m_ServerWaitTime = CType(info.GetValue("m_ServerWaitTime", GetType(Integer)), Integer) : Catch ex As Exception : m_ServerWaitTime = Nothing : End Try
         Try : m_ReadAmount = CType(info.GetValue("m_ReadAmount", GetType(Long)), Long) : Catch ex As Exception : m_ReadAmount = Nothing : End Try
         ' Enum fields fall back to a named member rather than to 0.
-        Try : m_MySQLEncoding = CType(info.GetValue("m_MySQLEncoding", GetType(MySQLCRObjectIcon.MySQLEncodingTypes)), MySQLCRObjectIcon.MySQLEncodingTypes) : Catch ex As Exception : m_MySQLEncoding = MySQLCRObjectIcon.MySQLEncodingTypes.Default : End Try
+        Try : m_MySQLEncoding = CType(info.GetValue("m_MySQLEncoding", GetType(Integer)), MySQLCRObjectIcon.MySQLEncodingTypes) : Catch ex As Exception : m_MySQLEncoding = MySQLCRObjectIcon.MySQLEncodingTypes.Default : End Try
         Try : m_DNSName = CStr(info.GetValue("m_DNSName", GetType(String))) : Catch ex As Exception : m_DNSName = Nothing : End Try
         Try : m_UserName = CStr(info.GetValue("m_UserName", GetType(String))) : Catch ex As Exception : m_UserName = Nothing : End Try
         Try : m_Password = CStr(info.GetValue("m_Password", GetType(String))) : Catch ex As Exception : m_Password = Nothing : End Try
@@ -73,8 +73,8 @@ Namespace AldaZo
         Try : m_TableName = CStr(info.GetValue("m_TableName", GetType(String))) : Catch ex As Exception : m_TableName = Nothing : End Try
         Try : m_Server = CStr(info.GetValue("m_Server", GetType(String))) : Catch ex As Exception : m_Server = Nothing : End Try
         Try : m_Catalog = CStr(info.GetValue("m_Catalog", GetType(String))) : Catch ex As Exception : m_Catalog = Nothing : End Try
-        Try : m_Action = CType(info.GetValue("m_Action", GetType(MySQLCRObjectIcon.MySQLActions)), MySQLCRObjectIcon.MySQLActions) : Catch ex As Exception : m_Action = MySQLCRObjectIcon.MySQLActions.None : End Try
-        Try : m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(MySQLCRObjectIcon.MySQLSQLGenerate)), MySQLCRObjectIcon.MySQLSQLGenerate) : Catch ex As Exception : m_GenerateSQL = MySQLCRObjectIcon.MySQLSQLGenerate.Yes : End Try
+        Try : m_Action = CType(info.GetValue("m_Action", GetType(Integer)), MySQLCRObjectIcon.MySQLActions) : Catch ex As Exception : m_Action = MySQLCRObjectIcon.MySQLActions.None : End Try
+        Try : m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(Integer)), MySQLCRObjectIcon.MySQLSQLGenerate) : Catch ex As Exception : m_GenerateSQL = MySQLCRObjectIcon.MySQLSQLGenerate.Yes : End Try
         Try : m_SQL = CStr(info.GetValue("m_SQL", GetType(String))) : Catch ex As Exception : m_SQL = Nothing : End Try
         Try : m_WHERE = CStr(info.GetValue("m_WHERE", GetType(String))) : Catch ex As Exception : m_WHERE = Nothing : End Try
         Try : m_HAVING = CStr(info.GetValue("m_HAVING", GetType(String))) : Catch ex As Exception : m_HAVING = Nothing : End Try
@@ -83,8 +83,8 @@ Namespace AldaZo
         Try : m_OtherConnectStringParams = CStr(info.GetValue("m_OtherConnectStringParams", GetType(String))) : Catch ex As Exception : m_OtherConnectStringParams = "" : End Try
         Try : m_PreDML = CStr(info.GetValue("m_PreDML", GetType(String))) : Catch ex As Exception : m_PreDML = "" : End Try
         Try : m_PostDML = CStr(info.GetValue("m_PostDML", GetType(String))) : Catch ex As Exception : m_PostDML = "" : End Try
-        Try : m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(MySQLCRObjectIcon.MySQLPrePostActions)), MySQLCRObjectIcon.MySQLPrePostActions) : Catch ex As Exception : m_OnPreDMLFailure = MySQLCRObjectIcon.MySQLPrePostActions.AbortJob : End Try
-        Try : m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(MySQLCRObjectIcon.MySQLPrePostActions)), MySQLCRObjectIcon.MySQLPrePostActions) : Catch ex As Exception : m_OnPostDMLFailure = MySQLCRObjectIcon.MySQLPrePostActions.AbortJob : End Try
+        Try : m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), MySQLCRObjectIcon.MySQLPrePostActions) : Catch ex As Exception : m_OnPreDMLFailure = MySQLCRObjectIcon.MySQLPrePostActions.AbortJob : End Try
+        Try : m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), MySQLCRObjectIcon.MySQLPrePostActions) : Catch ex As Exception : m_OnPostDMLFailure = MySQLCRObjectIcon.MySQLPrePostActions.AbortJob : End Try
         Try : m_DateTimeFormat = CStr(info.GetValue("m_DateTimeFormat", GetType(String))) : Catch ex As Exception : m_DateTimeFormat = "" : End Try
         Try : m_SQLOutputFile = CStr(info.GetValue("m_SQLOutputFile", GetType(String))) : Catch ex As Exception : m_SQLOutputFile = "" : End Try
 

@@ -143,12 +143,12 @@ Namespace AldaZo
         ' Enum fields are stored as their own enum type. Renaming or moving that type makes the
         ' read fail, so the default below is used. A stored number that is not a defined member is
         ' kept as it is.
-        m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(NZBULKCRObjectIcon.NZBULKPrePostActions)), NZBULKCRObjectIcon.NZBULKPrePostActions)
+        m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), NZBULKCRObjectIcon.NZBULKPrePostActions)
       Catch ex As Exception
         m_OnPreDMLFailure = NZBULKCRObjectIcon.NZBULKPrePostActions.AbortJob
       End Try
       Try
-        m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(NZBULKCRObjectIcon.NZBULKPrePostActions)), NZBULKCRObjectIcon.NZBULKPrePostActions)
+        m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), NZBULKCRObjectIcon.NZBULKPrePostActions)
       Catch ex As Exception
         m_OnPostDMLFailure = NZBULKCRObjectIcon.NZBULKPrePostActions.AbortJob
       End Try
@@ -174,7 +174,7 @@ Namespace AldaZo
         m_TableName = ""
       End Try
       Try
-        m_LoadType = CType(info.GetValue("m_LoadType", GetType(NZBULKCRObjectIcon.NZBULKLoadTypes)), NZBULKCRObjectIcon.NZBULKLoadTypes)
+        m_LoadType = CType(info.GetValue("m_LoadType", GetType(Integer)), NZBULKCRObjectIcon.NZBULKLoadTypes)
       Catch ex As Exception
         m_LoadType = NZBULKCRObjectIcon.NZBULKLoadTypes.INSERT
       End Try
@@ -190,7 +190,7 @@ Namespace AldaZo
         m_ControlFileName = ""
       End Try
       Try
-        m_LoadFileFormat = CType(info.GetValue("m_LoadFileFormat", GetType(NZBULKCRObjectIcon.NZBULKLoadFileFormats)), NZBULKCRObjectIcon.NZBULKLoadFileFormats)
+        m_LoadFileFormat = CType(info.GetValue("m_LoadFileFormat", GetType(Integer)), NZBULKCRObjectIcon.NZBULKLoadFileFormats)
       Catch ex As Exception
         m_LoadFileFormat = NZBULKCRObjectIcon.NZBULKLoadFileFormats.text
       End Try
@@ -205,7 +205,7 @@ Namespace AldaZo
         m_FillRecord = True
       End Try
       Try
-        m_QuotedValue = CType(info.GetValue("m_QuotedValue", GetType(NZBULKCRObjectIcon.NZBULKQuotedValueTypes)), NZBULKCRObjectIcon.NZBULKQuotedValueTypes)
+        m_QuotedValue = CType(info.GetValue("m_QuotedValue", GetType(Integer)), NZBULKCRObjectIcon.NZBULKQuotedValueTypes)
       Catch ex As Exception
         m_QuotedValue = NZBULKCRObjectIcon.NZBULKQuotedValueTypes.DOUBLE
       End Try
@@ -216,7 +216,7 @@ Namespace AldaZo
       End Try
 
       Try
-        m_DateStyle = CType(info.GetValue("m_DateStyle", GetType(NZBULKCRObjectIcon.NZBULKDateFormats)), NZBULKCRObjectIcon.NZBULKDateFormats)
+        m_DateStyle = CType(info.GetValue("m_DateStyle", GetType(Integer)), NZBULKCRObjectIcon.NZBULKDateFormats)
       Catch ex As Exception
         m_DateStyle = NZBULKCRObjectIcon.NZBULKDateFormats.YMD
       End Try
@@ -227,7 +227,7 @@ Namespace AldaZo
         m_Y2Base = 1976
       End Try
       Try
-        m_TimeStyle = CType(info.GetValue("m_TimeStyle", GetType(NZBULKCRObjectIcon.NZBULKTimeStyles)), NZBULKCRObjectIcon.NZBULKTimeStyles)
+        m_TimeStyle = CType(info.GetValue("m_TimeStyle", GetType(Integer)), NZBULKCRObjectIcon.NZBULKTimeStyles)
       Catch ex As Exception
         m_TimeStyle = NZBULKCRObjectIcon.NZBULKTimeStyles.As24HOUR
       End Try
@@ -280,7 +280,7 @@ Namespace AldaZo
         m_BadFile = ""
       End Try
       Try
-        m_BoolStyle = CType(info.GetValue("m_BoolStyle", GetType(NZBULKCRObjectIcon.NZBULKBooleanStyles)), NZBULKCRObjectIcon.NZBULKBooleanStyles)
+        m_BoolStyle = CType(info.GetValue("m_BoolStyle", GetType(Integer)), NZBULKCRObjectIcon.NZBULKBooleanStyles)
       Catch ex As Exception
         m_BoolStyle = NZBULKCRObjectIcon.NZBULKBooleanStyles.Style_1_0
       End Try
@@ -307,7 +307,7 @@ Namespace AldaZo
 
       ' If the saved encoding is missing or can't be read, internal is used.
       Try
-        m_Encoding = CType(info.GetValue("m_Encoding", GetType(NZBULKCRObjectIcon.NZBULKEncodings)), NZBULKCRObjectIcon.NZBULKEncodings)
+        m_Encoding = CType(info.GetValue("m_Encoding", GetType(Integer)), NZBULKCRObjectIcon.NZBULKEncodings)
       Catch ex As Exception
         m_Encoding = NZBULKCRObjectIcon.NZBULKEncodings.internal
       End Try

@@ -157,13 +157,13 @@ Namespace AldaZo
             Try
                 ' The value is read back as the enum type, cast to Integer and then assigned to
                 ' the enum field. On the writing side, GetObjectData stores it with CInt.
-                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(NZBULKSACRObjectIcon.NZBULKSAPrePostActions)), Integer)
+                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), Integer)
             Catch ex As Exception
                 ' A job saved before this key existed gets AbortJob when a pre command fails.
                 m_OnPreDMLFailure = NZBULKSACRObjectIcon.NZBULKSAPrePostActions.AbortJob
             End Try
             Try
-                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(NZBULKSACRObjectIcon.NZBULKSAPrePostActions)), Integer)
+                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_OnPostDMLFailure = NZBULKSACRObjectIcon.NZBULKSAPrePostActions.AbortJob
             End Try
@@ -194,7 +194,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_LoadType = CType(info.GetValue("m_LoadType", GetType(NZBULKSACRObjectIcon.NZBULKSALoadTypes)), Integer)
+                m_LoadType = CType(info.GetValue("m_LoadType", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_LoadType = NZBULKSACRObjectIcon.NZBULKSALoadTypes.INSERT
             End Try
@@ -209,7 +209,7 @@ Namespace AldaZo
                 m_ControlFileName = ""
             End Try
             Try
-                m_LoadFileFormat = CType(info.GetValue("m_LoadFileFormat", GetType(NZBULKSACRObjectIcon.NZBULKSALoadFileFormats)), Integer)
+                m_LoadFileFormat = CType(info.GetValue("m_LoadFileFormat", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_LoadFileFormat = NZBULKSACRObjectIcon.NZBULKSALoadFileFormats.text
             End Try
@@ -226,7 +226,7 @@ Namespace AldaZo
                 m_FillRecord = True
             End Try
             Try
-                m_QuotedValue = CType(info.GetValue("m_QuotedValue", GetType(NZBULKSACRObjectIcon.NZBULKSAQuotedValueTypes)), Integer)
+                m_QuotedValue = CType(info.GetValue("m_QuotedValue", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_QuotedValue = NZBULKSACRObjectIcon.NZBULKSAQuotedValueTypes.DOUBLE
             End Try
@@ -236,7 +236,7 @@ Namespace AldaZo
                 m_RequireQuotes = False
             End Try
             Try
-                m_DateStyle = CType(info.GetValue("m_DateStyle", GetType(NZBULKSACRObjectIcon.NZBULKSADateFormats)), Integer)
+                m_DateStyle = CType(info.GetValue("m_DateStyle", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_DateStyle = NZBULKSACRObjectIcon.NZBULKSADateFormats.YMD
             End Try
@@ -246,7 +246,7 @@ Namespace AldaZo
                 m_Y2Base = 1976
             End Try
             Try
-                m_TimeStyle = CType(info.GetValue("m_TimeStyle", GetType(NZBULKSACRObjectIcon.NZBULKSATimeStyles)), Integer)
+                m_TimeStyle = CType(info.GetValue("m_TimeStyle", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_TimeStyle = NZBULKSACRObjectIcon.NZBULKSATimeStyles.As24HOUR
             End Try
@@ -298,7 +298,7 @@ Namespace AldaZo
 
             ' new stuff
             Try
-                m_BoolStyle = CType(info.GetValue("m_BoolStyle", GetType(NZBULKSACRObjectIcon.NZBULKSABooleanStyles)), Integer)
+                m_BoolStyle = CType(info.GetValue("m_BoolStyle", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_BoolStyle = NZBULKSACRObjectIcon.NZBULKSABooleanStyles.Style_1_0
             End Try
@@ -318,7 +318,7 @@ Namespace AldaZo
                 m_DecimalDelimiter = "."
             End Try
             Try
-                m_Encoding = CType(info.GetValue("m_Encoding", GetType(NZBULKSACRObjectIcon.NZBULKSAEncodings)), Integer)
+                m_Encoding = CType(info.GetValue("m_Encoding", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_Encoding = NZBULKSACRObjectIcon.NZBULKSAEncodings.internal
             End Try
@@ -345,7 +345,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_RunTime = CType(info.GetValue("m_RunTime", GetType(NZBULKSACRObjectIcon.NZBULKSARuntimes)), Integer)
+                m_RunTime = CType(info.GetValue("m_RunTime", GetType(Integer)), Integer)
             Catch ex As Exception
                 m_RunTime = NZBULKSACRObjectIcon.NZBULKSARuntimes.AfterJob
             End Try

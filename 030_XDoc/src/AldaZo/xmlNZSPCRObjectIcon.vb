@@ -135,13 +135,13 @@ Namespace AldaZo
             Try
                 ' The value is read as the enum type and passed through CInt before being cast
                 ' back. When the key is absent, the failure action falls back to AbortJob.
-                m_OnPreDMLFailure = CType(CInt(info.GetValue("m_OnPreDMLFailure", GetType(NZSPCRObjectIcon.NZSPPrePostActions))), NZSPCRObjectIcon.NZSPPrePostActions)
+                m_OnPreDMLFailure = CType(CInt(info.GetValue("m_OnPreDMLFailure", GetType(Integer))), NZSPCRObjectIcon.NZSPPrePostActions)
             Catch ex As Exception
                 m_OnPreDMLFailure = NZSPCRObjectIcon.NZSPPrePostActions.AbortJob
             End Try
 
             Try
-                m_OnPostDMLFailure = CType(CInt(info.GetValue("m_OnPostDMLFailure", GetType(NZSPCRObjectIcon.NZSPPrePostActions))), NZSPCRObjectIcon.NZSPPrePostActions)
+                m_OnPostDMLFailure = CType(CInt(info.GetValue("m_OnPostDMLFailure", GetType(Integer))), NZSPCRObjectIcon.NZSPPrePostActions)
             Catch ex As Exception
                 m_OnPostDMLFailure = NZSPCRObjectIcon.NZSPPrePostActions.AbortJob
             End Try
@@ -153,7 +153,7 @@ Namespace AldaZo
             End Try
             Try
                 ' When the key is absent, the step is treated as one that runs before the job.
-                m_Execute = CType(CInt(info.GetValue("m_Execute", GetType(NZSPCRObjectIcon.NZSPExecute))), NZSPCRObjectIcon.NZSPExecute)
+                m_Execute = CType(CInt(info.GetValue("m_Execute", GetType(Integer))), NZSPCRObjectIcon.NZSPExecute)
             Catch ex As Exception
                 m_Execute = NZSPCRObjectIcon.NZSPExecute.BeforeJob
             End Try

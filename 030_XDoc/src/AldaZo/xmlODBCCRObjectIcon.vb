@@ -55,7 +55,7 @@ Namespace AldaZo
                 m_ReadAmount = 0
             End Try
             Try
-                m_ODBCEncoding = info.GetValue("m_ODBCEncoding", GetType(ODBCCRObjectIcon.ODBCEncodingTypes))
+                m_ODBCEncoding = info.GetValue("m_ODBCEncoding", GetType(Integer))
             Catch ex As Exception
                 m_ODBCEncoding = ODBCCRObjectIcon.ODBCEncodingTypes.Default
             End Try
@@ -85,12 +85,12 @@ Namespace AldaZo
                 m_TableName = ""
             End Try
             Try
-                m_Action = info.GetValue("m_Action", GetType(ODBCCRObjectIcon.ODBCActions))
+                m_Action = info.GetValue("m_Action", GetType(Integer))
             Catch ex As Exception
                 m_Action = ODBCCRObjectIcon.ODBCActions.None
             End Try
             Try
-                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(ODBCCRObjectIcon.ODBCSQLGenerate))
+                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(Integer))
             Catch ex As Exception
                 m_GenerateSQL = ODBCCRObjectIcon.ODBCSQLGenerate.Yes
             End Try
@@ -132,13 +132,13 @@ Namespace AldaZo
                 m_PostDML = ""
             End Try
             Try
-                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(ODBCCRObjectIcon.OdbcPrePostActions))
+                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer))
             Catch ex As Exception
                 m_OnPreDMLFailure = ODBCCRObjectIcon.OdbcPrePostActions.AbortJob
             End Try
 
             Try
-                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(ODBCCRObjectIcon.OdbcPrePostActions))
+                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer))
             Catch ex As Exception
                 m_OnPostDMLFailure = ODBCCRObjectIcon.OdbcPrePostActions.AbortJob
             End Try

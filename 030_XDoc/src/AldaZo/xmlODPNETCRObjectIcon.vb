@@ -93,7 +93,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_ODPNETEncoding = CType(info.GetValue("m_ODPNETEncoding", GetType(ODPNETCRObjectIcon.ODPNETEncodingTypes)), ODPNETCRObjectIcon.ODPNETEncodingTypes)
+                m_ODPNETEncoding = CType(info.GetValue("m_ODPNETEncoding", GetType(Integer)), ODPNETCRObjectIcon.ODPNETEncodingTypes)
             Catch ex As Exception
                 m_ODPNETEncoding = ODPNETCRObjectIcon.ODPNETEncodingTypes.Default
             End Try
@@ -141,13 +141,13 @@ Namespace AldaZo
             End Try
 
             Try
-                m_Action = CType(info.GetValue("m_Action", GetType(ODPNETCRObjectIcon.ODPNETActions)), ODPNETCRObjectIcon.ODPNETActions)
+                m_Action = CType(info.GetValue("m_Action", GetType(Integer)), ODPNETCRObjectIcon.ODPNETActions)
             Catch ex As Exception
                 m_Action = ODPNETCRObjectIcon.ODPNETActions.None
             End Try
 
             Try
-                m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(ODPNETCRObjectIcon.ODPNETSQLGenerate)), ODPNETCRObjectIcon.ODPNETSQLGenerate)
+                m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(Integer)), ODPNETCRObjectIcon.ODPNETSQLGenerate)
             Catch ex As Exception
                 ' A missing entry means SQL generation is on.
                 m_GenerateSQL = ODPNETCRObjectIcon.ODPNETSQLGenerate.Yes
@@ -198,14 +198,14 @@ Namespace AldaZo
             End Try
 
             Try
-                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(ODPNETCRObjectIcon.ODPNETPrePostActions)), ODPNETCRObjectIcon.ODPNETPrePostActions)
+                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), ODPNETCRObjectIcon.ODPNETPrePostActions)
             Catch ex As Exception
                 ' If no failure action was saved, a failing pre- or post-statement aborts the job.
                 m_OnPreDMLFailure = ODPNETCRObjectIcon.ODPNETPrePostActions.AbortJob
             End Try
 
             Try
-                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(ODPNETCRObjectIcon.ODPNETPrePostActions)), ODPNETCRObjectIcon.ODPNETPrePostActions)
+                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), ODPNETCRObjectIcon.ODPNETPrePostActions)
             Catch ex As Exception
                 m_OnPostDMLFailure = ODPNETCRObjectIcon.ODPNETPrePostActions.AbortJob
             End Try

@@ -143,14 +143,14 @@ Namespace AldaZo
             End Try
 
             Try
-                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(PGCPCRObjectIcon.PGCPPrePostActions))
+                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer))
             Catch ex As Exception
                 ' A job saved without a failure action aborts when its pre-load SQL fails.
                 m_OnPreDMLFailure = PGCPCRObjectIcon.PGCPPrePostActions.AbortJob
             End Try
 
             Try
-                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(PGCPCRObjectIcon.PGCPPrePostActions))
+                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer))
             Catch ex As Exception
                 m_OnPostDMLFailure = PGCPCRObjectIcon.PGCPPrePostActions.AbortJob
             End Try
@@ -189,7 +189,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_RunningAs = info.GetValue("m_RunningAs", GetType(PGCPCRObjectIcon.PGCPRunningAs))
+                m_RunningAs = info.GetValue("m_RunningAs", GetType(Integer))
             Catch ex As Exception
                 ' Jobs saved without a running mode load as PostgreSQL.
                 m_RunningAs = PGCPCRObjectIcon.PGCPRunningAs.PostgreSQL
@@ -222,7 +222,7 @@ Namespace AldaZo
                 m_FTPFileToPath = ""
             End Try
             Try
-                m_BulkAction = info.GetValue("m_BulkAction", GetType(PGCPCRObjectIcon.PGCPBulkActions))
+                m_BulkAction = info.GetValue("m_BulkAction", GetType(Integer))
             Catch ex As Exception
                 ' Jobs saved without a bulk action load as insert-only.
                 m_BulkAction = PGCPCRObjectIcon.PGCPBulkActions.InsertOnly

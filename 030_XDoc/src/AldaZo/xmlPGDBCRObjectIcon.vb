@@ -72,7 +72,7 @@ Namespace AldaZo
                 m_ReadAmount = Nothing
             End Try
             Try
-                m_PGDBEncoding = CType(info.GetValue("m_PGDBEncoding", GetType(PGDBCRObjectIcon.PGDBEncodingTypes)), PGDBCRObjectIcon.PGDBEncodingTypes)
+                m_PGDBEncoding = CType(info.GetValue("m_PGDBEncoding", GetType(Integer)), PGDBCRObjectIcon.PGDBEncodingTypes)
             Catch ex As Exception
                 ' Enums are stored as Integer and converted back here, so the stored number maps
                 ' to whichever member now has that value.
@@ -114,12 +114,12 @@ Namespace AldaZo
                 m_Catalog = Nothing
             End Try
             Try
-                m_Action = CType(info.GetValue("m_Action", GetType(PGDBCRObjectIcon.PGDBActions)), PGDBCRObjectIcon.PGDBActions)
+                m_Action = CType(info.GetValue("m_Action", GetType(Integer)), PGDBCRObjectIcon.PGDBActions)
             Catch ex As Exception
                 m_Action = PGDBCRObjectIcon.PGDBActions.None
             End Try
             Try
-                m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(PGDBCRObjectIcon.PGDBSQLGenerate)), PGDBCRObjectIcon.PGDBSQLGenerate)
+                m_GenerateSQL = CType(info.GetValue("m_GenerateSQL", GetType(Integer)), PGDBCRObjectIcon.PGDBSQLGenerate)
             Catch ex As Exception
                 m_GenerateSQL = PGDBCRObjectIcon.PGDBSQLGenerate.Yes
             End Try
@@ -160,13 +160,13 @@ Namespace AldaZo
                 m_PostDML = ""
             End Try
             Try
-                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(PGDBCRObjectIcon.PGDBPrePostActions)), PGDBCRObjectIcon.PGDBPrePostActions)
+                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), PGDBCRObjectIcon.PGDBPrePostActions)
             Catch ex As Exception
                 ' Older jobs without this setting abort the job when the pre-statement fails.
                 m_OnPreDMLFailure = PGDBCRObjectIcon.PGDBPrePostActions.AbortJob
             End Try
             Try
-                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(PGDBCRObjectIcon.PGDBPrePostActions)), PGDBCRObjectIcon.PGDBPrePostActions)
+                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), PGDBCRObjectIcon.PGDBPrePostActions)
             Catch ex As Exception
                 m_OnPostDMLFailure = PGDBCRObjectIcon.PGDBPrePostActions.AbortJob
             End Try
@@ -241,7 +241,7 @@ Namespace AldaZo
                 m_CacheObject = New CacheObject
             End Try
             Try
-                m_RunningAs = CType(info.GetValue("m_RunningAs", GetType(PGDBCRObjectIcon.PGDBRunningAs)), PGDBCRObjectIcon.PGDBRunningAs)
+                m_RunningAs = CType(info.GetValue("m_RunningAs", GetType(Integer)), PGDBCRObjectIcon.PGDBRunningAs)
             Catch ex As Exception
                 ' Jobs without this setting load as PostgreSQL.
                 m_RunningAs = PGDBCRObjectIcon.PGDBRunningAs.PostgreSQL

@@ -90,7 +90,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_PROVEncoding = info.GetValue("m_PROVEncoding", GetType(PROVCRObjectIcon.PROVEncodingTypes))
+                m_PROVEncoding = info.GetValue("m_PROVEncoding", GetType(Integer))
             Catch ex As Exception
                 m_PROVEncoding = PROVCRObjectIcon.PROVEncodingTypes.Default
             End Try
@@ -149,14 +149,14 @@ Namespace AldaZo
             End Try
 
             Try
-                m_Action = info.GetValue("m_Action", GetType(PROVCRObjectIcon.PROVActions))
+                m_Action = info.GetValue("m_Action", GetType(Integer))
             Catch ex As Exception
                 m_Action = PROVCRObjectIcon.PROVActions.None
             End Try
 
             Try
                 'ECR 8662 Replaced Load SQL with QDS when available
-                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(PROVCRObjectIcon.PROVSQLGenerate))
+                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(Integer))
             Catch ex As Exception
                 ' Files without this key default to generated SQL.
                 m_GenerateSQL = PROVCRObjectIcon.PROVSQLGenerate.Yes
@@ -207,14 +207,14 @@ Namespace AldaZo
             End Try
 
             Try
-                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(PROVCRObjectIcon.PROVPrePostActions))
+                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer))
             Catch ex As Exception
                 ' A file without this key makes a failing pre-load command abort the job.
                 m_OnPreDMLFailure = PROVCRObjectIcon.PROVPrePostActions.AbortJob
             End Try
 
             Try
-                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(PROVCRObjectIcon.PROVPrePostActions))
+                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer))
             Catch ex As Exception
                 ' Same default as the pre-load failure setting.
                 m_OnPostDMLFailure = PROVCRObjectIcon.PROVPrePostActions.AbortJob

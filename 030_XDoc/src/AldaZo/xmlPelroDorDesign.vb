@@ -90,7 +90,7 @@ Namespace AldaZo
             Me.m_AppDomain = Nothing
         End Try
         Try
-            Me.m_SmallLargeIconFlag = CType(info.GetValue("m_SmallLargeIconFlag", GetType(XDocument.IconSize)), XDocument.IconSize)
+            Me.m_SmallLargeIconFlag = CType(info.GetValue("m_SmallLargeIconFlag", GetType(Integer)), XDocument.IconSize)
         Catch ex As Exception
             Me.m_SmallLargeIconFlag = XDocument.IconSize.LargeIcons
         End Try
@@ -161,7 +161,7 @@ Namespace AldaZo
             Me.m_RunServerStats = False
         End Try
         Try
-            Me.m_JobType = CType(info.GetValue("m_JobType", GetType(XDocument.JobTypes)), XDocument.JobTypes)
+            Me.m_JobType = CType(info.GetValue("m_JobType", GetType(Integer)), XDocument.JobTypes)
         Catch ex As Exception
             Me.m_JobType = XDocument.JobTypes.ETLJob
         End Try

@@ -51,7 +51,7 @@ Namespace AldaZo
 
 
             Try
-                m_Runtime = info.GetValue("m_Runtime", GetType(XDoc.AldaZo.RunSQLCRObjectIcon.RunSQLRuntimes))
+                m_Runtime = info.GetValue("m_Runtime", GetType(Integer))
             Catch ex As Exception
                 ' Without a saved value, the step runs before the job.
                 m_Runtime = AldaZo.RunSQLCRObjectIcon.RunSQLRuntimes.BeforeJob
@@ -64,7 +64,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_DBType = info.GetValue("m_DBType", GetType(XDoc.AldaZo.RunSQLCRObjectIcon.RunSQLDBTypes))
+                m_DBType = info.GetValue("m_DBType", GetType(Integer))
             Catch ex As Exception
                 ' Without a saved value, the step connects through ODBC.
                 m_DBType = AldaZo.RunSQLCRObjectIcon.RunSQLDBTypes.Odbc

@@ -59,7 +59,7 @@ Public Class xmlSAPQUERYCRObjectIcon
             Me.m_UserGroup = ""
         End Try
         Try
-            Me.m_Workspace = CType(CInt(info.GetValue("m_Workspace", GetType(SAPUtilities.SAPWorkspaces))), SAPUtilities.SAPWorkspaces)
+            Me.m_Workspace = CType(CInt(info.GetValue("m_Workspace", GetType(Integer))), SAPUtilities.SAPWorkspaces)
         Catch ex As Exception
             Me.m_Workspace = SAPUtilities.SAPWorkspaces.Global
         End Try

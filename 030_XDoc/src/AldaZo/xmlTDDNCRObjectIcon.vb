@@ -90,7 +90,7 @@ Namespace AldaZo
             End Try
 
             Try
-                m_TDDNEncoding = info.GetValue("m_TDDNEncoding", GetType(TDDNCRObjectIcon.TDDNEncodingTypes))
+                m_TDDNEncoding = info.GetValue("m_TDDNEncoding", GetType(Integer))
             Catch ex As Exception
                 m_TDDNEncoding = TDDNCRObjectIcon.TDDNEncodingTypes.Default
             End Try
@@ -140,13 +140,13 @@ Namespace AldaZo
             End Try
 
             Try
-                m_Action = info.GetValue("m_Action", GetType(TDDNCRObjectIcon.TDDNActions))
+                m_Action = info.GetValue("m_Action", GetType(Integer))
             Catch ex As Exception
                 m_Action = TDDNCRObjectIcon.TDDNActions.None
             End Try
 
             Try
-                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(TDDNCRObjectIcon.TDDNSQLGenerate))
+                m_GenerateSQL = info.GetValue("m_GenerateSQL", GetType(Integer))
             Catch ex As Exception
                 ' When the key is missing, SQL generation is on.
                 m_GenerateSQL = TDDNCRObjectIcon.TDDNSQLGenerate.Yes
@@ -195,14 +195,14 @@ Namespace AldaZo
             End Try
 
             Try
-                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(TDDNCRObjectIcon.TDDNPrePostActions))
+                m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer))
             Catch ex As Exception
                 ' When the key is missing, a failed pre or post statement aborts the job.
                 m_OnPreDMLFailure = TDDNCRObjectIcon.TDDNPrePostActions.AbortJob
             End Try
 
             Try
-                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(TDDNCRObjectIcon.TDDNPrePostActions))
+                m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer))
             Catch ex As Exception
                 m_OnPostDMLFailure = TDDNCRObjectIcon.TDDNPrePostActions.AbortJob
             End Try

@@ -125,7 +125,7 @@ Namespace AldaZo
         m_Catalog = Nothing
       End Try
       Try
-        m_Action = CInt(info.GetValue("m_Action", GetType(TDFLCRObjectIcon.TDFLActions)))
+        m_Action = CInt(info.GetValue("m_Action", GetType(Integer)))
       Catch ex As Exception
         ' An older document without an action loads as ClearThenInsert.
         m_Action = TDFLCRObjectIcon.TDFLActions.ClearThenInsert
@@ -153,14 +153,14 @@ Namespace AldaZo
         m_PostDML = ""
       End Try
       Try
-        m_OnPreDMLFailure = CInt(info.GetValue("m_OnPreDMLFailure", GetType(TDFLCRObjectIcon.TDFLPrePostActions)))
+        m_OnPreDMLFailure = CInt(info.GetValue("m_OnPreDMLFailure", GetType(Integer)))
       Catch ex As Exception
         ' When no setting is stored, a failed pre-DML step defaults to aborting the job. The
         ' post-DML setting below uses the same default.
         m_OnPreDMLFailure = TDFLCRObjectIcon.TDFLPrePostActions.AbortJob
       End Try
       Try
-        m_OnPostDMLFailure = CInt(info.GetValue("m_OnPostDMLFailure", GetType(TDFLCRObjectIcon.TDFLPrePostActions)))
+        m_OnPostDMLFailure = CInt(info.GetValue("m_OnPostDMLFailure", GetType(Integer)))
       Catch ex As Exception
         m_OnPostDMLFailure = TDFLCRObjectIcon.TDFLPrePostActions.AbortJob
       End Try
@@ -289,12 +289,12 @@ Namespace AldaZo
       End Try
       ' When no setting is stored, both data encryption and restart support default to OFF.
       Try
-        m_DataEncryption = CType(info.GetValue("m_DataEncryption", GetType(TDFLCRObjectIcon.TDFLDataEncryption)), TDFLCRObjectIcon.TDFLDataEncryption)
+        m_DataEncryption = CType(info.GetValue("m_DataEncryption", GetType(Integer)), TDFLCRObjectIcon.TDFLDataEncryption)
       Catch ex As Exception
         m_DataEncryption = TDFLCRObjectIcon.TDFLDataEncryption.OFF
       End Try
       Try
-        m_SupportRestarting = CType(info.GetValue("m_SupportRestarting", GetType(TDFLCRObjectIcon.TDFLSupportRestarting)), TDFLCRObjectIcon.TDFLSupportRestarting)
+        m_SupportRestarting = CType(info.GetValue("m_SupportRestarting", GetType(Integer)), TDFLCRObjectIcon.TDFLSupportRestarting)
       Catch ex As Exception
         m_SupportRestarting = TDFLCRObjectIcon.TDFLSupportRestarting.OFF
       End Try

@@ -136,7 +136,7 @@ Namespace AldaZo
         End Try
         Try
             ' A document without a stored action loads as ClearThenInsert.
-            m_Action = info.GetValue("m_Action", GetType(TDFLSACRObjectIcon.TDFLSAActions))
+            m_Action = info.GetValue("m_Action", GetType(Integer))
         Catch ex As Exception
             m_Action = TDFLSACRObjectIcon.TDFLSAActions.ClearThenInsert
         End Try
@@ -164,12 +164,12 @@ Namespace AldaZo
             m_PostDML = ""
         End Try
         Try
-            m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(TDFLSACRObjectIcon.TDFLSAPrePostActions))
+            m_OnPreDMLFailure = info.GetValue("m_OnPreDMLFailure", GetType(Integer))
         Catch ex As Exception
             m_OnPreDMLFailure = TDFLSACRObjectIcon.TDFLSAPrePostActions.AbortJob
         End Try
         Try
-            m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(TDFLSACRObjectIcon.TDFLSAPrePostActions))
+            m_OnPostDMLFailure = info.GetValue("m_OnPostDMLFailure", GetType(Integer))
         Catch ex As Exception
             m_OnPostDMLFailure = TDFLSACRObjectIcon.TDFLSAPrePostActions.AbortJob
         End Try
@@ -292,12 +292,12 @@ Namespace AldaZo
             m_Checkpoint = 50000
         End Try
         Try
-            m_DataEncryption = info.GetValue("m_DataEncryption", GetType(TDFLSACRObjectIcon.TDFLSADataEncryption))
+            m_DataEncryption = info.GetValue("m_DataEncryption", GetType(Integer))
         Catch ex As Exception
             m_DataEncryption = TDFLSACRObjectIcon.TDFLSADataEncryption.OFF
         End Try
         Try
-            m_SupportRestarting = info.GetValue("m_SupportRestarting", GetType(TDFLSACRObjectIcon.TDFLSASupportRestarting))
+            m_SupportRestarting = info.GetValue("m_SupportRestarting", GetType(Integer))
         Catch ex As Exception
             m_SupportRestarting = TDFLSACRObjectIcon.TDFLSASupportRestarting.OFF
         End Try
@@ -338,7 +338,7 @@ Namespace AldaZo
             m_WorkingDirectory = ""
         End Try
         Try
-            m_RunTime = info.GetValue("m_RunTime", GetType(TDFLSACRObjectIcon.TDFLSARuntimes))
+            m_RunTime = info.GetValue("m_RunTime", GetType(Integer))
         Catch ex As Exception
             m_RunTime = TDFLSACRObjectIcon.TDFLSARuntimes.AfterJob
         End Try

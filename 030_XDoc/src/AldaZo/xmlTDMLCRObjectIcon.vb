@@ -149,7 +149,7 @@ Namespace AldaZo
             Try
                 ' Enum values are stored as their enum type, so renaming or moving that type makes
                 ' this read fail and the default is used.
-                m_Action = CType(info.GetValue("m_Action", GetType(XDoc.AldaZo.TDMLCRObjectIcon.TDMLActions)), TDMLCRObjectIcon.TDMLActions)
+                m_Action = CType(info.GetValue("m_Action", GetType(Integer)), TDMLCRObjectIcon.TDMLActions)
             Catch ex As Exception
                 m_Action = TDMLCRObjectIcon.TDMLActions.ClearThenInsert
             End Try
@@ -175,12 +175,12 @@ Namespace AldaZo
                 m_PostDML = ""
             End Try
             Try
-                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(XDoc.AldaZo.TDMLCRObjectIcon.TDMLPrePostActions)), TDMLCRObjectIcon.TDMLPrePostActions)
+                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), TDMLCRObjectIcon.TDMLPrePostActions)
             Catch ex As Exception
                 m_OnPreDMLFailure = TDMLCRObjectIcon.TDMLPrePostActions.AbortJob
             End Try
             Try
-                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(XDoc.AldaZo.TDMLCRObjectIcon.TDMLPrePostActions)), TDMLCRObjectIcon.TDMLPrePostActions)
+                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), TDMLCRObjectIcon.TDMLPrePostActions)
             Catch ex As Exception
                 m_OnPostDMLFailure = TDMLCRObjectIcon.TDMLPrePostActions.AbortJob
             End Try
@@ -314,12 +314,12 @@ Namespace AldaZo
             End Try
 
             Try
-                m_DataEncryption = CType(info.GetValue("m_DataEncryption", GetType(XDoc.AldaZo.TDMLCRObjectIcon.TDMLDataEncryption)), TDMLCRObjectIcon.TDMLDataEncryption)
+                m_DataEncryption = CType(info.GetValue("m_DataEncryption", GetType(Integer)), TDMLCRObjectIcon.TDMLDataEncryption)
             Catch ex As Exception
                 m_DataEncryption = TDMLCRObjectIcon.TDMLDataEncryption.OFF
             End Try
             Try
-                m_SupportRestarting = CType(info.GetValue("m_SupportRestarting", GetType(XDoc.AldaZo.TDMLCRObjectIcon.TDMLSupportRestarting)), TDMLCRObjectIcon.TDMLSupportRestarting)
+                m_SupportRestarting = CType(info.GetValue("m_SupportRestarting", GetType(Integer)), TDMLCRObjectIcon.TDMLSupportRestarting)
             Catch ex As Exception
                 m_SupportRestarting = TDMLCRObjectIcon.TDMLSupportRestarting.OFF
             End Try
@@ -370,12 +370,12 @@ Namespace AldaZo
                 m_WorkingDirectory = ""
             End Try
             Try
-                m_AMPCheck = CType(info.GetValue("m_AMPCheck", GetType(TDMLCRObjectIcon.AMPCheckTypes)), TDMLCRObjectIcon.AMPCheckTypes)
+                m_AMPCheck = CType(info.GetValue("m_AMPCheck", GetType(Integer)), TDMLCRObjectIcon.AMPCheckTypes)
             Catch ex As Exception
                 m_AMPCheck = TDMLCRObjectIcon.AMPCheckTypes.APPLY
             End Try
             Try
-                m_DateForm = CType(info.GetValue("m_DateForm", GetType(TDMLCRObjectIcon.DateFormTypes)), TDMLCRObjectIcon.DateFormTypes)
+                m_DateForm = CType(info.GetValue("m_DateForm", GetType(Integer)), TDMLCRObjectIcon.DateFormTypes)
             Catch ex As Exception
                 m_DateForm = TDMLCRObjectIcon.DateFormTypes.DEFAULT
             End Try

@@ -63,7 +63,7 @@ Namespace AldaZo
             m_Catalog = Nothing
         End Try
         Try
-            m_Action = CType(info.GetValue("m_Action", GetType(TDMLSACRObjectIcon.TDMLSAActions)), TDMLSACRObjectIcon.TDMLSAActions)
+            m_Action = CType(info.GetValue("m_Action", GetType(Integer)), TDMLSACRObjectIcon.TDMLSAActions)
         Catch ex As Exception
             m_Action = TDMLSACRObjectIcon.TDMLSAActions.ClearThenInsert
         End Try
@@ -92,14 +92,14 @@ Namespace AldaZo
             m_PostDML = ""
         End Try
         Try
-            m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(TDMLSACRObjectIcon.TDMLSAPrePostActions)), TDMLSACRObjectIcon.TDMLSAPrePostActions)
+            m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), TDMLSACRObjectIcon.TDMLSAPrePostActions)
         Catch ex As Exception
             m_OnPreDMLFailure = TDMLSACRObjectIcon.TDMLSAPrePostActions.AbortJob
         End Try
         Try
             ' Reads the key "m_OnPosTDMLSAFailure", which GetObjectData also writes. Both sides
             ' must change together, or saved records fall back to AbortJob.
-            m_OnPostDMLFailure = CType(info.GetValue("m_OnPosTDMLSAFailure", GetType(TDMLSACRObjectIcon.TDMLSAPrePostActions)), TDMLSACRObjectIcon.TDMLSAPrePostActions)
+            m_OnPostDMLFailure = CType(info.GetValue("m_OnPosTDMLSAFailure", GetType(Integer)), TDMLSACRObjectIcon.TDMLSAPrePostActions)
         Catch ex As Exception
             m_OnPostDMLFailure = TDMLSACRObjectIcon.TDMLSAPrePostActions.AbortJob
         End Try
@@ -223,12 +223,12 @@ Namespace AldaZo
             m_Checkpoint = 50000
         End Try
         Try
-            m_DataEncryption = CType(info.GetValue("m_DataEncryption", GetType(TDMLSACRObjectIcon.TDMLSADataEncryption)), TDMLSACRObjectIcon.TDMLSADataEncryption)
+            m_DataEncryption = CType(info.GetValue("m_DataEncryption", GetType(Integer)), TDMLSACRObjectIcon.TDMLSADataEncryption)
         Catch ex As Exception
             m_DataEncryption = TDMLSACRObjectIcon.TDMLSADataEncryption.OFF
         End Try
         Try
-            m_SupportRestarting = CType(info.GetValue("m_SupportRestarting", GetType(TDMLSACRObjectIcon.TDMLSASupportRestarting)), TDMLSACRObjectIcon.TDMLSASupportRestarting)
+            m_SupportRestarting = CType(info.GetValue("m_SupportRestarting", GetType(Integer)), TDMLSACRObjectIcon.TDMLSASupportRestarting)
         Catch ex As Exception
             m_SupportRestarting = TDMLSACRObjectIcon.TDMLSASupportRestarting.OFF
         End Try
@@ -270,12 +270,12 @@ Namespace AldaZo
             m_WorkingDirectory = ""
         End Try
         Try
-            m_AMPCheck = CType(info.GetValue("m_AMPCheck", GetType(TDMLSACRObjectIcon.TDMLSAAMPCheckTypes)), TDMLSACRObjectIcon.TDMLSAAMPCheckTypes)
+            m_AMPCheck = CType(info.GetValue("m_AMPCheck", GetType(Integer)), TDMLSACRObjectIcon.TDMLSAAMPCheckTypes)
         Catch ex As Exception
             m_AMPCheck = TDMLSACRObjectIcon.TDMLSAAMPCheckTypes.APPLY
         End Try
         Try
-            m_DateForm = CType(info.GetValue("m_DateForm", GetType(TDMLSACRObjectIcon.TDMLSADateFormTypes)), TDMLSACRObjectIcon.TDMLSADateFormTypes)
+            m_DateForm = CType(info.GetValue("m_DateForm", GetType(Integer)), TDMLSACRObjectIcon.TDMLSADateFormTypes)
         Catch ex As Exception
             m_DateForm = TDMLSACRObjectIcon.TDMLSADateFormTypes.DEFAULT
         End Try
@@ -321,7 +321,7 @@ Namespace AldaZo
         End Try
 
         Try
-            m_RunTime = CType(info.GetValue("m_RunTime", GetType(TDMLSACRObjectIcon.TDMLSARuntimes)), TDMLSACRObjectIcon.TDMLSARuntimes)
+            m_RunTime = CType(info.GetValue("m_RunTime", GetType(Integer)), TDMLSACRObjectIcon.TDMLSARuntimes)
         Catch ex As Exception
             m_RunTime = TDMLSACRObjectIcon.TDMLSARuntimes.AfterJob
         End Try

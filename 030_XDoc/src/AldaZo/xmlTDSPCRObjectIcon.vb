@@ -128,13 +128,13 @@ Namespace AldaZo
                 m_PostDML = Nothing
             End Try
             Try
-                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(TDSPCRObjectIcon.TDSPPrePostActions)), TDSPCRObjectIcon.TDSPPrePostActions)
+                m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), TDSPCRObjectIcon.TDSPPrePostActions)
             Catch ex As Exception
                 ' Documents saved before this field existed stop the job when the pre-DML fails.
                 m_OnPreDMLFailure = TDSPCRObjectIcon.TDSPPrePostActions.AbortJob
             End Try
             Try
-                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(TDSPCRObjectIcon.TDSPPrePostActions)), TDSPCRObjectIcon.TDSPPrePostActions)
+                m_OnPostDMLFailure = CType(info.GetValue("m_OnPostDMLFailure", GetType(Integer)), TDSPCRObjectIcon.TDSPPrePostActions)
             Catch ex As Exception
                 ' The same fallback applies to the post-DML step.
                 m_OnPostDMLFailure = TDSPCRObjectIcon.TDSPPrePostActions.AbortJob
@@ -147,7 +147,7 @@ Namespace AldaZo
                 m_CommandTimeout = 0
             End Try
             Try
-                m_Execute = CType(info.GetValue("m_Execute", GetType(TDSPCRObjectIcon.TDSPExecute)), TDSPCRObjectIcon.TDSPExecute)
+                m_Execute = CType(info.GetValue("m_Execute", GetType(Integer)), TDSPCRObjectIcon.TDSPExecute)
             Catch ex As Exception
                 ' Documents without this field run the procedure before the job.
                 m_Execute = TDSPCRObjectIcon.TDSPExecute.BeforeJob

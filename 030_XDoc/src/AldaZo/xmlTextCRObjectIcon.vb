@@ -93,19 +93,19 @@ Namespace AldaZo
       End Try
 
       Try
-        Me.m_EOFMarker = CType(info.GetValue("m_EOFMarker", GetType(EOFMarkers)), EOFMarkers)
+        Me.m_EOFMarker = CType(info.GetValue("m_EOFMarker", GetType(Integer)), EOFMarkers)
       Catch ex As Exception
         Me.m_EOFMarker = EOFMarkers.DOS
       End Try
 
       Try
-        Me.m_LayoutType = CType(info.GetValue("m_LayoutType", GetType(LayoutTypes)), LayoutTypes)
+        Me.m_LayoutType = CType(info.GetValue("m_LayoutType", GetType(Integer)), LayoutTypes)
       Catch ex As Exception
         Me.m_LayoutType = LayoutTypes.Delimited
       End Try
 
       Try
-        Me.m_DelimiterType = CType(info.GetValue("m_DelimiterType", GetType(DelimiterTypes)), DelimiterTypes)
+        Me.m_DelimiterType = CType(info.GetValue("m_DelimiterType", GetType(Integer)), DelimiterTypes)
       Catch ex As Exception
         Me.m_DelimiterType = DelimiterTypes.Comma
       End Try
@@ -129,13 +129,13 @@ Namespace AldaZo
       End Try
 
       Try
-        Me.m_TextEncoding = CType(info.GetValue("m_TextEncoding", GetType(TextEncodingTypes)), TextEncodingTypes)
+        Me.m_TextEncoding = CType(info.GetValue("m_TextEncoding", GetType(Integer)), TextEncodingTypes)
       Catch ex As Exception
         Me.m_TextEncoding = TextEncodingTypes.Default
       End Try
 
       Try
-        Me.m_Action = CType(info.GetValue("m_Action", GetType(TEXTActions)), TEXTActions)
+        Me.m_Action = CType(info.GetValue("m_Action", GetType(Integer)), TEXTActions)
       Catch ex As Exception
         Me.m_Action = TextCRObjectIcon.TEXTActions.None
       End Try

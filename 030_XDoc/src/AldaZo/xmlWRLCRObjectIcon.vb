@@ -29,7 +29,7 @@ Namespace AldaZo
                 m_ServerWaitTime = 0
             End Try
             Try
-                m_Execute = CType(info.GetValue("m_Execute", GetType(WRLCRObjectIcon.WRLRuntimes)), WRLCRObjectIcon.WRLRuntimes)
+                m_Execute = CType(info.GetValue("m_Execute", GetType(Integer)), WRLCRObjectIcon.WRLRuntimes)
             Catch ex As Exception
                 m_Execute = WRLCRObjectIcon.WRLRuntimes.BeforeJob
             End Try

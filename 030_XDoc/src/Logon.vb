@@ -35,6 +35,13 @@ Public Class Logon
         End Get
     End Property
 
+    ''' <summary>The promotion manager's name for ReturnValue.</summary>
+    Public ReadOnly Property Status() As Boolean
+        Get
+            Return m_ReturnValue
+        End Get
+    End Property
+
     Public ReadOnly Property ServerAddress() As String
         Get
             Return txtServer.Text.Trim
