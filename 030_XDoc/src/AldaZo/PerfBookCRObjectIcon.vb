@@ -832,7 +832,7 @@ Public Class xmlPerfBookCRObjectIcon
         End Try
 
         Try
-            ' The action is written as an Integer. If reading it back as the enum fails, the catch
+            ' The action is written as an Integer and read back as one. If the read fails, the catch
             ' sets ClearThenInsert, which is the only value the enum has.
             m_Action = CType(info.GetValue("m_Action", GetType(Integer)), PerfBookCRObjectIcon.PERFBOOKActions)
         Catch ex As Exception

@@ -370,8 +370,8 @@ Namespace AldaZo
 
             info.AddValue("m_Catalog", CType(Me.m_Catalog, String))
             info.AddValue("m_Server", CType(Me.m_Server, String))
-            ' Enums are stored as their Integer value, not as the enum type. The constructor asks
-            ' for the enum type when reading back, and if that read fails the field takes its
+            ' Enums are stored as their Integer value, not as the enum type. The constructor reads
+            ' them back as Integer, and if that read fails the field takes its
             ' Catch default. Changing an enum's member numbers changes what saved data maps to.
             info.AddValue("m_Action", CType(Me.m_Action, Integer))
 

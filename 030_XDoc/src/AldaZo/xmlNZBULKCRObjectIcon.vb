@@ -140,8 +140,8 @@ Namespace AldaZo
         m_PostDML = ""
       End Try
       Try
-        ' Enum fields are stored as their own enum type. Renaming or moving that type makes the
-        ' read fail, so the default below is used. A stored number that is not a defined member is
+        ' Enum fields are stored as Integer values and read back as Integer. A missing or
+        ' unreadable entry gets the default below. A stored number that is not a defined member is
         ' kept as it is.
         m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), NZBULKCRObjectIcon.NZBULKPrePostActions)
       Catch ex As Exception
@@ -364,8 +364,8 @@ Namespace AldaZo
       info.AddValue("m_NZLoadPath", m_NZLoadPath)
       info.AddValue("m_CommandLineArgs", m_CommandLineArgs)
       info.AddValue("m_TableName", m_TableName)
-      ' Enum values are written as their enum type, which the constructor reads back with the same
-      ' type.
+      ' Enum values are written as Integer values, which the constructor reads back as Integer
+      ' and casts to the enum.
       info.AddValue("m_LoadType", m_LoadType)
       info.AddValue("m_LoadFilename", m_LoadFilename)
       info.AddValue("m_ControlFileName", m_ControlFileName)

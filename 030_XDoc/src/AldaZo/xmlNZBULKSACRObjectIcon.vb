@@ -155,7 +155,7 @@ Namespace AldaZo
                 m_PostDML = ""
             End Try
             Try
-                ' The value is read back as the enum type, cast to Integer and then assigned to
+                ' The value is read back as Integer and then assigned to
                 ' the enum field. On the writing side, GetObjectData stores it with CInt.
                 m_OnPreDMLFailure = CType(info.GetValue("m_OnPreDMLFailure", GetType(Integer)), Integer)
             Catch ex As Exception

@@ -133,7 +133,7 @@ Namespace AldaZo
             End Try
 
             Try
-                ' The value is read as the enum type and passed through CInt before being cast
+                ' The value is read as Integer and passed through CInt before being cast
                 ' back. When the key is absent, the failure action falls back to AbortJob.
                 m_OnPreDMLFailure = CType(CInt(info.GetValue("m_OnPreDMLFailure", GetType(Integer))), NZSPCRObjectIcon.NZSPPrePostActions)
             Catch ex As Exception

@@ -264,8 +264,8 @@ Namespace AldaZo
         Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
             info.AddValue("m_ServerWaitTime", m_ServerWaitTime)
             info.AddValue("m_ReadAmount", m_ReadAmount)
-            ' Enum fields are stored as their Integer values and read back as the enum type in the
-            ' constructor.
+            ' Enum fields are stored as their Integer values and read back as Integer, then cast to
+            ' the enum type, in the constructor.
             info.AddValue("m_OleDbEncoding", CInt(m_OleDbEncoding))
             info.AddValue("m_DNSName", m_DNSName)
             info.AddValue("m_UserName", m_UserName)

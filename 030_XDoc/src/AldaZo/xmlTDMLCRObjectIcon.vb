@@ -147,8 +147,8 @@ Namespace AldaZo
                 m_Catalog = Nothing
             End Try
             Try
-                ' Enum values are stored as their enum type, so renaming or moving that type makes
-                ' this read fail and the default is used.
+                ' Enum values are stored as Integer values and read back as Integer. A missing or
+                ' unreadable entry gets the default.
                 m_Action = CType(info.GetValue("m_Action", GetType(Integer)), TDMLCRObjectIcon.TDMLActions)
             Catch ex As Exception
                 m_Action = TDMLCRObjectIcon.TDMLActions.ClearThenInsert
