@@ -97,6 +97,14 @@ Namespace AldaZo
                     Case CRObjectIcon.DataTypes.RUNSQL
                         sReturn = BuildBATCHRunSQLCode(JobName, s, cs, pf)
 
+                        ' Stored procedures
+                    Case CRObjectIcon.DataTypes.DB2PROC
+                        sReturn = BuildBATCHDB2SPCode(JobName, s, cs, pf)
+                    Case CRObjectIcon.DataTypes.NZSP
+                        sReturn = BuildBATCHNZSPCode(JobName, s, cs, pf)
+                    Case CRObjectIcon.DataTypes.TDSP
+                        sReturn = BuildBATCHTDSPCode(JobName, s, cs, pf)
+
                         'TDFLSA -- TD Form Level Security Administration
                     Case CRObjectIcon.DataTypes.TDFLSA
                         sReturn = BuildBATCHTDFLSACode(JobName, s, cs, pf)
