@@ -471,6 +471,7 @@ Partial Public Class XDocument
             Return m_ParamCollection
         End Get
         Set(ByVal value As LanraTor.LanraTor.CRParametersCollection)
+            m_ParamCollection = value
             'Loop through and get all parameters objects on the design window
             'and update the default label with the available parameters
             Dim objCR As Object
