@@ -36,7 +36,7 @@ Partial Public Class MainForm
             'Checking for the current language settings.
             CheckLanguageSettings()
 
-            Dim crc As New CR.CRConfigFile
+            Dim crc As New BradaVex.CR.CRConfigFile
 
             Dim fWaitTime As Integer = crc.ConfigSettings.ServerTimeout
             crc.Cleanup()
@@ -126,7 +126,7 @@ Partial Public Class MainForm
             Dim PreviousCulture As String = System.Globalization.CultureInfo.CurrentCulture.TwoLetterISOLanguageName.ToUpper
 
             If PreviousCulture <> "EN" Then
-                Dim crc As New CR.CRConfigFile
+                Dim crc As New BradaVex.CR.CRConfigFile
                 ' This only runs for a non-English UI language. "DEFAULT" or blank JobEncoding
                 ' becomes ISO-8859-1, and the file is written back even when unchanged. Any error
                 ' is ignored.
@@ -211,7 +211,7 @@ Partial Public Class MainForm
     Private Sub ReConnect(ByVal ShowSplash As Boolean)
         Dim fCurrConnection As New PelreTo.PririRia.CRCurrentConnection
 
-        Dim crc As CR.CRConfigFile
+        Dim crc As BradaVex.CR.CRConfigFile
         Dim fMainForm As System.Windows.Forms.Form
         Dim fVisCtrl As VISSysComp.VISSys.VISCtrl
         Dim sAppPath As String
@@ -227,7 +227,7 @@ Partial Public Class MainForm
             ' attempt in progress.
             m_SignOnState = SignonStates.Checking
             Try
-                crc = New CR.CRConfigFile
+                crc = New BradaVex.CR.CRConfigFile
                 ServerIPAddress = crc.ConfigSettings.LastServer
                 ServerPort = crc.ConfigSettings.DefaultPort
                 CurrentUsername = crc.ConfigSettings.LastUser

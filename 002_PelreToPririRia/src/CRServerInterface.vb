@@ -57,6 +57,16 @@ Public Class CRServerInterface
     Private m_SendOnShowDialog As Boolean
     Private m_TimedOutFlag As Boolean
     Private m_WithMessage As Boolean
+
+    ''' <summary>With a message shown, the reply is held a second longer so it can be read.</summary>
+    Public Property WithMessage() As Boolean
+        Get
+            Return m_WithMessage
+        End Get
+        Set(ByVal Value As Boolean)
+            m_WithMessage = Value
+        End Set
+    End Property
     Private m_Username As String
     Private m_Password As String
     Private m_Server As String

@@ -154,6 +154,14 @@ Public Class SmartConnection
     Private _ConnectionValid As Boolean
     Private m_LastError As String
     Private m_RunInBackground As Boolean
+    Private m_HostName As String = ""
+
+    ''' <summary>The server name or address this connection was made to.</summary>
+    Public ReadOnly Property HostName() As String
+        Get
+            Return m_HostName
+        End Get
+    End Property
 
     Private _Queue As Queue = Queue.Synchronized(New Queue)
 
@@ -194,6 +202,7 @@ Public Class SmartConnection
             s &= "1. Start the Personal or Enterprise Server?" & CR
             s &= "2. Enter the server name or IP address correctly?"
             ConnectTo(New TcpClient(hostName, port))
+            m_HostName = hostName
             _ConnectionValid = True
         Catch ex As Exception
             If m_RunInBackground = False Then
@@ -215,7 +224,7 @@ Public Class SmartConnection
         Dim BytesReceived As Integer
 
         Try
-            BytesReceived = _Client.GetStream().EndRead(ar)
+            BytesReceived = _ClientStream.EndRead(ar)
         Catch
             BytesReceived = 0
         End Try
@@ -367,10 +376,22 @@ Public Class SmartListener
             Close()
         End If
         _Port = port
-        _Listener = New System.Net.Sockets.TcpListener(Dns.GetHostByName(Dns.GetHostName()).AddressList(0), port)
+        _Listener = New System.Net.Sockets.TcpListener(GetListenAddress(), port)
         _ListenThread = New Thread(AddressOf Me.DoListen)
         _ListenThread.Start()
     End Sub
+
+    'The address named by ListenAddress in the server's settings file (CRServerInit.xml);
+    'the host's first address where the setting is blank.
+    Private Function GetListenAddress() As IPAddress
+        Dim Init As New CRServerInit.CR.CRServerInitFile
+        Dim Address As String = Init.ConfigSettings.ListenAddress
+        Init.Cleanup()
+        If Address Is Nothing OrElse Address.Trim = "" Then
+            Return Dns.GetHostByName(Dns.GetHostName()).AddressList(0)
+        End If
+        Return IPAddress.Parse(Address.Trim)
+    End Function
 
     Public Sub Close()
         While _Servers.Count > 0
@@ -619,6 +640,10 @@ End Class
     Private m_State As CRCommandState
     Private m_ObjectToProcess As Object
 
+    Public Sub New(ByVal cmd As String)
+        Me.New(cmd, CRCommandState.NONE)
+    End Sub
+
     Public Sub New(ByVal cmd As String, ByVal state As CRCommandState)
         m_Command = cmd
         m_State = state
@@ -628,6 +653,44 @@ End Class
     Public Enum CRCommandState
         CRSend
         CRReturn
+        CMD_RETURN
+        CmdRequest
+        CommandRequest
+        Complete
+        Completed
+        DO_COMMAND
+        DoThisCommand
+        Download
+        EnumeratingFileNames
+        HasParameters
+        INITIATE
+        InputData
+        InvokeMethod
+        NONE
+        NoAnswerRequested
+        NoError
+        NoState
+        Normal
+        NotStarted
+        OK
+        PROCEED
+        Pending
+        PostNoResponseExpected
+        ProcessSuccess
+        Processed
+        REQUEST
+        Response
+        Send
+        Sending
+        SentFromClientAdmin
+        SoltaRix2ServerRequest
+        Start
+        Status
+        Successful
+        Unknown
+        wait
+        xEqualTo
+        [Nothing]
     End Enum
 
     Public Property Command() As String

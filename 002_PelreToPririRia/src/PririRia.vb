@@ -107,6 +107,9 @@ End Class
         Running = 1
         Aborted = 2
         Finished = 3
+        Complete = 3
+        Completed = 3
+        ImportCompleted = 3
     End Enum
 End Class
 
@@ -284,8 +287,10 @@ End Class
     Public AdditionalMessages As String
     Public Status As String
     Public TheCode As String
+    Public JobName As String
 
     Public Sub New()
+        JobName = ""
         Output = ""
         CompileErrors = Nothing
         AdditionalMessages = ""

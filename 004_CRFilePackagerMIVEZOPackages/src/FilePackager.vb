@@ -5,9 +5,9 @@ Imports System.Collections
 Imports System.text
 Imports System.runtime.serialization
 Imports System.Runtime.serialization.Formatters.Binary
-Public Class MIVEZOFilePackager
+Public Class VISFilePackager
     Private sFileName As String
-    Private coll As New MIVEZOFilePieceCollection
+    Private coll As New VISFilePieceCollection
     Public LastError As String
 
     Sub New(ByVal PackageFileName As String)
@@ -15,11 +15,11 @@ Public Class MIVEZOFilePackager
     End Sub
 
     ' Property routine to give access to the packaging array
-    Public Property FileCollection() As MIVEZOFilePieceCollection
+    Public Property FileCollection() As VISFilePieceCollection
         Get
             Return coll
         End Get
-        Set(ByVal Value As MIVEZOFilePieceCollection)
+        Set(ByVal Value As VISFilePieceCollection)
             coll = Value
         End Set
     End Property
@@ -29,15 +29,15 @@ Public Class MIVEZOFilePackager
         ByVal OriginalFileName As String, _
         ByVal OriginalDomain As String, _
         ByVal JobName As String, _
-        ByVal PieceType As MIVEZOFilePiece.FilePieceTypes) _
+        ByVal PieceType As VISFilePiece.FilePieceTypes) _
         As Boolean
 
         Dim bReturn As Boolean = True
-        Dim vfp As MIVEZOFilePiece
+        Dim vfp As VISFilePiece
 
         Try
 
-            vfp = New MIVEZOFilePiece
+            vfp = New VISFilePiece
             vfp.Piece = piece           ' Add a file to the file piece collection
             vfp.OriginalFileName = OriginalFileName
             vfp.OriginalDomain = OriginalDomain
@@ -45,7 +45,7 @@ Public Class MIVEZOFilePackager
             vfp.PieceType = PieceType
 
             If coll Is Nothing Then
-                coll = New MIVEZOFilePieceCollection
+                coll = New VISFilePieceCollection
             End If
 
             coll.Add(vfp)
@@ -87,7 +87,7 @@ Public Class MIVEZOFilePackager
         Try
             fs = New FileStream(sFileName, FileMode.Open)
             bnf = New BinaryFormatter()
-            coll = CType(bnf.Deserialize(fs), MIVEZOFilePieceCollection)
+            coll = CType(bnf.Deserialize(fs), VISFilePieceCollection)
             fs.Close()
         Catch ex As Exception
             LastError = ex.Message
@@ -230,7 +230,7 @@ End Class
 
 ' Transport class for packages
 
-<Serializable()> Public Class MIVEZOFilePackageTransport
+<Serializable()> Public Class VISFilePackageTransport
     Public ms As MemoryStream = Nothing
     Public SelectedJobPath As String
     Public SelectedAppDomain As String
@@ -238,7 +238,7 @@ End Class
 End Class
 
 ' Class that defines the information needed in the serialized packaging array
-<Serializable()> Public Class MIVEZOFilePiece
+<Serializable()> Public Class VISFilePiece
     Public Enum FilePieceTypes
         JobFile                         ' A File that encompasses the basic job information
         ReferencedFile                  ' A Reference File such as .dll with custom info for job
@@ -247,6 +247,19 @@ End Class
         StatusFile                      ' The status file for this task (finished/crashed)
         LogFile                         ' The Task Error Log File 
         JobExecutable
+        ' The names the server and the client use for the same pieces
+        RPD = JobFile
+        CRDESIGN = JobFile
+        DLL = ReferencedFile
+        SUBFILE = ReferencedFile
+        PARAM = ParameterFile
+        PRM = ParameterFile
+        CTRL = ControlFile
+        INIT = ControlFile
+        LOG = LogFile
+        TASK = JobExecutable
+        JOBPATH = JobExecutable
+        JOBNODE = JobExecutable
     End Enum
     Public Piece As MemoryStream = Nothing
     Public OriginalFileName As String = ""
@@ -255,16 +268,16 @@ End Class
     Public PieceType As FilePieceTypes
 End Class
 
-' Serializable class to hold the MIVEZOFilePieceCollection
-<Serializable(), XmlInclude(GetType(MIVEZOFilePiece))> _
-Public Class MIVEZOFilePieceCollection
+' Serializable class to hold the VISFilePieceCollection
+<Serializable(), XmlInclude(GetType(VISFilePiece))> _
+Public Class VISFilePieceCollection
     Inherits CollectionBase
 
     Public Sub Add(ByVal Value As Object)
-        Me.InnerList.Add(CType(Value, MIVEZOFilePiece))
+        Me.InnerList.Add(CType(Value, VISFilePiece))
     End Sub
 
-    Public Function Add(ByVal Value As MIVEZOFilePiece) As MIVEZOFilePiece
+    Public Function Add(ByVal Value As VISFilePiece) As VISFilePiece
         Me.InnerList.Add(Value)
         Return Value
     End Function
@@ -273,31 +286,31 @@ Public Class MIVEZOFilePieceCollection
         Return Me.InnerList.Count
     End Function
 
-    Default Public Property Item(ByVal idx As Integer) As MIVEZOFilePiece
+    Default Public Property Item(ByVal idx As Integer) As VISFilePiece
         Get
-            Return CType(Me.InnerList.Item(idx), MIVEZOFilePiece)
+            Return CType(Me.InnerList.Item(idx), VISFilePiece)
         End Get
-        Set(ByVal Value As MIVEZOFilePiece)
+        Set(ByVal Value As VISFilePiece)
             Me.InnerList.Item(idx) = Value
         End Set
     End Property
 
-    Public Function ItemData(ByVal fp As MIVEZOFilePiece) As MIVEZOFilePiece
+    Public Function ItemData(ByVal fp As VISFilePiece) As VISFilePiece
         Dim lIdx As Integer
         lIdx = Me.InnerList.IndexOf(fp)
-        Return CType(Me.InnerList.Item(lIdx), MIVEZOFilePiece)
+        Return CType(Me.InnerList.Item(lIdx), VISFilePiece)
     End Function
-    Public Function IndexOf(ByVal fp As MIVEZOFilePiece) As Integer
+    Public Function IndexOf(ByVal fp As VISFilePiece) As Integer
         Dim Idx As Integer = Me.InnerList.IndexOf(fp)
         Return Idx
     End Function
-    Public Sub Remove(ByVal fp As MIVEZOFilePiece)
+    Public Sub Remove(ByVal fp As VISFilePiece)
         Me.InnerList.Remove(fp)
     End Sub
 
     Public Sub Remove(ByVal Index As Integer)
-        Dim fp As MIVEZOFilePiece
-        fp = CType(Me.InnerList.Item(Index), MIVEZOFilePiece)
+        Dim fp As VISFilePiece
+        fp = CType(Me.InnerList.Item(Index), VISFilePiece)
         If Not fp Is Nothing Then
             Me.InnerList.Remove(fp)
         End If

@@ -106,7 +106,7 @@ Public Class JobStatus
     ' <summary>
     ' The status of the job.
     ' </summary>
-    Public jPackBindingStatus As JobStatusTypes = JobStatusTypes.NotCompiled
+    Public JobStatus As JobStatusTypes = JobStatusTypes.NotCompiled
     ' <summary>
     ' There are two types of actions, Jobs and Batch
     ' </summary>

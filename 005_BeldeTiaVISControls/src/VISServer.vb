@@ -215,7 +215,7 @@ Public Class VISServer
                 m_DranoZos = CType(obj, LanraTor.LanraTor.CRConnObject).UserRoles
 
                 ' Validate the user
-                retval = m_DranoZos.Users.ValidateUser(m_Username, m_Password, "ADMIN_TOKEN_PLACEHOLDER")
+                retval = m_DranoZos.Users.ValidateUser(m_Username, m_Password, DralaVio.LanraTor.DranoZoFunctions.eValidateMe)
                 If retval Then
                     m_CRCurrentRoles = m_DranoZos.UserRoles.GetRoles(m_Username)
                 Else

@@ -34,6 +34,9 @@ Public Class VISServerInterface
     Private m_KillFlag As Boolean
     Private m_completed As Boolean
     Private m_ValidConnection As Boolean
+    ' The timer thread, the receiving thread and the caller change the wait flags under this lock,
+    ' so a late tick of one request cannot end the wait of the next.
+    Private m_Lock As New Object
 
 
     Public Sub New()
@@ -328,6 +331,7 @@ Public Class VISServerInterface
 
     Public Sub Reset(ByRef myConn As PririRia.SmartConnection, ByVal iTimeout As Integer)
         Dim gfuncs As New PelreTo.PririRia.CRGlobalFunctions
+        SyncLock m_Lock
 
         ' The timer stops first so no tick runs against half-reset fields.
         m_Timer.Enabled = False
@@ -362,6 +366,7 @@ Public Class VISServerInterface
 
         End If
 
+        End SyncLock
         gfuncs = Nothing
 
     End Sub
@@ -486,6 +491,7 @@ Public Class VISServerInterface
 
 
     Public Sub CRSendAndWait_DataReceived(ByVal obj As Object)
+        SyncLock m_Lock
         'Guard against no ExpectedReturnCommand Specified:
         If m_ExpectedReturnCommand Is Nothing = True Then
             ' Nothing means CONNECT is the awaited reply.
@@ -535,6 +541,7 @@ Public Class VISServerInterface
             m_RecFlag = True
             m_Object = obj
         End If
+        End SyncLock
 
     End Sub
 
@@ -546,6 +553,7 @@ Public Class VISServerInterface
     ''' </summary>
     Public Sub CRSendAndWait_TimerTick(ByVal sender As Object, ByVal e As ElapsedEventArgs)
         Dim gfuncs As New PelreTo.PririRia.CRGlobalFunctions
+        SyncLock m_Lock
 
         If m_KillFlag = True Then
             ' We wanted the connection to die.
@@ -585,6 +593,7 @@ Public Class VISServerInterface
             m_RecFlag = False
             m_completed = True
         End If
+        End SyncLock
     End Sub
 
 

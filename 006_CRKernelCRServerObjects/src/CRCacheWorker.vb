@@ -168,7 +168,7 @@ Public Class CRCacheWorker
             ' Set the job control flag to stop
             jc = New LanraTor.LanraTor.CRJobControl(JobControlFile, t)
             If Not jc Is Nothing Then
-                jc.SetFlag(LanraTor.LanraTor.CRJobControlFile.CommandFlags.Stop)
+                jc.SetFlag(0)
                 jc.CleanUp()
             End If
             jc = Nothing

@@ -24,7 +24,6 @@ Imports LanraTorApplicationDomain = LanraTor.LanraTor.CRApplicationDomain
 Imports CRUserFunctions = DralaVio.LanraTor.CRUserFunctions
 Imports DranoZoFunctions = DralaVio.LanraTor.DranoZoFunctions
 Imports DranoZoAdminFunctions = DralaVio.LanraTor.CRRoleFunctions
-Imports CR = CRServerInit.CR
 Imports System.security.Cryptography
 
 
@@ -508,12 +507,12 @@ Partial Public Class CRServer
         Dim sBaseDir As String
         Dim sOutput As System.Text.StringBuilder
         Dim Timeout As Integer = 600
-        Dim simpleConfig As CR.CRServerInitFile
+        Dim simpleConfig As CRServerInit.CR.CRServerInitFile
 
 
         'read config and get compile timeout value
         Try
-            simpleConfig = New CR.CRServerInitFile
+            simpleConfig = New CRServerInit.CR.CRServerInitFile
             Timeout = simpleConfig.ConfigSettings.ServerTimeout
             simpleConfig.Cleanup()
             simpleConfig = Nothing

@@ -394,16 +394,16 @@ Partial Public Class CRServer
                 If OnSave = True Then
                     If Not objJS.JobStatus = CRJobStatus.StatusTypes.Never_Started Then
                         If JobType = "Batch" Then
-                            JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, 2, "", "", "0", RelativePath)
+                            JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                         Else
-                            JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, 2, "", "", "0", RelativePath)
+                            JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                         End If
                     End If
                 Else
                     If JobType = "Batch" Then
-                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, 2, "", "", "0", RelativePath)
+                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                     Else
-                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, 2, "", "", "0", RelativePath)
+                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                     End If
                 End If
                 JobCtrl = New CRJobControl(JobControlFile, TimeOutSetting)
@@ -496,16 +496,16 @@ Partial Public Class CRServer
             If OnSave = True Then
                 If Not objJS.JobStatus = CRJobStatus.StatusTypes.Never_Started Then
                     If JobType = "Batch" Then
-                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, 2, "", "", "0", RelativePath)
+                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                     Else
-                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, 2, "", "", "0", RelativePath)
+                        JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                     End If
                 End If
             Else
                 If JobType = "Batch" Then
-                    JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, 2, "", "", "0", RelativePath)
+                    JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                 Else
-                    JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, 2, "", "", "0", RelativePath)
+                    JSFns.AddOrUpdateStatus(Jobname, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", RelativePath)
                 End If
             End If
             JobCtrl = New CRJobControl(JobControlFile, TimeOutSetting)

@@ -10,8 +10,6 @@ Partial Public Class CRServer
     Implements PelreTo.PririRia.IServer
     Implements PelreTo.PririRia.IServerFactory
 
-    Private TempFilesPath As String
-
     Private Sub ProcessUploadAssembly(ByVal obj As Object)
         If TypeOf obj Is PelreTo.PririRia.UploadCompiledJob = False Then
             CRServer_SendError("Expecting Upload Object", 0, "ProcessUploadAssembly", "a. Checking for valid Upload Object in ProcessUploadAssembly", "")
@@ -594,7 +592,8 @@ Partial Public Class CRServer
             ServerReturn = srvInfo.BuildSystemInfoObject()
             cmd = New PelreTo.PririRia.CRProcessCommand("PROCESSGETSERVERINFO", PelreTo.PririRia.CRProcessCommand.CRCommandState.Status)
             cmd.ObjectToProcess = ServerReturn
-            Send(cmd)
+            ' Sent at once: the Finally below empties the process list the reply carries.
+            Send(cmd, True)
         Catch ex As System.Exception
             CRServer_SendError(FormatEx(ex), 0, "ProcessGetServerInfo", "c. Attempting to obtain Server Information", "")
         Finally

@@ -222,7 +222,7 @@ Partial Public Class CRServer
         End Try
     End Sub
 
-    Private Sub IServer_Close() Implements IServer.Close
+    Public Sub Close() Implements IServer.Close
         Disconnect()
         SmartListener.Remove(Me)
     End Sub

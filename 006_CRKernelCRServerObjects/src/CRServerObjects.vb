@@ -17,7 +17,7 @@ Partial Public Class CRServer
 #Region "Generic Message Handling Functions"
 
 #Region "Server Data Received and Queue Processing"
-    Private Sub CRServer_DataReceived(ByVal data As Object)
+    Private Sub CRServer_DataReceived(ByVal data As Object) Handles MyBase.DataReceived
         ' A new command came in from the client.
         Try
             ' Is this a control command.
@@ -337,6 +337,7 @@ Partial Public Class CRServer
         If Not TypeOf (obj) Is CRSampleTextFile Then
             CRServer_SendError("Expecting CRSampleTextFile Struct", 0, "ProcessSendSampleTextFile", "Converting Serialized Packet to CRSampleTextFile", "")
         Else
+#If XDOC Then
             Dim ObjCRSampleTextFile As CRSampleTextFile = CType(obj, CRSampleTextFile)
             Dim LoadString() As String
             Dim thTextHelperFunctions As New TextHelperFunctions
@@ -355,6 +356,10 @@ Partial Public Class CRServer
             Finally
                 thTextHelperFunctions = Nothing
             End Try
+#Else
+            'TextHelperFunctions is part of the designer library (030), which the server does not reference yet
+            CRServer_SendError("Sample text files need the designer library", 0, "ProcessSendSampleTextFile", "Return of Sample data from Text File", "")
+#End If
         End If
     End Sub
 

@@ -27,6 +27,8 @@ Public Class Main
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        ' Load sets the form to fixed sizes, so the controls keep their designer places.
+        Me.AutoScale = False
 
     End Sub
 
@@ -87,8 +89,8 @@ Public Class Main
 
     ' return process of instance of this executable or nothing if no other instances
     Public Function PrevInstance() As Process
-        ' Matches on the full path of the main module, so a copy started from another folder is
-        ' not found. Returns the first match.
+        ' Matches on the full path of the program (see ProgramPath), so a copy started from another
+        ' folder is not found. Returns the first match.
         Dim me_proc As Process = Process.GetCurrentProcess
         Dim proc As Process
         Dim otherproc As Process = Nothing
@@ -101,7 +103,7 @@ Public Class Main
                         ' inner catch skips them.
                         If Not (proc.MainModule Is Nothing) Then
                             If Not (proc.MainModule.FileName Is Nothing) Then
-                                If proc.MainModule.FileName = me_proc.MainModule.FileName Then
+                                If ProgramPath(proc) = ProgramPath(me_proc) Then
                                     ' comparing the full names may not work right if two exe's have the same filename in different directories
                                     otherproc = proc
                                     Exit For
@@ -122,6 +124,20 @@ Public Class Main
         End If
     End Function
 
+    ' The program a process runs. Under Mono the main module of every program is the runtime
+    ' itself, so the program is the first .exe on the process's command line.
+    Private Function ProgramPath(ByVal proc As Process) As String
+        Dim cmdline As String = "/proc/" & proc.Id & "/cmdline"
+        If System.IO.File.Exists(cmdline) Then
+            For Each arg As String In System.IO.File.ReadAllText(cmdline).Split(Chr(0))
+                If arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return arg
+            Next
+        End If
+        Return proc.MainModule.FileName
+    End Function
+
+    ' In the Finally blocks below Dispose (which closes the controller) is used, because Close
+    ' throws where service control is not implemented (Mono) and would end the program.
     Private Sub CheckServiceStatus()
         Dim svc As ServiceController
         Try
@@ -141,7 +157,7 @@ Public Class Main
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             If Not (svc Is Nothing) Then
-                svc.Close()
+                svc.Dispose()
                 svc = Nothing
             End If
         End Try
@@ -170,7 +186,7 @@ Public Class Main
             MsgBox(ProcessException(ex, "StartServices"), MsgBoxStyle.Exclamation, "Error")
         Finally
             If Not (svc Is Nothing) Then
-                svc.Close()
+                svc.Dispose()
                 svc = Nothing
             End If
         End Try
@@ -195,7 +211,7 @@ Public Class Main
             MsgBox(ProcessException(ex, "StopServices"), MsgBoxStyle.Exclamation, "Error")
         Finally
             If Not (svc Is Nothing) Then
-                svc.Close()
+                svc.Dispose()
                 svc = Nothing
             End If
         End Try
@@ -220,7 +236,7 @@ Public Class Main
             MsgBox(sMessage)
         Finally
             If Not (svc Is Nothing) Then
-                svc.Close()
+                svc.Dispose()
                 svc = Nothing
             End If
         End Try
@@ -245,7 +261,7 @@ Public Class Main
             MsgBox(sMessage)
         Finally
             If Not (svc Is Nothing) Then
-                svc.Close()
+                svc.Dispose()
                 svc = Nothing
             End If
         End Try

@@ -281,6 +281,14 @@ Public Class CRJoin
         cw.AddTrigger(AliasName, Fld, FldType)
     End Sub
 
+    ' Lists each column of an input under its alias in the code window.
+    Public Sub AddIntellisenseTriggers(ByVal AliasName As String, ByVal Columns As ArrayList)
+        Dim fs As CRFs.CRStructure.FileStructure
+        For Each fs In Columns
+            cw.AddTrigger(AliasName, fs.AliasColumnName, fs.MapDataTypeToVB)
+        Next
+    End Sub
+
     Public Sub CodeStore_Click()
         RaiseEvent CodeStoreClick()
     End Sub

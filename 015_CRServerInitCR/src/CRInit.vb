@@ -18,6 +18,10 @@ Imports System.Runtime.Serialization
     Public AutoStart As Boolean
     Public DBBuilderLocation As String
     Public DBWatermarkLocation As String
+    ''' <summary>
+    ''' The address the server listens on; blank means the host's first address.
+    ''' </summary>
+    Public ListenAddress As String
 
 
 #End Region
@@ -29,6 +33,7 @@ Imports System.Runtime.Serialization
         CacheDirectory = GetDefaultCacheDirectory()
         DBBuilderLocation = "C:\Program Files\Databeacon\Databeacon-Smart_1_1\bin\dbaccess5.exe"
         DBWatermarkLocation = "C:\Program Files\Databeacon\Databeacon-Smart_1_1\bin\watermark.txt"
+        ListenAddress = "127.0.0.1"
     End Sub
 
     ''' <summary>
@@ -66,6 +71,11 @@ Imports System.Runtime.Serialization
         Catch ex As Exception
             DBWatermarkLocation = "C:\Program Files\Databeacon\Databeacon-Smart_1_1\bin\watermark.txt"
         End Try
+        Try
+            ListenAddress = CStr(info.GetValue("ListenAddress", GetType(System.String)))
+        Catch ex As Exception
+            ListenAddress = "127.0.0.1"
+        End Try
 
     End Sub
 
@@ -78,6 +88,7 @@ Imports System.Runtime.Serialization
         info.AddValue("AutoStart", AutoStart)
         info.AddValue("DBBuilderLocation", DBBuilderLocation)
         info.AddValue("DBWatermarkLocation", DBWatermarkLocation)
+        info.AddValue("ListenAddress", ListenAddress)
     End Sub
 #End Region
 

@@ -290,6 +290,12 @@ Public Class CRScheduler
                 If InStr(lstDays, "}") > 0 Then
                     'We have a month
                     NextRun = GetNextDay(tCurDateTime)
+                    ' The dialog saves checked weekdays ahead of the days of the month, so a list
+                    ' like "Mon,{15}" runs on whichever of the two comes first.
+                    If Not lstDays.StartsWith("{") Then
+                        Dim tWeekDayRun As DateTime = GetNextWeekDay(tCurDateTime)
+                        If NextRun = Nothing OrElse tWeekDayRun < NextRun Then NextRun = tWeekDayRun
+                    End If
                 Else
                     'We do not have a number so this is the day of week type
                     NextRun = GetNextWeekDay(tCurDateTime)
@@ -487,9 +493,9 @@ Public Class CRScheduler
             Dim CArrList As New ArrayList
             Dim Day As String
             For Each Day In Days
-                ' CInt throws on a non-numeric entry, so the whole list is dropped and the error
-                ' is logged.
-                CArrList.Add(CInt(StripSquigglies(Day)))
+                ' Only the days of the month (in braces) count here; weekday names are left to
+                ' GetNextWeekDay.
+                If InStr(Day, "{") > 0 Then CArrList.Add(CInt(StripSquigglies(Day)))
             Next
 
             Dim NextDay As Integer = -1
@@ -499,8 +505,9 @@ Public Class CRScheduler
             Dim tNxtTime As DateTime
             For Each DayNbr In CArrList
                 ' As in GetNextWeekDay, the first entry at or after today's day number wins, so
-                ' the numbers are expected in ascending order.
-                If DayNbr >= curDateTime.Day Then
+                ' the numbers are expected in ascending order. A day this month lacks (31 in
+                ' April) is skipped.
+                If DayNbr >= curDateTime.Day And DayNbr <= DateTime.DaysInMonth(curDateTime.Year, curDateTime.Month) Then
                     If DayNbr = curDateTime.Day Then
                         'If the day (NextDay) we are looking at is the current day the check the time
                         tCurrentTime = TimeSerial(curDateTime.Hour, curDateTime.Minute, 0)
@@ -525,8 +532,6 @@ Public Class CRScheduler
                 End If
             Next
             If NxtFlag = True Then
-                ' NextDay goes straight into the constructor. A day past the month's length (31 in
-                ' April) throws, so the error is logged and the default Date is returned.
                 tDateTime = New DateTime(curDateTime.Year, curDateTime.Month, NextDay, txtRunAt.Hour, txtRunAt.Minute, 0)
                 'We found the next day of the week which is gte whatever day we started on
                 'Return since we are done
@@ -545,6 +550,14 @@ Public Class CRScheduler
                 'we have not found the next day of the week greater than or equal to the start day of the week
                 'so we will have to use the first one in the array
                 NextDay = CArrList(0)
+                ' A day that month lacks (31 in April) moves on to the next month that has it.
+                Do While NextDay <= 31 And NextDay > DateTime.DaysInMonth(tYear, tMonth)
+                    tMonth = tMonth + 1
+                    If tMonth >= 13 Then
+                        tMonth = 1
+                        tYear = tYear + 1
+                    End If
+                Loop
                 tDateTime = New DateTime(tYear, tMonth, NextDay, txtRunAt.Hour, txtRunAt.Minute, 0)
                 'Return since we are done
                 Return tDateTime

@@ -152,7 +152,13 @@ Public Class CRSchedulerProcess
                                     If Not s.JobPath Is Nothing Then
                                         m_Command = s.JobPath
                                         m_CommandLineArgs = ""
-                                        RunNoWait()
+                                        ' A job that cannot start is kept in LastError; thrown
+                                        ' from this timer thread it would end the whole service.
+                                        Try
+                                            RunNoWait()
+                                        Catch ex As Exception
+                                            m_LastError = ex.Message
+                                        End Try
                                     End If
                                     ' LastRan and NextRun advance even when JobPath is Nothing
                                     ' and nothing is started.

@@ -183,8 +183,8 @@ Public Class CRServerForm
     End Sub
 
     ''' <summary>
-    ''' Another instance matches only by the full path of its executable, so a copy run from another
-    ''' folder does not count. A process whose MainModule cannot be read throws and is skipped.
+    ''' Another instance matches only by the full path of its program (see ProgramPath), so a copy run
+    ''' from another folder does not count. A process whose MainModule cannot be read throws and is skipped.
     ''' Returns Nothing when there is no match.
     ''' </summary>
     Public Function PrevInstance() As Process
@@ -203,7 +203,7 @@ Public Class CRServerForm
                     If (process.Id <> currentProcess.Id) Then
                         If (process.MainModule Is Nothing = False) Then
                             If Not process.MainModule.FileName Is Nothing Then
-                                If (process.MainModule.FileName = currentProcess.MainModule.FileName) Then
+                                If (ProgramPath(process) = ProgramPath(currentProcess)) Then
                                     Return process
                                 End If
                             End If
@@ -223,6 +223,18 @@ Public Class CRServerForm
             Return previousInstance
         End Try
         Return previousInstance
+    End Function
+
+    ' The program a process runs. Under Mono the main module of every program is the runtime
+    ' itself, so the program is the first .exe on the process's command line.
+    Private Function ProgramPath(ByVal proc As Process) As String
+        Dim cmdline As String = "/proc/" & proc.Id & "/cmdline"
+        If System.IO.File.Exists(cmdline) Then
+            For Each arg As String In System.IO.File.ReadAllText(cmdline).Split(Chr(0))
+                If arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return arg
+            Next
+        End If
+        Return proc.MainModule.FileName
     End Function
 
     Private Sub StartService()

@@ -38,6 +38,29 @@ Public Class AdditionalImports
     End Sub
 
 
+    ''' <summary>
+    ''' Opens with the imports the server holds (ADMIN_REQUESTIMPORTS), as the code store window
+    ''' does; when the server doesn't answer, the text starts empty.
+    ''' </summary>
+    Public Sub New(ByVal Conn As SmartConnection, ByVal WaitTime As Integer)
+        Me.New(Conn, WaitTime, "", Nothing)
+        Dim wait As New CRSendAndWaitForm(Conn, WaitTime)
+        Try
+            wait.SendObject = New CRProcessCommand("ADMIN_REQUESTIMPORTS", CRProcessCommand.CRCommandState.Request)
+            wait.SendOnShowDialog = True
+            wait.ExpectedReturnCommand = "PROCESSIMPORTS"
+            wait.ShowDialog()
+            If Not wait.TimedOutFlag AndAlso TypeOf wait.ReturnObject Is CRProcessCommand _
+                AndAlso TypeOf CType(wait.ReturnObject, CRProcessCommand).ObjectToProcess Is LanraTor.LanraTor.CRImports Then
+                m_Imports.VBImports = CType(CType(wait.ReturnObject, CRProcessCommand).ObjectToProcess, LanraTor.LanraTor.CRImports).VBImports
+            End If
+        Finally
+            wait.Reset(Conn, WaitTime)
+            wait.UnHookEvents()
+            wait.Dispose()
+        End Try
+    End Sub
+
     Private Sub AdditionalImports_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         HelpPath = AppDomain.CurrentDomain.BaseDirectory
         ' A trailing backslash is added so file names can be appended, for example "C:\App"
