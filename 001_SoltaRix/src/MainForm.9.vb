@@ -396,8 +396,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub PackageJob()
-        Dim x As CRFilePackager.VISPackages.VISFilePackager
-        Dim xFile As CRFilePackager.VISPackages.VISFilePackageTransport
+        Dim x As CRFilePackager.MIVEZOPackages.VISFilePackager
+        Dim xFile As CRFilePackager.MIVEZOPackages.VISFilePackageTransport
         Dim fParent As Form
         Dim sJobName As String
         Dim pkgd As String
@@ -444,8 +444,8 @@ Partial Public Class MainForm
                 If form.TimedOutFlag = False Then
                     If Not form.ReturnObject Is Nothing Then
                         If TypeOf form.ReturnObject Is CRProcessCommand Then
-                            If TypeOf CType(form.ReturnObject, CRProcessCommand).ObjectToProcess Is CRFilePackager.VISPackages.VISFilePackageTransport Then
-                                xFile = CType(CType(form.ReturnObject, CRProcessCommand).ObjectToProcess, CRFilePackager.VISPackages.VISFilePackageTransport)
+                            If TypeOf CType(form.ReturnObject, CRProcessCommand).ObjectToProcess Is CRFilePackager.MIVEZOPackages.VISFilePackageTransport Then
+                                xFile = CType(CType(form.ReturnObject, CRProcessCommand).ObjectToProcess, CRFilePackager.MIVEZOPackages.VISFilePackageTransport)
                                 If Not xFile Is Nothing Then
                                     If Not xFile.ms Is Nothing Then
 
@@ -458,7 +458,7 @@ Partial Public Class MainForm
 
                                         If saveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                                             pkgd = saveFileDialog.FileName
-                                            x = New CRFilePackager.VISPackages.VISFilePackager(pkgd)
+                                            x = New CRFilePackager.MIVEZOPackages.VISFilePackager(pkgd)
                                             x.DumpMemoryStreamToFile(pkgd, xFile.ms)
                                             x = Nothing
                                         End If
@@ -510,7 +510,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub LoadJobPackage()
-        Dim filePackager As CRFilePackager.VISPackages.VISFilePackager
+        Dim filePackager As CRFilePackager.MIVEZOPackages.VISFilePackager
         Dim f As ServerFileOpenSave
         Dim sJobName As String
         Dim myStream As System.IO.MemoryStream
@@ -519,7 +519,7 @@ Partial Public Class MainForm
         Dim sel_domain As String
         Dim form As CRSendAndWaitForm = Nothing
         Dim sJobPath As String
-        Dim x As CRFilePackager.VISPackages.VISFilePackageTransport
+        Dim x As CRFilePackager.MIVEZOPackages.VISFilePackageTransport
         Dim msg As CRSimpleMessage
         Dim message As CRProcessCommand
         Dim sPackageJobName As String
@@ -538,7 +538,7 @@ Partial Public Class MainForm
                     sJobName = ""
                 End If
 
-                filePackager = New CRFilePackager.VISPackages.VISFilePackager(openFileDialog.FileName)
+                filePackager = New CRFilePackager.MIVEZOPackages.VISFilePackager(openFileDialog.FileName)
                 'Trying to open up the file stream again
                 myStream = filePackager.ReadFileIntoMemoryStream(openFileDialog.FileName)
                 If Not myStream Is Nothing Then
@@ -557,7 +557,7 @@ Partial Public Class MainForm
                         sel_domain = f.SelectedAppDomain
                         sPackageJobName = f.SelectedDesignName
 
-                        x = New CRFilePackager.VISPackages.VISFilePackageTransport
+                        x = New CRFilePackager.MIVEZOPackages.VISFilePackageTransport
                         x.ms = myStream
                         x.SelectedJobPath = sJobPath
                         x.SelectedAppDomain = sel_domain
@@ -635,19 +635,19 @@ Partial Public Class MainForm
     End Sub
 
     Private Function GetPackageJobName(ByVal PackageFileName As String) As String
-        Dim filePackager As CRFilePackager.VISPackages.VISFilePackager
-        Dim x As CRFilePackager.VISPackages.VISFilePiece
+        Dim filePackager As CRFilePackager.MIVEZOPackages.VISFilePackager
+        Dim x As CRFilePackager.MIVEZOPackages.VISFilePiece
         Dim HasFoundServerJob As Boolean
         Dim ServerJobName As String
         Try
-            filePackager = New CRFilePackager.VISPackages.VISFilePackager(PackageFileName)
+            filePackager = New CRFilePackager.MIVEZOPackages.VISFilePackager(PackageFileName)
             filePackager.ReadCollection()
             HasFoundServerJob = False
             ServerJobName = ""
             ' The loop does not stop at the first job node, so when several exist, the last one's
             ' name is returned.
             For Each x In filePackager.FileCollection
-                If x.PieceType = CRFilePackager.VISPackages.VISFilePiece.FilePieceTypes.JOBNODE Then
+                If x.PieceType = CRFilePackager.MIVEZOPackages.VISFilePiece.FilePieceTypes.JOBNODE Then
                     ServerJobName = x.JobName
                     HasFoundServerJob = True
                 End If

@@ -1,6 +1,6 @@
 Imports PelreTo.PririRia
 Imports LanraTor.LanraTor
-Imports CRFilePackager.VISPackages
+Imports CRFilePackager.MIVEZOPackages
 Imports CRScheduler.CRServerObjects
 Imports System.IO
 Imports CRServerInit.CR

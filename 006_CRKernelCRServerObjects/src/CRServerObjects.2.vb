@@ -352,7 +352,7 @@ cont:
         Dim sd As CRScheduler.CRServerObjects.CRSchedulerFunctions = Nothing
         Dim cr As LanraTor.LanraTor.CRJobWorld = Nothing
         Dim jsf As LanraTor.LanraTor.CRJobStatusFunctions = Nothing
-        Dim vis As CRFilePackager.VISPackages.VISFilePackager = Nothing
+        Dim vis As CRFilePackager.MIVEZOPackages.VISFilePackager = Nothing
         Dim ms As System.IO.MemoryStream = Nothing
 
         Try
@@ -412,7 +412,7 @@ cont:
 
             If Not bJobRunning Then
                 Dim sPackageFile As String = TempFilesPath & cr.JobName.Trim & ".pkg"
-                vis = New CRFilePackager.VISPackages.VISFilePackager(sPackageFile)
+                vis = New CRFilePackager.MIVEZOPackages.VISFilePackager(sPackageFile)
 
                 Dim sdi As New PelreTo.PririRia.CRServerDirectoryInfo(cr.ExePathOnly)
 
@@ -426,7 +426,7 @@ cont:
                                             ms = Nothing
                                         End If
                                         ms = vis.ReadFileIntoMemoryStream(fi.FullName)
-                                        vis.AddFile(ms, vis.ExtractFileName(fi.FullName), cr.AppDomainName, cr.JobName, CRFilePackager.VISPackages.VISFilePiece.FilePieceTypes.DLL)
+                                        vis.AddFile(ms, vis.ExtractFileName(fi.FullName), cr.AppDomainName, cr.JobName, CRFilePackager.MIVEZOPackages.VISFilePiece.FilePieceTypes.DLL)
 
 
                                     End If
@@ -442,31 +442,31 @@ cont:
                     ms = Nothing
                 End If
                 ms = vis.ReadFileIntoMemoryStream(cr.ControlFileName)
-                vis.AddFile(ms, vis.ExtractFileName(cr.ControlFileName), cr.AppDomainName, cr.JobName, CRFilePackager.VISPackages.VISFilePiece.FilePieceTypes.CTRL)
+                vis.AddFile(ms, vis.ExtractFileName(cr.ControlFileName), cr.AppDomainName, cr.JobName, CRFilePackager.MIVEZOPackages.VISFilePiece.FilePieceTypes.CTRL)
 
                 If ms IsNot Nothing Then
                     ms = Nothing
                 End If
                 ms = vis.ReadFileIntoMemoryStream(cr.LogFileName)
-                vis.AddFile(ms, vis.ExtractFileName(cr.LogFileName), cr.AppDomainName, cr.JobName, CRFilePackager.VISPackages.VISFilePiece.FilePieceTypes.LOG)
+                vis.AddFile(ms, vis.ExtractFileName(cr.LogFileName), cr.AppDomainName, cr.JobName, CRFilePackager.MIVEZOPackages.VISFilePiece.FilePieceTypes.LOG)
 
                 If ms IsNot Nothing Then
                     ms = Nothing
                 End If
                 ms = vis.ReadFileIntoMemoryStream(cr.ParameterFileName)
-                vis.AddFile(ms, vis.ExtractFileName(cr.ParameterFileName), cr.AppDomainName, cr.JobName, CRFilePackager.VISPackages.VISFilePiece.FilePieceTypes.PARAM)
+                vis.AddFile(ms, vis.ExtractFileName(cr.ParameterFileName), cr.AppDomainName, cr.JobName, CRFilePackager.MIVEZOPackages.VISFilePiece.FilePieceTypes.PARAM)
 
                 If ms IsNot Nothing Then
                     ms = Nothing
                 End If
                 ms = vis.ReadFileIntoMemoryStream(cr.JobPath)
-                vis.AddFile(ms, vis.ExtractFileName(cr.JobPath), cr.AppDomainName, cr.JobName, CRFilePackager.VISPackages.VISFilePiece.FilePieceTypes.TASK)
+                vis.AddFile(ms, vis.ExtractFileName(cr.JobPath), cr.AppDomainName, cr.JobName, CRFilePackager.MIVEZOPackages.VISFilePiece.FilePieceTypes.TASK)
 
                 If ms IsNot Nothing Then
                     ms = Nothing
                 End If
                 ms = vis.ReadFileIntoMemoryStream(cr.JobDesignFile)
-                vis.AddFile(ms, vis.ExtractFileName(cr.JobDesignFile), cr.AppDomainName, cr.JobName, CRFilePackager.VISPackages.VISFilePiece.FilePieceTypes.RPD)
+                vis.AddFile(ms, vis.ExtractFileName(cr.JobDesignFile), cr.AppDomainName, cr.JobName, CRFilePackager.MIVEZOPackages.VISFilePiece.FilePieceTypes.RPD)
 
 
                 If ms IsNot Nothing Then
@@ -486,7 +486,7 @@ cont:
 
                 If System.IO.File.Exists(sPackageFile) Then
                     ms = vis.ReadFileIntoMemoryStream(sPackageFile)
-                    Dim vpt As New CRFilePackager.VISPackages.VISFilePackageTransport
+                    Dim vpt As New CRFilePackager.MIVEZOPackages.VISFilePackageTransport
                     vpt.ms = ms
 
                     Dim rowtosend As New PelreTo.PririRia.CRProcessCommand("PROCESSPACKAGEDFILE", CRProcessCommand.CRCommandState.Sending)

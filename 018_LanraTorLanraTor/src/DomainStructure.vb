@@ -263,7 +263,7 @@ Public Class Server_ApplicationDomainFunctions
         Dim fs As FileStream
 
         xDoc = New XmlSerializer(GetType(CRApplicationDomain()))
-        fs = New FileStream(m_ServerAppDomainFile, FileMode.Open)
+        fs = New FileStream(m_ServerAppDomainFile, FileMode.Open, FileAccess.Read, FileShare.Read)
         m_CurrentAppDomains = Nothing
 
         ' No Try here: a missing or malformed file throws to the caller, and the success flags are
@@ -281,7 +281,7 @@ Public Class Server_ApplicationDomainFunctions
         Dim AppDomReturn As CRApplicationDomain
 
         Dim xDoc As XmlSerializer = New XmlSerializer(GetType(CRApplicationDomain()))
-        fs = New FileStream(m_ServerAppDomainFile, FileMode.Open)
+        fs = New FileStream(m_ServerAppDomainFile, FileMode.Open, FileAccess.Read, FileShare.Read)
         ads = CType(xDoc.Deserialize(fs), CRApplicationDomain())
         fs.Close()
         ' The loop does not stop at a match, so the last entry with this name is returned, and

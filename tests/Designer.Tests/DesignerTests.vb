@@ -1,0 +1,150 @@
+Imports System.Xml.Serialization
+Imports CRFs.CRStructure
+Imports XDoc.AldaZo
+
+' Designs made through the designer's own document (XDocument), as the canvas drops icons and
+' links them; the message boxes and the conversion dialog it opens are answered by a timer.
+Public Class DesignerTests
+    Implements IDisposable
+
+    Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "designer_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_Form As New Form
+    Private ReadOnly m_Canvas As New UserControl
+    Private ReadOnly m_Answer As New Timer
+    Private m_Messages As Integer = 0
+
+    Public Sub New()
+        Directory.CreateDirectory(m_Dir)
+        m_Canvas.Size = New Drawing.Size(800, 600)
+        m_Form.Controls.Add(m_Canvas)
+        m_Form.CreateControl()
+        m_Answer.Interval = 100
+        AddHandler m_Answer.Tick, AddressOf Answer
+        m_Answer.Start()
+    End Sub
+
+    ' Picks the first kind in the conversion dialog; closes any message box.
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms
+            If f Is m_Form OrElse Not f.Visible Then Continue For
+            If TypeOf f Is ConvertObjectTo Then
+                CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+            Else
+                m_Messages += 1
+                f.Close()
+            End If
+            Exit For
+        Next
+    End Sub
+
+    Private Function NewDesign() As XDocument
+        Dim doc As New XDocument("", m_Canvas, Nothing, Nothing, 0, Nothing)
+        doc.GridSize = 10
+        Return doc
+    End Function
+
+    Private Function Drop(ByVal doc As XDocument, ByVal DragType As String, ByVal x As Integer) As CRObjectIcon
+        Dim p As Drawing.Point = m_Canvas.PointToScreen(New Drawing.Point(x, 50))
+        Return doc.AddCRObjectIcon(New ImageList, New ImageList, True, DragType, p.X, p.Y)
+    End Function
+
+    Private Shared Function Links(ByVal doc As XDocument) As List(Of String)
+        Dim l As New List(Of String)
+        For Each c As Connections In doc.ConnectionArray
+            l.Add(doc.CRObjectArray.ItemData(c.FromCRObject).Alias & ">" & doc.CRObjectArray.ItemData(c.ToCRObject).Alias & ":" & c.IOType.ToString())
+        Next
+        l.Sort()
+        Return l
+    End Function
+
+    <Fact>
+    Public Sub TextJoinTextDesignSavedAndReadBack()
+        Dim doc As XDocument = NewDesign()
+        doc.DesignName = "RoundTrip"
+        Dim src As TextCRObjectIcon = Drop(doc, "Text", 20)
+        src.Alias = "orders"
+        src.PathAndFilename = Path.Combine(m_Dir, "orders.csv")
+        src.FirstRowColumnHeaders = True
+        Dim f As New CRFileStructure
+        f.Add("OrderId", "OrderId", True, "Integer", 10, 0, "")
+        f.Add("Amount", "Amount", False, "Double", 20, 0, "")
+        src.ColumnLayout = f
+        Dim join As CRObjectIcon = Drop(doc, "XFORM", 200)
+        join.Alias = "J1"
+        Dim dst As TextCRObjectIcon = Drop(doc, "Text", 400)
+        dst.Alias = "big"
+        dst.PathAndFilename = Path.Combine(m_Dir, "big.csv")
+        dst.FilterCode = "Return orders.Amount > 10"
+        doc.AddConnector(src, join)
+        doc.AddConnector(join, dst)
+        Assert.Equal(New String() {"J1>big:Output", "orders>J1:PrimaryInput"}, Links(doc).ToArray())
+
+        ' Saved as the main form saves a design, read back as a design is opened.
+        Dim file As String = Path.Combine(m_Dir, "RoundTrip.xml")
+        doc.SyncronizeSerializedMembers()
+        Using s As New FileStream(file, FileMode.Create)
+            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
+        End Using
+        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+
+        Assert.Equal("RoundTrip", back.DesignName)
+        Assert.Equal(3, back.CRObjectArray.Count)
+        Assert.Equal(Links(doc), Links(back))
+        Dim src2 As TextCRObjectIcon = back.CRObjectArray.ItemData(src.Tag)
+        Assert.Equal("orders", src2.Alias)
+        Assert.Equal(src.PathAndFilename, src2.PathAndFilename)
+        Assert.True(src2.FirstRowColumnHeaders)
+        Assert.Equal(2, src2.ColumnLayout.Count)
+        Assert.Equal("Amount", src2.ColumnLayout(1).AliasColumnName)
+        Assert.True(src2.ColumnLayout(0).IsKey)
+        Assert.IsType(Of JoinCRObjectIcon)(back.CRObjectArray.ItemData(join.Tag))
+        Dim dst2 As TextCRObjectIcon = back.CRObjectArray.ItemData(dst.Tag)
+        Assert.Equal("Return orders.Amount > 10", dst2.FilterCode)
+        Assert.Equal(CRObjectIcon.IOTypes.Output, dst2.IOType)
+    End Sub
+
+    <Fact>
+    Public Sub DataToDataLinkIsRefusedInEtlJob()
+        Dim doc As XDocument = NewDesign()
+        Dim a As CRObjectIcon = Drop(doc, "Text", 20)
+        Dim b As CRObjectIcon = Drop(doc, "ODBC", 200)
+        doc.AddConnector(a, b)
+        Assert.Equal(0, doc.ConnectionArray.Count)
+        Assert.Equal(1, m_Messages)
+    End Sub
+
+    <Fact>
+    Public Sub OdbcConvertedToOtherKindKeepsItsLinks()
+        Dim doc As XDocument = NewDesign()
+        Dim src As CRObjectIcon = Drop(doc, "Text", 20)
+        src.Alias = "orders"
+        Dim join As CRObjectIcon = Drop(doc, "XFORM", 200)
+        join.Alias = "J1"
+        Dim odbc As ODBCCRObjectIcon = Drop(doc, "ODBC", 400)
+        odbc.Alias = "target"
+        odbc.TableName = "orders_out"
+        doc.AddConnector(src, join)
+        doc.AddConnector(join, odbc)
+
+        doc.ConvertObjectTo(odbc)
+
+        Assert.Equal(3, doc.CRObjectArray.Count)
+        Dim conv As CRObjectIcon = Nothing
+        For Each o As CRObjectIcon In doc.CRObjectArray
+            If o.Alias = "target" Then conv = o
+        Next
+        Assert.IsType(Of MSSQLCRObjectIcon)(conv)
+        Assert.Equal("orders_out", CType(conv, MSSQLCRObjectIcon).TableName)
+        Assert.Equal(New String() {"J1>target:Output", "orders>J1:PrimaryInput"}, Links(doc).ToArray())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Answer.Stop()
+        m_Form.Dispose()
+        Try
+            Directory.Delete(m_Dir, True)
+        Catch
+        End Try
+    End Sub
+
+End Class
