@@ -82,7 +82,7 @@ Partial Public Class CRServer
             ToSend.ObjectToProcess = AdminFunctions.AppDomains
             Me.Send(ToSend)
             Try
-               Dim ThisProcess As New System.ServiceProcess.ServiceController("VISEnterpriseScheduler")
+               Dim ThisProcess As New System.ServiceProcess.ServiceController("ValtaTec Integration Studio - Scheduler")
                If Not ThisProcess Is Nothing Then
                   Try
                      If ThisProcess.Status = ServiceControllerStatus.Running Then
@@ -172,7 +172,7 @@ Partial Public Class CRServer
             ToSend.ObjectToProcess = AdminFunctions.AppDomains
             Me.Send(ToSend)
             Try
-               Dim ThisProcess As New System.ServiceProcess.ServiceController("VISEnterpriseScheduler")
+               Dim ThisProcess As New System.ServiceProcess.ServiceController("ValtaTec Integration Studio - Scheduler")
                If Not ThisProcess Is Nothing Then
                   Try
                      If ThisProcess.Status = ServiceControllerStatus.Running Then
@@ -223,7 +223,7 @@ Partial Public Class CRServer
             Me.Send(ToSend)
 
             Try
-               Dim ThisProcess As New System.ServiceProcess.ServiceController("VISEnterpriseScheduler")
+               Dim ThisProcess As New System.ServiceProcess.ServiceController("ValtaTec Integration Studio - Scheduler")
                If Not ThisProcess Is Nothing Then
                   Try
                      If ThisProcess.Status = ServiceControllerStatus.Running Then
