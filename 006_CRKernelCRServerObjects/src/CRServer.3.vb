@@ -491,6 +491,21 @@ Partial Public Class CRServer
     End Sub
 
 
+    ''' <summary>
+    ''' The project's libraries that generated jobs use, and theirs, from the server's own folder,
+    ''' added to the assemblies of CRAssemblies.xml where it does not name them: the upload copies
+    ''' them beside the job, where the compiler references them and the running job loads them.
+    ''' </summary>
+    Private Shared Function AddJobLibraries(ByVal Assemblies As LanraTor.LanraTor.CRAssemblyCollection, ByVal BaseDir As String) As LanraTor.LanraTor.CRAssemblyCollection
+        If Assemblies Is Nothing Then Assemblies = New LanraTor.LanraTor.CRAssemblyCollection
+        For Each sName As String In New String() {"LanraTorLanraTor", "CRTextCRTextFiles", "CRHashCRHashTables", "CRFsCRStructure", "BradaVexCR", "CRSchedulerCRServerObjects", "DralaVioLanraTor", "CREncryption"}
+            If Assemblies.ItemData(sName) Is Nothing AndAlso File.Exists(BaseDir & sName & ".dll") Then
+                Assemblies.Add(New LanraTor.LanraTor.CRAssembly(sName, "", BaseDir & sName & ".dll", False))
+            End If
+        Next
+        Return Assemblies
+    End Function
+
     Private Sub ProcessUploadCompiledJob(ByVal obj As Object)
 
         Dim suCompileFile As CRInterfaces.UploadCompiledJob
@@ -555,6 +570,7 @@ Partial Public Class CRServer
             Dim crAssemblyFuncs As New LanraTor.LanraTor.CRAssemblyFunctions(sBaseDir + "CRAssemblies.xml", Timeout)
             Dim bLoaded As Boolean = crAssemblyFuncs.LoadAssemblies
             crAssemblyFuncs.Cleanup()
+            crAssemblyFuncs.AssemblyCollection = AddJobLibraries(crAssemblyFuncs.AssemblyCollection, sBaseDir)
 
             Dim crAssemblyFile As LanraTor.LanraTor.CRAssembly = Nothing
             If Not crAssemblyFuncs.AssemblyCollection Is Nothing Then

@@ -109,6 +109,7 @@ Partial Public Class CRServer
             objAssemblyFunctions = New CRAssemblyFunctions(dumFileName + "CRAssemblies.xml", TimeOutSetting)
             Results = objAssemblyFunctions.LoadAssemblies()
             objAssemblyFunctions.Cleanup()
+            objAssemblyFunctions.AssemblyCollection = AddJobLibraries(objAssemblyFunctions.AssemblyCollection, dumFileName)
 
             If Not objAssemblyFunctions.AssemblyCollection Is Nothing Then
                 For Each objAssembly In objAssemblyFunctions.AssemblyCollection

@@ -114,7 +114,7 @@ Partial Public Class CRServer
 				szErrStep = "c. Attempting to start process"
 				msgCom = CType(obj, PelreTo.PririRia.CRSimpleMessage)
 
-				szProcess = msgCom.Message
+				szProcess = CRScheduler.CRServerObjects.CRSchedulerProcess.NativePath(msgCom.Message)
 				szParam = msgCom.UDF1
 
 				JobControl = New LanraTor.LanraTor.CRProcess(szProcess, szParam)

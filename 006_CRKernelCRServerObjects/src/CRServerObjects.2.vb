@@ -29,7 +29,7 @@ Partial Public Class CRServer
 
             If rco.RunJobFlag Then
                 Try
-                    sExePath = rco.ExeFile
+                    sExePath = CRScheduler.CRServerObjects.CRSchedulerProcess.NativePath(rco.ExeFile)
                     sCmdLine = ""
 
                     cp = New LanraTor.LanraTor.CRProcess(sExePath, sCmdLine)
@@ -269,7 +269,7 @@ Partial Public Class CRServer
             Exit Sub
         End If
 
-        Dim cm As CyleVik.PrideTec.CRCorLibMethods
+        Dim cm As VISEditor.PrideTec.CRCorLibMethods
 
         Dim sReflectionDirectory As String = StartupPath & "MetaData\"
         If Not System.IO.Directory.Exists(sReflectionDirectory) Then
@@ -288,7 +288,7 @@ Partial Public Class CRServer
 
             cm = Nothing
 
-            cm = New CyleVik.PrideTec.CRCorLibMethods(sReflectionDirectory, True)
+            cm = New VISEditor.PrideTec.CRCorLibMethods(sReflectionDirectory, True)
 
             Dim sXmlFile As String = cm.ReflectAndCreateFile(sReflectionDirectory, sAssemblyName)
             If System.IO.File.Exists(sXmlFile) Then

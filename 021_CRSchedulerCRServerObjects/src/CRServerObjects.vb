@@ -182,7 +182,7 @@ Public Class CRSchedulerProcess
 
         Try
             myProcess = New Process()
-            myProcess.StartInfo.FileName = m_Command
+            myProcess.StartInfo.FileName = NativePath(m_Command)
             myProcess.StartInfo.Arguments = m_CommandLineArgs
             ' Shell execution lets m_Command be anything the shell can open. The call does not
             ' wait for the process to exit.
@@ -198,6 +198,17 @@ Public Class CRSchedulerProcess
             myProcess = Nothing
         End Try
         Return status
+    End Function
+
+    ''' <summary>
+    ''' A path as another program or a process start needs it: where paths use "/" (Mono), its "\"
+    ''' become "/". Mono starts a job's .exe with its own runtime, but from a path with "\" the job
+    ''' would run with the wrong base folder, away from its libraries and the log and statistics
+    ''' files that Job Control reads there.
+    ''' </summary>
+    Public Shared Function NativePath(ByVal Command As String) As String
+        If Path.DirectorySeparatorChar = "/"c Then Return Command.Replace("\", "/")
+        Return Command
     End Function
 End Class
 Public Class TimerState

@@ -51,12 +51,7 @@ Public Class JoinerTests
                 Dim ed As VISEditor.VISEditorControl = cw.Controls.OfType(Of VISEditor.VISEditorControl)().First
                 Type(ed.ActiveTextAreaControl.TextArea, "Return i.")
 
-                Dim shown As New List(Of String)
-                For Each item As VISEditor.ValteTia.PopUpTypesList.TriggerListItem In CType(ed.SyntaxPopupList.ListBox, ListBox).Items
-                    shown.Add(item.Display)
-                Next
-                shown.Sort()
-                Assert.Equal(New String() {"Amount", "CustId"}, shown.ToArray)
+                Assert.Equal(New String() {"Amount", "CustId"}, Shown(ed.SyntaxPopupList.ListBox))
                 Assert.Equal("Return i.", cw.CodeText)
                 ed.SyntaxPopupList.HideList()
             Finally

@@ -1,6 +1,6 @@
 #Region "Imports..."
 Imports System.Drawing.Drawing2D
-Imports CyleVik.PrideTec
+Imports VISEditor.PrideTec
 #End Region
 
 Namespace ValteTia

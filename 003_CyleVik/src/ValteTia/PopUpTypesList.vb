@@ -6,7 +6,7 @@ Public Class PopUpTypesList
     Private WithEvents frm As Form
     Private WithEvents _list As New ImageListBox
     Private _triggers As ArrayList
-    Private _corlib As CyleVik.PrideTec.CRCorLibMethods
+    Private _corlib As VISEditor.PrideTec.CRCorLibMethods
     Private _IncludeLeadingSpace As Boolean = True
     Private _IncludeTrailingSpace As Boolean = False
     Private _AppendSelected As Boolean = False
@@ -36,7 +36,7 @@ Public Class PopUpTypesList
   Public Delegate Sub SelectionChangeEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
   Public Delegate Sub KeyInsertedEventHandler(ByVal sender As Object, ByVal e As KeyPressEventArgs)
   Public Delegate Sub PeriodPressedEventHandler(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-    Public Delegate Sub TriggeredEventHandler(ByVal sender As Object, ByVal e As TriggeredEventArgs)
+    Public Delegate Sub TriggeredEventHandler(ByVal sender As Object, ByVal e As VISEditor.ValteTia.PopUpTypesList.TriggeredEventArgs)
 
 #End Region
 #Region "Constructor"
@@ -175,11 +175,11 @@ Public Class PopUpTypesList
 #End Region
 
 #Region "Functions"
-    Public Sub AddTrigger(ByVal trigger As TriggerItem)
+    Public Sub AddTrigger(ByVal trigger As VISEditor.ValteTia.PopUpTypesList.TriggerItem)
         _triggers.Add(trigger)
     End Sub
 
-    Public Sub RemoveTrigger(ByVal trigger As TriggerItem)
+    Public Sub RemoveTrigger(ByVal trigger As VISEditor.ValteTia.PopUpTypesList.TriggerItem)
         _triggers.Remove(trigger)
     End Sub
     Public ReadOnly Property ListBox() As Object
@@ -188,7 +188,7 @@ Public Class PopUpTypesList
         End Get
 
     End Property
-    Public Sub SetCorLib(ByRef cl As CyleVik.PrideTec.CRCorLibMethods)
+    Public Sub SetCorLib(ByRef cl As VISEditor.PrideTec.CRCorLibMethods)
         _corlib = cl
     End Sub
 
@@ -355,14 +355,14 @@ Public Class PopUpTypesList
                         ' has no members to offer, so no popup is shown. Any other two-entry
                         ' result skips the filtering below and is shown as returned.
                         If lst.Count = 2 Then
-                            If CType(lst(0), TriggerListItem).Display = ".ctor" And CType(lst(1), TriggerListItem).Display.Trim = "" Then
+                            If CType(lst(0), VISEditor.ValteTia.PopUpTypesList.TriggerListItem).Display = ".ctor" And CType(lst(1), VISEditor.ValteTia.PopUpTypesList.TriggerListItem).Display.Trim = "" Then
                                 validWord = False
                             End If
                         Else
                             'Needed to add a removal of the namespace so you
                             'can access methods without the namespace.
                             '----------------------------------------------
-                            Dim trig As TriggerListItem
+                            Dim trig As VISEditor.ValteTia.PopUpTypesList.TriggerListItem
                             For Each trig In lst
                                 If trig.Display = ".ctor" Then ctrlList.Add(trig)
                                 'Remove blank column
@@ -391,10 +391,10 @@ Public Class PopUpTypesList
                             ctrlList = Nothing
                         End If
                         If validWord Then
-                            Dim itm As New TriggerItem(word, lst)
+                            Dim itm As New VISEditor.ValteTia.PopUpTypesList.TriggerItem(word, lst)
                             _list.Items.Clear()
                             _list.Items.AddRange(itm.List.ToArray)
-                            Dim e1 As New TriggeredEventArgs(itm)
+                            Dim e1 As New VISEditor.ValteTia.PopUpTypesList.TriggeredEventArgs(itm)
                             RaiseEvent Triggered(Me, e1)
                             ' Handlers of Triggered can set Cancel to keep the list hidden. The
                             ' items are already loaded by then.
@@ -410,7 +410,7 @@ Public Class PopUpTypesList
             ' Custom triggers still fire only on the period key, or on space when
             ' AllowSpaceTrigger is set. Every keyword that matches reloads the list and shows it.
             If _CustomTriggers Then
-                For Each itm As TriggerItem In _triggers
+                For Each itm As VISEditor.ValteTia.PopUpTypesList.TriggerItem In _triggers
                     Dim trig As String
                     trig = itm.Keyword
                     If _IncludeTrailingSpace Then trig += " "
@@ -425,7 +425,7 @@ Public Class PopUpTypesList
                     If word = trig Then
                         _list.Items.Clear()
                         _list.Items.AddRange(itm.List.ToArray)
-                        Dim e1 As New TriggeredEventArgs(itm)
+                        Dim e1 As New VISEditor.ValteTia.PopUpTypesList.TriggeredEventArgs(itm)
                         RaiseEvent Triggered(Me, e1)
                         If Not e1.Cancel Then
                             ShowList(loc)
@@ -753,7 +753,7 @@ Public Class PopUpTypesList
         Dim itmText As String
         For idx = 0 To (LstBox.Items.Count - 1)
             Try
-                If CType(LstBox.Items(idx), TriggerListItem).Display.ToUpper Like SearchText.ToUpper & "*" Then
+                If CType(LstBox.Items(idx), VISEditor.ValteTia.PopUpTypesList.TriggerListItem).Display.ToUpper Like SearchText.ToUpper & "*" Then
                     idxMatch = idx
                     Exit For
                 End If
@@ -825,6 +825,8 @@ Public Class PopUpTypesList
 #End Region
 
 #Region "Structures"
+  ' Left out of the build: Methods fills the list with the same classes of VISEditor.ValteTia.PopUpTypesList (named in full below).
+#If False Then
   ''' <summary>
   ''' A keyword and the entries shown when that keyword is typed. Custom triggers compare Keyword
   ''' with the word before the caret.
@@ -951,6 +953,7 @@ Public Class PopUpTypesList
 
     End Class
 
+#End If
 #End Region
 #Region "Classes"
   ''' <summary>
@@ -1013,7 +1016,7 @@ Public Class PopUpTypesList
       rect = ea.Bounds
       Try
         Dim size As Size = ImageList.ImageSize
-        Dim ImGrIdx As Int32 = CType(Me.Items(ea.Index), TriggerListItem).ImageIndex
+        Dim ImGrIdx As Int32 = CType(Me.Items(ea.Index), VISEditor.ValteTia.PopUpTypesList.TriggerListItem).ImageIndex
         Dim dis As String
         dis = CType(Me.Items(ea.Index).GetType() _
          .GetProperty(Me.DisplayMember).GetValue(Me.Items(ea.Index), Nothing), String)

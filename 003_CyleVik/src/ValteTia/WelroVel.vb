@@ -57,7 +57,7 @@ Public Class WelroVel
         End If
 
         corlib = Nothing
-        corlib = New CyleVik.PrideTec.CRCorLibMethods(myAppDomainDirectory, True)
+        corlib = New VISEditor.PrideTec.CRCorLibMethods(myAppDomainDirectory, True)
         AddHandler corlib.LoadMessage, AddressOf LoadMessageEvent
 
         pu = New PopUpTypesList(Me)
@@ -121,11 +121,11 @@ Public Class WelroVel
     End Sub
 
     <System.ComponentModel.Browsable(False), System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> _
-    Public Property ReflectionClass() As CyleVik.PrideTec.CRCorLibMethods
+    Public Property ReflectionClass() As VISEditor.PrideTec.CRCorLibMethods
         Get
             Return corlib
         End Get
-        Set(ByVal Value As CyleVik.PrideTec.CRCorLibMethods)
+        Set(ByVal Value As VISEditor.PrideTec.CRCorLibMethods)
             corlib = Value
         End Set
     End Property
@@ -309,16 +309,16 @@ Public Class WelroVel
 
 #Region " CorLib Interface "
     Private MethodList As ArrayList
-    Private corlib As CyleVik.PrideTec.CRCorLibMethods
+    Private corlib As VISEditor.PrideTec.CRCorLibMethods
     ''' <summary>
     ''' pu must already exist. The constructor creates it.
     ''' </summary>
-    Public Sub SetCorlib(ByRef cl As CyleVik.PrideTec.CRCorLibMethods)
+    Public Sub SetCorlib(ByRef cl As VISEditor.PrideTec.CRCorLibMethods)
         corlib = cl
         pu.SetCorLib(corlib)
     End Sub
 
-    Public Sub InitCorlib(ByVal language As CyleVik.PrideTec.CRCorLibMethods.SyntaxLanguages)
+    Public Sub InitCorlib(ByVal language As VISEditor.PrideTec.CRCorLibMethods.SyntaxLanguages)
         ' Does nothing until a reflection object has been set.
         If Not corlib Is Nothing Then
             corlib.InitControl(language)
@@ -330,7 +330,7 @@ Public Class WelroVel
     Public Sub AddTrigger(ByVal sTriggerString As String, ByVal al As ArrayList)
         If pu IsNot Nothing Then
             ' Ignored when there is no popup list. al must not be Nothing.
-            pu.AddTrigger(New PopUpTypesList.TriggerItem(sTriggerString, al.ToArray))
+            pu.AddTrigger(New VISEditor.ValteTia.PopUpTypesList.TriggerItem(sTriggerString, al.ToArray))
         End If
     End Sub
 

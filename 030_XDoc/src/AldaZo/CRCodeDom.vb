@@ -69,9 +69,9 @@ Namespace AldaZo
 #Region "Methods"
 
         ''' <summary>
-        ''' Returns everything up to and including the last backslash. For example,
-        ''' "C:\Out\Report.dll" gives "C:\Out\". With no backslash, LastBackSlash stays -1 and the
-        ''' result is "". Nothing gives "\".
+        ''' Returns everything up to and including the last backslash or slash (Mono's paths use
+        ''' "/"). For example, "C:\Out\Report.dll" gives "C:\Out\". With neither, LastBackSlash
+        ''' stays -1 and the result is "". Nothing gives "\".
         ''' </summary>
         Public Function ExtractPath(ByVal FullJobPathAndName As String) As String
 
@@ -86,7 +86,7 @@ Namespace AldaZo
             Dim PathAndName As String
 
             For Idx = TheString.Length - 1 To 0 Step -1
-                If TheString.Chars(Idx) = "\" Then
+                If TheString.Chars(Idx) = "\" OrElse TheString.Chars(Idx) = "/" Then
                     LastBackSlash = Idx
                     Exit For
                 End If
@@ -99,9 +99,9 @@ Namespace AldaZo
         End Function
 
         ''' <summary>
-        ''' Returns False only when an exception is thrown, after showing its message in a box. A
-        ''' compile that finishes with errors still returns True, so callers must inspect Errors.
-        ''' After an exception, Errors and Output keep whatever the previous call left, or Nothing.
+        ''' Returns True, also when the compile finishes with errors, so callers must inspect
+        ''' Errors. An exception (e.g. no compiler to run) comes back as the one error in Errors and
+        ''' in Output, which the server passes on in its CompilationReturnObject; no box is shown.
         ''' </summary>
         Public Function CompileVB() As Boolean
 
@@ -120,6 +120,10 @@ Namespace AldaZo
 
                 VBProvider = New VBCodeProvider
                 CompParams = New CompilerParameters
+
+                ' The compiler runs as another program: on Mono it needs the paths with "/".
+                m_InputFile = CRScheduler.CRServerObjects.CRSchedulerProcess.NativePath(m_InputFile)
+                m_OutputTo = CRScheduler.CRServerObjects.CRSchedulerProcess.NativePath(m_OutputTo)
 
                 ' GenerateExecutable alone would build a console program. /t:winexe builds a
                 ' Windows application without a console window.
@@ -199,8 +203,9 @@ Namespace AldaZo
                 m_Errors = Results.Errors()
                 m_Output = Results.Output()
             Catch ex As Exception
-                MsgBox(ex.Message)
-                Success = False
+                m_Errors = New CompilerErrorCollection(New CompilerError() {New CompilerError(m_InputFile, 0, 0, "", ex.Message)})
+                m_Output = New System.Collections.Specialized.StringCollection
+                m_Output.Add("Error: " & ex.Message)
             Finally
 
             End Try
