@@ -337,7 +337,6 @@ Partial Public Class CRServer
         If Not TypeOf (obj) Is CRSampleTextFile Then
             CRServer_SendError("Expecting CRSampleTextFile Struct", 0, "ProcessSendSampleTextFile", "Converting Serialized Packet to CRSampleTextFile", "")
         Else
-#If XDOC Then
             Dim ObjCRSampleTextFile As CRSampleTextFile = CType(obj, CRSampleTextFile)
             Dim LoadString() As String
             Dim thTextHelperFunctions As New TextHelperFunctions
@@ -356,10 +355,6 @@ Partial Public Class CRServer
             Finally
                 thTextHelperFunctions = Nothing
             End Try
-#Else
-            'TextHelperFunctions is part of the designer library (030), which the server does not reference yet
-            CRServer_SendError("Sample text files need the designer library", 0, "ProcessSendSampleTextFile", "Return of Sample data from Text File", "")
-#End If
         End If
     End Sub
 

@@ -330,7 +330,8 @@ Partial Public Class FastCopyWizard
                 reply = CType(frmSend.ReturnObject, CRProcessCommand)
                 ProcessDefineTextGrid(reply.ObjectToProcess)
                 If SourceTextBestGuessFs IsNot Nothing AndAlso SourceFsGrid IsNot Nothing Then
-                    If SourceFsGrid.FileStructure Is Nothing OrElse SourceFsGrid.FileStructure.Count = 0 Then
+                    ' Validation drops the grid's blank typing row, so a grid without columns counts 0.
+                    If SourceFsGrid.Validation(False) AndAlso SourceFsGrid.FileStructure.Count = 0 Then
                         SourceFsGrid.FileStructure = SourceTextBestGuessFs
                     End If
                 End If
