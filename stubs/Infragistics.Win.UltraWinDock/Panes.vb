@@ -388,17 +388,14 @@ Namespace Infragistics.Win.UltraWinDock
 
     End Class
 
-    Public Class DockablePanesCollection
+    ' The list the panes of an area and the areas of a manager are: by position, count and
+    ' enumeration; each adds to it in its own AddRange.
+    Public MustInherit Class PaneList(Of T)
         Implements IEnumerable
 
-        Private ReadOnly m_Area As DockAreaPane
-        Private ReadOnly m_List As New List(Of DockablePaneBase)
+        Protected ReadOnly m_List As New List(Of T)
 
-        Friend Sub New(ByVal area As DockAreaPane)
-            m_Area = area
-        End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As DockablePaneBase
+        Default Public ReadOnly Property Item(ByVal index As Integer) As T
             Get
                 Return m_List(index)
             End Get
@@ -409,6 +406,21 @@ Namespace Infragistics.Win.UltraWinDock
                 Return m_List.Count
             End Get
         End Property
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return m_List.GetEnumerator()
+        End Function
+
+    End Class
+
+    Public Class DockablePanesCollection
+        Inherits PaneList(Of DockablePaneBase)
+
+        Private ReadOnly m_Area As DockAreaPane
+
+        Friend Sub New(ByVal area As DockAreaPane)
+            m_Area = area
+        End Sub
 
         Public Sub AddRange(ByVal panes() As DockablePaneBase)
             For Each p As DockablePaneBase In panes
@@ -421,33 +433,16 @@ Namespace Infragistics.Win.UltraWinDock
             If m_Area.Manager IsNot Nothing Then m_Area.Manager.UpdateLayout()
         End Sub
 
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_List.GetEnumerator()
-        End Function
-
     End Class
 
     Public Class DockAreasCollection
-        Implements IEnumerable
+        Inherits PaneList(Of DockAreaPane)
 
         Private ReadOnly m_Manager As UltraDockManager
-        Private ReadOnly m_List As New List(Of DockAreaPane)
 
         Friend Sub New(ByVal manager As UltraDockManager)
             m_Manager = manager
         End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As DockAreaPane
-            Get
-                Return m_List(index)
-            End Get
-        End Property
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_List.Count
-            End Get
-        End Property
 
         Public Sub AddRange(ByVal areas() As DockAreaPane)
             For Each a As DockAreaPane In areas
@@ -460,10 +455,6 @@ Namespace Infragistics.Win.UltraWinDock
             Next
             m_Manager.UpdateLayout()
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_List.GetEnumerator()
-        End Function
 
     End Class
 

@@ -402,13 +402,18 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
+        ' The editor's text box while the cell is being edited, else Nothing.
+        Private Function EditorTextBox() As TextBoxBase
+            Return If(Row.Grid Is Nothing, Nothing, Row.Grid.GetEditorTextBox(Me))
+        End Function
+
         Public Property SelStart As Integer
             Get
-                Dim tb As TextBoxBase = If(Row.Grid Is Nothing, Nothing, Row.Grid.GetEditorTextBox(Me))
+                Dim tb As TextBoxBase = EditorTextBox()
                 Return If(tb Is Nothing, 0, tb.SelectionStart)
             End Get
             Set(ByVal value As Integer)
-                Dim tb As TextBoxBase = If(Row.Grid Is Nothing, Nothing, Row.Grid.GetEditorTextBox(Me))
+                Dim tb As TextBoxBase = EditorTextBox()
                 If tb IsNot Nothing Then tb.SelectionStart = value
             End Set
         End Property
@@ -416,11 +421,11 @@ Namespace Infragistics.Win.UltraWinGrid
         ''' <summary>The length of the selected text while the cell is being edited (0 otherwise).</summary>
         Public Property SelLength As Integer
             Get
-                Dim tb As TextBoxBase = If(Row.Grid Is Nothing, Nothing, Row.Grid.GetEditorTextBox(Me))
+                Dim tb As TextBoxBase = EditorTextBox()
                 Return If(tb Is Nothing, 0, tb.SelectionLength)
             End Get
             Set(ByVal value As Integer)
-                Dim tb As TextBoxBase = If(Row.Grid Is Nothing, Nothing, Row.Grid.GetEditorTextBox(Me))
+                Dim tb As TextBoxBase = EditorTextBox()
                 If tb IsNot Nothing Then tb.SelectionLength = value
             End Set
         End Property

@@ -16,28 +16,12 @@ Namespace Infragistics.Win.UltraWinListBar
         Horizontal = 1
     End Enum
 
-    Public Class Item
+    ' What an item and a group share: a key, a text (a change redraws the bar) and a tag.
+    Public MustInherit Class ListBarElement
 
-        Private m_Group As Group
-        Private m_Appearance As Infragistics.Win.Appearance
         Private m_Key As String = ""
         Private m_Text As String = ""
         Private m_Tag As Object
-        Private m_LargeImageIndex As Integer = -1
-        Private m_SmallImageIndex As Integer = -1
-
-        Public Sub New()
-        End Sub
-
-        Public ReadOnly Property Group() As Group
-            Get
-                Return m_Group
-            End Get
-        End Property
-
-        Friend Sub SetGroup(ByVal g As Group)
-            m_Group = g
-        End Sub
 
         Public Property Key() As String
             Get
@@ -66,6 +50,71 @@ Namespace Infragistics.Win.UltraWinListBar
                 m_Tag = value
             End Set
         End Property
+
+        ' Redraws the bar the element is on, if any.
+        Friend MustOverride Sub Invalidate()
+
+    End Class
+
+    ' The keyed list the groups of a bar and the items of a group are: by position, by Key
+    ' (ordinal), count and enumeration.
+    Public MustInherit Class ListBarCollection(Of T As ListBarElement)
+        Implements IEnumerable
+
+        Protected ReadOnly m_List As New List(Of T)
+        Private ReadOnly m_Kind As String
+
+        Friend Sub New(ByVal kind As String)
+            m_Kind = kind
+        End Sub
+
+        Default Public ReadOnly Property Item(ByVal index As Integer) As T
+            Get
+                Return m_List(index)
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal key As String) As T
+            Get
+                For Each e As T In m_List
+                    If String.Equals(e.Key, key, StringComparison.Ordinal) Then Return e
+                Next
+                Throw New KeyNotFoundException("No " & m_Kind & " with the key '" & key & "'.")
+            End Get
+        End Property
+
+        Public ReadOnly Property Count() As Integer
+            Get
+                Return m_List.Count
+            End Get
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return m_List.GetEnumerator()
+        End Function
+
+    End Class
+
+    Public Class Item
+        Inherits ListBarElement
+
+        Private m_Group As Group
+        Private m_Appearance As Infragistics.Win.Appearance
+        Private m_LargeImageIndex As Integer = -1
+        Private m_SmallImageIndex As Integer = -1
+
+        Public Sub New()
+        End Sub
+
+        Public ReadOnly Property Group() As Group
+            Get
+                Return m_Group
+            End Get
+        End Property
+
+        Friend Sub SetGroup(ByVal g As Group)
+            m_Group = g
+        End Sub
 
         Public Property LargeImageIndex() As Integer
             Get
@@ -98,42 +147,21 @@ Namespace Infragistics.Win.UltraWinListBar
             End Set
         End Property
 
-        Private Sub Invalidate()
+        Friend Overrides Sub Invalidate()
             If m_Group IsNot Nothing AndAlso m_Group.ListBar IsNot Nothing Then m_Group.ListBar.Invalidate()
         End Sub
 
     End Class
 
     Public Class ItemsCollection
-        Implements IEnumerable
+        Inherits ListBarCollection(Of Item)
 
         Private ReadOnly m_Group As Group
-        Private ReadOnly m_List As New List(Of Item)
 
         Friend Sub New(ByVal group As Group)
+            MyBase.New("item")
             m_Group = group
         End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Item
-            Get
-                Return m_List(index)
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal key As String) As Item
-            Get
-                For Each i As Item In m_List
-                    If String.Equals(i.Key, key, StringComparison.Ordinal) Then Return i
-                Next
-                Throw New KeyNotFoundException("No item with the key '" & key & "'.")
-            End Get
-        End Property
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_List.Count
-            End Get
-        End Property
 
         Public Function Add(ByVal item As Item) As Item
             item.SetGroup(m_Group)
@@ -142,21 +170,15 @@ Namespace Infragistics.Win.UltraWinListBar
             Return item
         End Function
 
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_List.GetEnumerator()
-        End Function
-
     End Class
 
     Public Class Group
+        Inherits ListBarElement
 
         Private ReadOnly m_Items As ItemsCollection
         Private m_ListBar As UltraListBar
         Private m_Appearance As Infragistics.Win.Appearance
         Private m_HeaderAppearance As Infragistics.Win.Appearance
-        Private m_Key As String = ""
-        Private m_Text As String = ""
-        Private m_Tag As Object
         Private m_Selected As Boolean
 
         Public Sub New()
@@ -184,33 +206,9 @@ Namespace Infragistics.Win.UltraWinListBar
             End Get
         End Property
 
-        Public Property Key() As String
-            Get
-                Return m_Key
-            End Get
-            Set(ByVal value As String)
-                m_Key = If(value, "")
-            End Set
-        End Property
-
-        Public Property Text() As String
-            Get
-                Return m_Text
-            End Get
-            Set(ByVal value As String)
-                m_Text = If(value, "")
-                If m_ListBar IsNot Nothing Then m_ListBar.Invalidate()
-            End Set
-        End Property
-
-        Public Property Tag() As Object
-            Get
-                Return m_Tag
-            End Get
-            Set(ByVal value As Object)
-                m_Tag = value
-            End Set
-        End Property
+        Friend Overrides Sub Invalidate()
+            If m_ListBar IsNot Nothing Then m_ListBar.Invalidate()
+        End Sub
 
         Public Property Appearance() As Infragistics.Win.Appearance
             Get
@@ -265,35 +263,14 @@ Namespace Infragistics.Win.UltraWinListBar
     End Class
 
     Public Class GroupsCollection
-        Implements IEnumerable
+        Inherits ListBarCollection(Of Group)
 
         Private ReadOnly m_ListBar As UltraListBar
-        Private ReadOnly m_List As New List(Of Group)
 
         Friend Sub New(ByVal listBar As UltraListBar)
+            MyBase.New("group")
             m_ListBar = listBar
         End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Group
-            Get
-                Return m_List(index)
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal key As String) As Group
-            Get
-                For Each g As Group In m_List
-                    If String.Equals(g.Key, key, StringComparison.Ordinal) Then Return g
-                Next
-                Throw New KeyNotFoundException("No group with the key '" & key & "'.")
-            End Get
-        End Property
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_List.Count
-            End Get
-        End Property
 
         Public Function Add(ByVal group As Group) As Group
             group.ListBar = m_ListBar
@@ -305,10 +282,6 @@ Namespace Infragistics.Win.UltraWinListBar
 
         Friend Function IndexOf(ByVal group As Group) As Integer
             Return m_List.IndexOf(group)
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_List.GetEnumerator()
         End Function
 
     End Class
