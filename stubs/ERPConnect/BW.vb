@@ -1,10 +1,12 @@
 ' Stand-in (not the vendor's code): BW cubes of the connector, written from the calls the project
 ' makes. A cube's variables, dimensions and measures come from the stand-in SAP system's folder.
 Imports System.Collections.ObjectModel
+Imports System.Linq
 
 Namespace ERPConnect.BW
 
     Public Class BWVariable
+        Inherits RangeSelection
         Friend Sub New(ByVal name As String, ByVal type As RFCTYPE, ByVal required As Boolean)
             Me.Name = name
             Me.Type = type
@@ -16,7 +18,11 @@ Namespace ERPConnect.BW
     End Class
 
     Public Class BWVariableCollection
-        Inherits Collection(Of BWVariable)
+        Inherits NamedCollection(Of BWVariable)
+
+        Protected Overrides Function ItemName(ByVal item As BWVariable) As String
+            Return item.Name
+        End Function
     End Class
 
     ''' <summary>A characteristic (dimension) or key figure (measure) of a cube.</summary>
@@ -31,6 +37,8 @@ Namespace ERPConnect.BW
         Public ReadOnly Property DataType As RFCTYPE
         Public ReadOnly Property Decimals As Integer
         Public ReadOnly Property Description As String
+        ''' <summary>Whether the column is in the result of Execute.</summary>
+        Public Property SelectForFlatMDX As Boolean
     End Class
 
     Public Class BWMeasure
@@ -41,11 +49,19 @@ Namespace ERPConnect.BW
     End Class
 
     Public Class BWDimensionCollection
-        Inherits Collection(Of BWDimension)
+        Inherits NamedCollection(Of BWDimension)
+
+        Protected Overrides Function ItemName(ByVal item As BWDimension) As String
+            Return item.Name
+        End Function
     End Class
 
     Public Class BWMeasureCollection
-        Inherits Collection(Of BWMeasure)
+        Inherits NamedCollection(Of BWMeasure)
+
+        Protected Overrides Function ItemName(ByVal item As BWMeasure) As String
+            Return item.Name
+        End Function
     End Class
 
     Public Class BWCube
@@ -54,6 +70,21 @@ Namespace ERPConnect.BW
         Public ReadOnly Property Variables As New BWVariableCollection()
         Public ReadOnly Property Dimensions As New BWDimensionCollection()
         Public ReadOnly Property Measures As New BWMeasureCollection()
+        Friend Rows As New List(Of String())
+        Public Property Result As DataTable
+
+        ''' <summary>Runs the flat MDX selection: the stand-in system's rows of the cube (its [ROWS]
+        ''' lines, dimensions then measures) with the selected columns. The stand-in takes the
+        ''' variables' ranges but does not apply them.</summary>
+        Public Sub Execute()
+            Dim all As New List(Of BWDimension)(Dimensions)
+            all.AddRange(Measures)
+            Dim keep As New List(Of Integer)
+            For i As Integer = 0 To all.Count - 1
+                If all(i).SelectForFlatMDX Then keep.Add(i)
+            Next
+            Result = SapSystemFolder.ResultTable(all.Select(Function(d) d.Name).ToList(), all.Select(Function(d) d.DataType).ToList(), Rows, keep)
+        End Sub
     End Class
 
 End Namespace

@@ -182,6 +182,7 @@ Namespace ERPConnect
                 Throw New ArgumentException("Query " & queryName & " not found in user group " & userGroup & " of that work space.")
             End If
             Dim q As New Queries.Query()
+            q.Rows = def.Lines("ROWS")
             For Each l As String() In def.Lines("SELECTIONS")
                 q.SelectionParameters.Add(New Queries.SelectionParameter(l(0), ParseType(l, 1), IsFlag(l, 2)))
             Next
@@ -197,6 +198,7 @@ Namespace ERPConnect
             If Not File.Exists(ObjectPath("cubes", name)) AndAlso File.Exists(ObjectPath("cubes", "$" & name)) Then name = "$" & name
             Dim def As SectionFile = ReadObject("cubes", name)
             Dim c As New BW.BWCube()
+            c.Rows = def.Lines("ROWS")
             For Each l As String() In def.Lines("VARIABLES")
                 c.Variables.Add(New BW.BWVariable(l(0), ParseType(l, 1), IsFlag(l, 2)))
             Next
@@ -207,6 +209,26 @@ Namespace ERPConnect
                 c.Measures.Add(New BW.BWMeasure(l(0), ParseType(l, 1), ParseInt(l, 2), Text(l, 3)))
             Next
             Return c
+        End Function
+
+        Public Function TableRows(ByVal tableName As String) As List(Of String())
+            Return ReadObject("tables", tableName).Lines("ROWS")
+        End Function
+
+        ''' <summary>The rows (tab-separated values in column order) as a data table of the kept columns.</summary>
+        Friend Shared Function ResultTable(ByVal names As IList(Of String), ByVal types As IList(Of RFCTYPE), ByVal rows As List(Of String()), ByVal keep As IList(Of Integer)) As DataTable
+            Dim dt As New DataTable()
+            For Each i As Integer In keep
+                dt.Columns.Add(names(i), Convert(types(i), "").GetType())
+            Next
+            For Each r As String() In rows
+                Dim values As New List(Of Object)
+                For Each i As Integer In keep
+                    values.Add(Convert(types(i), If(i < r.Length, r(i), "")))
+                Next
+                dt.Rows.Add(values.ToArray())
+            Next
+            Return dt
         End Function
 
         Public Function TableFields(ByVal tableName As String) As List(Of Utils.ReadTableField)

@@ -72,7 +72,7 @@ Public Class JobCompilerTests
     End Function
 
     ' Generates and compiles the job into the test folder; returns the compiler.
-    Private Function Compile(ByVal doc As XDocument, Optional ByVal JobName As String = "OrdersJob") As CRCodeDom
+    Private Function Compile(ByVal doc As XDocument, Optional ByVal JobName As String = "OrdersJob", Optional ByVal Libraries As String() = Nothing) As CRCodeDom
         Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
         Dim up As String = bin
         While Not up Is Nothing AndAlso Not File.Exists(Path.Combine(up, "stubs", "vbnc", "vbnc"))
@@ -90,7 +90,7 @@ Public Class JobCompilerTests
 
         ' The job references the project's libraries from its own folder, as the server copies them.
         Dim libs As New CRAssemblyCollection
-        For Each n As String In New String() {"CRTextCRTextFiles", "LanraTorLanraTor", "CRFsCRStructure"}
+        For Each n As String In New String() {"CRTextCRTextFiles", "LanraTorLanraTor", "CRFsCRStructure"}.Concat(If(Libraries, New String() {}))
             Dim a As New CRAssembly()
             a.AssemblyName = n
             a.AssemblyFullName = Path.Combine(bin, n & ".dll")

@@ -124,6 +124,9 @@ Partial Public Class CRCompiler
         pf.Parameters = Nothing
         ps.Add(New CRParameter("JOBNAME", JobName))
         ps.Add(New CRParameter("ALIAS", s.Alias))
+        ' The loader the icon names runs once the control file is written.
+        ps.Add(New CRParameter("COMMAND", NotNull(CType(s, ORCLCRObjectIcon).Command).Replace("""", """""")))
+        ps.Add(New CRParameter("COMMANDLINEARGS", NotNull(CType(s, ORCLCRObjectIcon).CommandLineArgs).Replace("""", """""")))
         ' s must be an ORCLCRObjectIcon here, or CType throws InvalidCastException. The template
         ' key is EOFMARKER even though the value comes from EOLMarker.
         ps.Add(New CRParameter("EOFMARKER", CType(s, ORCLCRObjectIcon).EOLMarker.ToString))

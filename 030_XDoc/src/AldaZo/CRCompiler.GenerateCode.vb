@@ -104,6 +104,7 @@ Namespace AldaZo
                 sb.Append(TemplateCode(cs, "LoggersCode", TemplateParams("JOBNAME", JobName)) & nl)
                 sb.Append(TemplateCode(cs, "CRProcessClass", Nothing) & nl)
                 sb.Append(TemplateCode(cs, "RunSQLRuntime", Nothing) & nl)
+                sb.Append(BuildFamilyRuntimeCode(cs))
                 sb.Append(TemplateCode(cs, "CRMailerObject", Nothing) & nl)
                 sb.Append(TemplateCode(cs, "JobClassEndClass", Nothing) & nl)
                 If CodeType = CodeTypes.AsDLL Then
@@ -175,6 +176,7 @@ Namespace AldaZo
 
             sb.Append(TemplateCode(cs, "JobClassRunJobHeader", TemplateParams("JOBNAME", JobName, "JOBTYPE", JobType, _
                 "RUNSERVERSTATS", pdoc.RunServerStatistics.ToString)) & nl)
+            sb.Append(BuildMapDrivesCode(cs, pf))
 
             If IsSequence Then
                 Steps = BuildExecutionPathForSequence(ErrorStrings)
@@ -206,17 +208,20 @@ Namespace AldaZo
                 sb.Append(BuildPrePostJobCode(JobName, "JobFinished", "AfterJob", cs, pf))
             End If
 
+            sb.Append(BuildUnMapDrivesCall(cs))
             sb.Append(TemplateCode(cs, "JobClassRunJobFooter", TemplateParams("JOBNAME", JobName, "JOBTYPE", JobType, _
                 "LOGKEEPLINES", CStr(pdoc.LogTrimmingKeepLast))) & nl)
 
             ' Mails sent when the job aborts.
             sb.Append(TemplateCode(cs, "JobClassOnAbortHeader", Nothing) & nl)
+            sb.Append(BuildUnMapDrivesCall(cs))
             If Not IsSequence Then
                 For Each s In BuildMailsArray("JobAborts")
                     sb.Append(BuildBATCHMailCode(JobName, s, cs, pf) & nl)
                 Next
             End If
             sb.Append(TemplateCode(cs, "JobClassOnAbortFooter", Nothing) & nl)
+            sb.Append(BuildUnMapDrivesCode(cs, pf))
 
             ' Functions the steps call: batch code, conditions, loop control.
             If IsSequence Then
@@ -234,6 +239,7 @@ Namespace AldaZo
                             sb.Append(BuildRunJobConditionFunctionCode(JobName, s, cs, pf) & nl)
                     End Select
                 Next
+                sb.Append(BuildStepFunctions(JobName, Steps, cs, pf))
             Else
                 For Each s In BuildBatchArray("JobStarts")
                     sb.Append(BuildBATCHCodeFunction(JobName, s, cs, pf) & nl)
@@ -241,6 +247,8 @@ Namespace AldaZo
                 For Each s In BuildBatchArray("JobFinished")
                     sb.Append(BuildBATCHCodeFunction(JobName, s, cs, pf) & nl)
                 Next
+                sb.Append(BuildStepFunctions(JobName, BuildExecsArray("BeforeJob"), cs, pf))
+                sb.Append(BuildStepFunctions(JobName, BuildExecsArray("AfterJob"), cs, pf))
                 RaiseEvent Feedback(New CRCompilerFeedback(20, "Building Transform Classes..."))
                 For Each s In BuildXFORMArray()
                     sb.Append(BuildXFORMClass(JobName, s, cs, pf))
@@ -300,10 +308,14 @@ Namespace AldaZo
                 Case CRObjectIcon.DataTypes.PROV
                     Return BuildGENPROVClass(JobName, s, cs, pf)
                 Case CRObjectIcon.DataTypes.ODPNET
+                    ' The DAL class (DBTYPE ODPNET) with its object layer interface, which the
+                    ' ODP.NET class appended after it implements.
                     ODPNETExists = True
-                    Return BuildODPNETClass(JobName, s, cs, pf)
+                    Return BuildDALClass(JobName, s, cs, pf)
                 Case CRObjectIcon.DataTypes.DBSWITCHER
-                    Return BuildDBSWITCHERClass(JobName, s, cs, pf)
+                    Return BuildDALClass(JobName, s, cs, pf)
+                Case CRObjectIcon.DataTypes.DBSWITCH
+                    Return BuildDBSWITCHClass(JobName, s, cs, pf)
                 Case CRObjectIcon.DataTypes.OraBulk
                     Return BuildORCLClass(JobName, s, cs, pf)
                 Case CRObjectIcon.DataTypes.PERFBOOK

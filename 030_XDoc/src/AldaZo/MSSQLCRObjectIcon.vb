@@ -690,6 +690,10 @@ Namespace AldaZo
             Return m_ConnectString
 
         End Function
+        Public Function GetActionAsString() As String
+            Return m_Action.ToString
+        End Function
+
         ''' <summary>
         ''' Quote-doubled form; every setter that changes a connection field calls this.
         ''' </summary>
