@@ -9,10 +9,8 @@ Public Class CreateTableWizardTests
 
     <Fact>
     Public Sub ExecuteNowCreatesGeneratedTable()
-        Dim pg As New NpgsqlConnectionStringBuilder(Environment.GetEnvironmentVariable("CR_TEST_PGSQL"))
-        Dim ini As String = Path.Combine(Path.GetTempPath(), "crtest_odbc_" & Guid.NewGuid.ToString("N") & ".ini")
-        File.WriteAllText(ini, "[crtest]" & vbLf & "Driver=PostgreSQL Unicode" & vbLf & "Servername=" & pg.Host & vbLf & "Port=" & pg.Port & vbLf & "Database=" & pg.Database & vbLf)
-        Environment.SetEnvironmentVariable("ODBCINI", ini)
+        Dim ini As String = Nothing
+        Dim pg As NpgsqlConnectionStringBuilder = LocalServer.PostgresDataSource("crtest", ini)
 
         Dim messages As New List(Of String)
         Dim sql As String

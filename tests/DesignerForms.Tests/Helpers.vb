@@ -3,12 +3,15 @@ Imports System.ComponentModel
 ' Acting on a modal form from inside its loop, and the context a property grid hands an editor.
 Friend Module Helpers
 
-    ''' <summary>Runs action on the first shown form of type T, from inside that form's modal loop.</summary>
-    Friend Function WhenShown(Of T As Form)(ByVal action As Action(Of T)) As Timer
+    ''' <summary>
+    ''' Runs action on the first shown form of type T, from inside that form's modal loop, once
+    ''' ready (if given) holds for it.
+    ''' </summary>
+    Friend Function WhenShown(Of T As Form)(ByVal action As Action(Of T), Optional ByVal ready As Func(Of T, Boolean) = Nothing) As Timer
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
-                                    If TypeOf f Is T AndAlso f.Visible Then
+                                    If TypeOf f Is T AndAlso f.Visible AndAlso (ready Is Nothing OrElse ready(CType(f, T))) Then
                                         tm.Stop()
                                         action(CType(f, T))
                                         Exit For
@@ -19,15 +22,44 @@ Friend Module Helpers
         Return tm
     End Function
 
+    ''' <summary>
+    ''' Opens the property's editor as the grid does (EditProperty); on its form of type T, once
+    ''' ready, fill acts as the user and then the OK button is pressed. Returns the editor's value.
+    ''' </summary>
+    Friend Function EditOnForm(Of T As Form)(ByVal icon As Object, ByVal prop As String, ByVal fill As Action(Of T), Optional ByVal ready As Func(Of T, Boolean) = Nothing, Optional ByVal okButton As String = "btnOK") As Object
+        Using tm = WhenShown(Of T)(Sub(f)
+                                       fill(f)
+                                       Find(Of Button)(f, okButton).PerformClick()
+                                   End Sub, ready)
+            Return EditProperty(icon, prop)
+        End Using
+    End Function
+
+    ''' <summary>A new job document on the designer's connection, as the designer opens one.</summary>
+    Friend Function NewDocument(ByVal conn As PelreTo.PririRia.SmartConnection) As XDoc.AldaZo.XDocument
+        Return New XDoc.AldaZo.XDocument("", New UserControl, Nothing, conn, 60, Nothing) With {.GridSize = 10}
+    End Function
+
+    ''' <summary>Adds an icon of the toolbox type dragType at x to doc, as a drop on the canvas does.</summary>
+    Friend Function AddIcon(ByVal doc As XDoc.AldaZo.XDocument, ByVal dragType As String, ByVal x As Integer) As XDoc.AldaZo.CRObjectIcon
+        Return doc.AddCRObjectIcon(New ImageList, New ImageList, True, dragType, x, 50)
+    End Function
+
     Friend Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
         Return CType(parent.Controls.Find(name, True)(0), T)
     End Function
 
-    ''' <summary>Opens the editor the property names, as the property grid does, and returns its value.</summary>
+    ''' <summary>
+    ''' Opens the editor the property names, as the property grid does, writes a changed value
+    ''' back through the property as the grid does, and returns the editor's value.
+    ''' </summary>
     Friend Function EditProperty(ByVal icon As Object, ByVal prop As String) As Object
         Dim pd As PropertyDescriptor = TypeDescriptor.GetProperties(icon)(prop)
         Dim ed As Drawing.Design.UITypeEditor = CType(pd.GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
-        Return ed.EditValue(New GridContext(icon, pd), Nothing, pd.GetValue(icon))
+        Dim old As Object = pd.GetValue(icon)
+        Dim result As Object = ed.EditValue(New GridContext(icon, pd), Nothing, old)
+        If Not pd.IsReadOnly AndAlso Not Equals(result, old) Then pd.SetValue(icon, result)
+        Return result
     End Function
 
     Private Class GridContext

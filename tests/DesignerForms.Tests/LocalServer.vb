@@ -28,6 +28,19 @@ Friend Class LocalServer
         Assert.True(Connection.ConnectionValid, "no server on 127.0.0.1:" & port)
     End Sub
 
+    ''' <summary>
+    ''' The test's PostgreSQL (CR_TEST_PGSQL), and an ODBC data source named dsn for it that
+    ''' unixODBC (and the server's data source list) read from the ini file odbcIni, which the
+    ''' caller deletes.
+    ''' </summary>
+    Public Shared Function PostgresDataSource(ByVal dsn As String, ByRef odbcIni As String) As Npgsql.NpgsqlConnectionStringBuilder
+        Dim pg As New Npgsql.NpgsqlConnectionStringBuilder(Environment.GetEnvironmentVariable("CR_TEST_PGSQL"))
+        odbcIni = Path.Combine(Path.GetTempPath(), "crtest_odbc_" & Guid.NewGuid.ToString("N") & ".ini")
+        File.WriteAllText(odbcIni, "[" & dsn & "]" & vbLf & "Driver=PostgreSQL Unicode" & vbLf & "Servername=" & pg.Host & vbLf & "Port=" & pg.Port & vbLf & "Database=" & pg.Database & vbLf)
+        Environment.SetEnvironmentVariable("ODBCINI", odbcIni)
+        Return pg
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Listener.Close()
     End Sub

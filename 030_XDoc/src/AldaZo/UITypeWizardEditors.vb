@@ -135,6 +135,7 @@ Public Class UITypeSelectEDISchema
             theForm.JobPath = theIcon.XDocument.Filename
             theForm.AppDomain = theIcon.XDocument.AppDomain
             theForm.JobName = theIcon.XDocument.DesignName
+            theForm.EDISchema = CStr(value)
             theForm.ShowDialog()
             If theForm.Status Then
                 theIcon.ColumnLayout = theForm.FileStructureFromEDISchema
