@@ -135,6 +135,8 @@ Partial Public Class CRServer
                         ProcessDeleteCodeStoreItem(rpC.ObjectToProcess)
                     Case "ADMIN_REQUESTJOBPARAMETERS"
                         ProcessRequestJobParameters(rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTALLPARAMETERS"
+                        ProcessRequestAllParameters(rpC.ObjectToProcess)
                     Case "ADMIN_SAVEJOBPARAMETERS"
                         ProcessSaveJobParameters(rpC.ObjectToProcess)
                     Case "ADMIN_SETJOBPARAMETER"
@@ -195,6 +197,10 @@ Partial Public Class CRServer
                         ' Did we need to run a stored procedure/create table statement?
                     Case "ADMIN_RUNCREATETABLESTMT"
                         ProcessRunCreateTable(rpC.ObjectToProcess)
+                    Case "ADMIN_RUNNONQUERYSQLSTATEMENT"
+                        ProcessRunNonQuerySQLStatement(rpC.ObjectToProcess)
+                    Case "DB_GETDATATABLE"
+                        ProcessGetDataTable(rpC.ObjectToProcess)
 
                         ' Did we send a file system request to the server?
                     Case "FILEIO_GETJOBSTREENODES"
@@ -223,6 +229,12 @@ Partial Public Class CRServer
                         ProcessPackageJob(rpC.ObjectToProcess)
                     Case "FILEIO_UNPACKAGEJOB"
                         ProcessUnPackageJob(rpC.ObjectToProcess)
+                    Case "FILEIO_READTEXTFILE"
+                        ProcessReadTextFile(rpC.ObjectToProcess)
+                    Case "FILEIO_WRITETEXTFILE"
+                        ProcessWriteTextFile(rpC.ObjectToProcess)
+                    Case "FILEIO_GETJOBDATESTAMPS"
+                        ProcessGetJobDateStamps(rpC.ObjectToProcess)
 
                         ' Is this an 'unknown' command?
                     Case Else

@@ -388,24 +388,24 @@ Public Class CRJobWorld
 
     Dim sFull As String
     Dim sLen As String
-    Dim iEndOfFilename As Integer
+    Dim iEndOfFilename As Integer = -1
     Dim i As Integer
 
     If FullJobPathAndName Is Nothing Then Return ""
     If FullJobPathAndName Is "" Then Return ""
 
     Try
-      ' This is the first dot in the whole path, 1-based. With no dot, or a dot in a folder name,
-      ' the length goes negative and the catch returns "".
-      sLen = InStr(FullJobPathAndName, ".")
-
       sFull = FullJobPathAndName
       For i = sFull.Length - 1 To 0 Step -1
-        If sFull.Chars(i) = "\" Then
+        If sFull.Chars(i) = "\" Or sFull.Chars(i) = "/" Then
           iEndOfFilename = i
           Exit For
         End If
       Next i
+
+      ' The first dot after the last separator of either kind, 1-based. With no dot there the
+      ' length goes negative and the catch returns "".
+      sLen = InStr(iEndOfFilename + 2, FullJobPathAndName, ".")
 
       ' Example: "C:\J\Pay.exe" has its last backslash at 4 and its dot at 9, so Substring(5, 9 -
       ' 1 - 5) gives "Pay".
