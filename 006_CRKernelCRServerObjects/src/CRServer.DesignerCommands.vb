@@ -211,6 +211,8 @@ Partial Public Class CRServer
             Case "ODBC", "PROV", "ODPNET"
                 vConnection = New OdbcConnection(ConnectString)
             Case "OLEDB", "EXCEL", "ACCESS"
+                ' Mono has no OLE DB: a connection made there ends the process when it is finalized.
+                If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New NotSupportedException("No OLE DB provider for " & TypeName & " on this system")
                 vConnection = New OleDbConnection(ConnectString)
             Case Else
                 Throw New NotSupportedException("The server runs SQL through ODBC or OLE DB only, not " & TypeName)

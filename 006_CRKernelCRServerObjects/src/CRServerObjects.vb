@@ -201,6 +201,30 @@ Partial Public Class CRServer
                         ProcessRunNonQuerySQLStatement(rpC.ObjectToProcess)
                     Case "DB_GETDATATABLE"
                         ProcessGetDataTable(rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTDB2PROCEDURES"
+                        ProcessRequestProcedures("DB2", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTOLEDBPROCEDURES"
+                        ProcessRequestProcedures("OLEDB", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTTERADATAPROCEDURES"
+                        ProcessRequestProcedures("TERADATA", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTDB2PROCEDUREPARAMS"
+                        ProcessRequestProcedureParams("DB2", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTOLEDBPROCEDUREPARAMS"
+                        ProcessRequestProcedureParams("OLEDB", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTTERADATAPROCEDUREPARAMS"
+                        ProcessRequestProcedureParams("TERADATA", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTDB2PROCEDURECODE"
+                        ProcessRequestProcedureCode("DB2", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTTERADATAPROCEDURECODE"
+                        ProcessRequestProcedureCode("TERADATA", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTNETEZZAPROCEDURECODE"
+                        ProcessRequestProcedureCode("NETEZZA", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTCREATEDB2PROCEDURE"
+                        ProcessCreateProcedure("DB2", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTCREATEOLEDBPROCEDURE"
+                        ProcessCreateProcedure("OLEDB", rpC.ObjectToProcess)
+                    Case "ADMIN_REQUESTCREATETERADATAPROCEDURE"
+                        ProcessCreateProcedure("TERADATA", rpC.ObjectToProcess)
 
                         ' Did we send a file system request to the server?
                     Case "FILEIO_GETJOBSTREENODES"
