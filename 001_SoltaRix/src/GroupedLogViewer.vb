@@ -177,7 +177,7 @@ Public Class GroupedLogViewer
             m_LogDataTable.Columns.Add(TheColumn)
 
             TheColumn = New DataColumn("LOGEVENTPICTURE")
-            TheColumn.DataType = Type.GetType("System.Byte[]")
+            TheColumn.DataType = GetType(Image)
             m_LogDataTable.Columns.Add(TheColumn)
 
             TheColumn = New DataColumn("LOGEVENTTYPE")

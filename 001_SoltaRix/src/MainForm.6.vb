@@ -426,6 +426,8 @@ Partial Public Class MainForm
                     End If
 
                     MsgBox(sMessage.Message, MsgBoxStyle.OkOnly, "Warning")
+                ElseIf TypeOf obj Is CompilationReturnObject Then
+                    ' The compile's result: CompileCode's wait window takes it and shows it
                 Else
                     MsgBox("Expected return: CRSimpleMessage, returned: " + obj.GetType.ToString(), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Error")
                 End If

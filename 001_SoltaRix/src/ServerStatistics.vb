@@ -166,7 +166,11 @@ Public Class ServerStatistics
 
             ''update the graph with the data
             ServerChart.Data.DataSource = ServerInfo.ActiveProcessDataTable
-            ServerChart.Data.DataBind()
+            Try
+                ServerChart.Data.DataBind()
+            Catch ex As Infragistics.UltraChart.Shared.Exceptions.ChartedDataInvalidException
+                ' No process used CPU: the chart keeps its frame and the other tabs still fill
+            End Try
 
             txtServerInfo.Text = ServerInfo.SystemInformation
             BuildListview(ServerInfo.ProcessInformation)

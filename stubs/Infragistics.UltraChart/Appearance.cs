@@ -54,7 +54,7 @@ namespace Infragistics.UltraChart.Resources.Appearance
 
 	public class AxisItem
 	{
-		public int Extent { get; set; } = 40;
+		public int Extent { get; set; } = 50;
 		public double TickmarkInterval { get; set; }
 		public GridLinesAppearance MajorGridLines { get; } = new GridLinesAppearance();
 		public GridLinesAppearance MinorGridLines { get; } = new GridLinesAppearance { Visible = false };
