@@ -233,7 +233,7 @@ Public Class SmartConnection
                 HandleData(BytesReceived)
             Finally
                 Try
-                    _ClientStream.BeginRead(_ClientBuffer, 0, _Client.ReceiveBufferSize, AddressOf Me.OnReceive, Nothing)
+                    _ClientStream.BeginRead(_ClientBuffer, 0, _ClientBuffer.Length, AddressOf Me.OnReceive, Nothing)
                 Catch ex As Exception
                     'Do Nothing
                 End Try

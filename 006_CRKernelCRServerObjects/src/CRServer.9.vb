@@ -460,6 +460,8 @@ Partial Public Class CRServer
             Else
                 nodes = helpers.GetDirectoryTreeNodes(path)
             End If
+            ' The tree goes as a TreeNode that keeps its children under Mono too.
+            If nodes IsNot Nothing Then nodes = New JobTreeNodeForClient(nodes)
             cmd.ObjectToProcess = nodes
             Me.Send(cmd)
         Catch e As Exception

@@ -45,6 +45,17 @@ Friend Module Helpers
         Return doc.AddCRObjectIcon(New ImageList, New ImageList, True, dragType, x, 50)
     End Function
 
+    ''' <summary>Pumps messages until cond holds or 20 s pass; returns whether it held.</summary>
+    Friend Function WaitUntil(ByVal cond As Func(Of Boolean)) As Boolean
+        Dim till As Date = Now.AddSeconds(20)
+        Do Until cond()
+            If Now > till Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
+
     Friend Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
         Return CType(parent.Controls.Find(name, True)(0), T)
     End Function

@@ -16,13 +16,6 @@ Public Class JobControlTests
     ''' <summary>names.csv -> Join -> copy.csv drawn on a new canvas, saved, and built as an executable.</summary>
     Private Sub BuildCopyJob(ByVal main As MainForm, ByVal name As String)
         File.WriteAllText(Path.Combine(S.RootDir, "names.csv"), "Name" & vbLf & "Ann" & vbLf & "Bob" & vbLf)
-        ' The server's code store, as Admin › Code Store leaves it: validation waits for it up to ServerTimeout.
-        Dim store As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CRCs.xml")
-        If Not File.Exists(store) Then
-            Using fs As FileStream = File.Create(store)
-                Call New Xml.Serialization.XmlSerializer(GetType(CREvaluator.CREvaluationCode.CRCodeStoreItems)).Serialize(fs, New CREvaluator.CREvaluationCode.CRCodeStoreItems)
-            End Using
-        End If
         Dim doc As XFormDoc = NewDesign(main)
         Dim names As TextCRObjectIcon = Drop(doc, "Text")
         Dim join As CRObjectIcon = Drop(doc, "XFORM")

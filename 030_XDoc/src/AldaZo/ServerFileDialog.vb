@@ -166,25 +166,31 @@ Public Class ServerFileDialog
                 ' still enumerate.
                 If DirInfo.ServerDirectories Is Nothing And DirInfo.ServerFiles Is Nothing Then
                     Me.Cursor = Cursors.Default
-                    MsgBox("Drive is not ready")
+                    ' A server without "C:\" (a Linux server has "/") finds nothing for the first
+                    ' request; the tree then moves to its first drive below.
+                    If m_LoadedDrives OrElse Array.IndexOf(DirInfo.ServerDrives, "C:\") >= 0 Then MsgBox("Drive is not ready")
                     m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
                 Else
                     EnumerateDirs(DirInfo)
                     LastFullPathRequestNode.Expand()
                 End If
 
+                ' Reset comes before the combo is filled: a rebuilt tree sends its own request.
+                m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
+
                 ' The combo is filled from the first reply. Selecting "C:\" raises
                 ' SelectedIndexChanged, which sets m_LoadedDrives instead of rebuilding the tree.
+                ' Without "C:\" the first drive is selected and the tree is rebuilt for it.
                 If Not m_LoadedDrives Then
                     cboDrives.Items.Clear()
                     For Each sDrive In DirInfo.ServerDrives
                         cboDrives.Items.Add(sDrive)
                     Next sDrive
-                    cboDrives.SelectedIndex = cboDrives.Items.IndexOf("C:\")
+                    m_LoadedDrives = Not cboDrives.Items.Contains("C:\")
+                    cboDrives.SelectedIndex = Math.Max(cboDrives.Items.IndexOf("C:\"), 0)
                 End If
 
                 DirInfo = Nothing
-                m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
 
                 Me.Cursor = Cursors.Default
 
@@ -232,7 +238,6 @@ Public Class ServerFileDialog
     End Sub
 
     Private Sub EnumerateDirs(ByVal dirs As PelreTo.PririRia.CRServerDirectoryInfo)
-        Dim server As New System.IO.DirectoryInfo(LastFullPathRequestNode.FullPath & "\")
         Dim dir As System.IO.DirectoryInfo
         Dim file As System.IO.FileInfo
 
@@ -280,9 +285,9 @@ Public Class ServerFileDialog
 
     Private Sub RequestDirectoryInfo(ByVal sFullPath As String)
         Dim pCmd As New PelreTo.PririRia.CRProcessCommand("SENDDIRECTORYINFO", PelreTo.PririRia.CRProcessCommand.CRCommandState.Normal)
-        ' The trailing backslash turns a node path such as "D:\Data" into "D:\Data\" and a root
-        ' "D:" into "D:\".
-        Dim pObj As New PelreTo.PririRia.CRSimpleMessage(sFullPath & "\")
+        ' The trailing separator turns a node path such as "D:\Data" into "D:\Data\" and a root
+        ' "D:" into "D:\"; under a Linux server's root "/" the node path "//home" becomes "/home/".
+        Dim pObj As New PelreTo.PririRia.CRSimpleMessage((sFullPath & TreeView1.PathSeparator).Replace("//", "/"))
         If Not (m_SendAndWait Is Nothing) Then
             pCmd.ObjectToProcess = pObj
             ' Reset comes before Send so the wait starts with the configured timeout for this
@@ -323,7 +328,7 @@ Public Class ServerFileDialog
             Exit Sub
         End If
 
-        m_SelectedPath = sel.FullPath
+        m_SelectedPath = sel.FullPath.Replace("//", "/")
         m_Status = True
         Me.Close()
     End Sub
@@ -339,7 +344,7 @@ Public Class ServerFileDialog
     Private Sub cboDrives_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDrives.SelectedIndexChanged
         Dim iniNode As New System.Windows.Forms.TreeNode
         ' The first change event comes from the programmatic selection above, and the tree already
-        ' shows C:, so the rebuild is skipped.
+        ' shows C:, so the rebuild is skipped (on a server without "C:\" the flag is already set).
         If Not m_LoadedDrives Then
             m_LoadedDrives = True
             Exit Sub
@@ -349,8 +354,11 @@ Public Class ServerFileDialog
             iniNode.ImageIndex = 0
             iniNode.SelectedImageIndex = 0
             ' Keeps the drive letter and colon only, e.g. "D:\" becomes "D:". Child paths then
-            ' join with "\" to give "D:\Data".
-            iniNode.Text = cboDrives.Items(cboDrives.SelectedIndex).Substring(0, 2)
+            ' join with "\" to give "D:\Data". A Linux server's drive ("/") stays whole and joins
+            ' with "/".
+            Dim sDrive As String = cboDrives.Items(cboDrives.SelectedIndex)
+            TreeView1.PathSeparator = If(sDrive.StartsWith("/"), "/", "\")
+            iniNode.Text = If(sDrive.StartsWith("/"), sDrive, sDrive.Substring(0, 2))
             TreeView1.Nodes.Add(iniNode)
             iniNode.Nodes.Add("")
             TreeView1.Nodes(0).Expand()

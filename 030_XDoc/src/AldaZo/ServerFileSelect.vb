@@ -141,7 +141,9 @@ Public Class ServerFileSelect
                 ' still loaded.
                 If (DirInfo.ServerDirectories Is Nothing And DirInfo.ServerFiles Is Nothing) Then
                     Me.Cursor = Cursors.Default
-                    MsgBox("Drive is not ready")
+                    ' Not for the first request on a server without "C:\" (Linux): the tree moves
+                    ' to the server's first drive below.
+                    If m_LoadedDrives Or Array.IndexOf(DirInfo.ServerDrives, "C:\") >= 0 Then MsgBox("Drive is not ready")
                     m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
                 Else
                     Call EnumerateDirs(DirInfo)
@@ -149,17 +151,20 @@ Public Class ServerFileSelect
                     ' request is sent and the node takes the open-folder image.
                     LastFullPathRequestNode.Expand()
                 End If
+                m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
                 ' The drive list is filled from the first reply only; the flag is set by the
-                ' SelectedIndexChanged that the selection below raises.
+                ' SelectedIndexChanged that the selection below raises. With no "C:\" the flag is
+                ' set first, so selecting the first drive rebuilds the tree (and sends after the
+                ' Reset above).
                 If Not m_LoadedDrives Then
                     cboDrives.Items.Clear()
                     For Each sDrv In DirInfo.ServerDrives
                         cboDrives.Items.Add(sDrv)
                     Next
-                    cboDrives.SelectedIndex = cboDrives.Items.IndexOf("C:\")
+                    m_LoadedDrives = cboDrives.Items.IndexOf("C:\") < 0
+                    cboDrives.SelectedIndex = If(m_LoadedDrives, 0, cboDrives.Items.IndexOf("C:\"))
                 End If
                 DirInfo = Nothing
-                m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
                 Me.Cursor = Cursors.Default
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
@@ -199,7 +204,6 @@ Public Class ServerFileSelect
     Private Sub EnumerateDirs(ByVal dirs As CRServerDirectoryInfo)
         Dim d As DirectoryInfo
         Dim f As FileInfo
-        Dim requestDirInfo As New DirectoryInfo(LastFullPathRequestNode.FullPath & "\")
 
         Try
             For Each d In dirs.ServerDirectories
@@ -240,9 +244,9 @@ Public Class ServerFileSelect
 
     Private Sub RequestDirectoryInfo(ByVal sFullPath As String)
         Dim cmd As CRProcessCommand = New CRProcessCommand("SENDDIRECTORYINFO", CRProcessCommand.CRCommandState.[Nothing])
-        ' The trailing backslash turns a root "C:" into "C:\" and a folder "C:\Data" into
-        ' "C:\Data\".
-        Dim obj As New CRSimpleMessage(sFullPath & "\")
+        ' The trailing separator turns a root "C:" into "C:\" and a folder "C:\Data" into
+        ' "C:\Data\"; on a Linux server "/" stays "/" and "//tmp" (under the root "/") gives "/tmp/".
+        Dim obj As New CRSimpleMessage((sFullPath & TreeView1.PathSeparator).Replace("//", "/"))
 
         If Not m_SendAndWait Is Nothing Then
             'Send the request
@@ -271,7 +275,7 @@ Public Class ServerFileSelect
         If Not i.ImageIndex = 2 Then
             m_SelectedPath = i.FullPath
             ' A drive root has FullPath "C:", so the separator is added before the name.
-            If m_SelectedPath.Chars(m_SelectedPath.Length - 1) <> "\" Then m_SelectedPath = m_SelectedPath & "\"
+            If m_SelectedPath.Chars(m_SelectedPath.Length - 1) <> TreeView1.PathSeparator Then m_SelectedPath = m_SelectedPath & TreeView1.PathSeparator
             If txtFileName.Text.Trim <> "" Then
                 m_SelectedPath = m_SelectedPath & txtFileName.Text
             Else
@@ -283,10 +287,12 @@ Public Class ServerFileSelect
                 m_SelectedPath = i.FullPath
             Else
                 m_SelectedPath = ExtractPath(i.FullPath)
-                If m_SelectedPath.Chars(m_SelectedPath.Length - 1) <> "\" Then m_SelectedPath = m_SelectedPath & "\"
+                If m_SelectedPath.Chars(m_SelectedPath.Length - 1) <> TreeView1.PathSeparator Then m_SelectedPath = m_SelectedPath & TreeView1.PathSeparator
                 m_SelectedPath = m_SelectedPath & txtFileName.Text
             End If
         End If
+        ' Under a Linux server's root "/" the tree's paths begin "//".
+        m_SelectedPath = m_SelectedPath.Replace("//", "/")
         If m_SelectedPath Is Nothing Then
             MsgBox("You must select a path...", MsgBoxStyle.Exclamation)
             Exit Sub
@@ -300,8 +306,8 @@ Public Class ServerFileSelect
     End Sub
 
     ''' <summary>
-    ''' Returns the text before the last backslash: "C:\Data\a.txt" gives "C:\Data", "C:\a.txt"
-    ''' gives "C:". With no backslash LastSlash stays 0 and the result is empty.
+    ''' Returns the text before the last separator of the tree: "C:\Data\a.txt" gives "C:\Data",
+    ''' "C:\a.txt" gives "C:". With no separator LastSlash stays 0 and the result is empty.
     ''' </summary>
     Private Function ExtractPath(ByVal FullPathAndName As String) As String
         If FullPathAndName Is Nothing Then Return ""
@@ -314,7 +320,7 @@ Public Class ServerFileSelect
             Dim idx As Integer
             For idx = sTemp.Length - 1 To 0 Step -1
                 sLetter = sTemp(idx)
-                If sLetter = "\" Then
+                If sLetter = TreeView1.PathSeparator Then
                     LastSlash = idx
                     Exit For
                 End If
@@ -339,7 +345,8 @@ Public Class ServerFileSelect
 
 
         ' Filling the drive list the first time sets SelectedIndex and lands here; that call only
-        ' sets the flag, so the tree already built for C: is kept. Later choices rebuild the tree.
+        ' sets the flag, so the tree already built for C: is kept. Later choices rebuild the tree,
+        ' and so does the first one on a server without "C:\".
         If Not m_LoadedDrives Then
             m_LoadedDrives = True
             GoTo EndOfSub
@@ -352,8 +359,10 @@ Public Class ServerFileSelect
             p.ImageIndex = 0
             p.SelectedImageIndex = 0
             ' Drive entries such as "D:\" are cut to "D:" to match the initial "C:" root, so
-            ' FullPath builds as "D:\Data".
-            p.Text = cboDrives.Items(cboDrives.SelectedIndex).Substring(0, 2)
+            ' FullPath builds as "D:\Data". A Linux server's "/" stays whole; its paths join with "/".
+            Dim drv As String = cboDrives.Items(cboDrives.SelectedIndex)
+            TreeView1.PathSeparator = If(drv.StartsWith("/"), "/", "\")
+            p.Text = If(drv.StartsWith("/"), drv, drv.Substring(0, 2))
             TreeView1.Nodes.Add(p)
             p.Nodes.Add("")
             TreeView1.Nodes(0).Expand()

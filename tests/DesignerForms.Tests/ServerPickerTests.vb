@@ -1,0 +1,57 @@
+Imports XDoc.AldaZo
+
+' The property editors that browse the server: its folders and files, and its saved jobs.
+Public Class ServerPickerTests
+
+    <Fact>
+    Public Sub FileDialogReturnsFilePickedInServerFolder()
+        Dim dir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "crtest_pick_" & Guid.NewGuid.ToString("N"))
+        Dim picked As String = Path.Combine(dir, "orders.csv")
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(picked, "id")
+        Dim messages As New List(Of String)
+        Dim icon As AccessCRObjectIcon
+        Using server As New LocalServer, boxes As Timer = AnswerMessages(messages)
+            icon = AddIcon(NewDocument(server.Connection), "ACCESS", 20)
+            EditOnForm(Of ServerFileDialog)(icon, "DatabaseFileName", Sub(f)
+                                                                          Dim tree As TreeView = Find(Of TreeView)(f, "TreeView1")
+                                                                          Dim node As TreeNode = tree.Nodes(0)
+                                                                          For Each part As String In picked.Split("/"c).Skip(1)
+                                                                              node.Expand()
+                                                                              Dim folder As TreeNode = node
+                                                                              Assert.True(WaitUntil(Function() folder.Nodes.Count > 0 AndAlso folder.Nodes(0).Text <> ""), "nothing under " & folder.FullPath & ": " & String.Join(" | ", messages))
+                                                                              node = folder.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = part)
+                                                                          Next
+                                                                          tree.SelectedNode = node
+                                                                      End Sub, Function(f) Find(Of TreeView)(f, "TreeView1").Nodes(0).Text = "/")
+        End Using
+        Directory.Delete(dir, True)
+        Assert.Empty(messages)
+        Assert.Equal(picked, icon.DatabaseFileName)
+    End Sub
+
+    <Fact>
+    Public Sub JobPickerReturnsSavedJob()
+        Dim domainPath As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim messages As New List(Of String)
+        Dim icon As BATCHWaitForJobsCRObjectIcon
+        Using server As New LocalServer, boxes As Timer = AnswerMessages(messages)
+            ' Saved as job promotion saves a design; the save enters the job in the domain's status file.
+            Dim design As New PelreTo.PririRia.RemoteDesignObject With {.JobType = "Job", .MemStream = New MemoryStream(Text.Encoding.UTF8.GetBytes("<design/>"))}
+            Assert.True(New JobPromo().SaveDesignDocument(server.Connection, 30, design, New LanraTor.LanraTor.CRJobWorld("crtest_pick", "\", "SharedDomain", domainPath)))
+            Dim doc As XDocument = NewDocument(server.Connection)
+            doc.AppDomain = "SharedDomain"
+            doc.CurrentAppDomains = {New LanraTor.LanraTor.CRApplicationDomain With {.m_ApplicationDomainName = "SharedDomain", .m_FilePath = domainPath}}
+            icon = AddIcon(doc, "WAITFORJOBS", 20)
+            EditOnForm(Of XDoc.SelectJobsForm)(icon, "SelectedJobs", Sub(f)
+                                                                    Dim tree As TreeView = Find(Of TreeView)(f, "JobsTree")
+                                                                    tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "crtest_pick")
+                                                                    Find(Of Button)(f, "btnAddJob").PerformClick()
+                                                                End Sub, Function(f) Find(Of TreeView)(f, "JobsTree").Nodes.Count > 0)
+        End Using
+        File.Delete(Path.Combine(domainPath, "SharedDomain", "Jobs", "crtest_pick.xml"))
+        Directory.Delete(Path.Combine(domainPath, "SharedDomain", "Jobs", "crj_crtest_pick"), True)
+        Assert.Empty(messages)
+        Assert.Equal({"crtest_pick"}, icon.InternalSelectedJobs.Cast(Of String).ToArray())
+    End Sub
+End Class
