@@ -45,6 +45,21 @@ Friend Module Helpers
         Return doc.AddCRObjectIcon(New ImageList, New ImageList, True, dragType, x, 50)
     End Function
 
+    ''' <summary>
+    ''' Saves a job named name in SharedDomain under domainPath as job promotion saves a design;
+    ''' the save enters the job in the domain's status file.
+    ''' </summary>
+    Friend Sub SaveJob(ByVal conn As PelreTo.PririRia.SmartConnection, ByVal name As String, ByVal domainPath As String)
+        Dim design As New PelreTo.PririRia.RemoteDesignObject With {.JobType = "Job", .MemStream = New MemoryStream(Text.Encoding.UTF8.GetBytes("<design/>"))}
+        Assert.True(New XDoc.AldaZo.JobPromo().SaveDesignDocument(conn, 30, design, New LanraTor.LanraTor.CRJobWorld(name, "\", "SharedDomain", domainPath)))
+    End Sub
+
+    ''' <summary>Removes the job SaveJob saved: its design file and its package folder.</summary>
+    Friend Sub DeleteJob(ByVal name As String, ByVal domainPath As String)
+        File.Delete(Path.Combine(domainPath, "SharedDomain", "Jobs", name & ".xml"))
+        Directory.Delete(Path.Combine(domainPath, "SharedDomain", "Jobs", "crj_" & name), True)
+    End Sub
+
     ''' <summary>Pumps messages until cond holds or 20 s pass; returns whether it held.</summary>
     Friend Function WaitUntil(ByVal cond As Func(Of Boolean)) As Boolean
         Dim till As Date = Now.AddSeconds(20)

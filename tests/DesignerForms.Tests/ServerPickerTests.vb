@@ -36,9 +36,7 @@ Public Class ServerPickerTests
         Dim messages As New List(Of String)
         Dim icon As BATCHWaitForJobsCRObjectIcon
         Using server As New LocalServer, boxes As Timer = AnswerMessages(messages)
-            ' Saved as job promotion saves a design; the save enters the job in the domain's status file.
-            Dim design As New PelreTo.PririRia.RemoteDesignObject With {.JobType = "Job", .MemStream = New MemoryStream(Text.Encoding.UTF8.GetBytes("<design/>"))}
-            Assert.True(New JobPromo().SaveDesignDocument(server.Connection, 30, design, New LanraTor.LanraTor.CRJobWorld("crtest_pick", "\", "SharedDomain", domainPath)))
+            SaveJob(server.Connection, "crtest_pick", domainPath)
             Dim doc As XDocument = NewDocument(server.Connection)
             doc.AppDomain = "SharedDomain"
             doc.CurrentAppDomains = {New LanraTor.LanraTor.CRApplicationDomain With {.m_ApplicationDomainName = "SharedDomain", .m_FilePath = domainPath}}
@@ -49,8 +47,7 @@ Public Class ServerPickerTests
                                                                     Find(Of Button)(f, "btnAddJob").PerformClick()
                                                                 End Sub, Function(f) Find(Of TreeView)(f, "JobsTree").Nodes.Count > 0)
         End Using
-        File.Delete(Path.Combine(domainPath, "SharedDomain", "Jobs", "crtest_pick.xml"))
-        Directory.Delete(Path.Combine(domainPath, "SharedDomain", "Jobs", "crj_crtest_pick"), True)
+        DeleteJob("crtest_pick", domainPath)
         Assert.Empty(messages)
         Assert.Equal({"crtest_pick"}, icon.InternalSelectedJobs.Cast(Of String).ToArray())
     End Sub

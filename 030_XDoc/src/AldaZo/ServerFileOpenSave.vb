@@ -283,8 +283,7 @@ Public Class ServerFileOpenSave
                 If lastgood < 0 Then lastgood = 0
                 ' Setting SelectedIndex on the freshly cleared combo raises
                 ' cboAppDomain_SelectedIndexChanged, which builds a tree and writes the favourite
-                ' back to the config file. The lines below then rebuild the tree with ADPath taken
-                ' from AppDomains(0).
+                ' back to the config file. The lines below then rebuild the tree for that domain.
                 cboAppDomain.SelectedIndex = lastgood
             End If
 
@@ -294,7 +293,7 @@ Public Class ServerFileOpenSave
             Try
                 NewNode.ImageIndex = 0
                 NewNode.SelectedImageIndex = 0
-                ADPath = AppDomains(0).m_FilePath
+                ADPath = SelectedDomainPath()
                 If ADPath.Chars(ADPath.Length - 1) <> "\" Then
                     ADPath &= "\"c
                 End If
@@ -315,6 +314,14 @@ Public Class ServerFileOpenSave
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' The selected domain's folder, found by name (the list leaves out domains the user may not
+    ''' design in), or the first domain's when none is selected.
+    ''' </summary>
+    Private Function SelectedDomainPath() As String
+        Return If(Array.Find(AppDomains, Function(d) d.m_ApplicationDomainName = cboAppDomain.Text), AppDomains(0)).m_FilePath
+    End Function
 
     Private Sub ProcessDirectoryInfo(ByVal obj As Object)
         Dim msg As String
@@ -615,7 +622,7 @@ Public Class ServerFileOpenSave
         Try
             NewNode.ImageIndex = 0
             NewNode.SelectedImageIndex = 0
-            ADPath = AppDomains(cboAppDomain.SelectedIndex).m_FilePath
+            ADPath = SelectedDomainPath()
             If ADPath.Chars(ADPath.Length - 1) <> "\" Then
                 ADPath &= "\"c
             End If
