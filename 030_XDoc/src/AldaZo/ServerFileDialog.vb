@@ -169,7 +169,6 @@ Public Class ServerFileDialog
                     ' A server without "C:\" (a Linux server has "/") finds nothing for the first
                     ' request; the tree then moves to its first drive below.
                     If m_LoadedDrives OrElse Array.IndexOf(DirInfo.ServerDrives, "C:\") >= 0 Then MsgBox("Drive is not ready")
-                    m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
                 Else
                     EnumerateDirs(DirInfo)
                     LastFullPathRequestNode.Expand()

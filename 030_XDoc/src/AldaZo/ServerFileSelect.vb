@@ -144,7 +144,6 @@ Public Class ServerFileSelect
                     ' Not for the first request on a server without "C:\" (Linux): the tree moves
                     ' to the server's first drive below.
                     If m_LoadedDrives Or Array.IndexOf(DirInfo.ServerDrives, "C:\") >= 0 Then MsgBox("Drive is not ready")
-                    m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
                 Else
                     Call EnumerateDirs(DirInfo)
                     ' Expanding raises BeforeExpand again; the placeholder is gone, so no second
