@@ -197,6 +197,8 @@ Public Class JobControlForm
 
             CRServerConnection = New PelreTo.PririRia.SmartConnection
             CRServerConnection.Synchronize(Nothing)
+            AddHandler CRServerConnection.DataReceived, AddressOf CRServerConnection_DataReceived
+            AddHandler CRServerConnection.ConnectionClosed, AddressOf CRServerConnection_ConnectionClosed
 
             CRServerConnection.ConnectTo(m_ServerIP, CInt(m_ServerPort))
 
@@ -214,9 +216,6 @@ Public Class JobControlForm
             If bValid = True Then
                 m_NoServerResponse = False
                 Timer1.Enabled = True
-
-                AddHandler CRServerConnection.DataReceived, AddressOf CRServerConnection_DataReceived
-                AddHandler CRServerConnection.ConnectionClosed, AddressOf CRServerConnection_ConnectionClosed
 
             Else
                 m_NoServerResponse = True

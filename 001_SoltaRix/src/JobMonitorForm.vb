@@ -133,6 +133,8 @@ Partial Public Class JobMonitorForm
         Try
             CRServerConnection = New PelreTo.PririRia.SmartConnection
             CRServerConnection.Synchronize(Nothing)
+            AddHandler CRServerConnection.DataReceived, AddressOf CRServerConnection_DataReceived
+            AddHandler CRServerConnection.ConnectionClosed, AddressOf CRServerConnection_ConnectionClosed
             CRServerConnection.ConnectTo(m_ServerIP, m_ServerPort)
 
             If Not (CRServerConnection Is Nothing) Then
@@ -147,9 +149,6 @@ Partial Public Class JobMonitorForm
             If CRGUIFuncs.ValidateConnection(CRServerConnection, False) Then
                 m_NoServerResponse = False
                 Timer1.Enabled = True
-                ' Handlers are attached only to a valid connection.
-                AddHandler CRServerConnection.DataReceived, AddressOf CRServerConnection_DataReceived
-                AddHandler CRServerConnection.ConnectionClosed, AddressOf CRServerConnection_ConnectionClosed
             Else
                 m_NoServerResponse = True
                 Timer1.Enabled = False

@@ -387,6 +387,8 @@ Partial Public Class MainForm
             Try
                 MyConnection = New SmartConnection
                 MyConnection.Synchronize(Nothing)
+                AddHandler MyConnection.DataReceived, AddressOf MyConnection_DataReceived
+                AddHandler MyConnection.ConnectionClosed, AddressOf MyConnection_ConnectionClosed
 
                 ' CType throws when ServerPort is not numeric. The inner catch below then shows
                 ' the message, and no handlers are attached.
@@ -400,13 +402,11 @@ Partial Public Class MainForm
                 Else
                     ServerStatusChanged("Unable to connect to Server")
                 End If
-                ' Handlers are attached only to a connection that validated. Each reconnect builds
-                ' a new SmartConnection, so one object never gets the same handler twice.
+                ' Each reconnect builds a new SmartConnection, so one object never gets the same
+                ' handler twice; they are attached before the server's first message can come.
                 If fGlobal.ValidateConnection(MyConnection, False) Then
                     NoServerResponse = False
                     Timer1.Enabled = True
-                    AddHandler MyConnection.DataReceived, AddressOf MyConnection_DataReceived
-                    AddHandler MyConnection.ConnectionClosed, AddressOf MyConnection_ConnectionClosed
                 Else
                     NoServerResponse = True
                     Timer1.Enabled = False

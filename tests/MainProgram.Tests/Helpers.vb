@@ -154,10 +154,10 @@ Friend Module Helpers
 
         MyConnection = New SmartConnection
         MyConnection.Synchronize(Nothing)
-        MyConnection.ConnectTo(ServerIPAddress, CType(ServerPort, Integer))
-        Assert.True(MyConnection.ConnectionValid, "no server on 127.0.0.1:" & port)
         Dim handler As MethodInfo = GetType(MainForm).GetMethod("MyConnection_DataReceived", BindingFlags.Instance Or BindingFlags.NonPublic)
         AddHandler MyConnection.DataReceived, CType([Delegate].CreateDelegate(GetType(SmartConnection.DataReceivedEventHandler), main, handler), SmartConnection.DataReceivedEventHandler)
+        MyConnection.ConnectTo(ServerIPAddress, CType(ServerPort, Integer))
+        Assert.True(MyConnection.ConnectionValid, "no server on 127.0.0.1:" & port)
     End Sub
 
     ''' <summary>Clicks a menu tool of MainForm as the toolbar does: through its ToolClick handler.</summary>

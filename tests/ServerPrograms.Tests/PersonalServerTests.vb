@@ -30,7 +30,11 @@ Public Class PersonalServerTests
                 Dim conn As New SmartConnection
                 AddHandler conn.DataReceived, Sub(d) received.Add(TryCast(d, CRProcessCommand))
                 conn.RunInBackground = True
-                conn.ConnectTo("127.0.0.1", port)
+                For i As Integer = 1 To 50 ' the listener starts on a thread of its own
+                    conn.ConnectTo("127.0.0.1", port)
+                    If conn.ConnectionValid Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
                 Assert.True(conn.ConnectionValid)
                 conn.Send(New CRProcessCommand("ADMIN_GETSERVERINFO", CRProcessCommand.CRCommandState.Request))
                 Dim reply As CRProcessCommand = Nothing

@@ -281,6 +281,8 @@ Partial Public Class JobPromo
 
             l_ServerConnection = New PelreTo.PririRia.SmartConnection()
             l_ServerConnection.Synchronize(Nothing)
+            AddHandler l_ServerConnection.DataReceived, AddressOf lsServerConnection_DataReceived
+            AddHandler l_ServerConnection.ConnectionClosed, AddressOf lsServerConnection_ConnectionClosed
             l_ServerConnection.ConnectTo(l_ServerIP, l_ServerPort)
 
             If Not l_ServerConnection Is Nothing Then
@@ -293,8 +295,6 @@ Partial Public Class JobPromo
             End If
 
             If GlobalFxns.ValidateConnection(l_ServerConnection, False) Then
-                AddHandler l_ServerConnection.DataReceived, AddressOf lsServerConnection_DataReceived
-                AddHandler l_ServerConnection.ConnectionClosed, AddressOf lsServerConnection_ConnectionClosed
                 l_NoServerResponse = False
                 lsTimer1.Enabled = True
             Else
@@ -673,6 +673,8 @@ Partial Public Class JobPromo
 
             r_ServerConnection = New PelreTo.PririRia.SmartConnection()
             r_ServerConnection.Synchronize(Nothing)
+            AddHandler r_ServerConnection.DataReceived, AddressOf rsServerConnection_DataReceived
+            AddHandler r_ServerConnection.ConnectionClosed, AddressOf rsServerConnection_ConnectionClosed
             r_ServerConnection.ConnectTo(r_ServerIP, r_ServerPort)
 
             If Not r_ServerConnection Is Nothing Then
@@ -685,8 +687,6 @@ Partial Public Class JobPromo
             End If
 
             If GlobalFxns.ValidateConnection(r_ServerConnection, False) Then
-                AddHandler r_ServerConnection.DataReceived, AddressOf rsServerConnection_DataReceived
-                AddHandler r_ServerConnection.ConnectionClosed, AddressOf rsServerConnection_ConnectionClosed
                 r_NoServerResponse = False
                 rsTimer1.Enabled = True
             Else
