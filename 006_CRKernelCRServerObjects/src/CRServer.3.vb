@@ -506,7 +506,7 @@ Partial Public Class CRServer
         Return Assemblies
     End Function
 
-    Private Sub ProcessUploadCompiledJob(ByVal obj As Object)
+    Private Sub ProcessUploadCompiledJob(ByVal obj As Object, Optional ByVal Results As CRInterfaces.CompilationReturnObjects = Nothing)
 
         Dim suCompileFile As CRInterfaces.UploadCompiledJob
         Dim fsCompileFile As FileStream
@@ -631,7 +631,11 @@ Partial Public Class CRServer
 
             crProcessCommand = New CRInterfaces.CRProcessCommand("PROCESSUPLOADCOMPILEDJOB", CRInterfaces.CRProcessCommand.CRCommandState.OK)
             crProcessCommand.ObjectToProcess = crCompilationReturnObject
-            Me.Send(crProcessCommand)
+            If Results Is Nothing Then
+                Me.Send(crProcessCommand)
+            Else
+                Results.Add(crCompilationReturnObject)
+            End If
 
         Catch ex As Exception
             CRServer_SendError(FormatEx(ex), 0, "ProcessUploadCompiledJob", "c. Attempting to compile and save job", "")
@@ -652,6 +656,56 @@ Partial Public Class CRServer
         Catch ex As Exception
         Finally
             suCompileFile = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' FILEIO_COMPILEJOBS (Job Promo): each job's design, already saved on this server, is generated
+    ''' here as the main program generates it (this server's code store, stored code and imports)
+    ''' and compiled as an uploaded job is; PROCESSCOMPILEJOBS carries one result per job.
+    ''' </summary>
+    Private Sub ProcessCompileJobs(ByVal obj As Object)
+        Dim Results As New CRInterfaces.CompilationReturnObjects
+        Dim BaseDir As String = System.AppDomain.CurrentDomain.BaseDirectory
+        Dim Timeout As Integer = DesignerCommandTimeout()
+        If BaseDir(BaseDir.Length - 1) <> "\" Then BaseDir &= "\"
+
+        Try
+            For Each Job As CRInterfaces.UploadCompiledJob In CType(obj, CRInterfaces.UploadCompiledJobs)
+                Dim World As New LanraTor.LanraTor.CRJobWorld(Job.FilePath, Job.AppDomain, Job.AppDomainPath)
+                Dim Doc As AldaZo.XDocument
+                Using Reader As New StreamReader(Job.FilePath, Encoding.GetEncoding("ISO-8859-1"))
+                    Doc = CType(New Xml.Serialization.XmlSerializer(GetType(AldaZo.XDocument)).Deserialize(Reader), AldaZo.XDocument)
+                End Using
+                Doc.InitializeSerializedMembers()
+                Dim ImportFile As New LanraTor.LanraTor.CRImportFunctions(BaseDir & "CRImports.xml", Timeout)
+                ImportFile.LoadImports()
+                Doc.ImportsUsingCode = ImportFile.ImportsObject.VBImports
+                ImportFile.Cleanup()
+                Dim CodeStore As New CREvaluator.CREvaluationCode.CRCodeStoreFunctions(BaseDir & "CRCs.xml", Timeout)
+                CodeStore.LoadCodeStoreItems()
+                CodeStore.Cleanup()
+
+                Dim Compiler As New AldaZo.CRCompiler
+                Compiler.Document = Doc
+                Compiler.InstanceLocation = AldaZo.CRCompiler.InstanceLocations.Server
+                Compiler.AppDomain = New LanraTorApplicationDomain
+                Compiler.AppDomain.m_ApplicationDomainName = Job.AppDomain
+                Compiler.AppDomain.m_FilePath = Job.AppDomainPath
+                Compiler.CodeStore = CodeStore.CodeStoreItems
+                If Not Compiler.GenerateCode(World.VBFileName, BaseDir & "CRCodeStore.xml", If(Job.CompileAsEXE, AldaZo.CRCompiler.CodeTypes.AsEXE, AldaZo.CRCompiler.CodeTypes.AsDLL), Job.AppDomainPath & Job.AppDomain & "\CRJobStatus.xml") Then
+                    Throw New Exception(Job.JobName & ": " & Compiler.ErrorString)
+                End If
+
+                Job.JobType = If(Doc.JobType = AldaZo.XDocument.JobTypes.BatchProcess, "Batch", "Job")
+                Job.CompiledFilePath = If(Job.CompileAsEXE, World.JobPath, World.JobPathAsDll)
+                Job.FilePath = World.VBFileName
+                Job.MemStream = New MemoryStream(File.ReadAllBytes(World.VBFileName))
+                ProcessUploadCompiledJob(Job, Results)
+            Next
+            SendDesignerAnswer("PROCESSCOMPILEJOBS", Results)
+        Catch ex As Exception
+            CRServer_SendError(FormatEx(ex), 0, "ProcessCompileJobs", "a. Generating and compiling the promoted jobs", "")
         End Try
     End Sub
 

@@ -243,6 +243,8 @@ Partial Public Class CRServer
                         ProcessOpenDesign(rpC.ObjectToProcess)
                     Case "FILEIO_UPLOADCOMPILEDJOB"
                         ProcessUploadCompiledJob(rpC.ObjectToProcess)
+                    Case "FILEIO_COMPILEJOBS"
+                        ProcessCompileJobs(rpC.ObjectToProcess)
                     Case "FILEIO_UPLOADCOMPILEDCACHEJOB"
                         ProcessUploadCompiledCacheJob(rpC.ObjectToProcess)
                     Case "FILEIO_DOWNLOADCOMPONENT"

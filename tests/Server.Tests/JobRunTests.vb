@@ -17,14 +17,8 @@ Public Class JobRunTests
         S = fixture
     End Sub
 
-    <Fact>
-    Public Sub CompiledJob_StartedByServer_WritesStatusLogAndStatisticsWhereJobControlReadsThem()
-        Const JobName As String = "CopyNames"
-        Dim inFile As String = Path.Combine(S.RootDir, "names.csv")
-        Dim outFile As String = Path.Combine(S.RootDir, "copy.csv")
-        File.WriteAllText(inFile, "Name" & vbLf & "Ann" & vbLf & "Bob" & vbLf)
-
-        ' names.csv -> Join -> copy.csv
+    ''' <summary>A design names.csv -> Join -> copy.csv, as the designer builds it.</summary>
+    Private Shared Function CopyDesign(ByVal JobName As String, ByVal inFile As String, ByVal outFile As String) As XDocument
         Dim doc As New XDocument()
         doc.DesignName = JobName
         Dim names As New TextCRObjectIcon
@@ -53,6 +47,17 @@ Public Class JobRunTests
             c.IOType = If(i = 0, cLine.cIOTypes.PrimaryInput, cLine.cIOTypes.Output)
             doc.ConnectionArray.Add(c)
         Next
+        Return doc
+    End Function
+
+    <Fact>
+    Public Sub CompiledJob_StartedByServer_WritesStatusLogAndStatisticsWhereJobControlReadsThem()
+        Const JobName As String = "CopyNames"
+        Dim inFile As String = Path.Combine(S.RootDir, "names.csv")
+        Dim outFile As String = Path.Combine(S.RootDir, "copy.csv")
+        File.WriteAllText(inFile, "Name" & vbLf & "Ann" & vbLf & "Bob" & vbLf)
+
+        Dim doc As XDocument = CopyDesign(JobName, inFile, outFile)
 
         Dim compiler As New CRCompiler()
         compiler.Document = doc
@@ -97,5 +102,34 @@ Public Class JobRunTests
             Assert.Contains(stats.Cast(Of CRJobStatistics), Function(x) x.JobObj = "copy" AndAlso x.JobObjRecordCount = 2)
         End Using
         Assert.Equal(New String() {"Ann", "Bob"}, File.ReadAllLines(outFile))
+    End Sub
+
+    <Fact>
+    Public Sub PromotedJob_IsGeneratedAndCompiledOnTheServerFromItsSavedDesign()
+        Const JobName As String = "PromotedCopy"
+        Dim jw As New CRJobWorld(JobName, "\", ServerFixture.Domain, S.Root)
+        Directory.CreateDirectory(jw.ExePathOnly)
+        Dim doc As XDocument = CopyDesign(JobName, Path.Combine(S.RootDir, "in.csv"), Path.Combine(S.RootDir, "out.csv"))
+        doc.SyncronizeSerializedMembers()
+        Using w As New StreamWriter(jw.JobDesignFile, False, Text.Encoding.GetEncoding("ISO-8859-1"))
+            Dim ser As New Xml.Serialization.XmlSerializer(GetType(XDocument))
+            ser.Serialize(w, doc)
+        End Using
+
+        ' as Job Promo sends it: one job, its design file on the target server
+        Dim jobs As New UploadCompiledJobs
+        Dim job As New UploadCompiledJob
+        job.FilePath = jw.JobDesignFile
+        job.AppDomain = ServerFixture.Domain
+        job.AppDomainPath = S.Root
+        job.CompileAsEXE = True
+        job.JobName = JobName
+        jobs.Add(job)
+        Using c As New TestClient(S.Port)
+            Dim results = CType(c.Request("FILEIO_COMPILEJOBS", jobs, "PROCESSCOMPILEJOBS").ObjectToProcess, CompilationReturnObjects)
+            Assert.Equal(1, results.Count)
+            Assert.False(results(0).CompileErrors.HasErrors, results(0).Output)
+        End Using
+        Assert.True(File.Exists(jw.JobPath))
     End Sub
 End Class
