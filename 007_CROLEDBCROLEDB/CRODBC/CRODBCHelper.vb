@@ -169,7 +169,15 @@ Public Class CRODBCHelper
             l_Connection = New OdbcConnection(m_ConnectString)
             l_Connection.Open()
 
-            m_TablesDataTable = l_Connection.GetSchema("Tables")
+            Try
+                m_TablesDataTable = l_Connection.GetSchema("Tables")
+            Catch ex As ArgumentNullException
+                ' Mono's ODBC provider has no schema collections; the standard catalog view gives
+                ' the same first three columns.
+                m_TablesDataTable = New DataTable("Tables")
+                Dim l_Adapter As New OdbcDataAdapter("SELECT TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, TABLE_TYPE FROM INFORMATION_SCHEMA.TABLES", l_Connection)
+                l_Adapter.Fill(m_TablesDataTable)
+            End Try
 
         Catch ex As Exception
 

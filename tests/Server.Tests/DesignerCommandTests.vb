@@ -96,6 +96,14 @@ Public Class DesignerCommandTests
     End Sub
 
     <Fact>
+    Public Sub OdbcTables_ListCatalogSchemaAndName()
+        Using c As New TestClient(S.Port)
+            Dim tables = CType(c.Request("ADMIN_REQUESTODBCTABLES", PostgresOdbc(), "PROCESSODBCTABLES").ObjectToProcess, DataTable)
+            Assert.Contains(tables.Rows.Cast(Of DataRow), Function(r) CStr(r(1)) = "pg_catalog" AndAlso CStr(r(2)) = "pg_class")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DataTable_SelectsFromPostgresThroughOdbc()
         Dim msg As New CRSimpleMessage("DataObject")
         msg.Obj = New GenericDataObject With {.TypeName = "ODBC", .ConnectString = PostgresOdbc(), .SQL = "SELECT n FROM generate_series(1, 3) AS n"}
