@@ -55,8 +55,18 @@ Public Class ServerFixture
         Return Path.Combine(RootDir, Path.Combine(Domain, Path.Combine(parts)))
     End Function
 
+    ''' <summary>
+    ''' The close is tried again where a server's own connection thread closes it at the same moment
+    ''' (SmartListener.Close and SmartConnection.Disconnect of part 002 race there).
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        Listener.Close()
+        For i As Integer = 1 To 3
+            Try
+                Listener.Close()
+                Exit For
+            Catch ex As NullReferenceException
+            End Try
+        Next
         Try
             Directory.Delete(RootDir, True)
         Catch
