@@ -250,8 +250,8 @@ Partial Public Class CRServer
     End Sub
 
     ''' <summary>
-    ''' Obj is a GenericDataObject naming the source type, connect string and select, run as given.
-    ''' The answer's Message is "OK" with the rows as a DataTable in Obj, or the reason.
+    ''' Obj is a GenericDataObject naming the source type, connect string and select, run as given
+    ''' (for a text source, its file and column layout). The answer's Message is "OK" with the rows as a DataTable in Obj, or the reason.
     ''' </summary>
     Private Sub ProcessGetDataTable(ByVal obj As Object)
         Dim vDataObject As GenericDataObject
@@ -266,6 +266,11 @@ Partial Public Class CRServer
 
         Try
             vDataObject = CType(CType(obj, CRSimpleMessage).Obj, GenericDataObject)
+            If vDataObject.TypeName = "Text" Then
+                vAnswer.Obj = New XDoc.AldaZo.TextHelperFunctions().GetDataTable(CType(vDataObject.Fs, CRFs.CRStructure.CRFileStructure), vDataObject.TextEncoding, vDataObject.FilePath, vDataObject.FileTimeout)
+                SendDesignerAnswer("PROCESSDBDATATABLE", vAnswer)
+                Exit Sub
+            End If
             vConnection = OpenDesignerConnection(vDataObject.TypeName, vDataObject.ConnectString)
             Using vCommand As IDbCommand = vConnection.CreateCommand()
                 vCommand.CommandText = vDataObject.SQL

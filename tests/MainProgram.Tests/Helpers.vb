@@ -238,4 +238,34 @@ Friend Module Helpers
         WaitUntil(Function() CType(Field(main, "m_SignOnState"), MainForm.SignonStates) <> MainForm.SignonStates.Checking)
         Return CType(Field(main, "m_SignOnState"), MainForm.SignonStates)
     End Function
+
+    ''' <summary>
+    ''' Types a file name in the next open/save file dialog and confirms it (Mono's dialog window,
+    ''' a form of its own, holds the dialog in its owner field); closes it if it stays open.
+    ''' </summary>
+    Friend Sub ChooseFile(ByVal fileName As String)
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
+        Dim acted As Boolean
+        Dim till As Date
+        AddHandler tm.Tick, Sub()
+                                Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.GetType.Name = "DialogForm")
+                                If d Is Nothing Then
+                                    If acted Then tm.Stop()
+                                    Return
+                                End If
+                                If acted Then
+                                    If Now < till OrElse Application.OpenForms.Cast(Of Form).Any(Function(b) b.GetType.Name = "MessageBoxForm") Then Return
+                                    Stalled &= "FileDialog "
+                                    d.Close()
+                                    Return
+                                End If
+                                acted = True
+                                till = Now.AddSeconds(10)
+                                Dim owner As Object = Field(d, "owner")
+                                Const all As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                                CType(GetType(FileDialog).GetField("fileNameComboBox", all).GetValue(owner), ComboBox).Text = fileName
+                                CType(GetType(FileDialog).GetField("openSaveButton", all).GetValue(owner), Button).PerformClick()
+                            End Sub
+        tm.Start()
+    End Sub
 End Module
