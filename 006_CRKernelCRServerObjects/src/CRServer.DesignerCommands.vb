@@ -267,7 +267,7 @@ Partial Public Class CRServer
         Try
             vDataObject = CType(CType(obj, CRSimpleMessage).Obj, GenericDataObject)
             If vDataObject.TypeName = "Text" Then
-                vAnswer.Obj = New XDoc.AldaZo.TextHelperFunctions().GetDataTable(CType(vDataObject.Fs, CRFs.CRStructure.CRFileStructure), vDataObject.TextEncoding, vDataObject.FilePath, vDataObject.FileTimeout)
+                vAnswer.Obj = New XDoc.AldaZo.TextHelperFunctions().GetDataTable(CType(vDataObject.Fs, CRFs.CRStructure.CRFileStructure), vDataObject.TextEncoding, vDataObject.FilePath, vDataObject.FileTimeout, False, vDataObject)
                 SendDesignerAnswer("PROCESSDBDATATABLE", vAnswer)
                 Exit Sub
             End If

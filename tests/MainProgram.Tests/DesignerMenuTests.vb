@@ -36,10 +36,13 @@ Public Class DesignerMenuTests
         Assert.Equal("", Stalled)
     End Sub
 
-    ''' <summary>View › View Sample Data on the selected text source: the viewer's grid shows the file's rows.</summary>
+    ''' <summary>
+    ''' View › View Sample Data on the selected text source (a headed file, fields split by ";"):
+    ''' the viewer's grid shows the file's rows.
+    ''' </summary>
     <Fact>
     Public Sub ViewSampleData_ShowsTheSourceRows()
-        File.WriteAllText(Path.Combine(S.RootDir, "sample.csv"), "Ann,7" & vbCrLf & "Bob,9" & vbCrLf)
+        File.WriteAllText(Path.Combine(S.RootDir, "sample.csv"), "Name;Qty" & vbCrLf & "Ann;7" & vbCrLf & "Bob;9" & vbCrLf)
         Dim rows As String = "", count As String = ""
         Using main As New MainForm
             ShowMain(main)
@@ -47,6 +50,9 @@ Public Class DesignerMenuTests
             Dim answers = WhenShownMessageBox()
             Dim sample As TextCRObjectIcon = Drop(NewDesign(main), "Text")
             sample.PathAndFilename = Path.Combine(S.RootDir, "sample.csv")
+            sample.FirstRowColumnHeaders = True
+            sample.DelimiterType = TextCRObjectIcon.DelimiterTypes.Other
+            sample.DelimiterTypeOther = AscW(";"c)
             sample.ColumnLayout = New CRFs.CRStructure.CRFileStructure
             sample.ColumnLayout.Add("Name", "Name", False, "String", 20, 0, "")
             sample.ColumnLayout.Add("Qty", "Qty", False, "Int32", 4, 0, "")
@@ -98,39 +104,44 @@ Public Class DesignerMenuTests
     End Sub
 
     ''' <summary>
-    ''' View › EDI Schema Builder: a new schema shows its envelope in the tree, and the X12 sample
-    ''' loads into the preview one segment a line.
+    ''' View › EDI Schema Builder: a schema that maps BEG's fourth field opens as a tree, and the
+    ''' conversion of an X12 sample writes that field to the text file.
     ''' </summary>
     <Fact>
-    Public Sub EDISchemaBuilder_NewSchema_LoadsSample()
+    Public Sub EDISchemaBuilder_OpensSchema_ConvertsSample()
         Dim schema As String = Path.Combine(S.RootDir, "Schema.xml")
         Dim sample As String = Path.Combine(S.RootDir, "sample.x12")
-        File.Delete(schema)
+        Dim output As String = Path.Combine(S.RootDir, "orders.txt")
+        File.Delete(output)
         File.WriteAllText(sample, "ST*850*0001~BEG*00*SA*PO1~SE*3*0001~")
-        Dim tree As String = "", preview As String = ""
+        Dim message As New EvmeLio.PelroDor.EvmeLio.Message
+        Dim beg As New EvmeLio.PelroDor.EvmeLio.Segment("Order", "BEG")
+        beg.Elements.Add(New EvmeLio.PelroDor.EvmeLio.Element("PO", "BEG03", 3, "PO", 0, "String", 10, True, False, ""))
+        message.Segments.Add(beg)
+        message.Serialize(schema)
+        Dim tree As String = ""
         Using main As New MainForm
             ShowMain(main)
             LogOnAdmin(main, S.Port)
             Dim answers = WhenShownMessageBox()
             WhenShown(Of EDIParser)(Sub(f)
                                         ChooseFile(schema)
-                                        CType(Field(f, "mnuNew"), MenuItem).PerformClick()
-                                        tree = String.Join(",", Find(Of TreeView)(f, "sTree").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
-                                        Find(Of TabControl)(f, "tc").SelectedTab = Find(Of TabPage)(f, "tpShowEDI")
+                                        CType(Field(f, "mnuOpen"), MenuItem).PerformClick()
+                                        Dim root As TreeNode = Find(Of TreeView)(f, "sTree").Nodes(0)
+                                        tree = root.Text & ">" & String.Join(",", root.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
                                         Find(Of TextBox)(f, "txtEDIFilePath").Text = sample
-                                        Find(Of ComboBox)(f, "cboEOLMarker").Text = "Other"
                                         Find(Of TextBox)(f, "txtEOLMarkerOther").Text = "126"
-                                        Find(Of CheckBox)(f, "chkEDIInsertCRLF").Checked = True
-                                        Find(Of Button)(f, "btnLoadEDIFile").PerformClick()
-                                        preview = Find(Of TextBox)(f, "txtEDIFile").Text
+                                        Find(Of ComboBox)(f, "cboDelimiters").Text = "Star"
+                                        Find(Of TextBox)(f, "txtTextFile").Text = output
+                                        Find(Of TabControl)(f, "tc").SelectedTab = Find(Of TabPage)(f, "tpConvert")
+                                        Find(Of Button)(f, "btnExecuteConversion").PerformClick()
                                         f.Close()
                                     End Sub)
             ClickTool(main, "EDISchemaBuilder")
             answers.Stop()
         End Using
         Assert.Equal("", Stalled)
-        Assert.True(File.Exists(schema), "no schema written")
-        Assert.Equal("Message Envelope", tree)
-        Assert.Equal("ST*850*0001~" & vbCrLf & "BEG*00*SA*PO1~" & vbCrLf & "SE*3*0001~" & vbCrLf, preview)
+        Assert.Equal("Message Envelope>Order", tree)
+        Assert.Equal(New String() {"PO1"}, File.ReadAllLines(output))
     End Sub
 End Class

@@ -24,7 +24,8 @@ Namespace AldaZo
                                      ByVal en As System.Text.Encoding, _
                                      ByVal Filename As String, _
                                      ByVal Timeout As Long, _
-                                     ByVal WrapStrings As Boolean) As DataTable
+                                     ByVal WrapStrings As Boolean, _
+                                     Optional ByVal Source As PelreTo.PririRia.GenericDataObject = Nothing) As DataTable
             Dim tmpTF As CRText.CRTextFiles.CRTextClass = Nothing
             Try
                 Dim tfs As CRText.CRTextFiles.TextFileStructure
@@ -34,8 +35,8 @@ Namespace AldaZo
 
                 dt = Nothing
                 tmpTF = New CRText.CRTextFiles.CRTextClass
-                ' The reader is always set up for comma-delimited text without headings or wrapped
-                ' strings, whatever the source file uses.
+                ' The reader is set up for comma-delimited text without headings or wrapped strings,
+                ' unless the data source's own reading options are given.
                 tmpTF.EOFMarker = CRText.CRTextFiles.CRTextClass.EOFMarkers.None
                 tmpTF.FilePath = Filename
                 ' Timeout must fit in an Integer, because CInt raises an overflow otherwise.
@@ -45,6 +46,15 @@ Namespace AldaZo
                 tmpTF.TextDelimiter = CRText.CRTextFiles.CRTextClass.DelimiterTypes.Comma
                 tmpTF.TextEncoding = en
                 tmpTF.TextLayout = CRText.CRTextFiles.CRTextClass.LayoutTypes.Delimited
+                If Source IsNot Nothing Then
+                    tmpTF.EOFMarker = Source.EOFMarker
+                    tmpTF.FirstRecordIsHeadings = Source.FirstRecordIsHeadings
+                    tmpTF.StringsWrappedIn = Source.StringsWrappedIn
+                    tmpTF.StringsWrappedInChar = Source.StringsWrappedInChar
+                    tmpTF.TextDelimiter = Source.TextDelimiter
+                    tmpTF.TextDelimiterOther = Source.TextDelimiterOther
+                    tmpTF.TextLayout = Source.TextLayout
+                End If
 
                 ' we use crtext file structure, so 
                 ' convert from crfs file structure
