@@ -729,9 +729,7 @@ Public Class CRDirBrowser : Inherits FolderNameEditor
 
     '--- public methods --- 
     Public Function ShowDialog() As DialogResult
-        ' FolderNameEditor.FolderBrowser is a protected nested class, reachable only because
-        ' this class inherits FolderNameEditor.
-        Dim BrowseDialog As New FolderNameEditor.FolderBrowser()
+        Dim BrowseDialog As New FolderBrowserDialog()
         Dim s As DialogResult
 
         'set the description in the dialog 
@@ -740,7 +738,7 @@ Public Class CRDirBrowser : Inherits FolderNameEditor
         ' Any result other than OK clears ReturnPath, so a cancelled dialog never leaves the
         ' previous folder in place.
         If s = DialogResult.OK Then
-            _returnPath = BrowseDialog.DirectoryPath
+            _returnPath = BrowseDialog.SelectedPath
         Else
             _returnPath = String.Empty
         End If

@@ -238,4 +238,36 @@ Friend Module Helpers
         WaitUntil(Function() CType(Field(main, "m_SignOnState"), MainForm.SignonStates) <> MainForm.SignonStates.Checking)
         Return CType(Field(main, "m_SignOnState"), MainForm.SignonStates)
     End Function
+
+    ''' <summary>
+    ''' Answers the next standard dialog (Mono shows each as CommonDialog's DialogForm): a file
+    ''' dialog gets the name typed and confirmed, a folder dialog the folder chosen and confirmed.
+    ''' </summary>
+    Friend Sub WhenShownCommonDialog(ByVal choice As String)
+        Const hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim act As Action(Of Form) = Sub(f)
+                                         Dim dialog As Object = Field(f, "owner")
+                                         If TypeOf dialog Is FolderBrowserDialog Then
+                                             CType(dialog, FolderBrowserDialog).SelectedPath = choice
+                                             f.DialogResult = DialogResult.OK
+                                         Else
+                                             CType(GetType(FileDialog).GetField("fileNameComboBox", hidden).GetValue(dialog), ComboBox).Text = choice
+                                             CType(GetType(FileDialog).GetField("openSaveButton", hidden).GetValue(dialog), Button).PerformClick()
+                                         End If
+                                     End Sub
+        Dim dialogForm As Type = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
+        GetType(Helpers).GetMethod("WhenShown", BindingFlags.Static Or BindingFlags.NonPublic).MakeGenericMethod(dialogForm).Invoke(Nothing, New Object() {act, Nothing})
+    End Sub
+
+    ''' <summary>The texts of the message boxes that answers (WhenShownMessageBox) answers from now on.</summary>
+    Friend Function MessageBoxTexts(ByVal answers As System.Windows.Forms.Timer) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim seen As New HashSet(Of Form)
+        AddHandler answers.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms
+                                         If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible AndAlso seen.Add(f) Then texts.Add(CStr(Field(f, "msgbox_text")))
+                                     Next
+                                 End Sub
+        Return texts
+    End Function
 End Module
