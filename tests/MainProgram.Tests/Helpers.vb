@@ -240,32 +240,34 @@ Friend Module Helpers
     End Function
 
     ''' <summary>
-    ''' Types a file name in the next open/save file dialog and confirms it (Mono's dialog window,
-    ''' a form of its own, holds the dialog in its owner field); closes it if it stays open.
+    ''' Answers the next standard dialog (Mono shows each as CommonDialog's DialogForm): a file
+    ''' dialog gets the name typed and confirmed, a folder dialog the folder chosen and confirmed.
     ''' </summary>
-    Friend Sub ChooseFile(ByVal fileName As String)
-        Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
-        Dim acted As Boolean
-        Dim till As Date
-        AddHandler tm.Tick, Sub()
-                                Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.GetType.Name = "DialogForm")
-                                If d Is Nothing Then
-                                    If acted Then tm.Stop()
-                                    Return
-                                End If
-                                If acted Then
-                                    If Now < till OrElse Application.OpenForms.Cast(Of Form).Any(Function(b) b.GetType.Name = "MessageBoxForm") Then Return
-                                    Stalled &= "FileDialog "
-                                    d.Close()
-                                    Return
-                                End If
-                                acted = True
-                                till = Now.AddSeconds(10)
-                                Dim owner As Object = Field(d, "owner")
-                                Const all As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-                                CType(GetType(FileDialog).GetField("fileNameComboBox", all).GetValue(owner), ComboBox).Text = fileName
-                                CType(GetType(FileDialog).GetField("openSaveButton", all).GetValue(owner), Button).PerformClick()
-                            End Sub
-        tm.Start()
+    Friend Sub WhenShownCommonDialog(ByVal choice As String)
+        Const hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim act As Action(Of Form) = Sub(f)
+                                         Dim dialog As Object = Field(f, "owner")
+                                         If TypeOf dialog Is FolderBrowserDialog Then
+                                             CType(dialog, FolderBrowserDialog).SelectedPath = choice
+                                             f.DialogResult = DialogResult.OK
+                                         Else
+                                             CType(GetType(FileDialog).GetField("fileNameComboBox", hidden).GetValue(dialog), ComboBox).Text = choice
+                                             CType(GetType(FileDialog).GetField("openSaveButton", hidden).GetValue(dialog), Button).PerformClick()
+                                         End If
+                                     End Sub
+        Dim dialogForm As Type = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
+        GetType(Helpers).GetMethod("WhenShown", BindingFlags.Static Or BindingFlags.NonPublic).MakeGenericMethod(dialogForm).Invoke(Nothing, New Object() {act, Nothing})
     End Sub
+
+    ''' <summary>The texts of the message boxes that answers (WhenShownMessageBox) answers from now on.</summary>
+    Friend Function MessageBoxTexts(ByVal answers As System.Windows.Forms.Timer) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim seen As New HashSet(Of Form)
+        AddHandler answers.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms
+                                         If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible AndAlso seen.Add(f) Then texts.Add(CStr(Field(f, "msgbox_text")))
+                                     Next
+                                 End Sub
+        Return texts
+    End Function
 End Module
