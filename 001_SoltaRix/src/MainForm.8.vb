@@ -159,6 +159,9 @@ Partial Public Class MainForm
         Dim addImports As XDoc.AldaZo.AdditionalImports
         Try
             addImports = New XDoc.AldaZo.AdditionalImports(MyConnection, ServerWaitTime)
+            ' The editor shows the server's imports only once it is set up (as the code store does).
+            addImports.InitializeIntellisenseForVB()
+            addImports.ConfigureSyntaxEditorForVB()
             addImports.ShowDialog()
         Catch ex As Exception
             MsgBox(ProcessException(ex, "Designer->BuildImports"), MsgBoxStyle.Exclamation, "Unexpected Error")

@@ -239,3 +239,71 @@ Friend Module Helpers
         Return CType(Field(main, "m_SignOnState"), MainForm.SignonStates)
     End Function
 End Module
+
+Friend Module AdminHelpers
+    ''' <summary>
+    ''' Logs on as the administrator and opens Administrator › Users/Roles; runs action once the
+    ''' window lists the users (domain SharedDomain), then its OK publishes the server's lists to
+    ''' MyUserRoles.
+    ''' </summary>
+    Friend Sub OnUserRoles(ByVal port As Integer, ByVal action As Action(Of UserRoles))
+        Using main As New MainForm
+            LogOnAdmin(main, port)
+            ClickTool(main, "ViewAdministrator")
+            Dim answers = WhenShownMessageBox()
+            WhenShown(Of UserRoles)(Sub(f)
+                                        Find(Of ComboBox)(f, "cboAppDomains").SelectedItem = "SharedDomain"
+                                        action(f)
+                                        Find(Of Button)(f, "btnOK").PerformClick()
+                                    End Sub, Function(f) Not CType(Field(f, "Timer1"), System.Windows.Forms.Timer).Enabled AndAlso Find(Of ListBox)(f, "lstUsers").Items.Count > 0)
+            CallPrivate(main.MdiChildren.Single(Function(f) f.Name = "Admin"), "ShowUserRoles")
+            answers.Stop()
+        End Using
+        Assert.Equal("", Stalled)
+    End Sub
+
+    ''' <summary>Create User with the name and password typed in; then drops the user on the role, if one is named.</summary>
+    Friend Sub CreateUser(ByVal f As UserRoles, ByVal name As String, ByVal pwd As String, Optional ByVal role As String = Nothing)
+        Find(Of TextBox)(f, "txtUser_AddUser").Text = name
+        Find(Of TextBox)(f, "txtPwd_AddUser").Text = pwd
+        Find(Of Button)(f, "btnCreateUser").PerformClick()
+        If role IsNot Nothing Then DropUserOnRole(f, name, role)
+    End Sub
+
+    ''' <summary>The role's node in the Roles / Users tree (Nothing when no one holds the role).</summary>
+    Friend Function RoleNode(ByVal f As UserRoles, ByVal role As String) As TreeNode
+        Return Find(Of TreeView)(f, "CRTree").Nodes(0).Nodes.Cast(Of TreeNode).SingleOrDefault(Function(n) n.Text = role)
+    End Function
+
+    ''' <summary>On the Roles tab, drags the user from the list onto the role's node; back to the Users tab.</summary>
+    Friend Sub DropUserOnRole(ByVal f As UserRoles, ByVal user As String, ByVal role As String)
+        Find(Of TabControl)(f, "TabControl1").SelectedIndex = 1
+        DropOn(f, "CRTree_DragDrop", Find(Of TreeView)(f, "CRTree"), RoleNode(f, role), user)
+        Find(Of TabControl)(f, "TabControl1").SelectedIndex = 0
+    End Sub
+
+    ''' <summary>
+    ''' Picks a file in the server's file dialog (the test server's tree is rooted at "/"): expands
+    ''' the folders of the path one by one (each waits for the server's listing), then selects the
+    ''' file and confirms.
+    ''' </summary>
+    Friend Sub PickOnServer(ByVal serverPath As String)
+        WhenShown(Of XDoc.AldaZo.ServerFileDialog)(
+            Sub(f) Find(Of Button)(f, "btnOK").PerformClick(),
+            Function(f)
+                Dim tree = Find(Of TreeView)(f, "TreeView1")
+                If f.Cursor IsNot Cursors.Default OrElse tree.Nodes.Count = 0 OrElse tree.Nodes(0).Text <> "/" Then Return False
+                Dim node As TreeNode = tree.Nodes(0)
+                For Each part As String In serverPath.Trim("/"c).Split("/"c)
+                    If node.Nodes.Count = 1 AndAlso node.Nodes(0).Text = "" Then
+                        node.Expand()
+                        Return False
+                    End If
+                    node = node.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = part)
+                    If node Is Nothing Then Return False
+                Next
+                tree.SelectedNode = node
+                Return True
+            End Function)
+    End Sub
+End Module

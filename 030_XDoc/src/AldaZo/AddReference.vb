@@ -617,12 +617,12 @@ Public Class AddReference
         Try
             _DotDLLPos = InStr(FullPathAndName.ToUpper, ".DLL")
             For _Index As Int32 = FullPathAndName.Length - 1 To 0 Step -1
-                If FullPathAndName.Chars(_Index) = "\" Then
+                If FullPathAndName.Chars(_Index) = "\" OrElse FullPathAndName.Chars(_Index) = "/" Then
                     _BeforeNamePos = _Index
                     Exit For
                 End If
             Next
-            ' Takes the text between the last backslash and the first ".DLL", in any case. For
+            ' Takes the text between the last backslash (or slash) and the first ".DLL", in any case. For
             ' "C:\Libs\Foo.Bar.dll", InStr gives 16 and the last backslash is at index 7, so
             ' Substring(8, 16 - 1 - 8) returns "Foo.Bar". A path with no ".dll" makes the length
             ' negative, and the catch then returns "".
