@@ -49,12 +49,11 @@ Friend Module Helpers
         dog.Start()
     End Sub
 
-    ''' <summary>Answers each message box the program shows (it may show one from the connection's thread); notes its caption in told.</summary>
-    Friend Function WhenShownMessageBox(Optional ByVal told As List(Of String) = Nothing) As System.Windows.Forms.Timer
+    ''' <summary>Answers each message box the program shows (it may show one from the connection's thread).</summary>
+    Friend Function WhenShownMessageBox() As System.Windows.Forms.Timer
         Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
-                                    If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible AndAlso told IsNot Nothing Then told.Add(f.Text)
                                     If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible Then f.BeginInvoke(New MethodInvoker(Sub() Answer(f)))
                                 Next
                             End Sub

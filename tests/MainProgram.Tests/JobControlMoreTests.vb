@@ -9,7 +9,7 @@ Imports XDoc.AldaZo
 Public Class JobControlMoreTests
     Private ReadOnly S As ProgramServer
     Private ReadOnly Jobs As JobControlTests
-    Private ReadOnly Told As New List(Of String)   'captions of the message boxes shown
+    Private Told As List(Of String)   'texts of the message boxes shown
 
     Public Sub New(ByVal fixture As ProgramServer)
         S = fixture
@@ -19,7 +19,8 @@ Public Class JobControlMoreTests
     ''' <summary>Runs steps in a main window whose message boxes are answered; no window may stall.</summary>
     Private Sub WithMain(ByVal steps As Action(Of MainForm))
         Using main As New MainForm
-            Dim answers = WhenShownMessageBox(Told)
+            Dim answers = WhenShownMessageBox()
+            Told = MessageBoxTexts(answers)
             Try
                 steps(main)
             Finally
@@ -62,7 +63,7 @@ Public Class JobControlMoreTests
         Dim ctrl As String = S.DomainFile("Jobs", "crj_Stopped", "StoppedCtrl.crf")
         WithMain(Sub(main)
                      Find(Of Button)(BuiltJob(main, "Stopped").ListView.FindForm, "btnStop").PerformClick()
-                     Assert.True(WaitUntil(Function() ReadShared(ctrl).Trim = "0" AndAlso Told.Contains("Information")), "no stop flag in " & ctrl)
+                     Assert.True(WaitUntil(Function() ReadShared(ctrl).Trim = "0" AndAlso Told.Contains("Job stop message sent to server successfully")), "no stop flag in " & ctrl)
                  End Sub)
     End Sub
 
@@ -163,7 +164,7 @@ Public Class JobControlMoreTests
                                                        End Sub)
                  End Sub)
         Assert.Equal(ListBox.NoMatches, left)
-        Assert.Contains("Job deleted", Told)
+        Assert.Contains("Job has been sucessfully deleted", Told)
         Assert.False(File.Exists(S.DomainFile("Jobs", "Deleted.xml")), "the design is left")
         Assert.False(Directory.Exists(S.DomainFile("Jobs", "crj_Deleted")), "the job's folder is left")
     End Sub
@@ -185,7 +186,7 @@ Public Class JobControlMoreTests
                                                          DropOn(f, "DirTree_DragDrop", tree, archive, CStr(jobs.SelectedIndex))
                                                      End Sub)
                  End Sub)
-        Assert.Contains("Job moved", Told)
+        Assert.Contains("Job has been successfully moved", Told)
         Assert.True(File.Exists(S.DomainFile("Jobs", "Archive", "crj_Moved", "Moved.exe")), "the job is not in the new folder")
     End Sub
 End Class
