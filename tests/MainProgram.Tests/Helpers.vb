@@ -123,6 +123,10 @@ Friend Module Helpers
     Friend Sub LogOn(ByVal main As MainForm, ByVal port As Integer, ByVal user As String, ByVal pwd As String)
         Dim sAppPath As String = AppPath()
         Stalled = ""
+        ' A reply box of an earlier test that came after its end would hold every window of this one.
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(b) b.GetType.Name = "MessageBoxForm").ToArray
+            f.BeginInvoke(New MethodInvoker(Sub() Answer(f)))
+        Next
         WhenShown(Of XDoc.Logon)(Sub(f)
                                      Find(Of TextBox)(f, "txtServer").Text = "127.0.0.1"
                                      Find(Of NumericUpDown)(f, "nudPort").Value = port
@@ -245,18 +249,33 @@ Friend Module Helpers
     ''' </summary>
     Friend Sub WhenShownCommonDialog(ByVal choice As String)
         Const hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-        Dim act As Action(Of Form) = Sub(f)
-                                         Dim dialog As Object = Field(f, "owner")
-                                         If TypeOf dialog Is FolderBrowserDialog Then
-                                             CType(dialog, FolderBrowserDialog).SelectedPath = choice
-                                             f.DialogResult = DialogResult.OK
-                                         Else
-                                             CType(GetType(FileDialog).GetField("fileNameComboBox", hidden).GetValue(dialog), ComboBox).Text = choice
-                                             CType(GetType(FileDialog).GetField("openSaveButton", hidden).GetValue(dialog), Button).PerformClick()
-                                         End If
-                                     End Sub
-        Dim dialogForm As Type = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
-        GetType(Helpers).GetMethod("WhenShown", BindingFlags.Static Or BindingFlags.NonPublic).MakeGenericMethod(dialogForm).Invoke(Nothing, New Object() {act, Nothing})
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
+        Dim acted As Boolean
+        Dim till As Date = Now.AddSeconds(60)
+        AddHandler tm.Tick, Sub()
+                                Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.GetType.Name = "DialogForm")
+                                If d Is Nothing Then
+                                    If acted OrElse Now > till Then tm.Stop()
+                                    Return
+                                End If
+                                If acted Then
+                                    If Now < till Then Return
+                                    Stalled &= "DialogForm "
+                                    d.Close()
+                                    Return
+                                End If
+                                acted = True
+                                till = Now.AddSeconds(10)
+                                Dim dialog As Object = Field(d, "owner")
+                                If TypeOf dialog Is FolderBrowserDialog Then
+                                    CType(dialog, FolderBrowserDialog).SelectedPath = choice
+                                    d.DialogResult = DialogResult.OK
+                                Else
+                                    CType(GetType(FileDialog).GetField("fileNameComboBox", hidden).GetValue(dialog), ComboBox).Text = choice
+                                    CType(GetType(FileDialog).GetField("openSaveButton", hidden).GetValue(dialog), Button).PerformClick()
+                                End If
+                            End Sub
+        tm.Start()
     End Sub
 
     ''' <summary>The texts of the message boxes that answers (WhenShownMessageBox) answers from now on.</summary>
