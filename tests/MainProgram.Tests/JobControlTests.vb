@@ -14,7 +14,7 @@ Public Class JobControlTests
     End Sub
 
     ''' <summary>names.csv -> Join -> copy.csv drawn on a new canvas, saved, and built as an executable.</summary>
-    Friend Sub BuildCopyJob(ByVal main As MainForm, ByVal name As String)
+    Private Sub BuildCopyJob(ByVal main As MainForm, ByVal name As String)
         File.WriteAllText(Path.Combine(S.RootDir, "names.csv"), "Name" & vbLf & "Ann" & vbLf & "Bob" & vbLf)
         Dim doc As XFormDoc = NewDesign(main)
         Dim names As TextCRObjectIcon = Drop(doc, "Text")
@@ -38,7 +38,7 @@ Public Class JobControlTests
     End Sub
 
     ''' <summary>Opens Job Control on the test domain and selects the job once it is listed.</summary>
-    Friend Function SelectJob(ByVal main As MainForm, ByVal name As String) As ListViewItem
+    Private Function SelectJob(ByVal main As MainForm, ByVal name As String) As ListViewItem
         ClickTool(main, "ViewJobControl")
         Dim jc As JobControlForm = main.MdiChildren.OfType(Of JobControlForm).Single
         Dim domains = Find(Of ComboBox)(jc, "cboAppDomains")
