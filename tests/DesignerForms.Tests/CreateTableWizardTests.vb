@@ -59,8 +59,8 @@ Public Class CreateTableWizardTests
                 End Using
             End Using
             Call New NpgsqlCommand("DROP TABLE IF EXISTS crtest_orders", db).ExecuteNonQuery()
+            Assert.Equal("The statement ran successfully", messages.LastOrDefault())
             Assert.Equal({"orderid integer", "amount numeric"}, cols.ToArray())
         End Using
-        Assert.Equal("The statement ran successfully", messages.Last())
     End Sub
 End Class

@@ -4,7 +4,8 @@ Imports PelreTo.PririRia
 
 ''' <summary>
 ''' An enterprise server in the test process on a free port of 127.0.0.1, as the server programs
-''' start it (a SmartListener with a CRServer), and a designer's connection to it.
+''' start it (a SmartListener with a CRServer), and a designer's connection to it, signed on as the
+''' main program's is: the server's SENDCLIENTINFO answered before the designer sends anything.
 ''' </summary>
 Friend Class LocalServer
     Implements IDisposable
@@ -19,6 +20,17 @@ Friend Class LocalServer
         probe.Stop()
         m_Listener = New SmartListener(New CRKernel.CRServerObjects.CRServer(), "ENTERPRISE")
         m_Listener.ListenOn(port)
+        Dim signedOn As New Threading.ManualResetEvent(False)
+        Dim answer As SmartConnection.DataReceivedEventHandler =
+            Sub(obj)
+                Dim cmd As CRProcessCommand = TryCast(obj, CRProcessCommand)
+                If cmd Is Nothing OrElse cmd.Command <> "SENDCLIENTINFO" Then Return
+                Dim reply As New CRProcessCommand("PROCESSCLIENTINFO", CRProcessCommand.CRCommandState.CRSend)
+                reply.ObjectToProcess = New SoltaRixInfo With {.DNSName = "TESTCLIENT", .IPAddress = "127.0.0.1"}
+                Connection.Send(reply)
+                signedOn.Set()
+            End Sub
+        AddHandler Connection.DataReceived, answer
         ' The listener starts on its own thread: try until it answers.
         For i As Integer = 1 To 50
             Threading.Thread.Sleep(100)
@@ -26,6 +38,8 @@ Friend Class LocalServer
             If Connection.ConnectionValid Then Exit For
         Next
         Assert.True(Connection.ConnectionValid, "no server on 127.0.0.1:" & port)
+        Assert.True(signedOn.WaitOne(30000), "no SENDCLIENTINFO")
+        RemoveHandler Connection.DataReceived, answer
     End Sub
 
     ''' <summary>
