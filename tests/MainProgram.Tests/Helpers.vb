@@ -23,10 +23,10 @@ Friend Module Helpers
         Dim dog As New System.Windows.Forms.Timer With {.Interval = 500}
         Dim till As Date = Now.AddSeconds(60)
         Dim acted As Boolean
-        Dim shown As Func(Of Form()) = Function() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToArray
+        Dim shown As Func(Of Form()) = Function() OpenFormsNow().Where(Function(f) f.Visible).ToArray
         AddHandler tm.Tick, Sub()
                                 Dim open As Form() = shown()
-                                If Application.OpenForms.Cast(Of Form).Any(Function(b) b.GetType.Name = "MessageBoxForm") Then Return
+                                If OpenFormsNow().Any(Function(b) b.GetType.Name = "MessageBoxForm") Then Return
                                 If open.Length > 0 AndAlso TypeOf open.Last Is T AndAlso (ready Is Nothing OrElse ready(CType(open.Last, T))) Then
                                     tm.Stop()
                                     acted = True
@@ -53,12 +53,24 @@ Friend Module Helpers
     Friend Function WhenShownMessageBox() As System.Windows.Forms.Timer
         Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms
+                                For Each f As Form In OpenFormsNow()
                                     If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible Then f.BeginInvoke(New MethodInvoker(Sub() Answer(f)))
                                 Next
                             End Sub
         tm.Start()
         Return tm
+    End Function
+
+    ''' <summary>
+    ''' The open forms as they stand; a box the program shows from the connection's thread changes
+    ''' the list while it is read, and then the next tick reads it again.
+    ''' </summary>
+    Private Function OpenFormsNow() As Form()
+        Try
+            Return Application.OpenForms.Cast(Of Form).ToArray
+        Catch ex As InvalidOperationException
+            Return {}
+        End Try
     End Function
 
     ''' <summary>Answers Yes or OK where the box offers it, else closes it.</summary>
