@@ -671,6 +671,14 @@ Partial Public Class CRServer
         If BaseDir(BaseDir.Length - 1) <> "\" Then BaseDir &= "\"
 
         Try
+            ' The server's imports and stored code are the same for every job.
+            Dim ImportFile As New LanraTor.LanraTor.CRImportFunctions(BaseDir & "CRImports.xml", Timeout)
+            ImportFile.LoadImports()
+            ImportFile.Cleanup()
+            Dim CodeStore As New CREvaluator.CREvaluationCode.CRCodeStoreFunctions(BaseDir & "CRCs.xml", Timeout)
+            CodeStore.LoadCodeStoreItems()
+            CodeStore.Cleanup()
+
             For Each Job As CRInterfaces.UploadCompiledJob In CType(obj, CRInterfaces.UploadCompiledJobs)
                 Dim World As New LanraTor.LanraTor.CRJobWorld(Job.FilePath, Job.AppDomain, Job.AppDomainPath)
                 Dim Doc As AldaZo.XDocument
@@ -678,13 +686,7 @@ Partial Public Class CRServer
                     Doc = CType(New Xml.Serialization.XmlSerializer(GetType(AldaZo.XDocument)).Deserialize(Reader), AldaZo.XDocument)
                 End Using
                 Doc.InitializeSerializedMembers()
-                Dim ImportFile As New LanraTor.LanraTor.CRImportFunctions(BaseDir & "CRImports.xml", Timeout)
-                ImportFile.LoadImports()
                 Doc.ImportsUsingCode = ImportFile.ImportsObject.VBImports
-                ImportFile.Cleanup()
-                Dim CodeStore As New CREvaluator.CREvaluationCode.CRCodeStoreFunctions(BaseDir & "CRCs.xml", Timeout)
-                CodeStore.LoadCodeStoreItems()
-                CodeStore.Cleanup()
 
                 Dim Compiler As New AldaZo.CRCompiler
                 Compiler.Document = Doc
