@@ -63,14 +63,16 @@ Friend Module Helpers
 
     ''' <summary>
     ''' The open forms as they stand; a box the program shows from the connection's thread changes
-    ''' the list while it is read, and then the next tick reads it again.
+    ''' the list while it is read, and then it is read again (an empty list would tell the watchdog
+    ''' that the form is gone).
     ''' </summary>
     Private Function OpenFormsNow() As Form()
-        Try
-            Return Application.OpenForms.Cast(Of Form).ToArray
-        Catch ex As InvalidOperationException
-            Return {}
-        End Try
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form).ToArray
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
     End Function
 
     ''' <summary>Answers Yes or OK where the box offers it, else closes it.</summary>
