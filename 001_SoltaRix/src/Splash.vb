@@ -34,7 +34,8 @@ Public Class Splash
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Timer1.Enabled = False
-        Me.Close()
+        ' Dispose, where a modeless form's Close ends: Mono ignores Close while another form (a message box) is modal.
+        Me.Dispose()
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
