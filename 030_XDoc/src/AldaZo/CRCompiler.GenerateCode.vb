@@ -221,6 +221,9 @@ Namespace AldaZo
                 Next
             End If
             sb.Append(TemplateCode(cs, "JobClassOnAbortFooter", Nothing) & nl)
+            sb.Append(TemplateCode(cs, "JobClassInitializeStatisticsHeader", Nothing) & nl)
+            sb.Append(TemplateCode(cs, "JobClassInitializeStatisticsFooter", Nothing) & nl)
+            sb.Append(TemplateCode(cs, "JobClassInitializeJobControl", Nothing) & nl)
             sb.Append(BuildUnMapDrivesCode(cs, pf))
 
             ' Functions the steps call: batch code, conditions, loop control.
