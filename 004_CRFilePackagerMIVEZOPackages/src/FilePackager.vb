@@ -210,7 +210,7 @@ Public Class VISFilePackager
         Try
             sTemp = FullJobPathAndName
             For i As Integer = sTemp.Length - 1 To 0 Step -1
-                If sTemp.Chars(i) = "\" Then
+                If sTemp.Chars(i) = "\" Or sTemp.Chars(i) = "/" Then
                     iSlashIndex = i
                     Exit For
                 End If

@@ -18,7 +18,7 @@ Public Class JobRunTests
     End Sub
 
     ''' <summary>A design names.csv -> Join -> copy.csv, as the designer builds it.</summary>
-    Private Shared Function CopyDesign(ByVal JobName As String, ByVal inFile As String, ByVal outFile As String) As XDocument
+    Friend Shared Function CopyDesign(ByVal JobName As String, ByVal inFile As String, ByVal outFile As String) As XDocument
         Dim doc As New XDocument()
         doc.DesignName = JobName
         Dim names As New TextCRObjectIcon
