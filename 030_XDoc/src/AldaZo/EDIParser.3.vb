@@ -457,11 +457,11 @@ Partial Public Class EDIParser
         Dim i As Integer
         Try
             s = FullJobPathAndName
-            ' If no backslash is found, the loop ends with i = -1, so Substring(0) returns the
-            ' whole string. For example, "C:\jobs\a.job" gives "a.job", "a.job" gives "a.job", and
-            ' a path ending in "\" gives "". Forward slashes are not treated as separators.
+            ' If no backslash or slash is found, the loop ends with i = -1, so Substring(0) returns
+            ' the whole string. For example, "C:\jobs\a.job" and "/jobs/a.job" give "a.job", "a.job"
+            ' gives "a.job", and a path ending in a separator gives "".
             For i = s.Length - 1 To 0 Step -1
-                If s.Chars(i) = "\" Then Exit For
+                If s.Chars(i) = "\" Or s.Chars(i) = "/" Then Exit For
             Next
             s = FullJobPathAndName.Substring(i + 1)
             Return s
