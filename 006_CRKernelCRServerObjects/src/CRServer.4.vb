@@ -669,7 +669,7 @@ Partial Public Class CRServer
         Try
             dumname = FullJobPathAndName
             For i = dumname.Length - 1 To 0 Step -1
-                If StrComp(dumname.Chars(i), "\") = 0 Then
+                If StrComp(dumname.Chars(i), "\") = 0 Or StrComp(dumname.Chars(i), "/") = 0 Then
                     lenny = i
                     Exit For
                 End If
