@@ -15,17 +15,20 @@ Public Class PackageTests
         S = fixture
     End Sub
 
-    ''' <summary>Starts the job as Job Control does and waits for its status to say Finished.</summary>
-    Private Shared Sub RunToEnd(ByVal c As TestClient, ByVal jw As CRJobWorld)
+    ''' <summary>
+    ''' Starts the job as Job Control does and returns the end its log (as Job Control reads it) tells
+    ''' next: the status file can't tell, a loaded package's job is Complete there before it runs.
+    ''' </summary>
+    Private Shared Function RunToEnd(ByVal c As TestClient, ByVal jw As CRJobWorld) As String
+        Dim ends As Func(Of String()) = Function() CType(c.Request("ADMIN_REQUESTJOBLOG", New CRSimpleMessage(jw.LogFileName) With {.UDF1 = jw.JobName}, "PROCESSREQUESTLOG").ObjectToProcess, CRLogEventCollection).Cast(Of CRLogEvent).Select(Function(e) e.LogEventMessage).Where(Function(m) m.StartsWith("Job " & jw.JobName & " ended")).ToArray
+        Dim before As Integer = ends().Length
         Assert.Equal("OK", CType(c.Request("ADMIN_STARTPROCESS", New CRSimpleMessage(jw.JobPath) With {.UDF1 = ""}, "PROCESSSTARTPROCESS").ObjectToProcess, CRSimpleMessage).Message)
-        Dim status As CRJobStatus = Nothing
         For i As Integer = 1 To 120
-            status = CType(c.Request("ADMIN_REQUESTJOBSTATUSFILE", New CRSimpleMessage(jw.JobStatusFileName), "PROCESSJOBSTATUSFILE").ObjectToProcess, CRJobStatusCollection).ItemData(jw.JobName)
-            If status.JobStatus = CRJobStatus.StatusTypes.Finished Then Exit For
+            If ends().Length > before Then Return ends().Last
             Threading.Thread.Sleep(500)
         Next
-        Assert.Equal(CRJobStatus.StatusTypes.Finished, status.JobStatus)
-    End Sub
+        Return "no end logged"
+    End Function
 
     <Fact>
     Public Sub PackagedJob_LoadedOnSecondServer_RunsThere()
@@ -44,7 +47,7 @@ Public Class PackageTests
             Dim up As New UploadCompiledJob With {.FilePath = jw.VBFileName, .CompileAsEXE = True, .JobType = "Job", .CompiledFilePath = jw.JobPath, .AppDomain = ServerFixture.Domain, .AppDomainPath = S.Root, .JobName = JobName, .MemStream = New MemoryStream(File.ReadAllBytes(vb))}
             Dim cro = CType(c.Request("FILEIO_UPLOADCOMPILEDJOB", up, "PROCESSUPLOADCOMPILEDJOB").ObjectToProcess, CompilationReturnObject)
             Assert.False(cro.CompileErrors.HasErrors, cro.Output)
-            RunToEnd(c, jw)   ' a job is packaged when Ready or Finished
+            Assert.Equal("Job PackedCopy ended: Finished", RunToEnd(c, jw))   ' packaged when Finished
             File.Delete(outFile)
             Dim msg As New CRSimpleMessage(jw.JobDesignFile) With {.UDF1 = ServerFixture.Domain, .UDF2 = JobName}
             pkg = CType(c.Request("FILEIO_PACKAGEJOB", msg, "PROCESSPACKAGEDFILE").ObjectToProcess, VISFilePackageTransport)
@@ -68,10 +71,12 @@ Public Class PackageTests
                 pkg.SelectedJobName = JobName
                 Assert.Equal("OK", CType(c.Request("FILEIO_UNPACKAGEJOB", pkg, "PROCESSUNPACKAGEDFILE").ObjectToProcess, CRSimpleMessage).Message)
 
-                RunToEnd(c, jw2)
+                Assert.Equal("Job PackedCopy ended: Finished", RunToEnd(c, jw2))
             End Using
         Finally
-            second.Close()
+            For i As Integer = 1 To 3   ' as ServerFixture.Dispose: a connection's own close can race it
+                Try : second.Close() : Exit For : Catch ex As NullReferenceException : End Try
+            Next
         End Try
         Assert.Equal(New String() {"Ann", "Bob"}, File.ReadAllLines(outFile))
     End Sub
