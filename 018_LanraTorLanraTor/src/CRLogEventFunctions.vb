@@ -76,8 +76,8 @@ Public Class CRLogEventFunctions
     End Sub
 
     ''' <summary>
-    ''' Returns the text before the last backslash, so "C:\Logs\job.log" gives "C:\Logs". With no
-    ''' backslash, slashLoc stays 0 and the result is an empty string.
+    ''' Returns the text before the last backslash or slash, so "C:\Logs\job.log" gives "C:\Logs".
+    ''' With neither, slashLoc stays 0 and the result is an empty string.
     ''' </summary>
     Private Function ExtractLogPath(ByVal FullFileName As String) As String
         Try
@@ -87,7 +87,7 @@ Public Class CRLogEventFunctions
             strChar = FullFileName
             strLen = strChar.Length - 1
             For i As Integer = strLen To 0 Step -1
-                If strChar(i) = "\" Then
+                If strChar(i) = "\" Or strChar(i) = "/" Then
                     slashLoc = i
                     Exit For
                 End If

@@ -331,8 +331,8 @@ Public Class CRJobStatisticsFunctions
     End Property
 
     ''' <summary>
-    ''' Returns the text before the last backslash, e.g. "C:\Logs\stats.xml" gives "C:\Logs".
-    ''' Only backslashes are recognised; with none, iPos stays 0 and the result is empty. An
+    ''' Returns the text before the last backslash or slash, e.g. "C:\Logs\stats.xml" gives
+    ''' "C:\Logs"; with neither, iPos stays 0 and the result is empty. An
     ''' exception, such as on a Nothing name, also yields an empty string.
     ''' </summary>
     Private Function ExtractLogPath(ByVal FullFileName As String) As String
@@ -342,7 +342,7 @@ Public Class CRJobStatisticsFunctions
         Try
             sPath = FullFileName
             For i As Integer = sPath.Length - 1 To 0 Step -1
-                If sPath.Chars(i) = "\" Then
+                If sPath.Chars(i) = "\" Or sPath.Chars(i) = "/" Then
                     iPos = i
                     Exit For
                 End If

@@ -130,8 +130,8 @@ Public Class CRJobControl
     End Sub
 
     ''' <summary>
-    ''' Returns everything before the last backslash, so "C:\Jobs\run.flg" gives "C:\Jobs". With
-    ''' no backslash, index stays 0 and the result is an empty string.
+    ''' Returns everything before the last backslash or slash, so "C:\Jobs\run.flg" gives "C:\Jobs".
+    ''' With neither, index stays 0 and the result is an empty string.
     ''' </summary>
     Private Function ExtractLogPath(ByVal FullFileName As String) As String
         Dim index As Integer
@@ -140,7 +140,7 @@ Public Class CRJobControl
             sPath = FullFileName
             Dim n As Integer = sPath.Length
             For i As Integer = n - 1 To 0 Step -1
-                If sPath.Chars(i) = "\"c Then
+                If sPath.Chars(i) = "\"c Or sPath.Chars(i) = "/"c Then
                     index = i
                     Exit For
                 End If
