@@ -165,6 +165,8 @@ Partial Public Class MainForm
         Dim ButtonTool61 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("ServerServerStatistics")
         Dim ButtonTool62 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("ServerBackupReport")
         Dim ButtonTool63 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("ServerConnect")
+        Dim ButtonTool135 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("JobPromo")
+        Dim ButtonTool136 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("JobPromo")
         Dim ButtonTool64 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("ServerServerStatistics")
         Dim ButtonTool65 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("ServerConnect")
         Dim PopupMenuTool7 As Infragistics.Win.UltraWinToolbars.PopupMenuTool = New Infragistics.Win.UltraWinToolbars.PopupMenuTool("mnuWindow")
@@ -814,7 +816,7 @@ Partial Public Class MainForm
         PopupMenuTool6.SharedProps.Caption = "Server"
         PopupMenuTool6.SharedProps.Category = "Imported"
         ButtonTool63.InstanceProps.IsFirstInGroup = True
-        PopupMenuTool6.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {ButtonTool60, ButtonTool61, ButtonTool62, ButtonTool63})
+        PopupMenuTool6.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {ButtonTool60, ButtonTool135, ButtonTool61, ButtonTool62, ButtonTool63})
         ButtonTool64.SharedProps.Caption = "Server Statistics"
         ButtonTool64.SharedProps.Category = "Imported"
         ButtonTool65.SharedProps.Caption = "Connect"
@@ -896,6 +898,8 @@ Partial Public Class MainForm
         ButtonTool94.SharedProps.Shortcut = System.Windows.Forms.Shortcut.F12
         ButtonTool95.SharedProps.Caption = "Job Maintenance"
         ButtonTool95.SharedProps.Category = "Imported"
+        ButtonTool136.SharedProps.Caption = "Job Promotion"
+        ButtonTool136.SharedProps.Category = "Imported"
         Appearance37.Image = resources.GetObject("Appearance33.Image")
         ButtonTool96.SharedProps.AppearancesSmall.Appearance = Appearance37
         ButtonTool96.SharedProps.Category = "ImportedTB"
@@ -1010,7 +1014,7 @@ Partial Public Class MainForm
         PopupMenuTool18.SharedProps.Caption = "New"
         PopupMenuTool18.SharedProps.Category = "Imported"
         PopupMenuTool18.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {ButtonTool133, ButtonTool134})
-        Me.UltraToolbarsManager1.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {PopupMenuTool2, ButtonTool26, ButtonTool27, ButtonTool28, ButtonTool29, ButtonTool30, ButtonTool31, ButtonTool32, ButtonTool33, PopupMenuTool3, PopupMenuTool4, ButtonTool42, ButtonTool43, ButtonTool44, PopupMenuTool5, ButtonTool55, ButtonTool56, ButtonTool57, ButtonTool58, ButtonTool59, PopupMenuTool6, ButtonTool64, ButtonTool65, PopupMenuTool7, ButtonTool68, ButtonTool69, MdiWindowListTool2, PopupMenuTool16, ButtonTool76, ButtonTool77, ButtonTool78, ButtonTool79, ButtonTool80, ButtonTool81, ButtonTool82, ButtonTool83, ButtonTool84, ButtonTool85, ButtonTool86, ButtonTool87, ButtonTool88, ButtonTool89, ButtonTool90, ButtonTool91, ButtonTool92, ButtonTool93, ButtonTool94, ButtonTool95, ButtonTool96, ButtonTool97, ButtonTool98, ButtonTool99, ButtonTool100, ButtonTool101, StateButtonTool1, StateButtonTool4, PopupMenuTool17, ButtonTool112, ButtonTool113, ButtonTool114, ButtonTool115, ButtonTool116, ButtonTool117, ButtonTool118, ButtonTool119, ButtonTool120, ButtonTool121, ButtonTool122, ButtonTool123, ButtonTool124, ButtonTool125, ButtonTool126, ButtonTool127, ButtonTool128, ButtonTool129, ButtonTool130, ButtonTool131, ButtonTool132, PopupMenuTool18})
+        Me.UltraToolbarsManager1.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {PopupMenuTool2, ButtonTool26, ButtonTool27, ButtonTool28, ButtonTool29, ButtonTool30, ButtonTool31, ButtonTool32, ButtonTool33, PopupMenuTool3, PopupMenuTool4, ButtonTool42, ButtonTool43, ButtonTool44, PopupMenuTool5, ButtonTool55, ButtonTool56, ButtonTool57, ButtonTool58, ButtonTool59, PopupMenuTool6, ButtonTool64, ButtonTool65, PopupMenuTool7, ButtonTool68, ButtonTool69, MdiWindowListTool2, PopupMenuTool16, ButtonTool76, ButtonTool77, ButtonTool78, ButtonTool79, ButtonTool80, ButtonTool81, ButtonTool82, ButtonTool83, ButtonTool84, ButtonTool85, ButtonTool86, ButtonTool87, ButtonTool88, ButtonTool89, ButtonTool90, ButtonTool91, ButtonTool92, ButtonTool93, ButtonTool94, ButtonTool95, ButtonTool96, ButtonTool97, ButtonTool98, ButtonTool99, ButtonTool100, ButtonTool101, StateButtonTool1, StateButtonTool4, PopupMenuTool17, ButtonTool112, ButtonTool113, ButtonTool114, ButtonTool115, ButtonTool116, ButtonTool117, ButtonTool118, ButtonTool119, ButtonTool120, ButtonTool121, ButtonTool122, ButtonTool123, ButtonTool124, ButtonTool125, ButtonTool126, ButtonTool127, ButtonTool128, ButtonTool129, ButtonTool130, ButtonTool131, ButtonTool132, PopupMenuTool18, ButtonTool136})
         '
         '_MainForm_Toolbars_Dock_Area_Bottom
         '

@@ -222,6 +222,7 @@ Partial Public Class MainForm
             With Me.UltraToolbarsManager1.Tools
                 .Item(64).SharedProps.Enabled = ShowMenu
                 .Item(65).SharedProps.Enabled = ShowMenu
+                .Item(79).SharedProps.Enabled = ShowMenu
             End With
         Catch ex As Exception
             ProcessException(ex, "EnableAdministratorRelatedMenus")

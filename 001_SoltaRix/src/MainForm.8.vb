@@ -264,6 +264,9 @@ Partial Public Class MainForm
                     ShowServerBackupReport()
                 Case "JobMaint"
                     ShowJobMaintenance()
+                Case "JobPromo"
+                    Dim promo As New XDoc.AldaZo.JobPromo(ServerIPAddress, ServerPort, CurrentUsername, CurrentPassword, ServerWaitTime)
+                    promo.ShowDialog()
                 Case "JobDoc"
                     BuildJobDocumentation()
                 Case "WindowCascade"

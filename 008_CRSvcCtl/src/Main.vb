@@ -416,7 +416,7 @@ Public Class Main
     Private Sub btnDir_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDir.Click
         'Opens Directory Browse dialog
         Try
-            Dim ft As New CRDirBrowser
+            Dim ft As New LanraTor.LanraTor.CRDirBrowser
             ft.Description = "Select a directory..."
             If ft.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Me.txtCachePath.Text = ft.ReturnPath

@@ -14,7 +14,7 @@ Namespace Global.LanraTor
     Public Class CRMultiSelectTreeView
         Inherits System.Windows.Forms.TreeView
 
-        Private m_SelectedNodes As New ArrayList
+        Private m_SelectedNodes As ArrayList = New SelectionList
         Private m_SelectAllChildNodesOnSelection As Boolean = False
         Private m_LastNode As TreeNode = Nothing
 
@@ -33,8 +33,8 @@ Namespace Global.LanraTor
             End Get
             Set(ByVal Value As ArrayList)
                 UnpaintNodes()
-                If Value Is Nothing Then Value = New ArrayList
-                m_SelectedNodes = Value
+                m_SelectedNodes = New SelectionList
+                If Not Value Is Nothing Then m_SelectedNodes.AddRange(Value)
                 RefreshSelectedNodes()
             End Set
         End Property
@@ -183,6 +183,21 @@ Namespace Global.LanraTor
                 End If
             Next
         End Sub
+
+        ''' <summary>The selection; reading past its end gives Nothing, as callers test SelectedNodes(0) for "none".</summary>
+        Private Class SelectionList
+            Inherits ArrayList
+
+            Default Public Overrides Property Item(ByVal index As Integer) As Object
+                Get
+                    If index >= Count Then Return Nothing
+                    Return MyBase.Item(index)
+                End Get
+                Set(ByVal Value As Object)
+                    MyBase.Item(index) = Value
+                End Set
+            End Property
+        End Class
 
         Private Function AllNodes() As ArrayList
             Dim list As New ArrayList

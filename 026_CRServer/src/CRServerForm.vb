@@ -464,4 +464,20 @@ Public Class CRServerForm
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
+    Private Sub btnDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDir.Click
+        'Opens Directory Browse dialog
+        Try
+            Dim ft As New LanraTor.LanraTor.CRDirBrowser
+            ft.Description = "Select a directory..."
+            If ft.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                Me.txtCachePath.Text = ft.ReturnPath
+                If Me.txtCachePath.Text.Chars(Me.txtCachePath.Text.Length - 1) <> "\" Then
+                    Me.txtCachePath.Text = Me.txtCachePath.Text & "\"
+                End If
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        End Try
+    End Sub
+
 End Class
