@@ -1,0 +1,34 @@
+Imports XDoc.AldaZo
+Imports LanraTor.LanraTor
+
+' The Word documentation of a domain's jobs (the README's example): a saved and compiled job's icons and columns.
+Public Class DocumentationBuilderTests
+
+    <Fact>
+    Public Sub DomainDocumentNamesAJobsIconsAndColumns()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "crdoc" & Guid.NewGuid.ToString("N")) & "\"
+        Dim domain As New CRApplicationDomain With {.m_ApplicationDomainName = "DocDom", .m_FilePath = root}
+        Dim jw As New CRJobWorld("DocJob", "\", "DocDom", root)
+        Directory.CreateDirectory(jw.ExePathOnly)
+        Dim doc As XDocument = NewDocument(Nothing)
+        Dim icon As CRObjectIcon = AddIcon(doc, "TEXT", 20)
+        icon.Alias = "CustomerFile"
+        Dim cols As New CRFs.CRStructure.CRFileStructure
+        cols.Add("CustName", "CustName", False, "String", 20, 0, "")
+        icon.ColumnLayout = cols
+        doc.SyncronizeSerializedMembers()
+        File.WriteAllBytes(jw.JobDesignFile, New JobPromo().SerializeToMemoryStream(doc).ToArray())
+        ' as the server enters a compiled job
+        Call New CRJobStatusFunctions(jw.JobStatusFileName, 30).AddOrUpdateStatus("DocJob", CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", "\")
+        Dim errors As String = ""
+        Dim docx As MemoryStream = New XDoc.DocumentationBuilder().DoAllJobsDocumentation("DocDom", {domain}, "tester", Path.GetTempPath(), "", errors)
+        Directory.Delete(root, True)
+        Assert.Equal("", errors)
+        Dim text As String
+        Using w = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, False)
+            text = w.MainDocumentPart.Document.Body.InnerText
+        End Using
+        Assert.Contains("CustomerFile", text)
+        Assert.Contains("CustName", text)
+    End Sub
+End Class
