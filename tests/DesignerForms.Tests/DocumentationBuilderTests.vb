@@ -1,7 +1,7 @@
 Imports XDoc.AldaZo
 Imports LanraTor.LanraTor
 
-' The Word documentation of a domain's jobs (the README's example): a saved and compiled job's icons and columns.
+' The Word documentation of a domain's jobs (the README's example) names a built job's icons and columns.
 Public Class DocumentationBuilderTests
 
     <Fact>

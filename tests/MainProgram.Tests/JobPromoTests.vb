@@ -94,7 +94,7 @@ Public Class JobPromoTests
         Assert.Equal("", Stalled)
         Dim compiled As Boolean = File.Exists(promoted.JobPath)
         File.Delete(promoted.JobDesignFile)
-        Directory.Delete(promoted.ExePathOnly, True)
+        If Directory.Exists(promoted.ExePathOnly) Then Directory.Delete(promoted.ExePathOnly, True)
         Assert.True(compiled, "the job was not compiled on the second server")
     End Sub
 End Class
