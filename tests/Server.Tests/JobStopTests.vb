@@ -24,24 +24,7 @@ Public Class JobStopTests
                 w.Write("n" & i & vbLf)
             Next
         End Using
-        Dim compiler As New CRCompiler()
-        compiler.Document = JobRunTests.CopyDesign(JobName, inFile, Path.Combine(S.RootDir, JobName & "Out.csv"))
-        compiler.InstanceLocation = CRCompiler.InstanceLocations.Server
-        Dim vb As String = Path.Combine(S.RootDir, JobName & ".vb")
-        Assert.True(compiler.GenerateCode(vb, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CRCodeStore.xml"), CRCompiler.CodeTypes.Exe, S.Root & ServerFixture.Domain & "\CRJobStatus.xml"), compiler.ErrorString)
-        Dim jw As New CRJobWorld(JobName, "\", ServerFixture.Domain, S.Root)
-        Directory.CreateDirectory(jw.ExePathOnly)
-        Dim up As New UploadCompiledJob
-        up.FilePath = jw.VBFileName
-        up.CompileAsEXE = True
-        up.JobType = "Job"
-        up.CompiledFilePath = jw.JobPath
-        up.AppDomain = ServerFixture.Domain
-        up.AppDomainPath = S.Root
-        up.JobName = JobName
-        up.MemStream = New MemoryStream(File.ReadAllBytes(vb))
-        Dim cro = CType(c.Request("FILEIO_UPLOADCOMPILEDJOB", up, "PROCESSUPLOADCOMPILEDJOB").ObjectToProcess, CompilationReturnObject)
-        Assert.False(cro.CompileErrors.HasErrors, cro.Output)
+        Dim jw As CRJobWorld = JobRunTests.BuildOnServer(c, S, JobName, inFile, Path.Combine(S.RootDir, JobName & "Out.csv"))
         Dim start As New CRSimpleMessage(jw.JobPath)
         start.UDF1 = ""
         c.Request("ADMIN_STARTPROCESS", start, "PROCESSSTARTPROCESS")

@@ -35,18 +35,10 @@ Public Class PackageTests
         Const JobName As String = "PackedCopy"
         Dim outFile As String = Path.Combine(S.RootDir, "packed.csv")
         File.WriteAllText(Path.Combine(S.RootDir, "packin.csv"), "Name" & vbLf & "Ann" & vbLf & "Bob" & vbLf)
-        Dim compiler As New CRCompiler()
-        compiler.Document = JobRunTests.CopyDesign(JobName, Path.Combine(S.RootDir, "packin.csv"), outFile)
-        compiler.InstanceLocation = CRCompiler.InstanceLocations.Server
-        Dim vb As String = Path.Combine(S.RootDir, JobName & ".vb")
-        Assert.True(compiler.GenerateCode(vb, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CRCodeStore.xml"), CRCompiler.CodeTypes.Exe, S.Root & ServerFixture.Domain & "\CRJobStatus.xml"), compiler.ErrorString)
-        Dim jw As New CRJobWorld(JobName, "\", ServerFixture.Domain, S.Root)
-        Directory.CreateDirectory(jw.ExePathOnly)
+        Dim jw As CRJobWorld
         Dim pkg As VISFilePackageTransport
         Using c As New TestClient(S.Port)
-            Dim up As New UploadCompiledJob With {.FilePath = jw.VBFileName, .CompileAsEXE = True, .JobType = "Job", .CompiledFilePath = jw.JobPath, .AppDomain = ServerFixture.Domain, .AppDomainPath = S.Root, .JobName = JobName, .MemStream = New MemoryStream(File.ReadAllBytes(vb))}
-            Dim cro = CType(c.Request("FILEIO_UPLOADCOMPILEDJOB", up, "PROCESSUPLOADCOMPILEDJOB").ObjectToProcess, CompilationReturnObject)
-            Assert.False(cro.CompileErrors.HasErrors, cro.Output)
+            jw = JobRunTests.BuildOnServer(c, S, JobName, Path.Combine(S.RootDir, "packin.csv"), outFile)
             Assert.Equal("Job PackedCopy ended: Finished", RunToEnd(c, jw))   ' packaged when Finished
             File.Delete(outFile)
             Dim msg As New CRSimpleMessage(jw.JobDesignFile) With {.UDF1 = ServerFixture.Domain, .UDF2 = JobName}
