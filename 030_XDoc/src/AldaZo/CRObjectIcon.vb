@@ -1024,8 +1024,10 @@ Namespace AldaZo
                 RaiseEvent RepaintObjects()
             ElseIf m_blnDrawing Then
                 m_blnDrawing = False
-                Dim px As Integer = part.Left + e.X
-                Dim py As Integer = part.Top + e.Y
+                ' Mono's MouseUp Y is wrong when released left of the control: read the pointer.
+                Dim pt As Point = part.PointToClient(Control.MousePosition)
+                Dim px As Integer = part.Left + pt.X
+                Dim py As Integer = part.Top + pt.Y
                 If m_Doc IsNot Nothing AndAlso Not m_IconLabel.Bounds.Contains(px, py) Then
                     m_Doc.CRObjectIconHitTest(m_Tag, px, py)
                 End If
