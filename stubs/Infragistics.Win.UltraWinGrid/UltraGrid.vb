@@ -853,6 +853,9 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Protected Overrides Sub OnEditingControlShowing(ByVal e As DataGridViewEditingControlShowingEventArgs)
             MyBase.OnEditingControlShowing(e)
+            ' The column's cells share one drop-down: it shows this cell's value, not the one last chosen.
+            Dim cbx As ComboBox = TryCast(e.Control, ComboBox)
+            If cbx IsNot Nothing AndAlso CurrentCell IsNot Nothing Then cbx.SelectedIndex = cbx.FindStringExact(Convert.ToString(CurrentCell.FormattedValue))
             Dim tb As TextBox = TryCast(e.Control, TextBox)
             Dim c As UltraGridColumn = If(CurrentCell Is Nothing, Nothing, ColumnAt(CurrentCell.ColumnIndex))
             If tb IsNot Nothing AndAlso c IsNot Nothing Then
