@@ -64,6 +64,9 @@ Public Class PackageTests
                 Assert.Equal("OK", CType(c.Request("FILEIO_UNPACKAGEJOB", pkg, "PROCESSUNPACKAGEDFILE").ObjectToProcess, CRSimpleMessage).Message)
 
                 Assert.Equal("Job PackedCopy ended: Finished", RunToEnd(c, jw2))
+                Dim st = CType(c.Request("ADMIN_REQUESTJOBSTATUSFILE", New CRSimpleMessage(jw2.JobStatusFileName), "PROCESSJOBSTATUSFILE").ObjectToProcess, CRJobStatusCollection).ItemData(JobName)
+                Assert.Equal(CRJobStatus.StatusTypes.Finished, st.JobStatus)   ' as Job Control there reads it, with the run's end
+                Assert.False(String.IsNullOrEmpty(st.RunToTime), "the run did not reach the second server's status file")
             End Using
         Finally
             For i As Integer = 1 To 3   ' as ServerFixture.Dispose: a connection's own close can race it
