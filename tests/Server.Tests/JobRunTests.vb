@@ -55,14 +55,21 @@ Public Class JobRunTests
     ''' the job's folder, as Build › Executable does; returns the job's files.
     ''' </summary>
     Friend Shared Function BuildOnServer(ByVal c As TestClient, ByVal S As ServerFixture, ByVal JobName As String, ByVal inFile As String, ByVal outFile As String) As CRJobWorld
+        Return BuildOnServer(c, S, CopyDesign(JobName, inFile, outFile))
+    End Function
+
+    ''' <summary>Any design (a job or a sequence) so, with the domain set as the main program sets it.</summary>
+    Friend Shared Function BuildOnServer(ByVal c As TestClient, ByVal S As ServerFixture, ByVal doc As XDocument) As CRJobWorld
+        Dim JobName As String = doc.DesignName
         Dim compiler As New CRCompiler()
-        compiler.Document = CopyDesign(JobName, inFile, outFile)
+        compiler.Document = doc
         compiler.InstanceLocation = CRCompiler.InstanceLocations.Server
+        compiler.AppDomain = New CRApplicationDomain With {.m_ApplicationDomainName = ServerFixture.Domain, .m_FilePath = S.Root}
         Dim vb As String = Path.Combine(S.RootDir, JobName & ".vb")
         Assert.True(compiler.GenerateCode(vb, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CRCodeStore.xml"), CRCompiler.CodeTypes.Exe, S.Root & ServerFixture.Domain & "\CRJobStatus.xml"), compiler.ErrorString)
         Dim jw As New CRJobWorld(JobName, "\", ServerFixture.Domain, S.Root)
         Directory.CreateDirectory(jw.ExePathOnly)   ' as the design's save (FILEIO_PROCESSSAVEDESIGN) makes it
-        Dim up As New UploadCompiledJob With {.FilePath = jw.VBFileName, .CompileAsEXE = True, .JobType = "Job", .CompiledFilePath = jw.JobPath, .AppDomain = ServerFixture.Domain, .AppDomainPath = S.Root, .JobName = JobName, .MemStream = New MemoryStream(File.ReadAllBytes(vb))}
+        Dim up As New UploadCompiledJob With {.FilePath = jw.VBFileName, .CompileAsEXE = True, .JobType = If(doc.JobType = XDocument.JobTypes.BatchProcess, "Batch", "Job"), .CompiledFilePath = jw.JobPath, .AppDomain = ServerFixture.Domain, .AppDomainPath = S.Root, .JobName = JobName, .MemStream = New MemoryStream(File.ReadAllBytes(vb))}
         Dim cro = CType(c.Request("FILEIO_UPLOADCOMPILEDJOB", up, "PROCESSUPLOADCOMPILEDJOB").ObjectToProcess, CompilationReturnObject)
         Assert.False(cro.CompileErrors.HasErrors, cro.Output)
         Return jw
