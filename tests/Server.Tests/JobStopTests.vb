@@ -32,7 +32,8 @@ Public Class JobStopTests
         Return jw
     End Function
 
-    Private Function WaitForStatus(ByVal c As TestClient, ByVal jw As CRJobWorld, ByVal JobName As String, ByVal Wanted As CRJobStatus.StatusTypes) As CRJobStatus.StatusTypes
+    ''' <summary>The job's status once it is Wanted, or as it stands after a minute.</summary>
+    Friend Shared Function WaitForStatus(ByVal c As TestClient, ByVal jw As CRJobWorld, ByVal JobName As String, ByVal Wanted As CRJobStatus.StatusTypes) As CRJobStatus.StatusTypes
         Dim st As CRJobStatus = Nothing
         For i As Integer = 1 To 240
             st = CType(c.Request("ADMIN_REQUESTJOBSTATUSFILE", New CRSimpleMessage(jw.JobStatusFileName), "PROCESSJOBSTATUSFILE").ObjectToProcess, CRJobStatusCollection).ItemData(JobName)

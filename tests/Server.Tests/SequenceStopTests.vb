@@ -14,17 +14,6 @@ Public Class SequenceStopTests
         S = fixture
     End Sub
 
-    ''' <summary>The job's status once Done holds for it (at most two minutes).</summary>
-    Private Function StatusWhen(ByVal c As TestClient, ByVal jw As CRJobWorld, ByVal JobName As String, ByVal Done As Func(Of CRJobStatus.StatusTypes, Boolean)) As CRJobStatus.StatusTypes
-        Dim st As CRJobStatus = Nothing
-        For i As Integer = 1 To 480
-            st = CType(c.Request("ADMIN_REQUESTJOBSTATUSFILE", New CRSimpleMessage(jw.JobStatusFileName), "PROCESSJOBSTATUSFILE").ObjectToProcess, CRJobStatusCollection).ItemData(JobName)
-            If Done(st.JobStatus) Then Exit For
-            Threading.Thread.Sleep(250)
-        Next
-        Return st.JobStatus
-    End Function
-
     <Fact>
     Public Sub RunningSequence_StoppedThroughTheServer_EndsStoppedBeforeItsNextJob()
         Dim gate As String = Path.Combine(S.RootDir, "SeqGate")
@@ -46,7 +35,7 @@ Public Class SequenceStopTests
             Dim start As New CRSimpleMessage(jw.JobPath)
             start.UDF1 = ""
             c.Request("ADMIN_STARTPROCESS", start, "PROCESSSTARTPROCESS")
-            Assert.Equal(CRJobStatus.StatusTypes.Running, StatusWhen(c, jw, "SeqFirst", Function(x) x = CRJobStatus.StatusTypes.Running))
+            Assert.Equal(CRJobStatus.StatusTypes.Running, JobStopTests.WaitForStatus(c, jw, "SeqFirst", CRJobStatus.StatusTypes.Running))
             Dim v As New BeldeTia.VISControls.VISServer("127.0.0.1", CStr(S.Port), ServerFixture.User, ServerFixture.Password)
             v.ServerTimeout = 30
             Assert.True(v.Connect())
@@ -56,7 +45,7 @@ Public Class SequenceStopTests
                 v.Close()
                 File.WriteAllText(gate, "")
             End Try
-            Assert.Equal(CRJobStatus.StatusTypes.Stopped, StatusWhen(c, jw, "SeqStop", Function(x) x <> CRJobStatus.StatusTypes.Running))
+            Assert.Equal(CRJobStatus.StatusTypes.Stopped, JobStopTests.WaitForStatus(c, jw, "SeqStop", CRJobStatus.StatusTypes.Stopped))
         End Using
         Assert.False(File.Exists(Path.Combine(S.RootDir, "SeqSecondOut.csv")))
     End Sub
