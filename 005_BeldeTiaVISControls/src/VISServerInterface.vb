@@ -271,8 +271,9 @@ Public Class VISServerInterface
                 ' This blocks the calling thread. The loop ends only when m_completed is set,
                 ' either by CRSendAndWait_DataReceived or, once Reset has attached it to the
                 ' timer, by CRSendAndWait_TimerTick. Connect stays True after the wait, so a
-                ' time-out shows only in TimedOutFlag and m_LastError.
-                If m_Timer.Enabled = True Then
+                ' time-out shows only in TimedOutFlag and m_LastError. The reply to the server's
+                ' SENDCLIENTINFO stops the timer (Reset) before it completes, so it is waited for too.
+                If m_Timer.Enabled = True OrElse ClientInfoSent Then
                     While True
                         If m_completed = True Then
                             m_Timer.Enabled = False
