@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Reflection
 Imports SoltaRix
 Imports XDoc.AldaZo
@@ -12,23 +11,6 @@ Public Class JobPromoTests
         S = fixture
     End Sub
 
-    ''' <summary>A second server in this process, listening where its settings file says: 127.0.0.2.</summary>
-    Private Shared Function SecondServer(ByRef port As Integer) As PelreTo.PririRia.SmartListener
-        Dim probe As New Sockets.TcpListener(IPAddress.Parse("127.0.0.2"), 0)
-        probe.Start()
-        port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Dim init As New CRServerInit.CR.CRServerInitFile
-        Dim address As String = init.ConfigSettings.ListenAddress
-        init.ConfigSettings.ListenAddress = "127.0.0.2"
-        init.WriteConfigFile()
-        Dim listener As New PelreTo.PririRia.SmartListener(New CRKernel.CRServerObjects.CRServer(), "ENTERPRISE")
-        listener.ListenOn(port)
-        init.ConfigSettings.ListenAddress = address
-        init.WriteConfigFile()
-        Return listener
-    End Function
-
     ''' <summary>Clicks a label that serves as a button.</summary>
     Private Shared Sub Press(ByVal form As Form, ByVal name As String)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Find(Of Label)(form, name), {EventArgs.Empty})
@@ -39,7 +21,7 @@ Public Class JobPromoTests
         Dim importFile As New LanraTor.LanraTor.CRImportFunctions(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CRImports.xml"), 3)
         If Not File.Exists(importFile.Filename) Then importFile.CreateNew()
         Dim port2 As Integer
-        Dim second As PelreTo.PririRia.SmartListener = SecondServer(port2)
+        Dim second As PelreTo.PririRia.SmartListener = ServerFixture.StartServer("127.0.0.2", port2)
         ' A new name each run: the second server's domain would keep an earlier run's job, and the promotion ask to overwrite it.
         Dim name As String = "Promo" & Guid.NewGuid.ToString("N").Substring(0, 8)
         Dim promoted As New LanraTor.LanraTor.CRJobWorld(name, "\", "SharedDomain", AppPath())
@@ -83,13 +65,7 @@ Public Class JobPromoTests
             ClickTool(main, "JobPromo")
             answers.Stop()
         End Using
-        For i As Integer = 1 To 3 ' as ServerFixture closes: a connection's thread may close it at the same moment
-            Try
-                second.Close()
-                Exit For
-            Catch ex As NullReferenceException
-            End Try
-        Next
+        ServerFixture.CloseServer(second)
         Assert.Equal("", noDestination)
         Assert.Equal("", Stalled)
         Dim compiled As Boolean = File.Exists(promoted.JobPath)

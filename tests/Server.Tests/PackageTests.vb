@@ -46,13 +46,9 @@ Public Class PackageTests
         End Using
 
         ' the second server, with a domain of its own
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port2 As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        Dim port2 As Integer
         Dim root2 As String = S.Root & "second\"
-        Dim second As New SmartListener(New CRKernel.CRServerObjects.CRServer(), "ENTERPRISE")
-        second.ListenOn(port2)
+        Dim second As SmartListener = ServerFixture.StartServer("127.0.0.1", port2)
         Try
             Using c As New TestClient(port2)
                 Dim ad As New CRApplicationDomain With {.m_ApplicationDomainName = "SrvTest2", .m_FilePath = root2, .m_UserWhoCreated = "administrator"}
@@ -69,9 +65,7 @@ Public Class PackageTests
                 Assert.False(String.IsNullOrEmpty(st.RunToTime), "the run did not reach the second server's status file")
             End Using
         Finally
-            For i As Integer = 1 To 3   ' as ServerFixture.Dispose: a connection's own close can race it
-                Try : second.Close() : Exit For : Catch ex As NullReferenceException : End Try
-            Next
+            ServerFixture.CloseServer(second)
         End Try
         Assert.Equal(New String() {"Ann", "Bob"}, File.ReadAllLines(outFile))
     End Sub

@@ -56,17 +56,41 @@ Public Class ServerFixture
     End Function
 
     ''' <summary>
-    ''' The close is tried again where a server's own connection thread closes it at the same moment
-    ''' (SmartListener.Close and SmartConnection.Disconnect of part 002 race there).
+    ''' A further server in this process, on a free port of the given address: the address goes through
+    ''' the settings file (ListenAddress of CRServerInit.xml) as the server reads it, and back after.
     ''' </summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Shared Function StartServer(ByVal address As String, ByRef port As Integer) As SmartListener
+        Dim probe As New TcpListener(IPAddress.Parse(address), 0)
+        probe.Start()
+        port = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Dim init As New CRServerInit.CR.CRServerInitFile
+        Dim setting As String = init.ConfigSettings.ListenAddress
+        init.ConfigSettings.ListenAddress = address
+        init.WriteConfigFile()
+        Dim server As New SmartListener(New CRKernel.CRServerObjects.CRServer(), "ENTERPRISE")
+        server.ListenOn(port)
+        init.ConfigSettings.ListenAddress = setting
+        init.WriteConfigFile()
+        Return server
+    End Function
+
+    ''' <summary>
+    ''' Closes a server; the close is tried again where a server's own connection thread closes it at
+    ''' the same moment (SmartListener.Close and SmartConnection.Disconnect of part 002 race there).
+    ''' </summary>
+    Public Shared Sub CloseServer(ByVal server As SmartListener)
         For i As Integer = 1 To 3
             Try
-                Listener.Close()
+                server.Close()
                 Exit For
             Catch ex As NullReferenceException
             End Try
         Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseServer(Listener)
         Try
             Directory.Delete(RootDir, True)
         Catch
