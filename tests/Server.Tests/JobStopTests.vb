@@ -58,20 +58,25 @@ Public Class JobStopTests
         Return Nothing
     End Function
 
+    ''' <summary>Stops a job as Job Control's Stop does: VISServer.StopJob on a connection of its own.</summary>
+    Friend Shared Function StopThroughServer(ByVal S As ServerFixture, ByVal JobName As String) As Boolean
+        Dim v As New BeldeTia.VISControls.VISServer("127.0.0.1", CStr(S.Port), ServerFixture.User, ServerFixture.Password)
+        v.ServerTimeout = 30
+        Assert.True(v.Connect())
+        Try
+            Return v.StopJob(JobName, ServerFixture.Domain)
+        Finally
+            v.Close()
+        End Try
+    End Function
+
     <Fact>
     Public Sub RunningJob_StoppedThroughTheServer_EndsStoppedBeforeItsLastRow()
         Const JobName As String = "StopLong"
         Using c As New TestClient(S.Port)
             Dim jw As CRJobWorld = StartLongJob(c, JobName)
             Assert.NotNull(OutputStatistics(c, JobName))
-            Dim v As New BeldeTia.VISControls.VISServer("127.0.0.1", CStr(S.Port), ServerFixture.User, ServerFixture.Password)
-            v.ServerTimeout = 30
-            Assert.True(v.Connect())
-            Try
-                Assert.True(v.StopJob(JobName, ServerFixture.Domain))
-            Finally
-                v.Close()
-            End Try
+            Assert.True(StopThroughServer(S, JobName))
             Assert.Equal(CRJobStatus.StatusTypes.Stopped, WaitForStatus(c, jw, JobName, CRJobStatus.StatusTypes.Stopped))
         End Using
         Dim outRows As Integer = File.ReadLines(Path.Combine(S.RootDir, JobName & "Out.csv")).Count

@@ -36,13 +36,9 @@ Public Class SequenceStopTests
             start.UDF1 = ""
             c.Request("ADMIN_STARTPROCESS", start, "PROCESSSTARTPROCESS")
             Assert.Equal(CRJobStatus.StatusTypes.Running, JobStopTests.WaitForStatus(c, jw, "SeqFirst", CRJobStatus.StatusTypes.Running))
-            Dim v As New BeldeTia.VISControls.VISServer("127.0.0.1", CStr(S.Port), ServerFixture.User, ServerFixture.Password)
-            v.ServerTimeout = 30
-            Assert.True(v.Connect())
             Try
-                Assert.True(v.StopJob("SeqStop", ServerFixture.Domain))
+                Assert.True(JobStopTests.StopThroughServer(S, "SeqStop"))
             Finally
-                v.Close()
                 File.WriteAllText(gate, "")
             End Try
             Assert.Equal(CRJobStatus.StatusTypes.Stopped, JobStopTests.WaitForStatus(c, jw, "SeqStop", CRJobStatus.StatusTypes.Stopped))
