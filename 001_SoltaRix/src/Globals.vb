@@ -301,14 +301,15 @@ Public Module Globals
       bit2 = SC.ResizeBitmap640480(bit)
 
       ' ClientTempDirectory is joined with no separator, so it must end in a backslash. A failed
-      ' delete is ignored. Save may then throw, and the outer catch leaves no new image.
+      ' delete is ignored. Save may then throw, and the outer catch leaves no new image. GDI+ takes
+      ' the path as it is (no path mapping under Mono), so the separators are the system's.
       If IO.File.Exists(ClientTempDirectory + "jobscreen.jpg") Then
         Try
           IO.File.Delete(ClientTempDirectory + "jobscreen.jpg")
         Catch ex As Exception
         End Try
       End If
-      bit2.Save(ClientTempDirectory + "jobscreen.jpg", Drawing.Imaging.ImageFormat.Jpeg)
+      bit2.Save(ClientTempDirectory.Replace("\"c, IO.Path.DirectorySeparatorChar) + "jobscreen.jpg", Drawing.Imaging.ImageFormat.Jpeg)
     Catch ex As Exception
       'Just catch and don't show an image
     Finally

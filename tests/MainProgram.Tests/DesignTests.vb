@@ -1,6 +1,6 @@
 Imports SoltaRix
 
-''' <summary>Designs made in MainForm and kept on the server on 127.0.0.1, through the File menu.</summary>
+''' <summary>Designs made in MainForm: kept on the server on 127.0.0.1 through the File menu, edited with the keys, documented through the Build menu.</summary>
 <Collection("Program")>
 Public Class DesignTests
     Private ReadOnly S As ProgramServer
@@ -32,5 +32,42 @@ Public Class DesignTests
             answers.Stop()
         End Using
         Assert.Equal("", Stalled)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteKey_RemovesOnlyTheSelectedIcon()
+        Using main As New MainForm
+            ShowMain(main)
+            LogOnAdmin(main, S.Port)
+            Dim doc As XFormDoc = NewDesign(main)
+            Dim focused = Drop(doc, "Text")
+            Dim selected = Drop(doc, "XFORM")
+            focused.SetupCRObjectSelector(False)
+            selected.SetupCRObjectSelector(True)
+            focused.CRObjectLabel.Focus()
+            ' The key as the message loop hands it to the focused label (no window is active under Xvfb).
+            Dim key As Message = Message.Create(focused.CRObjectLabel.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)
+            If Not focused.CRObjectLabel.PreProcessMessage(key) Then CallPrivate(focused.CRObjectLabel, "WndProc", key)
+            WaitUntil(Function() doc.xDoc.CRObjectArray.Count < 2)
+            Application.DoEvents()
+            Assert.Same(focused, doc.xDoc.CRObjectArray.Cast(Of XDoc.AldaZo.CRObjectIcon).Single)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub JobDocumentation_WritesTheDesignPictureBesideThePage()
+        Dim temp As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Temp")
+        File.Delete(Path.Combine(temp, "jobscreen.jpg"))
+        Using main As New MainForm
+            ShowMain(main)
+            LogOnAdmin(main, S.Port)
+            Dim answers = WhenShownMessageBox() ' no program here opens the page
+            Drop(NewDesign(main), "Text")
+            ClickTool(main, "JobDoc")
+            answers.Stop()
+        End Using
+        For Each f As String In {"JobDoc.html", "jobscreen.jpg", "visheader.gif"}
+            Assert.True(File.Exists(Path.Combine(temp, f)), f)
+        Next
     End Sub
 End Class

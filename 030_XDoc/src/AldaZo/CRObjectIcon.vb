@@ -1049,7 +1049,7 @@ Namespace AldaZo
 
         ''' <summary>
         ''' Every key is passed on through CRObjectKeyDown first; unless a handler set Handled, F4
-        ''' shows the properties, F2 renames and Delete deletes the icon.
+        ''' shows the properties and F2 renames. Delete is the form's: it deletes the selected icons.
         ''' </summary>
         Private Sub IconLabel_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
             RaiseEvent CRObjectKeyDown(sender, e)
@@ -1061,9 +1061,6 @@ Namespace AldaZo
                 Case Keys.F2
                     BeginRename()
                     e.Handled = True
-                Case Keys.Delete
-                    e.Handled = True
-                    DeleteLater()
             End Select
         End Sub
 
