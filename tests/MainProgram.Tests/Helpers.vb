@@ -181,14 +181,25 @@ Friend Module Helpers
         handler.Invoke(main, New Object() {manager, New Infragistics.Win.UltraWinToolbars.ToolClickEventArgs(manager.Tools.Item(key))})
     End Sub
 
+    ''' <summary>The code editor's metadata load that the last main window started has ended.</summary>
+    Private MetadataLoaded As Boolean = True
+
     ''' <summary>
     ''' Shows the main window (designers are its MDI children and load only when it is shown) and
     ''' stops the startup timer of its Load, whose ReConnect would run the licence check: the test
-    ''' logs on with the steps after the check (LogOn).
+    ''' logs on with the steps after the check (LogOn). Each main window loads the code editor's
+    ''' metadata from MetaData on a thread of its own (its metadataTimer, into Globals.corlib); two
+    ''' windows of one test process loading at once open the same files, and one shows a sharing
+    ''' violation. So a window is shown once the load of the one before has ended.
     ''' </summary>
     Friend Sub ShowMain(ByVal main As MainForm)
+        WaitUntil(Function() MetadataLoaded)
+        Dim before As VISEditor.PrideTec.CRCorLibMethods = corlib
         main.Show()
         CType(Field(main, "StartupLogonTimer"), System.Windows.Forms.Timer).Enabled = False
+        MetadataLoaded = False
+        WaitUntil(Function() corlib IsNot before)
+        AddHandler corlib.LoadMessage, Sub(sender, msg) If msg = "Done" Then MetadataLoaded = True
     End Sub
 
     ''' <summary>
