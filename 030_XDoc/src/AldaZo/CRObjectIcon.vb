@@ -638,8 +638,8 @@ Namespace AldaZo
         End Sub
 
         ''' <summary>
-        ''' Deletes from a key or menu handler of the icon's own controls: the document disposes
-        ''' those controls, so the delete waits until the handler has returned.
+        ''' Deletes from the icon's own menu: the document disposes the icon's controls, so the
+        ''' delete waits until the menu's handler has returned.
         ''' </summary>
         Private Sub DeleteLater()
             If m_Container IsNot Nothing AndAlso m_Container.IsHandleCreated Then
@@ -1230,7 +1230,7 @@ Namespace AldaZo
 #End Region
 
         ''' <summary>
-        ''' The picture label: it can take the focus, so the icon gets F4, F2 and Delete.
+        ''' The picture label: it can take the focus, so the icon gets F4 and F2.
         ''' </summary>
         Private Class IconLabel
             Inherits Label
