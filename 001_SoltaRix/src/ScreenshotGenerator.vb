@@ -4,7 +4,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Takes a picture of one of this program's windows (the design canvas for the job documentation).
-''' The window draws itself into the bitmap, so windows lying over it are not in the picture.
+''' The picture is taken from the screen (Mono's DrawToBitmap leaves out the child controls, the
+''' icons), so a window lying over it is in the picture too.
 ''' </summary>
 Public Class ScreenshotGenerator
 
@@ -33,7 +34,9 @@ Public Class ScreenshotGenerator
         End If
 
         Dim bmp As New Bitmap(Math.Max(1, ctl.ClientSize.Width), Math.Max(1, ctl.ClientSize.Height))
-        ctl.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.CopyFromScreen(ctl.PointToScreen(Point.Empty), Point.Empty, bmp.Size)
+        End Using
         Return bmp
     End Function
 

@@ -62,12 +62,20 @@ Public Class DesignTests
             ShowMain(main)
             LogOnAdmin(main, S.Port)
             Dim answers = WhenShownMessageBox() ' no program here opens the page
-            Drop(NewDesign(main), "Text")
+            Dim doc As XFormDoc = NewDesign(main)
+            Drop(doc, "Text")
+            Dim shown As Date = Now.AddSeconds(1) ' drawn on the screen, as a user sees it before the menu
+            While Now < shown
+                Application.DoEvents()
+            End While
             ClickTool(main, "JobDoc")
             answers.Stop()
         End Using
         For Each f As String In {"JobDoc.html", "jobscreen.jpg", "visheader.gif"}
             Assert.True(File.Exists(Path.Combine(temp, f)), f)
         Next
+        Using pic As New Drawing.Bitmap(Path.Combine(temp, "jobscreen.jpg"))
+            Assert.True(Enumerable.Range(0, pic.Width * pic.Height).Any(Function(i) pic.GetPixel(i Mod pic.Width, i \ pic.Width).GetBrightness < 0.5), "the picture shows no icon")
+        End Using
     End Sub
 End Class

@@ -238,10 +238,13 @@ Friend Module Helpers
         Return main.MdiChildren.OfType(Of XFormDoc).Single
     End Function
 
-    ''' <summary>Drops a toolbox item on the canvas as the toolbox's drag does; returns the new icon.</summary>
+    ''' <summary>
+    ''' Drops a toolbox item on the canvas as the toolbox's drag does (at a point of the canvas, in
+    ''' screen coordinates); returns the new icon.
+    ''' </summary>
     Friend Function Drop(ByVal doc As XFormDoc, ByVal kind As String) As XDoc.AldaZo.CRObjectIcon
-        Dim x As Integer = 40 + 150 * doc.xDoc.CRObjectArray.Count
-        CallPrivate(doc, "WorkArea_DragDrop", doc.WorkArea, New DragEventArgs(New DataObject(DataFormats.Text, kind), 0, x, 40, DragDropEffects.Copy, DragDropEffects.Copy))
+        Dim p As Point = doc.WorkArea.PointToScreen(New Point(40 + 150 * doc.xDoc.CRObjectArray.Count, 40))
+        CallPrivate(doc, "WorkArea_DragDrop", doc.WorkArea, New DragEventArgs(New DataObject(DataFormats.Text, kind), 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.Copy))
         Return doc.xDoc.CRObjectArray.Cast(Of XDoc.AldaZo.CRObjectIcon).Last
     End Function
 
