@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Takes a picture of one of this program's windows (the design canvas for the job documentation).
-''' The picture is taken from the screen (Mono's DrawToBitmap leaves out the child controls, the
-''' icons), so a window lying over it is in the picture too.
+''' The picture is taken from the screen by XDoc's ScreenCapture (Mono's DrawToBitmap leaves out the
+''' child controls, the icons), so a window lying over it is in the picture too.
 ''' </summary>
 Public Class ScreenshotGenerator
 
@@ -33,11 +33,7 @@ Public Class ScreenshotGenerator
             Throw New ArgumentException("The window to capture is not a window of this program.")
         End If
 
-        Dim bmp As New Bitmap(Math.Max(1, ctl.ClientSize.Width), Math.Max(1, ctl.ClientSize.Height))
-        Using g As Graphics = Graphics.FromImage(bmp)
-            g.CopyFromScreen(ctl.PointToScreen(Point.Empty), Point.Empty, bmp.Size)
-        End Using
-        Return bmp
+        Return CType(New XDoc.ScreenShot.ScreenCapture().CaptureWindowRect(m_Window, New Rectangle(Point.Empty, ctl.ClientSize)), Bitmap)
     End Function
 
     ''' <summary>
