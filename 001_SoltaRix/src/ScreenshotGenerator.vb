@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Takes a picture of one of this program's windows (the design canvas for the job documentation).
 ''' The picture is taken from the screen by XDoc's ScreenCapture (Mono's DrawToBitmap leaves out the
-''' child controls, the icons), so a window lying over it is in the picture too.
+''' child controls, the icons), so another window lying over it is in the picture too.
 ''' </summary>
 Public Class ScreenshotGenerator
 
@@ -33,6 +33,9 @@ Public Class ScreenshotGenerator
             Throw New ArgumentException("The window to capture is not a window of this program.")
         End If
 
+        ' A menu just closed over the window stays on the screen until the window has repainted.
+        ctl.FindForm().Refresh()
+        Application.DoEvents()
         Return CType(New XDoc.ScreenShot.ScreenCapture().CaptureWindowRect(m_Window, New Rectangle(Point.Empty, ctl.ClientSize)), Bitmap)
     End Function
 

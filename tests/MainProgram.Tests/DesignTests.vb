@@ -45,13 +45,40 @@ Public Class DesignTests
             focused.SetupCRObjectSelector(False)
             selected.SetupCRObjectSelector(True)
             focused.CRObjectLabel.Focus()
-            ' The key as the message loop hands it to the focused label (no window is active under Xvfb).
-            Dim key As Message = Message.Create(focused.CRObjectLabel.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)
-            If Not focused.CRObjectLabel.PreProcessMessage(key) Then CallPrivate(focused.CRObjectLabel, "WndProc", key)
+            SendKey(focused.CRObjectLabel, &H100, Keys.Delete)
             WaitUntil(Function() doc.xDoc.CRObjectArray.Count < 2)
             Application.DoEvents()
             Assert.Same(focused, doc.xDoc.CRObjectArray.Cast(Of XDoc.AldaZo.CRObjectIcon).Single)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenameBox_EnterTakesTheName_F2OnAnUnselectedIconOpensNone()
+        Using main As New MainForm
+            ShowMain(main)
+            LogOnAdmin(main, S.Port)
+            Dim doc As XFormDoc = NewDesign(main)
+            Dim selected = Drop(doc, "Text")
+            Dim focused = Drop(doc, "XFORM")
+            selected.SetupCRObjectSelector(True)
+            focused.SetupCRObjectSelector(False)
+            Dim box = doc.WorkArea.Controls.OfType(Of TextBox).Where(Function(t) t.Visible)
+            SendKey(focused.CRObjectLabel, &H100, Keys.F2)
+            Assert.Empty(box)
+            SendKey(selected.CRObjectLabel, &H100, Keys.F2)
+            Dim edit As TextBox = box.Single
+            edit.Text = "Renamed"
+            SendKey(edit, &H100, Keys.Return) ' WM_KEYDOWN, then the WM_CHAR made of it
+            SendKey(edit, &H102, Keys.Return)
+            Assert.False(edit.Visible)
+            Assert.Equal("Renamed", selected.Alias)
+        End Using
+    End Sub
+
+    ''' <summary>A key message as the message loop hands it to the focused control (no window is active under Xvfb).</summary>
+    Private Shared Sub SendKey(ByVal target As Control, ByVal msg As Integer, ByVal key As Keys)
+        Dim m As Message = Message.Create(target.Handle, msg, New IntPtr(key), IntPtr.Zero)
+        If Not target.PreProcessMessage(m) Then CallPrivate(target, "WndProc", m)
     End Sub
 
     <Fact>

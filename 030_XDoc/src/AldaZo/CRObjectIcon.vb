@@ -264,6 +264,7 @@ Namespace AldaZo
             AddHandler m_TextLabel.MouseUp, AddressOf Part_MouseUp
             AddHandler m_TextLabel.DoubleClick, AddressOf TextLabel_DoubleClick
             AddHandler m_EditText.KeyDown, AddressOf EditText_KeyDown
+            AddHandler m_EditText.KeyPress, AddressOf EditText_KeyPress
             AddHandler m_EditText.LostFocus, AddressOf EditText_LostFocus
         End Sub
 
@@ -1049,7 +1050,8 @@ Namespace AldaZo
 
         ''' <summary>
         ''' Every key is passed on through CRObjectKeyDown first; unless a handler set Handled, F4
-        ''' shows the properties and F2 renames. Delete is the form's: it deletes the selected icons.
+        ''' shows the properties and F2 renames a selected icon. Delete is the form's: it deletes the
+        ''' selected icons.
         ''' </summary>
         Private Sub IconLabel_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
             RaiseEvent CRObjectKeyDown(sender, e)
@@ -1059,7 +1061,7 @@ Namespace AldaZo
                     RaiseEvent CRObjectF4()
                     e.Handled = True
                 Case Keys.F2
-                    BeginRename()
+                    If m_IsSelected Then BeginRename()
                     e.Handled = True
             End Select
         End Sub
@@ -1115,13 +1117,21 @@ Namespace AldaZo
         End Function
 
         Private Sub EditText_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-            If e.KeyCode = Keys.Enter Then
-                e.SuppressKeyPress = True
-                EndRename(True)
-                m_IconLabel.Focus()
-            ElseIf e.KeyCode = Keys.Escape Then
+            If e.KeyCode = Keys.Escape Then
                 e.SuppressKeyPress = True
                 EndRename(False)
+                m_IconLabel.Focus()
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Enter is taken as its character: the designer form (KeyPreview) marks the Return key
+        ''' handled, so the box's KeyDown never sees it.
+        ''' </summary>
+        Private Sub EditText_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+            If e.KeyChar = ControlChars.Cr Then
+                e.Handled = True
+                EndRename(True)
                 m_IconLabel.Focus()
             End If
         End Sub
