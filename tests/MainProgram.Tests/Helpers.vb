@@ -146,7 +146,7 @@ Friend Module Helpers
                                  End Sub)
         Dim fLoginForm As New XDoc.Logon(ServerIPAddress, CurrentUsername, ServerPort, ServerWaitTime)
         fLoginForm.ShowDialog()
-        Assert.True(fLoginForm.ReturnValue)
+        Assert.True(fLoginForm.ReturnValue, "no logon; open windows: " & String.Join(", ", OpenFormsNow().Select(Function(f) f.GetType.Name & " " & f.Text)))
         ServerIPAddress = fLoginForm.ServerAddress
         ServerPort = fLoginForm.Port
         CurrentUsername = fLoginForm.Username

@@ -726,9 +726,9 @@ Partial Public Class JobPromo
 
         If gf.ValidateConnection(r_ServerConnection, False) Then
             Try
-                r_ServerConnection.Disconnect()
                 RemoveHandler r_ServerConnection.DataReceived, AddressOf rsServerConnection_DataReceived
                 RemoveHandler r_ServerConnection.ConnectionClosed, AddressOf rsServerConnection_ConnectionClosed
+                r_ServerConnection.Disconnect()
             Catch ex As Exception
             Finally
                 r_ServerConnection = Nothing
@@ -737,9 +737,9 @@ Partial Public Class JobPromo
 
         If gf.ValidateConnection(l_ServerConnection, False) Then
             Try
-                l_ServerConnection.Disconnect()
                 RemoveHandler l_ServerConnection.DataReceived, AddressOf lsServerConnection_DataReceived
                 RemoveHandler l_ServerConnection.ConnectionClosed, AddressOf lsServerConnection_ConnectionClosed
+                l_ServerConnection.Disconnect()
             Catch ex As Exception
             Finally
                 l_ServerConnection = Nothing
