@@ -91,7 +91,9 @@ Public Class Admin
             End If
             dlgMetaData = New XDoc.AldaZo.FSMetaData(Globals.MyConnection, Globals.ServerWaitTime, Globals.MyCurrentRoles, False)
             dlgMetaData.ShowDialog()
+            dlgMetaData.Dispose()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Metadata")
         End Try
     End Sub
 
@@ -116,6 +118,7 @@ Public Class Admin
                     End If
                 Next ad
             Else
+                rtn = 0
                 If Not (Security Is Nothing) Then
                     If Security.IsUserAnAdministrator() = DralaVio.LanraTor.CRSecurityCheck.SecurityAnswers.HasAccess Then
                         rtn = 1
@@ -123,7 +126,6 @@ Public Class Admin
                         rtn = 0
                     End If
                 End If
-                rtn = 0
             End If
             Security = Nothing
         End If
@@ -147,6 +149,7 @@ Public Class Admin
         End If
         frm = New CreateAppDom()
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub lblUserAdmin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblUserAdmin.Click
@@ -164,6 +167,7 @@ Public Class Admin
         End If
         frm = New UserRoles()
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub lblCodeStore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblCodeStore.Click
@@ -214,7 +218,9 @@ Public Class Admin
 
             dlg = New XDoc.AldaZo.CodeStoreAdmin(Globals.MyConnection, timeout, Globals.MyCurrentRoles)
             dlg.ShowDialog()
+            dlg.Dispose()
         Catch e As Exception
+            MsgBox(e.Message, MsgBoxStyle.Exclamation, "Code Store")
         End Try
     End Sub
 End Class
