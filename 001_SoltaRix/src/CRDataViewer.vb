@@ -230,7 +230,7 @@ Public Class CRDataViewer
                 Throw New Exception("Server Object returned .ConnectionValid = False" & vbCrLf & "The server may not be running, or an invalid server address was given.")
             End If
 
-            If bFailed = True Then
+            If bFailed = False Then
                 m_IsConnected = True
             Else
                 m_IsConnected = False
@@ -704,6 +704,7 @@ Public Class CRDataViewer
                             Dim lv As New SoltaRix.LogViewer(m_DesignName, m_JobLogFile, m_Conn, Globals.ServerWaitTime)
                             lv.LogEvents = le
                             lv.ShowDialog()
+                            lv.Dispose()
                             lv = Nothing
                         End If
                     End If
