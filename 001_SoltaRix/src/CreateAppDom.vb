@@ -13,6 +13,7 @@ Public Class CreateAppDom
     Private m_Modes As Modes
 
     Private HelpPath As String
+    Private FakeForm As System.Windows.Forms.Form
 
     ''' <summary>
     ''' The pending operation decides what Apply sends and what happens when the refreshed list
@@ -368,15 +369,19 @@ Public Class CreateAppDom
         m_SendAndWait.UnHookEvents()
         RemoveHandler m_SendAndWait.ServerClosed, AddressOf ServerConnectionClosed
         m_SendAndWait = Nothing
+        If FakeForm IsNot Nothing Then FakeForm.Dispose()
+        FakeForm = Nothing
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             ' Help.ShowHelp needs a parent control; a separate form is created to serve as that
             ' parent.
-            Dim FakeForm As New System.Windows.Forms.Form
-            FakeForm.CreateControl()
-            FakeForm.FormBorderStyle = FormBorderStyle.Sizable
+            If FakeForm Is Nothing Then
+                FakeForm = New System.Windows.Forms.Form
+                FakeForm.CreateControl()
+                FakeForm.FormBorderStyle = FormBorderStyle.Sizable
+            End If
             ' Any failure opening the help file is ignored.
             Help.ShowHelp(FakeForm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Application_Domains.htm")
         Catch ex As Exception
