@@ -379,13 +379,13 @@ Public Module Globals
             ' Only line feeds become <br>. A carriage return from CRLF stays in, and HTML treats
             ' it as whitespace. Tabs become four non-breaking spaces so that indentation survives.
             ToReturn = ToReturn & "    <td><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" & _
-                CType(CommentObj, CommentCRObjectIcon).Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+                HtmlText(CType(CommentObj, CommentCRObjectIcon).Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
             ToReturn = ToReturn & "  </tr>" & sEOL
           End If
           If CType(CommentObj, CommentCRObjectIcon).Documentation.Trim <> "" Then
             ToReturn = ToReturn & "  <tr> " & sEOL
             ToReturn = ToReturn & "    <td><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" & _
-                CType(CommentObj, CommentCRObjectIcon).Documentation.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+                HtmlText(CType(CommentObj, CommentCRObjectIcon).Documentation).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
             ToReturn = ToReturn & "  </tr>" & sEOL
           End If
 
@@ -489,7 +489,7 @@ Public Module Globals
           For Each fs In FromCRObj.ColumnLayout
             ToReturn = ToReturn & "  <tr> " & sEOL
             ToReturn = ToReturn & "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" & _
-                fs.Code.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+                HtmlText(fs.Code).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
             ToReturn = ToReturn & "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" & _
                 "--> " & FromCRObj.Alias & "." & fs.AliasColumnName & "</font></td>" & sEOL
             ToReturn = ToReturn & "  </tr>" & sEOL
@@ -535,7 +535,7 @@ Public Module Globals
             ToReturn = ToReturn & "  </tr>" & sEOL
             ToReturn = ToReturn & "  <tr> " & sEOL
             ToReturn = ToReturn & "    <td><font color=""#000000"" size=""1"" face=""Courier New, Courier, mono"">" & _
-                JoinObj.InternalPreJoinCode.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+                HtmlText(JoinObj.InternalPreJoinCode).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
             ToReturn = ToReturn & "  </tr>" & sEOL
             ToReturn = ToReturn & "</table>"
           End If
@@ -551,7 +551,7 @@ Public Module Globals
             ToReturn = ToReturn & "  </tr>" & sEOL
             ToReturn = ToReturn & "  <tr> " & sEOL
             ToReturn = ToReturn & "    <td><font color=""#000000"" size=""1"" face=""Courier New, Courier, mono"">" & _
-                JoinObj.InternalPostJoinCode.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+                HtmlText(JoinObj.InternalPostJoinCode).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
             ToReturn = ToReturn & "  </tr>" & sEOL
             ToReturn = ToReturn & "</table>"
           End If
@@ -633,7 +633,7 @@ Public Module Globals
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn & "    <td><font color=""#000000"" size=""1"" face=""Courier New, Courier, mono"">" & _
-              pDoc.GlobalVarCode.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+              HtmlText(pDoc.GlobalVarCode).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "</table>"
         End If
@@ -648,7 +648,7 @@ Public Module Globals
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn & "    <td><font color=""#000000"" size=""1"" face=""Courier New, Courier, mono"">" & _
-              pDoc.GlobalNewCode.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+              HtmlText(pDoc.GlobalNewCode).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "</table>"
         End If
@@ -666,7 +666,7 @@ Public Module Globals
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn & "    <td><font color=""#000000"" size=""1"" face=""Courier New, Courier, mono"">" & _
-              pDoc.InternalPreJobCode.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+              HtmlText(pDoc.InternalPreJobCode).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "</table>"
         End If
@@ -682,7 +682,7 @@ Public Module Globals
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn & "    <td><font color=""#000000"" size=""1"" face=""Courier New, Courier, mono"">" & _
-              pDoc.InternalPostJobCode.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
+              HtmlText(pDoc.InternalPostJobCode).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") & "</font></td>" & sEOL
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "</table>"
         End If
@@ -766,7 +766,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
 
         ToReturn = ToReturn & BlankHTMLTableRow()
@@ -885,10 +885,10 @@ Public Module Globals
                 ToReturn = ToReturn & "  <tr> "
                 ToReturn = ToReturn & "    <td><font color=""#000000"" size=""3"" face=""Arial, Helvetica, sans-serif"">" & _
                     "Create Table Statement: " & "</font></td>" & sEOL
-                ' The create statement is inserted as it is, without the line-break and tab
-                ' conversion used for the other code blocks.
+                ' The create statement is inserted without the line-break and tab conversion
+                ' used for the other code blocks.
                 ToReturn = ToReturn + "    <td><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-                    objDBSwitch.CreateTable + "</font></td>" + sEOL
+                    HtmlText(objDBSwitch.CreateTable) + "</font></td>" + sEOL
                 ToReturn = ToReturn & "  </tr>" & sEOL
                 ToReturn = ToReturn & BlankHTMLTableRow()
               End If
@@ -904,7 +904,7 @@ Public Module Globals
           sSQLSelect = objDBSwitch.SQLSelect
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn & "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" & _
-              sSQLSelect & "</font></td>" & sEOL
+              HtmlText(sSQLSelect) & "</font></td>" & sEOL
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & BlankHTMLTableRow()
         End If
@@ -920,7 +920,7 @@ Public Module Globals
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-              objDBSwitch.PreDML.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+              HtmlText(objDBSwitch.PreDML).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & BlankHTMLTableRow()
         End If
@@ -931,7 +931,7 @@ Public Module Globals
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & "  <tr> " & sEOL
           ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-              objDBSwitch.PostDML.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+              HtmlText(objDBSwitch.PostDML).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
           ToReturn = ToReturn & "  </tr>" & sEOL
           ToReturn = ToReturn & BlankHTMLTableRow()
         End If
@@ -1072,7 +1072,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1153,7 +1153,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1165,7 +1165,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Description.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Description).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1177,7 +1177,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.DescriptiveName.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.DescriptiveName).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1273,7 +1273,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1318,7 +1318,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1408,7 +1408,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1427,7 +1427,7 @@ Public Module Globals
       ToReturn = ToReturn & "  </tr>" & sEOL
       ToReturn = ToReturn & "  <tr> " & sEOL
       ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""1"" face=""Courier New, Courier, mono"">" + _
-          objDBSwitch.NonVisibleCode.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+          HtmlText(objDBSwitch.NonVisibleCode).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
       ToReturn = ToReturn & "  </tr>" & sEOL
 
       ToReturn = ToReturn & BlankHTMLTableRow()
@@ -1444,7 +1444,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1502,7 +1502,7 @@ Public Module Globals
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & "  <tr> " & sEOL
         ToReturn = ToReturn + "    <td colspan=""2""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Comments.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Comments).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
         ToReturn = ToReturn & BlankHTMLTableRow()
       End If
@@ -1531,7 +1531,7 @@ Public Module Globals
         ToReturn = ToReturn & "  <tr> "
         ToReturn = ToReturn & "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">Files:</font></td>" & sEOL
         ToReturn = ToReturn + "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.Files.Replace(Chr(10), "<br>") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.Files).Replace(Chr(10), "<br>") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
       End If
 
@@ -1577,7 +1577,7 @@ Public Module Globals
         ToReturn = ToReturn & "  <tr> "
         ToReturn = ToReturn & "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">PreFTPOpSysCommands:</font></td>" & sEOL
         ToReturn = ToReturn + "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.PreFTPOpSysCommands.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.PreFTPOpSysCommands).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
       End If
 
@@ -1585,7 +1585,7 @@ Public Module Globals
         ToReturn = ToReturn & "  <tr> "
         ToReturn = ToReturn & "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">PostFTPOpSysCommands:</font></td>" & sEOL
         ToReturn = ToReturn + "    <td width ""50%""><font color=""#000000"" size=""2"" face=""Arial, Helvetica, sans-serif"">" + _
-            objDBSwitch.PostFTPOpSysCommands.Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
+            HtmlText(objDBSwitch.PostFTPOpSysCommands).Replace(Chr(10), "<br>").Replace(Chr(9), "&nbsp;&nbsp;&nbsp;&nbsp") + "</font></td>" + sEOL
         ToReturn = ToReturn & "  </tr>" & sEOL
       End If
 
@@ -1695,6 +1695,11 @@ Public Module Globals
     Return ToReturn
   End Function
 
+  Private Function HtmlText(ByVal s As String) As String
+    If s Is Nothing Then Return s
+    Return s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
+  End Function
+
 #End Region
 
 #Region " Extraction Routines "
@@ -1770,9 +1775,9 @@ Public Module Globals
     Return s
   End Function
   ''' <summary>
-  ''' The cut is made at the first period in the whole input, not only in the file name. Example:
-  ''' for "C:\jobs\load.job", InStr gives 13 (1-based) and the last backslash is at index 7, so
-  ''' Substring(8, 13 - 1 - 8) returns "load". With no period, or with the first period before the
+  ''' The cut is made at the last period in the whole input. Example:
+  ''' for "C:\jobs\load.job", InStrRev gives 13 (1-based) and the last backslash is at index 7, so
+  ''' Substring(8, 13 - 1 - 8) returns "load". With no period, or with the last period before the
   ''' last backslash, the length is negative, Substring throws, and "" is returned.
   ''' </summary>
   Public Function ExtractFileNameNoExt(ByVal FullPathAndName As String) As String
@@ -1793,9 +1798,9 @@ Public Module Globals
     End If
 
     Try
-      ' InStr is 1-based and returns 0 when there is no period. The value is held in a String and
+      ' InStrRev is 1-based and returns 0 when there is no period. The value is held in a String and
       ' converted back to a number in the Substring arithmetic.
-      iPeriodPosition = InStr(FullPathAndName, ".")
+      iPeriodPosition = InStrRev(FullPathAndName, ".")
       s = FullPathAndName
       iPathChar = -1
       For i = s.Length - 1 To 0 Step -1
