@@ -634,7 +634,7 @@ Public Class GroupedLogViewer
 
                 Case Keys.End
                     Me.LogList.PerformAction(UltraGridAction.DeactivateCell, False, False)
-                    Me.LogList.PerformAction(UltraGridAction.FirstCellInBand, False, False)
+                    Me.LogList.PerformAction(UltraGridAction.LastRowInBand, False, False)
                     e.Handled = True
                     
 
