@@ -861,11 +861,13 @@ Public Class JobControlForm
                 GLV = New LogViewer(m_LastJobName, m_LastLogRequest, CRServerConnection, TimeOutValue)
                 GLV.LogEvents = LE
                 GLV.ShowDialog()
+                GLV.Dispose()
                 GLV = Nothing
             Else
                 GroupedViewer = New GroupedLogViewer(m_LastJobName, m_LastLogRequest, CRServerConnection, TimeOutValue)
                 GroupedViewer.LogEvents = LE
                 GroupedViewer.ShowDialog()
+                GroupedViewer.Dispose()
                 GroupedViewer = Nothing
             End If
         End If
@@ -1063,6 +1065,10 @@ Public Class JobControlForm
         ControlPaint.DrawBorder3D(g, rect, Border3DStyle.RaisedOuter)
 
         lblRefreshEvery.BackColor = Color.FromKnownColor(KnownColor.Transparent)
+
+        aBrush.Dispose()
+        myBrush.Dispose()
+        tFont.Dispose()
 
     End Sub
 
