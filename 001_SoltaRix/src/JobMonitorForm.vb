@@ -5,7 +5,7 @@ Imports LanraTor.LanraTor
 Partial Public Class JobMonitorForm
     Inherits System.Windows.Forms.Form
     Const WM_SETREDRAW As Integer = &HB 'Constant for Redraw
-    Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Long) As Long
+    Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
     ''' <summary>
     ''' A class rather than a Structure, so raising Count on the instance fetched from the Hashtable
     ''' changes the stored entry. A copied value would lose the count.
@@ -519,6 +519,7 @@ Partial Public Class JobMonitorForm
                 CRServerConnection = Nothing
             End Try
         Else
+            CRServerConnection = Nothing
             MsgBox("Server has disconnected", MsgBoxStyle.Exclamation, "Information")
             Me.Close()
 
@@ -587,7 +588,7 @@ Partial Public Class JobMonitorForm
             ' nothing is counted and the matching unfreeze returns early, because Count is 0.
             If value And vControl.IsHandleCreated And vControl.Visible Then
                 If mPaintFrozen.Count = 0 Then
-                    SendMessageAPI(vControl.Handle.ToInt32, WM_SETREDRAW, 0, 0)
+                    SendMessageAPI(vControl.Handle, WM_SETREDRAW, IntPtr.Zero, IntPtr.Zero)
                 End If
                 mPaintFrozen.Count += 1
             End If
@@ -605,7 +606,7 @@ Partial Public Class JobMonitorForm
                 If mPaintFrozen.Count = 0 Then
                     'Count down to zero, so the control hasn't been frozen more than we've unfrozen
                     'set the control so it can be redrawn
-                    SendMessageAPI(vControl.Handle.ToInt32, WM_SETREDRAW, 1, 0)
+                    SendMessageAPI(vControl.Handle, WM_SETREDRAW, New IntPtr(1), IntPtr.Zero)
                     vControl.Invalidate(True)
                     'Remove it from the PaintFrozen collection
                     mPaintFrozenHT.Remove(vControl.GetHashCode)
