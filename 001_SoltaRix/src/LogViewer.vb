@@ -170,8 +170,8 @@ Public Class LogViewer
                     ' ". The selection handler turns every " >> " back into CR LF, so a literal "
                     ' >> " in a message also comes back as a line break.
                     If InStr(RowData.LogEventMessage, Chr(10)) > 0 Then ' LineFeed
-                        Msg = RowData.LogEventMessage.Replace(Chr(10), " >> ")
                         Msg = RowData.LogEventMessage.Replace(Chr(13) & Chr(10), " >> ")
+                        Msg = Msg.Replace(Chr(10), " >> ")
                     Else
                         Msg = RowData.LogEventMessage
                     End If
