@@ -100,9 +100,9 @@ Partial Public Class MainForm
 
             HelpProvider1.HelpNamespace = fAppDir & "VISHelp.chm"
 
-            CleanUpTheTempDirectory()
-
             ClientTempDirectory = sTempScriptsDir
+
+            CleanUpTheTempDirectory()
 
 
             LastUsed_LocalEDIFilePath = ""
@@ -114,7 +114,7 @@ Partial Public Class MainForm
             StartupLogonTimer.Enabled = True
 
         Catch ex As Exception
-            ProcessException(ex, "In Main Load")
+            MsgBox(ProcessException(ex, "In Main Load"))
         End Try
 
 
@@ -660,6 +660,7 @@ Partial Public Class MainForm
                     ' DoEvents lets the close finish before the remaining MDI children are
                     ' scanned.
                     System.Windows.Forms.Application.DoEvents()
+                    fDesigner = Nothing
 
                     If Not MdiChildren Is Nothing Then
                         For Each fnewActive In MdiChildren
