@@ -155,6 +155,9 @@ Partial Public Class MainForm
                     fDesigner.XDoc.VerifyJobDesignIntegrity()
                 Catch ex As Exception
                     MsgBox(ParseException(ex), MsgBoxStyle.Exclamation, "Error")
+                    KillDesigner()
+                    ValidateDesigner()
+                    Exit Sub
                 Finally
                     If (Not IsNothing(stream)) Then stream.Close()
                 End Try
@@ -304,6 +307,8 @@ Partial Public Class MainForm
             End If
         Catch ex As Exception
             ' Rethrown so OpenDocumentFromMemoryStream can choose the fallback read.
+            If Not reader Is Nothing Then reader.Close()
+            If Not stream Is Nothing Then stream.Close()
             Throw ex
         End Try
     End Sub
