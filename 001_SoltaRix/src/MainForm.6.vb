@@ -273,6 +273,7 @@ Partial Public Class MainForm
         Dim sJobType As String = "Job"
 
         Dim oSaveSendAndWaitForm As CRSendAndWaitForm
+        Dim bSaved As Boolean = False
 
         If MyConnection Is Nothing Then
             MsgBox(NO_CONNECTION_MESSAGE, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "ValtaTec Integration Studio")
@@ -378,6 +379,8 @@ Partial Public Class MainForm
 
                                 If sMessage.Message <> "OK" Then
                                     MsgBox(sMessage.Message, MsgBoxStyle.OkOnly, "Warning")
+                                Else
+                                    bSaved = True
                                 End If
                             End If
                         End If
@@ -392,8 +395,10 @@ Partial Public Class MainForm
                     ' clear any reference
                     oSaveSendAndWaitForm = Nothing
 
-                    ' The dirty flag is cleared even after a timeout or a warning reply.
-                    fDesigner.xDoc.DocumentChanged = False
+                    ' The dirty flag is cleared only when the server replied OK.
+                    If bSaved Then
+                        fDesigner.xDoc.DocumentChanged = False
+                    End If
 
 
                 End If
@@ -745,7 +750,9 @@ Partial Public Class MainForm
             m_SendAndWait = Nothing
 
             'reset the dirty state
-            fDesigner.xDoc.DocumentChanged = False
+            If Not IsNothing(oRDO.MemStream) Then
+                fDesigner.xDoc.DocumentChanged = False
+            End If
 
 
             'ensure that the designer can handle multiple AppDomains
@@ -758,8 +765,8 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Asks about saving only when the design has changed; No discards the changes. SaveDesign
-    ''' returns once the command is sent, so KillDesigner runs before the server reply is handled.
+    ''' Asks about saving only when the design has changed; No discards the changes. Yes waits for
+    ''' the server reply, and the design stays open if it is still unsaved.
     ''' </summary>
     Private Sub mnuFileClose()
         Try
@@ -767,7 +774,8 @@ Partial Public Class MainForm
 
                 If CType(ActiveMdiChild, XFormDoc).xDoc.DocumentChanged Then
                     If MsgBox("Save Changes to " + CType(ActiveMdiChild, XFormDoc).xDoc.DesignName + "?", MsgBoxStyle.YesNo, "Save Changes?") = MsgBoxResult.Yes Then
-                        SaveDesign(SaveType.Save)
+                        SaveDesignAndWait(SaveType.Save)
+                        If CType(ActiveMdiChild, XFormDoc).xDoc.DocumentChanged Then Exit Sub
                     End If
                 End If
                 KillDesigner()
