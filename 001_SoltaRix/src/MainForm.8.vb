@@ -55,7 +55,7 @@ Partial Public Class MainForm
         Catch ex As System.Exception
             If Not m_Progress Is Nothing Then
                 m_Progress.Close()
-                ActiveMdiChild.Controls.Remove(m_Progress)
+                If Not ActiveMdiChild Is Nothing Then ActiveMdiChild.Controls.Remove(m_Progress)
                 m_Progress = Nothing
                 Application.DoEvents()
             End If
@@ -290,7 +290,7 @@ Partial Public Class MainForm
                         Dim tmpForm As New Form
                         tmpForm.CreateControl()
                         tmpForm.FormBorderStyle = FormBorderStyle.Sizable
-                        Help.ShowHelp(tmpForm, myAppPath & "VISHelp.chm", HelpNavigator.TableOfContents)
+                        Help.ShowHelp(tmpForm, myAppPath & "VISHelp.chm", HelpNavigator.Index)
                     Catch ex As Exception
                     End Try
                 Case "HelpQuickStartGuide"
@@ -332,7 +332,7 @@ Partial Public Class MainForm
         Dim jm As XDoc.AldaZo.JobMaintenance
         Try
             ' Only administrators reach the dialog. Any exception, including one from the role
-            ' lookup, ends silently because the catch block is empty.
+            ' lookup, is reported to the user.
             If MyUserRoles.Users.Item(CurrentUsername).IsAdmin = False Then
                 MsgBox("You must be an Administrator to access Job Maintenance", MsgBoxStyle.Exclamation, "Security")
                 Exit Sub
@@ -340,8 +340,9 @@ Partial Public Class MainForm
             jm = New XDoc.AldaZo.JobMaintenance(MyConnection, MyCurrentRoles)
             jm.ShowDialog()
         Catch ex As Exception
-
+            MsgBox(ProcessException(ex, "ShowJobMaintenance"), MsgBoxStyle.Exclamation, "Unexpected Error")
         Finally
+            If Not jm Is Nothing Then jm.Dispose()
             jm = Nothing
         End Try
     End Sub
@@ -488,6 +489,8 @@ Partial Public Class MainForm
             LastUsed_LocalEDITextFilePath = frmEDIParser.LocalTextFilePath
         Catch ex As Exception
             ProcessException(ex, "ViewEDISchemaBuilder")
+        Finally
+            If Not frmEDIParser Is Nothing Then frmEDIParser.Dispose()
         End Try
     End Sub
 
