@@ -38,13 +38,14 @@ Partial Public Class MainForm
                     IO.File.Copy(htmlfullfilename & "visheader.gif", ClientTempDirectory & "visheader.gif")
                 End If
             End If
-            ' If this delete fails, the error is ignored and the old file stays. The existence
-            ' check below then skips the rewrite, and the old report is opened.
+            ' If this delete fails, the error is reported and the old report is not opened.
             If IO.File.Exists(ClientTempDirectory & htmlfilename) Then
                 'Delete old backup file from last system backup
                 Try
                     IO.File.Delete(ClientTempDirectory & htmlfilename)
-                Catch
+                Catch ex As Exception
+                    MsgBox(ProcessException(ex, "ShowServerBackupReport"), MsgBoxStyle.Exclamation, "Unexpected Error")
+                    Exit Function
                 End Try
             End If
             If Not IO.File.Exists(ClientTempDirectory & htmlfilename) Then
@@ -193,7 +194,7 @@ Partial Public Class MainForm
     Public Sub HelperWindowClick(ByVal sender As Object, ByVal retSel As Int32)
         Try
             ' The selection codes 1 to 7 come from HelperWindow. Code 7 expects the sender to be
-            ' that HelperWindow. Any exception here is discarded without a message.
+            ' that HelperWindow. Any exception here is reported.
             Select Case retSel
                 Case 1  'Make new design
                     NewDesign(XDoc.AldaZo.XDocument.JobTypes.ETLJob)
@@ -212,8 +213,8 @@ Partial Public Class MainForm
                 Case Else
 
             End Select
-        Catch
-
+        Catch ex As Exception
+            MsgBox(ProcessException(ex, "HelperWindowClick"), MsgBoxStyle.Exclamation, "Unexpected Error")
         End Try
     End Sub
 
@@ -292,7 +293,9 @@ Partial Public Class MainForm
             End If
             fChildForm = New FSMetaData(MyConnection, ServerWaitTime, MyCurrentRoles, False)
             fChildForm.ShowDialog()
-        Catch
+            fChildForm.Dispose()
+        Catch ex As Exception
+            MsgBox(ProcessException(ex, "ShowMetaDataManager"), MsgBoxStyle.Exclamation, "Unexpected Error")
         Finally
             fStrada = Nothing
             fChildForm = Nothing
@@ -354,6 +357,7 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
+            MsgBox(ProcessException(ex, "metadataTimer"), MsgBoxStyle.Exclamation, "Unexpected Error")
         Finally
             metadataTimer.Enabled = False
         End Try
@@ -586,21 +590,22 @@ Partial Public Class MainForm
                                         msg = CType(CType(form.ReturnObject, CRProcessCommand).ObjectToProcess, CRSimpleMessage)
                                         If Not msg Is Nothing Then
                                             ' "OK" shows success. "ERROR" shows UDF1, or a generic
-                                            ' message when UDF1 is Nothing. A blank UDF1 shows
-                                            ' nothing. Any other text is itself reported as the
-                                            ' error.
+                                            ' message when UDF1 is Nothing or blank. Any other
+                                            ' text is itself reported as the error.
                                             If msg.Message = "OK" Then
                                                 MsgBox("Job has been sucessfully unpacked", MsgBoxStyle.Information, "Information")
                                             ElseIf msg.Message = "ERROR" Then
                                                 If Not msg.UDF1 Is Nothing Then
                                                     If msg.UDF1.Trim() <> "" Then
-                                                        ProcessException(New System.Exception(msg.UDF1), "Unpacking Job")
+                                                        MsgBox(ProcessException(New System.Exception(msg.UDF1), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
+                                                    Else
+                                                        MsgBox(ProcessException(New System.Exception("Undefined Error occured during unpacking"), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
                                                     End If
                                                 Else
-                                                    ProcessException(New System.Exception("Undefined Error occured during unpacking"), "Unpacking Job")
+                                                    MsgBox(ProcessException(New System.Exception("Undefined Error occured during unpacking"), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
                                                 End If
                                             Else
-                                                ProcessException(New System.Exception(msg.Message), "Unpacking Job")
+                                                MsgBox(ProcessException(New System.Exception(msg.Message), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
                                             End If
                                         End If
                                     Else
@@ -680,11 +685,12 @@ Partial Public Class MainForm
 
     Private Sub StartupLogonTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles StartupLogonTimer.Tick
         ' The startup logon runs once. The timer is disabled before and after ReConnect(True), and
-        ' any exception from it is discarded.
+        ' any exception from it is reported.
         StartupLogonTimer.Enabled = False
         Try
             ReConnect(True)
-        Catch
+        Catch ex As Exception
+            MsgBox(ProcessException(ex, "StartupLogonTimer"), MsgBoxStyle.Exclamation, "Unexpected Error")
         Finally
             StartupLogonTimer.Enabled = False
         End Try
