@@ -27,10 +27,10 @@ Partial Public Class MyCustomPanel
         Select Case m.Msg
             Case WM_VSCROLL
                 RaiseEvent OnVScroll()
+                If (m.WParam.ToInt64() And &HFFFFL) = SB_ENDSCROLL Then RaiseEvent EndScroll()
             Case WM_HSCROLL
                 RaiseEvent OnHScroll()
-            Case &H8
-                RaiseEvent EndScroll()
+                If (m.WParam.ToInt64() And &HFFFFL) = SB_ENDSCROLL Then RaiseEvent EndScroll()
         End Select
         ' Exceptions thrown while the base control handles a message are discarded here.
         Try
@@ -59,7 +59,7 @@ Partial Public Class MyCustomPanel
     Private Const WM_VSCROLL As Integer = &H115
 
 
-    Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Int64) As Long
+    Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
     Public Sub ScrollToTop()
         ' Reading Handle creates the window handle if it does not exist yet.
