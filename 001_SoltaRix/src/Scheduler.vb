@@ -16,6 +16,7 @@ Public Class Scheduler
     Private m_JobPath As String
     Private m_SchedulerPath As String
     Private HelpPath As String
+    Private m_HelpForm As System.Windows.Forms.Form
 
     ''' <summary>
     ''' JobName and SchedulerPath go out with every request. WaitTime is used only when the form
@@ -852,6 +853,10 @@ Public Class Scheduler
             m_SendAndWait = Nothing
 
         End If
+        If Not m_HelpForm Is Nothing Then
+            m_HelpForm.Dispose()
+            m_HelpForm = Nothing
+        End If
     End Sub
 
     'This code makes sure that when the weekly values are checked
@@ -901,11 +906,14 @@ Public Class Scheduler
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         'Exception Handler
         Try
-            ' A new form serves as the help window's parent. Any exception here is swallowed, so a
-            ' failure shows nothing.
-            Dim f As New System.Windows.Forms.Form
-            f.CreateControl()
-            f.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
+            ' A form created on the first click and reused afterwards serves as the help window's
+            ' parent. Any exception here is swallowed, so a failure shows nothing.
+            If m_HelpForm Is Nothing Then
+                m_HelpForm = New System.Windows.Forms.Form
+                m_HelpForm.CreateControl()
+                m_HelpForm.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
+            End If
+            Dim f As System.Windows.Forms.Form = m_HelpForm
             System.Windows.Forms.Help.ShowHelp(f, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Scheduling_Jobs.htm")
 
         Catch ex As Exception
