@@ -132,12 +132,12 @@ Public Class UserRoles
                     If Role.AppDomainName = Me.cboAppDomains.Text Then
                         lstAvail.Items.Add(Role.Rolename)
                     End If
-                    If lstAvail.Items.Count = 0 Then
-                        lstAvail.Items.Add("Administer")
-                        lstAvail.Items.Add("JobControl")
-                        lstAvail.Items.Add("Design")
-                    End If
                 Next
+                If lstAvail.Items.Count = 0 Then
+                    lstAvail.Items.Add("Administer")
+                    lstAvail.Items.Add("JobControl")
+                    lstAvail.Items.Add("Design")
+                End If
             End If
             RebuildTree(UsersAndRoleData.UserRoles)
 
@@ -639,6 +639,7 @@ Public Class UserRoles
             node = n.Parent
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         ' An expanded node is treated as a group and not revoked.
         If n.IsExpanded Then Exit Sub
