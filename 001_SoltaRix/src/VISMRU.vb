@@ -136,7 +136,7 @@ Public Class VISMRUList
 
         Catch exp As Exception
             bSuccess = False
-            m_MRUObject = New VISMRU
+            m_MRUObject = Nothing
             Cleanup()
 
         Finally
@@ -150,6 +150,7 @@ Public Class VISMRUList
                 bSuccess = True
 
             End If
+            Cleanup()
         End Try
         Return bSuccess
         
@@ -170,6 +171,7 @@ Public Class VISMRUList
                 Dim serializer As XmlSerializer
                 serializer = New XmlSerializer(GetType(VISMRU))
                 serializer.Serialize(infile_stream, m_MRUObject)
+                infile_stream.Close()
                 bSuccess = True
 
             Else
@@ -201,9 +203,9 @@ Public Class VISMRUList
 
         Do Until bRet = False
             Try
-                ' FileShare.ReadWrite lets other handles read and write the file while this stream
+                ' FileShare.None keeps other handles from opening the file while this stream
                 ' is open.
-                infile_stream = New FileStream(m_Filename, fm, fa, FileShare.ReadWrite)
+                infile_stream = New FileStream(m_Filename, fm, fa, FileShare.None)
                 bGotLock = True
                 bRet = False
 
