@@ -134,7 +134,10 @@ Public Class XFormDoc
             ' The bitmap is rebuilt only when WorkArea's size has changed. A zero width or height
             ' makes the Bitmap constructor throw, and the Catch below then skips the whole paint.
             If offScreenBmp.Width <> WorkArea.Width Or offScreenBmp.Height <> WorkArea.Height Then
-                offScreenBmp = New Bitmap(WorkArea.Width, WorkArea.Height)
+                Dim newBmp As New Bitmap(WorkArea.Width, WorkArea.Height)
+                offScreenDC.Dispose()
+                offScreenBmp.Dispose()
+                offScreenBmp = newBmp
                 offScreenDC = Graphics.FromImage(offScreenBmp)
             End If
 
@@ -159,10 +162,16 @@ Public Class XFormDoc
             ' The finished frame is copied to the panel in one DrawImage, so partial drawing is
             ' never shown.
             offGr = WorkArea.CreateGraphics
-            offGr.DrawImage(offScreenBmp, WorkArea.Left, WorkArea.Top)
+            offGr.DrawImage(offScreenBmp, 0, 0)
         Catch ex As Exception
         Finally
-            ' The font and brush made for each paint are disposed here.
+            ' The fonts, brushes and graphics made for each paint are disposed here.
+            If Not Brush Is Nothing Then
+                Brush.Dispose()
+            End If
+            If Not offGr Is Nothing Then
+                offGr.Dispose()
+            End If
             If Not bFont Is Nothing Then
                 bFont.Dispose()
             End If
@@ -696,25 +705,27 @@ Public Class XFormDoc
     ''' </summary>
     Private Sub XFormDoc_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim gFuncs As New PelreTo.PririRia.CRGlobalFunctions
+        Dim SaveRequested As Boolean = False
 
         Try
             If Not XDoc Is Nothing Then
                 If XDoc.DocumentChanged = True Then
                     If MsgBox("Save Changes to " & XDoc.DesignName & "?", 4, "Save Changes?") = MsgBoxResult.Yes Then
                         RaiseEvent OnClosingSave(Me)
-                        e.Cancel = True
+                        ' The window stays open while the design is still unsaved, e.g. after a
+                        ' cancelled save.
+                        e.Cancel = XDoc.DocumentChanged
+                        SaveRequested = e.Cancel
                         Exit Sub
                     End If
                 End If
             End If
 
-            ' These handlers are removed only while the connection still validates. Otherwise they
-            ' stay attached to the global connection after this form closes.
+            ' These handlers are removed so they do not stay attached to the global connection
+            ' after this form closes.
             If Not Globals.MyConnection Is Nothing Then
-                If gFuncs.ValidateConnection(Globals.MyConnection, False) = True Then
-                    RemoveHandler Globals.MyConnection.DataReceived, AddressOf MyConnection_DataReceived
-                    RemoveHandler Globals.MyConnection.ConnectionClosed, AddressOf ServerConnectionClosed
-                End If
+                RemoveHandler Globals.MyConnection.DataReceived, AddressOf MyConnection_DataReceived
+                RemoveHandler Globals.MyConnection.ConnectionClosed, AddressOf ServerConnectionClosed
             End If
 
             Try
@@ -730,10 +741,12 @@ Public Class XFormDoc
         Catch ex As Exception
             Dim tmp As String = ex.Message
         Finally
-            RaiseEvent OnClosingDoc(Me)
-            Me.Cursor = Cursors.Default
-            IsClosing = True
-            e.Cancel = False
+            If Not SaveRequested Then
+                RaiseEvent OnClosingDoc(Me)
+                Me.Cursor = Cursors.Default
+                IsClosing = True
+                e.Cancel = False
+            End If
         End Try
     End Sub
 
