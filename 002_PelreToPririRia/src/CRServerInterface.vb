@@ -595,8 +595,9 @@ Public Class CRServerInterface
             End If
 
             If gf.ValidateConnection(m_Conn, False) Then
-                ' Connect does not attach the Tick handler, so the timer only counts once Reset
-                ' has attached it.
+                ' The Tick handler is attached here so the timeout can close the form.
+                RemoveHandler m_Timer.Tick, AddressOf CRSendAndWait_TimerTick
+                AddHandler m_Timer.Tick, AddressOf CRSendAndWait_TimerTick
                 m_Timer.Enabled = True
             Else
                 m_Timer.Enabled = False
@@ -636,8 +637,8 @@ Public Class CRServerInterface
 
         gf = Nothing
 
-        ' With 600 seconds Reset sets m_Timeout to 1801 ticks, about ten minutes, and attaches the
-        ' Tick handler, which Connect does not attach.
+        ' With 600 seconds Reset sets m_Timeout to 1801 ticks, about ten minutes, and re-attaches
+        ' the Tick handler.
         Reset(m_Conn, 600)
         m_ValidConnection = True
         m_ConnObject = obj
