@@ -26,16 +26,22 @@ Public Module StreamHelper
         Dim TargetFile As FileStream
 
         TargetFile = File.Create(fileName)
-        Copy(source, TargetFile)
-        TargetFile.Close()
+        Try
+            Copy(source, TargetFile)
+        Finally
+            TargetFile.Close()
+        End Try
     End Sub
 
     Public Sub AppendToFile(ByVal source As Stream, ByVal fileName As String)
         Dim TargetFile As FileStream
 
         TargetFile = File.Open(fileName, FileMode.Append)
-        Copy(source, TargetFile)
-        TargetFile.Close()
+        Try
+            Copy(source, TargetFile)
+        Finally
+            TargetFile.Close()
+        End Try
     End Sub
 
     Public Function ConvertToString(ByVal source As Stream) As String
@@ -51,7 +57,9 @@ Public Module StreamHelper
         TempFile = New MemoryStream()
         Copy(source, TempFile)
         TempFile.Position = 0
-        Image = Image.FromStream(TempFile)
+        Dim Loaded As Image = Image.FromStream(TempFile)
+        Image = New Bitmap(Loaded)
+        Loaded.Dispose()
         TempFile.Close()
         Return Image
     End Function
@@ -264,7 +272,9 @@ Public Class SmartConnection
         If _State = 2 AndAlso _BufferStream.Length >= _DataLength Then
             _BufferStream.Position = 0
             Data = ReadObject(_BufferStream)
-            OnMessageReceived(Data)
+            If Data IsNot Nothing Then
+                OnMessageReceived(Data)
+            End If
             _State = 0
             If _BufferStream.Length > _DataLength Then
                 _BufferStream.Read(_ClientBuffer, 0, CInt(_BufferStream.Length - _DataLength))
@@ -323,6 +333,9 @@ Public Class SmartConnection
     Private Sub DoSend(ByVal state As Object)
         Dim Tmp As New MemoryStream
         WriteObject(state, Tmp)
+        If _ClientStream Is Nothing Then
+            Exit Sub
+        End If
         SyncLock _ClientStream
             Try
                 Tmp.WriteTo(_ClientStream)
@@ -366,7 +379,9 @@ Public Class SmartListener
     Private Shared _Servers As New ArrayList
 
     Public Sub New(ByVal serverFactory As IServerFactory, ByVal ServerType As String)
-        _Servers = New ArrayList
+        If _Servers Is Nothing Then
+            _Servers = New ArrayList
+        End If
         _Factory = serverFactory
         _ServerType = ServerType
     End Sub
@@ -423,6 +438,8 @@ Public Class SmartListener
                     _Servers = New ArrayList
                     _Servers.Add(Server)
                 End If
+            Else
+                Client.Close()
             End If
         End While
     End Sub
@@ -572,8 +589,8 @@ End Class
     End Sub
 
     Public Sub CRSendAndWait_DataReceived(ByVal obj As Object)
-        m_RecFlag = True
         m_Object = obj
+        m_RecFlag = True
     End Sub
 
     Public Sub CRSendAndWait_TimerTick(ByVal sender As Object, ByVal e As System.EventArgs)
