@@ -483,11 +483,12 @@ Public Class CRCompilerErrorCollection : Inherits CollectionBase
         Dim iIndex As Integer
 
 
-        ' iIndex starts at 0, so if no ErrorText matches, the first item is returned. With
-        ' duplicate texts the last match wins, and an empty list throws from InnerList.Item.
+        ' If no ErrorText matches, Nothing is returned. With duplicate texts the last match wins.
+        iIndex = -1
         For Each sApp In InnerList
             If sApp.ErrorText = Index Then iIndex = InnerList.IndexOf(sApp)
         Next
+        If iIndex < 0 Then Return sAppHolder
 
 
         sApp = CType(InnerList.Item(iIndex), CRCompilerError)
@@ -523,17 +524,20 @@ Public Class CRCompilerErrorCollection : Inherits CollectionBase
         Dim iIndex As Integer
 
 
-        ' As in ItemData, no match leaves iIndex at 0, so the first item is removed. The return
-        ' value is always Nothing.
+        ' As in ItemData, no match removes nothing and returns Nothing. Otherwise the removed item
+        ' is returned.
+        iIndex = -1
         For Each sApp In InnerList
             If sApp.ErrorText = Index Then iIndex = InnerList.IndexOf(sApp)
         Next
+        If iIndex < 0 Then Return sAppHolder
 
 
         sApp = CType(InnerList.Item(iIndex), CRCompilerError)
 
         If Not sApp Is Nothing Then
             InnerList.Remove(sApp)
+            sAppHolder = sApp
         End If
 
         Return sAppHolder
