@@ -17,6 +17,7 @@ Namespace PrideTec
 
         Private MethodList As Methods
         Private m_DoneLoading As Boolean
+        Private m_LoadingFiles As Boolean
         Private m_Path As String
         Private m_LoadOnNewThread As Boolean
         Private m_language As SyntaxLanguages
@@ -67,6 +68,7 @@ Namespace PrideTec
             ' instead of reflecting again. m_language must be set first because the VB aliases
             ' depend on it.
             CreateStandardAssemblyFiles()
+            m_DoneLoading = False
             If m_LoadOnNewThread Then
                 Dim MyThread As New System.Threading.Thread(AddressOf LoadStandardAssemblyFiles)
                 MyThread.Start()
@@ -178,9 +180,9 @@ Namespace PrideTec
                 End If
             Finally
                 ' This is set in Finally, so DoneLoading is True after any attempt, including a
-                ' failed one. During LoadStandardAssemblyFiles it turns True after the first file
-                ' is read, before the rest of the list is loaded.
-                m_DoneLoading = True 'Threading this is ok
+                ' failed one. During LoadStandardAssemblyFiles it is left for that method to set
+                ' once the whole list is loaded.
+                If Not m_LoadingFiles Then m_DoneLoading = True 'Threading this is ok
 
                 If Not toclear Is Nothing Then
                     toclear.Clear()
@@ -312,6 +314,7 @@ Namespace PrideTec
 
             Dim sFullName As String = sPath & LIBSFileName
 
+            m_LoadingFiles = True
             ArrayOfFiles = ReadDefaultLibsFile(sFullName)
 
             For Each FileName In ArrayOfFiles
@@ -349,6 +352,7 @@ Namespace PrideTec
             End Try
 
             RaiseEvent LoadMessage(Me, "Done")
+            m_LoadingFiles = False
             m_DoneLoading = True
 
         End Sub
@@ -806,8 +810,8 @@ Namespace PrideTec
 
             End Try
 
-            ' This is set before any file is read back, so DoneLoading is True as soon as
-            ' InitControl gets here, even while the load thread is still running.
+            ' This is set before any file is read back. InitControl clears it again before
+            ' loading, so there DoneLoading turns True only when the load has finished.
             m_DoneLoading = True
         End Sub
 
@@ -863,8 +867,8 @@ Namespace PrideTec
                 Return Nothing
             Else
                 Try
-                    ' StreamReader decodes the text and Encoding.Default, the system ANSI code
-                    ' page, re-encodes it. The stream therefore holds the text, not necessarily
+                    ' StreamReader decodes the text and it is re-encoded in the encoding the
+                    ' reader detected. The stream therefore holds the text, not necessarily
                     ' the file's original bytes.
                     Dim fs As New FileStream(MetaDataFilePath, FileMode.Open, FileAccess.Read)
                     Dim sr As New StreamReader(fs)
@@ -873,7 +877,7 @@ Namespace PrideTec
                     fs.Close()
                     sr.Close()
 
-                    ReadFileIntoMemoryStream = New MemoryStream(System.Text.Encoding.Default.GetBytes(s))
+                    ReadFileIntoMemoryStream = New MemoryStream(sr.CurrentEncoding.GetBytes(s))
 
                 Catch ex As Exception
                     ReadFileIntoMemoryStream = Nothing
@@ -1446,6 +1450,7 @@ Namespace PrideTec
             Dim m As String         'Method
             Dim Parts() As String   'Temporary variable used to capture the method's canonical name
 
+            SyncLock m_ParseLock
             Try
                 If IsNew Then
                     lst = MethodList.CanonicalNameConstructorsOnly(UserCode)
@@ -1468,10 +1473,11 @@ Namespace PrideTec
                         If Not Parts Is Nothing Then
                             If Parts.GetUpperBound(0) > 0 Then
                                 m = Parts(Parts.GetUpperBound(0))
-                                ' InStr is 1-based, so subtracting 2 also drops the dot before m.
-                                ' For "System.IO.File": m is "File", InStr gives 11, and the
+                                ' InStrRev is 1-based and finds the last occurrence, so
+                                ' subtracting 2 also drops the dot before m. For
+                                ' "System.IO.File": m is "File", InStrRev gives 11, and the
                                 ' length is 9, giving "System.IO".
-                                c = UserCode.Substring(0, InStr(UserCode, m) - 2)
+                                c = UserCode.Substring(0, InStrRev(UserCode, m) - 2)
                                 lst = MethodList.ByClassMethod(c, m)
                             End If
                         End If
@@ -1501,6 +1507,7 @@ Namespace PrideTec
                     lst = New ArrayList()
                 End If
             End Try
+            End SyncLock
 
             Return lst
         End Function
@@ -1521,6 +1528,7 @@ Namespace PrideTec
             Dim m As String         ' Method
             Dim Parts() As String   ' Temporary for exploring the Canonical Name
 
+            SyncLock m_ParseLock
             Try
                 lst = MethodList.ClassArray(UserCode)
                 If lst.Count = 0 Then
@@ -1535,7 +1543,7 @@ Namespace PrideTec
                                 c = Parts(Parts.GetUpperBound(0))
                                 ' Same arithmetic as in GetMethodCompletion: "System.IO.File"
                                 ' gives ns "System.IO" and c "File".
-                                ns = UserCode.Substring(0, InStr(UserCode, c) - 2)
+                                ns = UserCode.Substring(0, InStrRev(UserCode, c) - 2)
                                 lst = MethodList.ByNamespaceClass(ns, c)
                             End If
                         End If
@@ -1551,6 +1559,7 @@ Namespace PrideTec
                     lst = New ArrayList()
                 End If
             End Try
+            End SyncLock
 
             Return lst
 
@@ -1572,6 +1581,7 @@ Namespace PrideTec
             Dim m As String
             Dim Parts() As String   'Temporary for exploring the Canonical Name
 
+            SyncLock m_ParseLock
             Try
                 ' Preloads is checked first. The lists for System, System.IO and System.Data are
                 ' computed once in LoadPreloads, so entries added to MethodList later under those
@@ -1593,9 +1603,9 @@ Namespace PrideTec
                         If Not Parts Is Nothing Then
                             If Parts.GetUpperBound(0) > 0 Then
                                 m = Parts(Parts.GetUpperBound(0))
-                                ' The same 1-based InStr arithmetic: "System.IO.File" gives ns
+                                ' The same 1-based InStrRev arithmetic: "System.IO.File" gives ns
                                 ' "System.IO" and m "File".
-                                ns = UserCode.Substring(0, InStr(UserCode, m) - 2)
+                                ns = UserCode.Substring(0, InStrRev(UserCode, m) - 2)
                                 lst = MethodList.ByNamespaceClassTriggerList(ns, m)
                             End If
                         End If
@@ -1629,6 +1639,7 @@ Namespace PrideTec
                     lst = New ArrayList()
                 End If
             End Try
+            End SyncLock
 
             Return lst
         End Function
@@ -1637,34 +1648,29 @@ Namespace PrideTec
 
 #Region " Parse User VB.NET Code to Create Defined Data Classes "
         Public Sub ParseVBCodeBlockNonThreaded(ByVal Code As String, ByVal LineDelimiter As Char, ByVal sVISCodeType As Short)
-            ' These three fields are the only way values reach _ParseVBCodeBlock. The threaded
-            ' overloads return before the worker reads them, so another call before the worker
-            ' starts replaces the values it will see.
-            m_ThreadCode = Code
-            m_ThreadDelimiter = LineDelimiter
-            m_ThreadVISType = sVISCodeType
+            ' These three fields are the only way values reach _ParseVBCodeBlock. They are set
+            ' and read under m_ParseLock, so each parse sees its own values.
+            SyncLock m_ParseLock
+                m_ThreadCode = Code
+                m_ThreadDelimiter = LineDelimiter
+                m_ThreadVISType = sVISCodeType
 
-            _ParseVBCodeBlock()
+                _ParseVBCodeBlock()
+            End SyncLock
 
         End Sub
 
         Public Sub ParseVBCodeBlock(ByVal Code As String, ByVal LineDelimiter As Char, ByVal sVISCodeType As Short)
-            m_ThreadCode = Code
-            m_ThreadDelimiter = LineDelimiter
-            m_ThreadVISType = sVISCodeType
-
-            Dim TmpThread As New System.Threading.Thread(AddressOf _ParseVBCodeBlock)
+            Dim TmpThread As New System.Threading.Thread(New ThreadStart(Sub() ParseVBCodeBlockNonThreaded(Code, LineDelimiter, sVISCodeType)))
             TmpThread.Start()
         End Sub
 
         Public Sub ParseVBCodeBlock(ByVal Code As String, ByVal LineDelimiter As Char)
-            m_ThreadCode = Code
-            m_ThreadDelimiter = LineDelimiter
-            m_ThreadVISType = 10
-
-            Dim TmpThread As New System.Threading.Thread(AddressOf _ParseVBCodeBlock)
+            Dim TmpThread As New System.Threading.Thread(New ThreadStart(Sub() ParseVBCodeBlockNonThreaded(Code, LineDelimiter, 10)))
             TmpThread.Start()
         End Sub
+
+        Private ReadOnly m_ParseLock As New Object()
 
         Private m_ThreadCode As String
 
