@@ -87,9 +87,9 @@ Namespace PrideTec
                 htFilter = New Hashtable
                 Dim currMethod As Method
                 For Each currMethod In Me.InnerList
-                    ' A Method with a null Namespace throws in the Hashtable lookup, and the empty
-                    ' Catch returns only the namespaces found before it, in first-seen order.
-                    If htFilter(currMethod.Namespace) Is Nothing Then
+                    ' A Method with a null Namespace is skipped, since it cannot be a Hashtable
+                    ' key. Namespaces are returned in first-seen order.
+                    If Not currMethod.Namespace Is Nothing AndAlso htFilter(currMethod.Namespace) Is Nothing Then
                         htFilter.Add(currMethod.Namespace, 1)
                         al.Add(currMethod.Namespace)
                     End If
@@ -339,9 +339,9 @@ Namespace PrideTec
                 Dim m As Method
                 For Each m In Me.InnerList
                     ' String.StartsWith(String) compares using the current culture. A null
-                    ' CanonicalName or a null Code throws, and the Catch then discards every match
-                    ' found so far and returns an empty list.
-                    If m.CanonicalName.StartsWith(Code) Then
+                    ' CanonicalName is skipped. A null Code throws, and the Catch then discards
+                    ' every match found so far and returns an empty list.
+                    If Not m.CanonicalName Is Nothing AndAlso m.CanonicalName.StartsWith(Code) Then
                         al.Add(m)
                     End If
                 Next
@@ -364,13 +364,12 @@ Namespace PrideTec
                 For Each m In Me.InnerList
                     ' A Method with a null CanonicalName, or a null Code, throws here, and the
                     ' whole call then returns an empty list.
-                    If m.CanonicalName.StartsWith(Code) Then
+                    If m.CanonicalName.StartsWith(Code) AndAlso m.CanonicalName.Length > Code.Length Then
                         sTemp = m.CanonicalName
                         ' Skips the prefix and the one separator after it, so Code "System" and
                         ' canonical name "System.IO.File" give "IO.File", whose first segment "IO"
-                        ' becomes the popup entry. A canonical name exactly equal to Code makes
-                        ' Substring throw, and the Catch then returns an empty list for the whole
-                        ' call.
+                        ' becomes the popup entry. A canonical name exactly equal to Code has no
+                        ' segment after it and is passed over.
                         sName = sTemp.Substring(Code.Length + 1)
                         arrayString = sName.Split("."c)
                         If arrayString.Length > 0 Then
