@@ -42,6 +42,7 @@ Namespace ValteTia
 
         Private m_CurrentMethods As ArrayList
         Private m_CurrentPoint As Point
+        Private m_TipFont As Font
 
         Public Property ShowMethods() As ArrayList
             Get
@@ -76,7 +77,8 @@ Namespace ValteTia
             Dim f As Font
 
             ff = FontFamily.GenericSansSerif
-            f = New Font(ff, 8, FontStyle.Regular)
+            If m_TipFont Is Nothing Then m_TipFont = New Font(ff, 8, FontStyle.Regular)
+            f = m_TipFont
             _text.Font = f
             ' This text is used to measure the window. LabelPaint fills the label with a gradient
             ' and draws the coloured content itself.
@@ -146,17 +148,19 @@ Namespace ValteTia
         End Function
 
         Private Function CalcTipSize() As System.Drawing.SizeF
-            Dim g As Graphics = _text.CreateGraphics
-            Dim size As SizeF
-            size = g.MeasureString(_text.Text, _text.Font)
-            Return size
+            Using g As Graphics = _text.CreateGraphics
+                Dim size As SizeF
+                size = g.MeasureString(_text.Text, _text.Font)
+                Return size
+            End Using
         End Function
 
         Private Function CalcStringSize(ByVal str As String) As System.Drawing.SizeF
-            Dim g As Graphics = _text.CreateGraphics
-            Dim size As SizeF
-            size = g.MeasureString(str, _text.Font)
-            Return size
+            Using g As Graphics = _text.CreateGraphics
+                Dim size As SizeF
+                size = g.MeasureString(str, _text.Font)
+                Return size
+            End Using
         End Function
 
         Public Sub HideList()
@@ -276,8 +280,9 @@ Namespace ValteTia
             e.Graphics.SmoothingMode = SmoothingMode.AntiAlias
             Dim rect As Drawing.Rectangle = New Drawing.Rectangle(0, 0, _text.Width, _text.Height)
 
-            Dim lgb As New Drawing2D.LinearGradientBrush(rect, Color.LightGoldenrodYellow, Color.White, LinearGradientMode.Vertical)
-            paintBuffer.FillRectangle(lgb, rect)
+            Using lgb As New Drawing2D.LinearGradientBrush(rect, Color.LightGoldenrodYellow, Color.White, LinearGradientMode.Vertical)
+                paintBuffer.FillRectangle(lgb, rect)
+            End Using
 
             Dim m As String
             Dim curLoc As Integer
@@ -298,16 +303,16 @@ Namespace ValteTia
                 curLoc = 0
                 Dim str As String = CStr(r + 1) & " of " & CStr(t + 1) & ": "
                 strSz = CalcStringSize(str)
-                e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Gray), curLoc, 0)
+                e.Graphics.DrawString(str, _text.Font, Brushes.Gray, curLoc, 0)
                 curLoc += CInt(strSz.Width)
 
                 str = m
                 strSz = CalcStringSize(str)
-                e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Blue), curLoc, 0)
+                e.Graphics.DrawString(str, _text.Font, Brushes.Blue, curLoc, 0)
                 curLoc += CInt(strSz.Width)
                 str = "("
                 strSz = CalcStringSize(str)
-                e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), curLoc, 0)
+                e.Graphics.DrawString(str, _text.Font, Brushes.Black, curLoc, 0)
                 curLoc += CInt(strSz.Width)
 
                 bParams = False
@@ -325,25 +330,25 @@ Namespace ValteTia
                 End If
                 str += ")" & retLine
                 strSz = CalcStringSize(str)
-                e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), curLoc, 0)
+                e.Graphics.DrawString(str, _text.Font, Brushes.Black, curLoc, 0)
                 curLoc += CInt(strSz.Width)
 
                 curLoc = 0
                 str = "Returns: "
                 strSz = CalcStringSize(str)
                 ' Drawing at the height of one text line puts the return type on the second row.
-                e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Blue), curLoc, strSz.Height)
+                e.Graphics.DrawString(str, _text.Font, Brushes.Blue, curLoc, strSz.Height)
                 curLoc += CInt(strSz.Width)
 
                 If selMethod.IsConstructor Then
                     str = "Instance of " & selMethod.asmClass & retLine
                     strSz = CalcStringSize(str)
-                    e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), curLoc, strSz.Height)
+                    e.Graphics.DrawString(str, _text.Font, Brushes.Black, curLoc, strSz.Height)
                     curLoc += CInt(strSz.Width)
                 Else
                     str = selMethod.ReturnType & retLine
                     strSz = CalcStringSize(str)
-                    e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), curLoc, strSz.Height)
+                    e.Graphics.DrawString(str, _text.Font, Brushes.Black, curLoc, strSz.Height)
                     curLoc += CInt(strSz.Width)
                 End If
             Catch ex As Exception
