@@ -19,7 +19,7 @@ Public Class PopUpTypesList
     ' Painting Related Members
     Private Const WM_SETREDRAW As Int32 = 11
     <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="SendMessageA", CharSet:=System.Runtime.InteropServices.CharSet.Ansi, SetLastError:=True, ExactSpelling:=True)> _
-  Private Shared Function SendMessageAPI(ByVal hWnd As Int32, ByVal wMsg As Int32, ByVal wParam As Int32, ByVal lParam As Int64) As Int64
+  Private Shared Function SendMessageAPI(ByVal hWnd As IntPtr, ByVal wMsg As Int32, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
     End Function
 
     ''' <summary>
@@ -258,6 +258,7 @@ Public Class PopUpTypesList
                 If textSize.Width > maxwd Then maxwd = textSize.Width
                 If textSize.Height > maxht Then maxht = textSize.Height
             Next
+            g.Dispose()
             frm.MinimumSize = New Size(1, 1)
             If Not IsNothing(.ImageList) Then
                 'Modify to show more Items. Height seems to be fared behind.
@@ -419,10 +420,11 @@ Public Class PopUpTypesList
                             trig = " " & trig
                         End If
                     End If
+                    Dim cmpWord As String = word
                     If _IncludeLeadingSpace Then
-                        word = " " & word
+                        cmpWord = " " & word
                     End If
-                    If word = trig Then
+                    If cmpWord = trig Then
                         _list.Items.Clear()
                         _list.Items.AddRange(itm.List.ToArray)
                         Dim e1 As New VISEditor.ValteTia.PopUpTypesList.TriggeredEventArgs(itm)
@@ -522,6 +524,10 @@ Public Class PopUpTypesList
             Case 8
                 HideList()
                 If rtf.SelectionStart > 0 Then
+                    If rtf.SelectionLength = 0 Then
+                        rtf.SelectionStart = rtf.SelectionStart - 1
+                        rtf.SelectionLength = 1
+                    End If
                     rtf.SelectedText = String.Empty
 
                 End If
@@ -793,7 +799,7 @@ Public Class PopUpTypesList
             If Value = True And vControl.IsHandleCreated And vControl.Visible Then
                 ' if the count is 0 then do a freeze
                 If vCount.Count = 0 Then
-                    SendMessageAPI(vControl.Handle.ToInt32, WM_SETREDRAW, 0, 0)
+                    SendMessageAPI(vControl.Handle, WM_SETREDRAW, IntPtr.Zero, IntPtr.Zero)
                 End If
                 vCount.Count += 1
             End If
@@ -810,7 +816,7 @@ Public Class PopUpTypesList
 
                 'if count is at unfrozen state then unfreeze
                 If vCount.Count = 0 Then
-                    SendMessageAPI(vControl.Handle.ToInt32, WM_SETREDRAW, 1, 0)
+                    SendMessageAPI(vControl.Handle, WM_SETREDRAW, New IntPtr(1), IntPtr.Zero)
                     ' Invalidate(True) repaints the child controls as well, because nothing was
                     ' drawn while redraw was off. The entry is removed so the table does not keep
                     ' controls that are no longer frozen.
@@ -1014,6 +1020,7 @@ Public Class PopUpTypesList
       ea.DrawFocusRectangle()
 
       rect = ea.Bounds
+      Dim br As New System.Drawing.SolidBrush(ea.ForeColor)
       Try
         Dim size As Size = ImageList.ImageSize
         Dim ImGrIdx As Int32 = CType(Me.Items(ea.Index), VISEditor.ValteTia.PopUpTypesList.TriggerListItem).ImageIndex
@@ -1027,24 +1034,25 @@ Public Class PopUpTypesList
            rect.Left, rect.Top, ImGrIdx)
 
           ea.Graphics.DrawString(dis, _
-           ea.Font, New System.Drawing.SolidBrush(ea.ForeColor), _
+           ea.Font, br, _
            rect.Left + size.Width, rect.Top)
         Else
           ea.Graphics.DrawString(dis, _
-           ea.Font, New System.Drawing.SolidBrush(ea.ForeColor), _
+           ea.Font, br, _
            rect.Left, rect.Top)
         End If
       Catch ex As Exception
         If ea.Index <> -1 Then
           ea.Graphics.DrawString(Me.Items(ea.Index).ToString, _
-           ea.Font, New System.Drawing.SolidBrush(ea.ForeColor), _
+           ea.Font, br, _
            rect.Left, rect.Top)
         Else
           ea.Graphics.DrawString(Text, _
-          ea.Font, New System.Drawing.SolidBrush(ea.ForeColor), _
+          ea.Font, br, _
           rect.Left, rect.Top)
         End If
       Finally
+        br.Dispose()
         MyBase.OnDrawItem(ea)
       End Try
     End Sub
@@ -1086,7 +1094,7 @@ Public Class PopUpTypesList
       Me.Size = lbo.Size
       Me.TabIndex = lbo.TabIndex
       Me.DrawMode = DrawMode.OwnerDrawFixed
-      lbo.ItemHeight = Me.ImageList.ImageSize.Height
+      Me.ItemHeight = lbo.ItemHeight
       With lbo.Parent
         .Controls.Remove(lbo)
         .Controls.Add(Me)
