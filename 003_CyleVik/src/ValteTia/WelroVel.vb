@@ -513,7 +513,7 @@ Public Class WelroVel
 
     Private Const WM_SETREDRAW As Integer = &HB
 
-    Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As Int32, ByVal wMsg As Int32, ByVal wParam As Int32, ByVal lParam As Int64) As Int64
+    Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Int32, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
 
     Private Class PaintFrozenCount
         Public Count As Integer
@@ -544,7 +544,7 @@ Public Class WelroVel
             ' stay balanced.
             If FreezePaint And vControl.IsHandleCreated And vControl.Visible Then
                 If FozenCount.Count = 0 Then
-                    SendMessageAPI(vControl.Handle.ToInt32, WM_SETREDRAW, 0, 0)
+                    SendMessageAPI(vControl.Handle, WM_SETREDRAW, IntPtr.Zero, IntPtr.Zero)
                 End If
                 FozenCount.Count += 1
             End If
@@ -555,7 +555,7 @@ Public Class WelroVel
                 If FozenCount.Count = 0 Then Exit Property
                 FozenCount.Count -= 1
                 If FozenCount.Count = 0 Then
-                    SendMessageAPI(vControl.Handle.ToInt32, WM_SETREDRAW, 1, 0)
+                    SendMessageAPI(vControl.Handle, WM_SETREDRAW, New IntPtr(1), IntPtr.Zero)
                     vControl.Invalidate(True)
                     mPaintFrozenHT.Remove(vControl.GetHashCode)
                 End If
@@ -835,6 +835,10 @@ Public Class WelroVel
                         If Not prevNoPaint Then
                             If Not inThick Then
                                 Me.SetWordAttributes(ep, rsCount, TheWord)
+                                If Me.Text.Length <> txt.Length Then
+                                    sp += Me.Text.Length - txt.Length
+                                    txt = Me.Text
+                                End If
                             End If
                         Else
                             If Not inThick Then
@@ -1050,10 +1054,12 @@ Public Class WelroVel
             End If
 
             Me.Select(orgpos, orglen)
-            ' After restoring the selection, the insertion formatting is reset to the defaults so
-            ' newly typed text does not inherit the last colour applied.
-            Me.SelectionColor = Me.ForeColor
-            Me.SelectionFont = Me.Font
+            ' After restoring a caret with nothing selected, the insertion formatting is reset to
+            ' the defaults so newly typed text does not inherit the last colour applied.
+            If orglen = 0 Then
+                Me.SelectionColor = Me.ForeColor
+                Me.SelectionFont = Me.Font
+            End If
         Catch
 
         Finally
@@ -1080,11 +1086,14 @@ Public Class WelroVel
             savelen = Me.SelectionLength
 
             ' "EndIf" is written out as "End If", which is one character longer. The saved caret
-            ' and selection are therefore moved by one so they stay at the same place in the text.
+            ' and selection are therefore moved by one when they lie past the word start, so they
+            ' stay at the same place in the text.
             If ts = "EndIf" Then
                 ts = "End If"
-                savestart += 1
-                savelen += 1
+                If savestart > startPosition Then
+                    savestart += 1
+                    savelen += 1
+                End If
             End If
 
             Me.SelectionStart = startPosition
