@@ -150,6 +150,7 @@ Public Class VISServer
                                     "The server may not be running, or an invalid server address was given.")
         End If
 
+        Try
         If m_Server.ConnectionValid Then
             ' If we have a connection to the server, get the 
             ' names of the various appdomains.
@@ -172,6 +173,10 @@ Public Class VISServer
             Throw New VISException("Server Object returned .ConnectionValid = False" & ControlChars.CrLf & _
                                     "The server may not be running, or an invalid server address was given.")
         End If
+        Catch
+            Close()
+            Throw
+        End Try
 
         ' Do we have a connection?
         If retval Then
@@ -282,7 +287,7 @@ Public Class VISServer
     '''   an error.
     ''' </remarks>
     Public Function RunJob(ByVal JobName As String, ByVal AppDomainName As String) As Boolean
-        Dim retval As Boolean = True
+        Dim retval As Boolean = False
         Dim pExists As Boolean = False
         Dim pADS As LanraTor.LanraTor.CRApplicationDomain
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
@@ -401,7 +406,7 @@ Public Class VISServer
     '''   an error.
     ''' </remarks>
     Public Function StopJob(ByVal JobName As String, ByVal AppDomainName As String) As Boolean
-        Dim retval As Boolean = True
+        Dim retval As Boolean = False
         Dim pExists As Boolean = False
         Dim pADS As LanraTor.LanraTor.CRApplicationDomain
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
@@ -522,7 +527,7 @@ Public Class VISServer
     '''   an error.
     ''' </remarks>
     Public Function ResetJob(ByVal JobName As String, ByVal AppDomainName As String) As Boolean
-        Dim retval As Boolean = True
+        Dim retval As Boolean = False
         Dim pExists As Boolean = False
         Dim pADS As LanraTor.LanraTor.CRApplicationDomain
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
@@ -650,7 +655,7 @@ Public Class VISServer
     '''   an error.
     ''' </remarks>
     Public Function ForceResetJob(ByVal JobName As String, ByVal AppDomainName As String) As Boolean
-        Dim retval As Boolean = True
+        Dim retval As Boolean = False
         Dim pExists As Boolean = False
         Dim pADS As LanraTor.LanraTor.CRApplicationDomain
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
@@ -1798,7 +1803,7 @@ Public Class VISServer
     '''   that can be used for ANY purpose.
     ''' </remarks>
     Public Function ClearParameters(ByVal JobName As String, ByVal AppDomainName As String) As Boolean
-        Dim retval As Boolean = True
+        Dim retval As Boolean = False
         Dim pExists As Boolean = False
         Dim pADS As LanraTor.LanraTor.CRApplicationDomain
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
@@ -1929,7 +1934,7 @@ Public Class VISServer
     '''        and a batch is run. 
     ''' </remarks>
     Public Function SetParameterValue(ByVal JobName As String, ByVal AppDomainName As String, ByVal ParameterName As String, ByVal ParameterValue As String) As Boolean
-        Dim retval As Boolean = True
+        Dim retval As Boolean = False
         Dim pExists As Boolean = False
         Dim pADS As LanraTor.LanraTor.CRApplicationDomain
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
@@ -2054,6 +2059,9 @@ Public Class VISServer
                 End If
             Next
 
+            If AD Is Nothing Then
+                Throw New VISException("Invalid Application Domain Name")
+            End If
             If Not (AD(AD.Length - 1) = "\") Then
                 AD = AD & "\"
             End If
@@ -2088,6 +2096,9 @@ Public Class VISServer
                     .Reset(.ConnectionObject, m_ServerTimeout)
                 End With
 
+                If pRoot Is Nothing Then
+                    Throw New VISException("Server returned a null Job Directory object")
+                End If
                 retval = New VISDirectoryInfo
                 retval.Node = "Jobs"
                 retval.Tag = CStr(pRoot.Tag)
