@@ -241,6 +241,8 @@ Public Class VISServerInterface
             ' Set the DataReceived event so we can process the message once we get it
             AddHandler m_Conn.DataReceived, AddressOf CRSendAndWait_DataReceived
             AddHandler m_Conn.ConnectionClosed, AddressOf ServerConnectionClosed
+            RemoveHandler m_Timer.Elapsed, AddressOf CRSendAndWait_TimerTick
+            AddHandler m_Timer.Elapsed, AddressOf CRSendAndWait_TimerTick
             ' Connect to the server
             m_Conn.Synchronize(Nothing)
             ' CInt throws on a non-numeric port; the Catch turns that into False with the message
@@ -269,8 +271,8 @@ Public Class VISServerInterface
                 End If
 
                 ' This blocks the calling thread. The loop ends only when m_completed is set,
-                ' either by CRSendAndWait_DataReceived or, once Reset has attached it to the
-                ' timer, by CRSendAndWait_TimerTick. Connect stays True after the wait, so a
+                ' either by CRSendAndWait_DataReceived, ServerConnectionClosed or
+                ' CRSendAndWait_TimerTick. Connect stays True after the wait, so a
                 ' time-out shows only in TimedOutFlag and m_LastError. The reply to the server's
                 ' SENDCLIENTINFO stops the timer (Reset) before it completes, so it is waited for too.
                 If m_Timer.Enabled = True OrElse ClientInfoSent Then
@@ -294,8 +296,9 @@ Public Class VISServerInterface
     End Function
 
     Public Sub ServerConnectionClosed()
-        ' Stops the timer only; a waiting loop still ends only when m_completed is set.
+        ' Stops the timer and marks the wait complete so a waiting loop ends.
         m_Timer.Enabled = False
+        m_completed = True
     End Sub
 
     ''' <summary>
@@ -508,7 +511,8 @@ Public Class VISServerInterface
                 ' Exact string match against the expected command. A match ends the wait at once
                 ' with the command as ReturnObject.
                 If CType(obj, PelreTo.PririRia.CRProcessCommand).Command = m_ExpectedReturnCommand Then
-                    m_RecFlag = True
+                    m_RecFlag = False
+                    m_TimeoutCounter = 0
                     m_Object = obj
                     m_completed = True
                 Else
