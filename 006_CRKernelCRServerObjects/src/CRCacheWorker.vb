@@ -271,7 +271,7 @@ Public Class CRCacheWorker
                 If (fslen - offset) < readsizebytes Then readsizebytes = (fslen - offset)
                 If readsizebytes < 0 Then readsizebytes = 0
                 fs.Position = offset
-                ReDim readbuf(readsizebytes)
+                ReDim readbuf(readsizebytes - 1)
                 fs.Read(readbuf, 0, readsizebytes)
                 ms = New MemoryStream(readsizebytes)
                 ms.Write(readbuf, 0, readbuf.Length)
