@@ -255,6 +255,8 @@ Partial Public Class CRServer
         Dim Cmd As PelreTo.PririRia.CRProcessCommand
         Dim FSMetaData As LanraTor.LanraTor.CRFileStructureMetaData
         Dim UserName As String
+        Dim BackupPath As String = Nothing
+        Dim Saved As Boolean = False
         Dim FSMetaDataStructMeta As LanraTor.LanraTor.Server_FileStructureMetaDataFunctions
         Dim RetSimpleMessage As PelreTo.PririRia.CRSimpleMessage
 
@@ -274,7 +276,10 @@ Partial Public Class CRServer
 
             If File.Exists(FullPath) Then
                 Try
-                    'delete it if it exists:
+                    'keep a copy, then delete it if it exists:
+                    Dim TmpPath As String = System.IO.Path.GetTempFileName()
+                    File.Copy(FullPath, TmpPath, True)
+                    BackupPath = TmpPath
                     File.Delete(FullPath)
                 Catch e As Exception
 
@@ -283,6 +288,7 @@ Partial Public Class CRServer
 
             FSMetaDataStructMeta = New LanraTor.LanraTor.Server_FileStructureMetaDataFunctions(UserName)
             If FSMetaDataStructMeta.SaveFileStructureMetaData(FSMetaData, FullPath) Then
+                Saved = True
                 Cmd = New CRProcessCommand("PROCESSSAVEMETADATASTATUS", CRProcessCommand.CRCommandState.ProcessSuccess)
                 RetSimpleMessage = New CRSimpleMessage("TRUE")
                 Cmd.ObjectToProcess = RetSimpleMessage
@@ -301,6 +307,17 @@ Partial Public Class CRServer
             Exit Sub
 
         Finally
+
+            If Not BackupPath Is Nothing Then
+                Try
+                    If Not Saved Then
+                        File.Copy(BackupPath, FullPath, True)
+                    End If
+                    File.Delete(BackupPath)
+                Catch e As Exception
+
+                End Try
+            End If
 
             FSMetaDataStructMeta = Nothing
             Cmd = Nothing
@@ -344,7 +361,7 @@ Partial Public Class CRServer
                 Exit Sub
             End If
 
-            NewPath = FSFilePath & NewFSFileName & ".xml"
+            NewPath = System.IO.Path.Combine(FSFilePath, NewFSFileName & ".xml")
 
             If File.Exists(NewPath) Then
                 CRServer_SendError("New metadata object file already exists...", 0, "ProcessDuplicateFsMetadata", "b. Duplicating Metadata information", "FullPath: " & NewPath)
