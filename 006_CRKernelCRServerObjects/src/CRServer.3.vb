@@ -450,6 +450,7 @@ Partial Public Class CRServer
             CRServer_SendError(FormatEx(ex), 0, "ProcessSaveDesign", "c. Attempting to save design document", "")
         Finally
             de = Nothing
+            If fs IsNot Nothing Then fs.Close()
             fs = Nothing
         End Try
 
@@ -472,7 +473,7 @@ Partial Public Class CRServer
         Try
             de = DirectCast(obj, CRInterfaces.RemoteDesignObject)
             fs = New FileStream(de.FilePath, FileMode.Open, FileAccess.Read)
-            sr = New StreamReader(fs)
+            sr = New StreamReader(fs, System.Text.Encoding.Default)
             sResult = ""
             sResult = sr.ReadToEnd()
             fs.Close()
@@ -486,6 +487,9 @@ Partial Public Class CRServer
 
         Catch ex As Exception
             CRServer_SendError(FormatEx(ex), 0, "ProcessOpenDesign", "c. Attempting to open design document", "")
+        Finally
+            If sr IsNot Nothing Then sr.Close()
+            If fs IsNot Nothing Then fs.Close()
         End Try
 
     End Sub
