@@ -79,7 +79,7 @@ Partial Public Class CRServer
             'Get Job Path
             JobDirectory = CacheFilesPath & Forcerty.JobName & "\"
 
-            If Not IsPathInsideFolder(CacheFilesPath, JobDirectory) OrElse Not IsPathInsideFolder(CacheFilesPath, Forcerty.FilePath) Then
+            If Not IsPathInsideFolder(CacheFilesPath, JobDirectory) OrElse Not IsPathInsideFolder(CacheFilesPath, Forcerty.FilePath) OrElse Not IsPathInsideFolder(CacheFilesPath, Forcerty.CompiledFilePath) Then
                 CRServer_SendError("Job name or file path is outside the cache folder", 0, "ProcessUploadCompiledCacheJob", "b. Checking job paths in ProcessUploadCompiledCacheJob", "")
                 Exit Sub
             End If
@@ -640,6 +640,17 @@ Partial Public Class CRServer
             End Try
         Catch ex As Exception
             CRServer_SendError(Me.FormatEx(ex), 0, "ProcessJobStatusFile", "c. Attempting to load Job Status File", "")
+        Finally
+            If Not JSFns Is Nothing Then
+                JSFns.Cleanup()
+                JSFns = Nothing
+            End If
+            Try
+                If File.Exists(TmpTempFilesPath) Then
+                    System.IO.File.Delete(TmpTempFilesPath)
+                End If
+            Catch
+            End Try
         End Try
     End Sub
 
