@@ -81,6 +81,11 @@ Partial Public Class CRServer
 				pJobStatsFunc = Nothing
 			Catch ex As Exception
 				CRServer_SendError(FormatEx(ex), 0, szProcName, szErrStep, "")
+			Finally
+				If pJobStatsFunc IsNot Nothing Then
+					pJobStatsFunc.Cleanup()
+					pJobStatsFunc = Nothing
+				End If
 			End Try
 		Else
 			CRServer_SendError("Expecting CRSimpleMessage Object", 0, szProcName, szErrStep, "")
@@ -196,8 +201,10 @@ Partial Public Class CRServer
 			Catch ex As Exception
 				CRServer_SendError(FormatEx(ex), 0, szProcName, szErrStep, prsMsg.Message)
 			Finally
-				pJobController.CleanUp()
-				pJobController = Nothing
+				If pJobController IsNot Nothing Then
+					pJobController.CleanUp()
+					pJobController = Nothing
+				End If
 			End Try
 
 		Else
