@@ -527,6 +527,11 @@ Partial Public Class CRServer
                 End If
             Next
 
+            If (vApplicationDomainDesired Is Nothing) Then
+                CRServer_SendError("Application Domain not found", 0, "ProcessDeleteJob", "b. Locating Application Domain in ProcessDeleteJob", vAppDomainName)
+                Exit Sub
+            End If
+
             vJobWorld = New LanraTor.LanraTor.CRJobWorld()
             vRelativePath = vJobWorld.BuildRelativePathFromJobPath(vFilename)
             vJobWorld.JobName = vJobName
