@@ -44,6 +44,14 @@ Partial Public Class CRServer
             ujac = Nothing
         Catch ex As System.Exception
             CRServer_SendError(FormatEx(ex), 0, "ProcessUploadAssembly", "c. Attempting to upload reference assembly", ujac.FilePath)
+        Finally
+            If Not FS Is Nothing Then
+                Try
+                    FS.Close()
+                Catch
+                End Try
+                FS = Nothing
+            End If
         End Try
     End Sub
 
@@ -293,6 +301,10 @@ Partial Public Class CRServer
         Catch ex As System.Exception
             CRServer_SendError(FormatEx(ex), 0, "ProcessGetUniqueID", "c. Attempting to generate a unique identifier", "")
         Finally
+            If Not oid Is Nothing Then
+                oid.Cleanup()
+                oid = Nothing
+            End If
         End Try
     End Sub
 
@@ -406,6 +418,7 @@ Partial Public Class CRServer
                     o.Obj = c
                     cmd.ObjectToProcess = o
                     Send(cmd)
+                    oEval = New CREvaluator.CREvaluationCode.CREvaluatorFunctions(TempFilesPath, lUniqueID)
                     Exit Try
                 End If
                 '*** Everything is OK, evaluate the code
@@ -592,7 +605,7 @@ Partial Public Class CRServer
             ServerReturn = srvInfo.BuildSystemInfoObject()
             cmd = New PelreTo.PririRia.CRProcessCommand("PROCESSGETSERVERINFO", PelreTo.PririRia.CRProcessCommand.CRCommandState.Status)
             cmd.ObjectToProcess = ServerReturn
-            ' Sent at once: the Finally below empties the process list the reply carries.
+            ' Sent at once, before the Finally below cleans up the system information.
             Send(cmd, True)
         Catch ex As System.Exception
             CRServer_SendError(FormatEx(ex), 0, "ProcessGetServerInfo", "c. Attempting to obtain Server Information", "")
