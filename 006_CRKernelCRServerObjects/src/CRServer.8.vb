@@ -489,9 +489,9 @@ Partial Public Class CRServer
             JobWorld.SetupPaths()
             LocalFileNameAndPath = FileInFolder(JobWorld.ExePathOnly, EDISchemaName)
             BackupFilePath = FileInFolder(JobWorld.ExePathOnly, EDISchemaName & ".bak")
-            ' Make an existence check for the backup file. If it does not exist, then do not raise the error
+            ' Make an existence check for the schema file before backing it up. If it does not exist, then do not raise the error
             ' that impairs the user's ability to save and sets up a buggy system
-            If IO.File.Exists(BackupFilePath) Then
+            If IO.File.Exists(LocalFileNameAndPath) Then
                 Try
                     File.Delete(BackupFilePath)
                     File.Copy(LocalFileNameAndPath, BackupFilePath)
@@ -559,7 +559,7 @@ Partial Public Class CRServer
             LocalFileNameAndPath = FileInFolder(EDISchemasPath, EDISchemaName)
             BackupFilePath = FileInFolder(EDISchemasPath, EDISchemaName & ".bak")
 
-            If IO.File.Exists(BackupFilePath) Then
+            If IO.File.Exists(LocalFileNameAndPath) Then
                 Try
                     File.Delete(BackupFilePath)
                     File.Copy(LocalFileNameAndPath, BackupFilePath)
