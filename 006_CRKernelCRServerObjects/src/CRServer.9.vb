@@ -282,6 +282,9 @@ Partial Public Class CRServer
                     '-----------------------------------------------------------------------------------
                     If Not System.IO.File.Exists(njw.JobStatusFileName) Then
                         Try
+                            If Not f2 Is Nothing Then
+                                f2.Cleanup()
+                            End If
                             f2 = New CRJobStatusFunctions(njw.JobStatusFileName, timeout)
                             f2.AddOrUpdateStatus(njw.JobName, CRJobStatus.StatusTypes.NotRun, CRJobStatus.JobTypes.Normal, CRJobStatusFunctions.UpdateFromToFlag.OnlyUpdateTo, "", "", "0", njw.RelativePath)
                         Catch
@@ -309,6 +312,11 @@ Partial Public Class CRServer
                         s = New CRSchedulerFunctions(njw.SchedulerPath, timeout)
                         Dim tt As Boolean
                         tt = s.LoadSchedule()
+                        ' A domain without a schedule file has no entry to carry over.
+                        If tt = False Then
+                            If System.IO.File.Exists(njw.SchedulerPath) Then Throw New Exception(s.LastError)
+                            Exit Try
+                        End If
                         Dim x As CRScheduler.CRServerObjects.CRScheduler = Nothing
                         Dim xs As CRScheduler.CRServerObjects.CRScheduler
                         For Each xs In s.Schedule
@@ -337,9 +345,11 @@ Partial Public Class CRServer
                         Next
                         If Not x Is Nothing Then
                             s.RemoveScheduleRecord(njw.JobName)
-                            s.AddScheduleRecord(x)
+                            If s.AddScheduleRecord(x) = False Then Throw New Exception(s.LastError)
                         End If
-                    Catch
+                    Catch ee As Exception
+                        CRServer_SendError("Unable to update the schedule entry for the moved job", 0, "ProcessMoveJob", "h. Attempting to move a job in ProcessMoveJob", StreamHelper.ParseException(ee))
+                        Exit Sub
                     Finally
                         s.Cleanup()
                     End Try
