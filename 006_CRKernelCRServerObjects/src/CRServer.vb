@@ -379,7 +379,7 @@ Partial Public Class CRServer
             For i = 0 To TableData.TableList.Count - 1
                Progress.Message = "Importing: " + TableData.TableList.Item(i)
                Try
-                  PercentDone = CInt(((i + 1) / (TableData.TableList.Count - 1)) * 100)
+                  PercentDone = CInt(((i + 1) / TableData.TableList.Count) * 100)
                Catch ex As Exception
                   PercentDone = 100
                End Try
@@ -500,7 +500,7 @@ Partial Public Class CRServer
             Progress.Message = "Processing Complete"
 
             Try
-               PercentDone = CInt(((i + 1) / (TableData.TableList.Count - 1)) * 100)
+               PercentDone = CInt((i / TableData.TableList.Count) * 100)
             Catch ex As Exception
                PercentDone = 100
             End Try
