@@ -86,16 +86,18 @@ Partial Public Class CRServer
             End If
 
             Dim Domains As LanraTor.LanraTor.Server_ApplicationDomainFunctions
-            Dim funImportInit As LanraTor.LanraTor.CRImportFunctions
+            Dim funImportInit As LanraTor.LanraTor.CRImportFunctions = Nothing
 
             'Load CRImports.xml file
             Try
                 funImportInit = New LanraTor.LanraTor.CRImportFunctions(StartupPath & "CRImports.xml", 3)
 
                 funImportInit.LoadImports()
-                funImportInit.Cleanup()
             Catch Ex As Exception
             Finally
+                If Not funImportInit Is Nothing Then
+                    funImportInit.Cleanup()
+                End If
                 funImportInit = Nothing
             End Try
 
@@ -113,6 +115,12 @@ Partial Public Class CRServer
                 Domains = Nothing
             End Try
         Catch ex As Exception
+            If UserRoleFunctions Is Nothing Then
+                Try
+                    UserRoleFunctions = New DralaVio.LanraTor.DranoZoFunctions(ConfFilesPath & "Users.dat", ConfFilesPath & "Roles.dat", ConfFilesPath & "UserRoles.dat")
+                Catch
+                End Try
+            End If
         Finally
             If Not CRServerInit Is Nothing Then
                 CRServerInit.Cleanup()
