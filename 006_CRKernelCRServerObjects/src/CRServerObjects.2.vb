@@ -118,8 +118,10 @@ Partial Public Class CRServer
                         Else
                             Try
                                 rco.MemStream = ccw.ReadBlock(rco.BlockStart, rco.BlockEnd)
-                            Catch
+                            Catch ex As Exception
                                 rco.MemStream = New System.IO.MemoryStream
+                                CRServer_SendError(FormatEx(ex), 0, "ProcessCacheJob", "b. Attempting to read cache block", "")
+                                Exit Sub
                             Finally
                                 rco.CurrentTotal = RecordTotal
                                 rco.IsComplete = True
@@ -228,7 +230,8 @@ Partial Public Class CRServer
                                         al.Add(dfo)
                                         ReDim buffer(0)
                                     Catch ex As Exception
-                                        'do nothing
+                                        CRServer_SendError(FormatEx(ex), 0, "ProcessDownloadComponent", "Attempting to read component file in ProcessDownloadComponent", sd.FullName)
+                                        Exit Sub
                                     Finally
                                         If fs IsNot Nothing Then
                                             Try
@@ -430,8 +433,9 @@ cont:
 
 
                                     End If
-                                Catch
-                                    'do nothing
+                                Catch ex As Exception
+                                    CRServer_SendError(FormatEx(ex), 0, "ProcessPackageJob", "b. Attempting to add component to package in ProcessPackageJob", fi.FullName)
+                                    Exit Sub
                                 End Try
                             End If
                         Next
