@@ -222,9 +222,11 @@ Public Class CRDataProviderHelper
 
         m_ConnectString = ConnString
 
-        BuildTableSchema(TableName)
-
-        BuildTableSchema = m_TableSchemaDataTable
+        If BuildTableSchema(TableName) Then
+            BuildTableSchema = m_TableSchemaDataTable
+        Else
+            BuildTableSchema = Nothing
+        End If
 
     End Function
 
