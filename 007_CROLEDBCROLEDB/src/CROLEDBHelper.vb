@@ -202,6 +202,10 @@ Public Class CROLEDBHelper
 
                 dr = SearchKeys(KeyName)
 
+                If (Not KeyName Is Nothing) Then
+                    KeyName.Close()
+                End If
+
                 ' Only CLSIDs that have an "OLE DB Provider" subkey produce a row.
                 If (Not dr Is Nothing) Then
 
@@ -217,6 +221,12 @@ Public Class CROLEDBHelper
             m_ErrorMessage = ex.Message
             m_NativeError = -1
             okRet = False
+
+        Finally
+
+            If (Not CLSIDKey Is Nothing) Then
+                CLSIDKey.Close()
+            End If
 
         End Try
 
@@ -259,21 +269,27 @@ Public Class CROLEDBHelper
                 ' keeps the row.
                 Try
 
-                    l_strProgID = CStr(key.OpenSubKey("ProgID", False).GetValue(keyNames(0)))
+                    Using progKey As RegistryKey = key.OpenSubKey("ProgID", False)
+                        l_strProgID = CStr(progKey.GetValue(keyNames(0)))
+                    End Using
 
                 Catch exFirst As Exception
                 End Try
 
                 Try
 
-                    l_strIndepProgID = CStr(key.OpenSubKey("VersionIndependentProgID", False).GetValue(keyNames(0)))
+                    Using indepKey As RegistryKey = key.OpenSubKey("VersionIndependentProgID", False)
+                        l_strIndepProgID = CStr(indepKey.GetValue(keyNames(0)))
+                    End Using
 
                 Catch exFirst As Exception
                 End Try
 
                 Try
 
-                    l_strProvider = CStr(key.OpenSubKey("OLE DB Provider", False).GetValue(keyNames(0)))
+                    Using provKey As RegistryKey = key.OpenSubKey("OLE DB Provider", False)
+                        l_strProvider = CStr(provKey.GetValue(keyNames(0)))
+                    End Using
 
                 Catch exFist As Exception
                 End Try
@@ -289,6 +305,12 @@ Public Class CROLEDBHelper
             m_ErrorMessage = ex.Message
             m_NativeError = -1
             l_drProvider = Nothing
+
+        Finally
+
+            If (Not DSNKey Is Nothing) Then
+                DSNKey.Close()
+            End If
 
         End Try
 
