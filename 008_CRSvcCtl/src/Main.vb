@@ -15,6 +15,7 @@ Public Class Main
     Private Const sHEIGHTDN As Integer = 260
 
     Private HelpPath As String
+    Private ServiceCallFailed As Boolean
 
     Public Declare Function ShowWindow Lib "user32.dll" ( _
         ByVal hwnd As IntPtr, _
@@ -46,9 +47,12 @@ Public Class Main
             ' before this copy closes.
             If Not (p Is Nothing) Then
                 ' 1 is SW_SHOWNORMAL, which restores a minimized window before it is activated.
-                ShowWindow(p.MainWindowHandle, 1)
-                AppActivate(p.Id)
-                Application.Exit()
+                Try
+                    ShowWindow(p.MainWindowHandle, 1)
+                    AppActivate(p.Id)
+                Finally
+                    Application.Exit()
+                End Try
             End If
         Catch ex As Exception
         End Try
@@ -125,12 +129,14 @@ Public Class Main
     End Function
 
     ' The program a process runs. Under Mono the main module of every program is the runtime
-    ' itself, so the program is the first .exe on the process's command line.
+    ' itself, so the program is the runtime with the first .exe on the process's command line;
+    ' the runtime keeps a wrapper (xvfb-run, a shell) whose command line names the .exe from
+    ' matching.
     Private Function ProgramPath(ByVal proc As Process) As String
         Dim cmdline As String = "/proc/" & proc.Id & "/cmdline"
         If System.IO.File.Exists(cmdline) Then
             For Each arg As String In System.IO.File.ReadAllText(cmdline).Split(Chr(0))
-                If arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return arg
+                If arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return proc.MainModule.FileName & " " & arg
             Next
         End If
         Return proc.MainModule.FileName
@@ -183,6 +189,7 @@ Public Class Main
             StartSchedulerService()             'Start the Scheduler Windows Service
             Exit Sub
         Catch ex As Exception
+            ServiceCallFailed = True
             MsgBox(ProcessException(ex, "StartServices"), MsgBoxStyle.Exclamation, "Error")
         Finally
             If Not (svc Is Nothing) Then
@@ -208,6 +215,7 @@ Public Class Main
             StopSchedulerService()          'Stop the Scheduler Windows Service
             Exit Sub
         Catch ex As Exception
+            ServiceCallFailed = True
             MsgBox(ProcessException(ex, "StopServices"), MsgBoxStyle.Exclamation, "Error")
         Finally
             If Not (svc Is Nothing) Then
@@ -403,13 +411,15 @@ Public Class Main
     Private Sub btnStartStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStartStop.Click
         'Toggle Services On and Off 
         If Me.btnStartStop.Text = "Start" Then
-            ' The text flips even if the call failed, since StartService reports its own errors
-            ' and returns nothing.
+            ' The text flips only if the call did not fail; StartService reports its own errors
+            ' and sets ServiceCallFailed.
+            ServiceCallFailed = False
             StartService()
-            Me.btnStartStop.Text = "Stop"
+            If Not ServiceCallFailed Then Me.btnStartStop.Text = "Stop"
         ElseIf Me.btnStartStop.Text = "Stop" Then
+            ServiceCallFailed = False
             StopService()
-            Me.btnStartStop.Text = "Start"
+            If Not ServiceCallFailed Then Me.btnStartStop.Text = "Start"
         End If
     End Sub
 
