@@ -477,7 +477,7 @@ Public Class CRJoin
         Dim row As Infragistics.Win.UltraWinGrid.UltraGridRow
         Dim strColumnName As String
         Dim strColumn As String
-        Dim strDataType As String
+        Dim strDataType As String = ""
         Dim arrColumn() As String
 
         '  Get the row that contains our current cell
@@ -500,7 +500,7 @@ Public Class CRJoin
                     If arrColumn.GetUpperBound(0) = 1 Then
                         strColumnName = arrColumn(1)
 
-                        If fs.AliasColumnName = strColumnName Then
+                        If fs.AliasColumnName.Trim = strColumnName Then
                             '  Get the column type
                             strDataType = fs.MapDataTypeToVB
                         End If
@@ -640,7 +640,7 @@ Public Class CRJoin
 
                 If Not IsNothing(Me.m_AliasText) Then
                     If Me.m_AliasText.Trim <> "" Then
-                        strColName = Me.m_AliasText.Trim & "." & fs.AliasColumnName
+                        strColName = Me.m_AliasText.Trim & "." & fs.AliasColumnName.Trim
                     End If
                 End If
 
@@ -677,6 +677,10 @@ Public Class CRJoin
         ControlPaint.DrawBorder3D(g, rc, Border3DStyle.Raised)
 
         g.DrawString(Me.lblHeader.Text, fnt, br, 5.0, 5.0)
+
+        fnt.Dispose()
+        br.Dispose()
+        gradientBrush.Dispose()
     End Sub
 
 
@@ -1054,6 +1058,10 @@ Public Class CRJoin
         ControlPaint.DrawBorder3D(g, rc, Border3DStyle.Raised)
 
         g.DrawString(Me.lblFooter.Text, fnt, br, 5.0, 5.0)
+
+        fnt.Dispose()
+        br.Dispose()
+        gradientBrush.Dispose()
     End Sub
 
     ' Allow user to join
