@@ -56,6 +56,7 @@ Public Class CRSelectJob
     Private m_ServerWaitTime As Integer
 
     Private m_WaitType As WaitTypes
+    Private m_DirRequestPending As Boolean
 
     Private ProcessDirParent As TreeNode
     Private ProcessDirWork As TreeNode
@@ -152,6 +153,12 @@ Public Class CRSelectJob
 
     Private Sub ServerFileDialog_TimedOut()
 
+        Me.Cursor = Cursors.Default
+        If m_DirRequestPending AndAlso LastFullPathRequestNode.GetNodeCount(False) = 0 Then
+            LastFullPathRequestNode.Nodes.Add("")
+            LastFullPathRequestNode.Collapse()
+        End If
+        m_DirRequestPending = False
         MsgBox("Timed out waiting for Server")
         m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
 
@@ -159,6 +166,7 @@ Public Class CRSelectJob
 
     Public Sub ServerConnectionClosed()
         Me.Cursor = Cursors.Default
+        m_DirRequestPending = False
         MsgBox("Server Connection Closed!")
 
     End Sub
@@ -177,6 +185,7 @@ Public Class CRSelectJob
                         ProcessDirectoryCreation(.ObjectToProcess)
                     Case "PROCESSSERVERERROR"
                         Me.Cursor = Cursors.Default
+                        m_DirRequestPending = False
                         BuildServerErrorMessage(.ObjectToProcess)
                 End Select
             End With
@@ -223,9 +232,9 @@ Public Class CRSelectJob
             Next
             If cboAppDomain.Items.Count > 0 Then
                 ' Setting the index raises cboAppDomain_SelectedIndexChanged, which builds the
-                ' tree too. The code below then clears the tree and rebuilds it for the first
-                ' domain.
+                ' tree for the first domain, so nothing more is needed here.
                 cboAppDomain.SelectedIndex = 0
+                Exit Sub
             End If
 
             'Now set up the tree view 
@@ -272,12 +281,13 @@ Public Class CRSelectJob
         Else
             EnumerateDirs(DirInfo)
 
-            ' The listing is added under the node that was expanded most recently, not necessarily
-            ' the one the request was sent for.
+            ' The listing is added under the node the pending request was sent for; no other
+            ' folder request is sent until it is answered.
             LastFullPathRequestNode.Expand()    'expand one level
         End If
         DirInfo = Nothing
 
+        m_DirRequestPending = False
         m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
         Me.Cursor = Cursors.Default
 
@@ -402,6 +412,10 @@ Public Class CRSelectJob
             ' Only a node whose single child is the empty placeholder is loaded. Nodes that are
             ' already loaded expand locally without a server request.
             If e.Node.GetNodeCount(False) = 1 And e.Node.Nodes(0).Text = "" Then 'contains dummy node, need to remove and to load the correct contents
+                If m_DirRequestPending Then
+                    e.Cancel = True
+                    Exit Sub
+                End If
                 e.Node.Nodes(0).Remove()
                 ' EnumerateDirs and ProcessDirectoryInfo read this node when the asynchronous
                 ' reply arrives.
@@ -417,6 +431,7 @@ Public Class CRSelectJob
                 ' FullPath starts with the root text "Jobs". For example, ADPath "D:\Srv\" and
                 ' domain "Sales" with node "Jobs\Daily" give "D:\Srv\Sales\Jobs\Daily", and
                 ' RequestDirectoryInfo then adds the trailing "\".
+                m_DirRequestPending = True
                 RequestDirectoryInfo(sPath & e.Node.FullPath)
             End If
         Catch ex As Exception
