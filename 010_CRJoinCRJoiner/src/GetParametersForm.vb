@@ -41,6 +41,7 @@ Public Class GetParametersForm
         If m_Conn Is Nothing Then
             MsgBox("Not connected to server, local or remote", MsgBoxStyle.Information, "Error")
             Me.Close()
+            Exit Sub
         End If
 
         Timer1.Enabled = True
@@ -114,11 +115,10 @@ Public Class GetParametersForm
             End If
         End If
         For Each drRow In dtParams.Rows
-            If Not drRow("NAME") Is Nothing AndAlso _
-               Not drRow("VALUE") Is Nothing AndAlso _
-               drRow("NAME") <> "" Then
+            If Not IsDBNull(drRow("NAME")) AndAlso _
+               CStr(drRow("NAME")) <> "" Then
                 m_Parameters.Add(New CRParameter(CStr(drRow("NAME")), _
-                                                 CStr(drRow("VALUE"))))
+                                                 drRow("VALUE").ToString))
             End If
         Next
     End Sub
@@ -262,7 +262,7 @@ Public Class GetParametersForm
             Case Keys.Home
                 ' Home, End, Left and Right change cells only when the whole text is selected;
                 ' otherwise they move the caret within the text.
-                If ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
+                If Not ug.ActiveCell Is Nothing AndAlso ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
                     'Selection extends through the complete length of the text - display start of text
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode, False, False)
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.FirstCellInRow, False, False)
@@ -270,7 +270,7 @@ Public Class GetParametersForm
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode, False, False)
                 End If
             Case Keys.End
-                If ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
+                If Not ug.ActiveCell Is Nothing AndAlso ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
                     'Selection extends through the complete length of the text - display end of text
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode, False, False)
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.LastCellInRow, False, False)
@@ -288,7 +288,7 @@ Public Class GetParametersForm
                 e.Handled = True
                 ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode, False, False)
             Case Keys.Right
-                If ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
+                If Not ug.ActiveCell Is Nothing AndAlso ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
                     'Selection extends through the complete length of the text - display end of text
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode, False, False)
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.NextCell, False, False)
@@ -296,7 +296,7 @@ Public Class GetParametersForm
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode, False, False)
                 End If
             Case Keys.Left
-                If ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
+                If Not ug.ActiveCell Is Nothing AndAlso ug.ActiveCell.SelLength = ug.ActiveCell.Text.Length Then
                     'Selection extends through the complete length of the text - display end of text
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode, False, False)
                     ug.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.PrevCell, False, False)
@@ -309,6 +309,11 @@ Public Class GetParametersForm
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' Parameters is rebuilt before Status becomes True, so a caller that sees True reads the
         ' edited list.
+        If dtParams Is Nothing OrElse m_Parameters Is Nothing Then
+            m_Status = False
+            Me.Close()
+            Exit Sub
+        End If
         SyncParams()
         m_Status = True
         Me.Close()
