@@ -138,7 +138,7 @@ Public Class JoinTables
         'loop through each Present Join in the ReportDoc object (not the temp joins)
         For Each J In JoinArray
             'Dont add the join we are Editing
-            If J.Type = JoinItem.JoinTypes.Input AndAlso J.Join.HeaderText <> NewJoin.HeaderText Then
+            If J.Type = JoinItem.JoinTypes.Input AndAlso (NewJoin Is Nothing OrElse J.Join.HeaderText <> NewJoin.HeaderText) Then
 
                 'Add triggers to the Joins Code Window (NewJoin) for the Present Join
                 If Not NewJoin Is Nothing Then
