@@ -164,6 +164,7 @@ Public Class CRFileStructure
                 oFsClone.ShouldRead = oItem.ShouldRead
                 oFsClone.ShouldWrite = oItem.ShouldWrite
                 oFsClone.Tag = oItem.Tag
+                oFsClone.FixSingleQuote = oItem.FixSingleQuote
                 oFsClone.Ordinal = oItem.Ordinal
                 ' Inside the function, Clone names the result variable, so this adds to the
                 ' new collection, not to this one.
@@ -271,18 +272,19 @@ Public Class CRFileStructure
                 InnerList.Remove(label)
             End If
         End If
+        Return label
 
     End Function
     ''' <summary>
-    ''' Index must be in 0..Count-1 or the read throws. Removal goes by value, so if the same
-    ''' column object also sits at an earlier index, that earlier entry is removed instead.
+    ''' Index must be in 0..Count-1 or the read throws. Removal goes by position, so if the same
+    ''' column object also sits at an earlier index, only the entry at Index is removed.
     ''' </summary>
     Public Sub Remove(ByVal Index As Integer)
 
         Dim label As FileStructure = CType(InnerList(Index), FileStructure)
 
         If Not label Is Nothing Then
-            InnerList.Remove(label)
+            InnerList.RemoveAt(Index)
         End If
 
     End Sub
@@ -921,7 +923,7 @@ Public Class CRFileStructureItems
         Try
             label = CType(InnerList(Index), CRFileStructureItem)
             If Not label Is Nothing Then
-                InnerList.Remove(label)
+                InnerList.RemoveAt(Index)
             End If
 
         Catch ex As Exception
