@@ -86,9 +86,6 @@ Imports System.Data
 
         Try
             ShouldWrite = info.GetBoolean("ShouldWrite")
-            ' A stored False is replaced with True here, so ShouldWrite always comes back True
-            ' after deserialization, whether the entry held True, False or was missing.
-            If ShouldWrite = False Then ShouldWrite = True
         Catch ex As System.Exception
             ShouldWrite = True
         End Try
