@@ -149,10 +149,9 @@ Public Class ValviNorFunctions
     End Function
     Public Sub QueryProcesses()
 
-        ' Clear acts on the same object that ProcessCollection handed out earlier, so a caller
-        ' still holding it sees it emptied.
+        ' A new collection is built each time, so a collection that ProcessCollection handed out
+        ' earlier keeps its data.
         If Not m_processColl Is Nothing Then
-            m_processColl.Clear()
             m_processColl = Nothing
         End If
         m_processColl = New CRProcessInfoCollection 'We will hold the process information in this Collection object
@@ -166,7 +165,7 @@ Public Class ValviNorFunctions
         'The WMI .ProcessID property is a unique value and is the same for every other Win32 class
         'that shares and cross references processes
         Dim objItem As ManagementObject
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             Dim crpi As New CRProcessInfo()
             crpi.processName = objItem.Item("Name")
             'Each process has a unique numeric identifier assigned to it
@@ -182,7 +181,7 @@ Public Class ValviNorFunctions
         m_queryCollection = getWMICollection("SELECT * FROM Win32_PerfRawData_PerfProc_Process")
         Dim N1, N2, C, D1, D2 As Long
 
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             C = Long.Parse(objItem("WorkingSet").ToString)
             ' With a Long operand, / is floating division converted back with rounding, not
             ' truncation. Example: 10,000 bytes gives 9.77, stored as 10.
@@ -201,7 +200,7 @@ Public Class ValviNorFunctions
         ' long.
         Thread.Sleep(1000) 'Sleep for one second...let some system ticks and processes consume some cpu time
         m_queryCollection = getWMICollection("SELECT * FROM Win32_PerfRawData_PerfProc_Process") 'Re-Query
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             C = Long.Parse(objItem("WorkingSet").ToString)
             C /= 1024 'Convert bytes to Kb 
             'Get current percent processor time
@@ -245,6 +244,10 @@ Public Class ValviNorFunctions
     End Sub
     Private Function getWMICollection(ByVal stringQuery As String) As ManagementObjectCollection
         Dim wmiCollection As ManagementObjectCollection = Nothing
+        If Not m_queryCollection Is Nothing Then
+            m_queryCollection.Dispose()
+            m_queryCollection = Nothing
+        End If
         ' Always queries the local machine's root\cimv2 namespace with default connection
         ' options.
         Dim wmiScopeString As String = "\\localhost\root\cimv2"
@@ -260,7 +263,12 @@ Public Class ValviNorFunctions
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
+        wmiSearcher.Dispose()
         Return wmiCollection
+    End Function
+    Private Function wmiItems(ByVal coll As ManagementObjectCollection) As IEnumerable
+        If coll Is Nothing Then Return New ManagementObject() {}
+        Return coll
     End Function
     Private Function QuerySystemInfo() As String
         Dim output As String
@@ -274,7 +282,7 @@ Public Class ValviNorFunctions
         'Get Operating System information
         m_queryCollection = getWMICollection("SELECT * FROM Win32_OperatingSystem")
 
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             ' Each property gets its own Try, so a failed read skips only that line and the
             ' rest of the section is still written.
             Try
@@ -308,7 +316,7 @@ Public Class ValviNorFunctions
         'Get Computer information
         m_queryCollection = getWMICollection("SELECT * FROM Win32_ComputerSystem")
 
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             Try
                 strInfoDisplay.Append("Computer Manufacturer: " + objItem("Manufacturer") + newLine)
             Catch
@@ -334,7 +342,7 @@ Public Class ValviNorFunctions
         'Get Processor information
         m_queryCollection = getWMICollection("SELECT * FROM Win32_processor")
 
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             Try
                 strInfoDisplay.Append("Manufacturer: " + objItem("Manufacturer") + newLine)
             Catch
@@ -359,25 +367,25 @@ Public Class ValviNorFunctions
         'Get Logical Memory Configuration information
         m_queryCollection = getWMICollection("SELECT * FROM Win32_LogicalMemoryConfiguration")
 
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             Try
-                ' The raw value is divided by 1024 and labelled K. Format with "###,##0"
+                ' The raw value, in kilobytes, is divided by 1024 and labelled M. Format with "###,##0"
                 ' rounds to a whole number with group separators. Example: 2,097,152 gives
-                ' "2,048K".
+                ' "2,048M".
                 result = Long.Parse(objItem("TotalPageFileSpace").ToString) / 1024
-                output = Format(result, "###,##0") + "K"
+                output = Format(result, "###,##0") + "M"
                 strInfoDisplay.Append("Total Page File Space: " + output + newLine)
             Catch
             End Try
             Try
                 result = Long.Parse(objItem("TotalVirtualMemory").ToString) / 1024
-                output = Format(result, "###,##0") + "K"
+                output = Format(result, "###,##0") + "M"
                 strInfoDisplay.Append("Total Virtual Memory: " + output + newLine)
             Catch
             End Try
             Try
                 result = Long.Parse(objItem("TotalPhysicalMemory").ToString) / 1024
-                output = Format(result, "###,##0") + "K"
+                output = Format(result, "###,##0") + "M"
                 strInfoDisplay.Append("Total Physical Memory: " + output + newLine)
             Catch
             End Try
@@ -386,7 +394,7 @@ Public Class ValviNorFunctions
         'Get BIOS information
         m_queryCollection = getWMICollection("SELECT * FROM Win32_bios")
 
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             Try
                 strInfoDisplay.Append("BIOS: " + objItem("Caption") + newLine)
             Catch
@@ -400,7 +408,7 @@ Public Class ValviNorFunctions
         'Get Timezone information
         m_queryCollection = getWMICollection("SELECT * FROM Win32_timezone")
 
-        For Each objItem In m_queryCollection
+        For Each objItem In wmiItems(m_queryCollection)
             Try
                 strInfoDisplay.Append("Time Zone: " + objItem("Caption") + newLine)
             Catch
@@ -422,7 +430,6 @@ Public Class ValviNorFunctions
             m_queryCollection = Nothing
         End If
         If Not m_processColl Is Nothing Then
-            m_processColl.Clear()
             m_processColl = Nothing
         End If
     End Sub
