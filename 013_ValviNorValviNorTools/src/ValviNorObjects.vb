@@ -172,6 +172,7 @@ Public Class CRProcessInfoCollection
 
         tmpItem = CType(InnerList(tmpIndex), CRProcessInfo)
         If tmpItem IsNot Nothing Then InnerList.Remove(tmpItem)
+        Return tmpItem
 
     End Function
 
@@ -180,10 +181,10 @@ Public Class CRProcessInfoCollection
 
         ' Check to see if there is an item at the supplied index.
         Dim tmpItem As CRProcessInfo
-        ' An index outside 0 to Count-1 throws here. Removal is by value, so it deletes the
-        ' first occurrence of this entry in the list.
+        ' An index outside 0 to Count-1 throws here. Removal is by position, so it deletes the
+        ' entry at Index even when the same entry also sits earlier in the list.
         tmpItem = CType(InnerList(Index), CRProcessInfo)
-        If tmpItem IsNot Nothing Then InnerList.Remove(tmpItem)
+        If tmpItem IsNot Nothing Then InnerList.RemoveAt(Index)
 
     End Sub
 
