@@ -144,9 +144,8 @@ Public Class CRTextClass
         ' First get a file handle
         If InitType = InitTypes.ForRead Then
             If File.Exists(m_FilePath) Then
-                ' Read mode still asks for ReadWrite access, so the caller needs write permission
-                ' on the file.
-                If GetLockedFileHandle(FileMode.Open, FileAccess.ReadWrite) Then
+                ' Read mode asks only for Read access, so read-only files can be opened.
+                If GetLockedFileHandle(FileMode.Open, FileAccess.Read) Then
                     Try
                         ' A TextEncoding of Nothing is replaced with code page 1252 here.
                         If m_encoding Is Nothing Then
@@ -477,6 +476,8 @@ Public Class CRTextClass
                             ' blank-row skipping does not apply to that line.
                             If stream_reader.Peek > -1 Then
                                 recBuffer = stream_reader.ReadLine
+                            Else
+                                Return tr
                             End If
                         End If
                     End If
@@ -625,7 +626,13 @@ Public Class CRTextClass
                             If WrapData And fsI.Datatype.ToUpper = "STRING" Then
                                 dr.Item(fsI.AliasColumnName.ToUpper) = "*" + my_rec.Column(fsI.AliasColumnName) + "*"
                             Else
-                                dr.Item(fsI.AliasColumnName.ToUpper) = my_rec.Column(fsI.AliasColumnName)
+                                ' ParseLine stores an empty or unconvertible field as "", which a typed column
+                                ' cannot convert, so that cell is left empty (DBNull) and the row is kept.
+                                Try
+                                    dr.Item(fsI.AliasColumnName.ToUpper) = my_rec.Column(fsI.AliasColumnName)
+                                Catch ex As InvalidCastException
+                                    dr.Item(fsI.AliasColumnName.ToUpper) = DBNull.Value
+                                End Try
                             End If
                         Next
                         GetDataTable.Rows.Add(dr)
@@ -669,7 +676,7 @@ Public Class CRTextClass
             Case "Integer"
                 t = GetType(System.Int32)
             Case "Number"
-                t = GetType(System.Int32)
+                t = GetType(System.Decimal)
             Case "SmallInt"
                 t = GetType(System.Int16)
             Case "Varchar"
