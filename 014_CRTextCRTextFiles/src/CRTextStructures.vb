@@ -196,12 +196,11 @@ Public Class CRTextRow : Inherits System.Collections.CollectionBase
 
   Public Function Remove(ByVal Index As Integer) As Boolean
     Dim ret As Boolean = False
-    ' An index outside the list throws here, since nothing catches it. Remove then drops the first
-    ' list entry equal to this column, which is the entry at Index unless the same instance was
-    ' added more than once.
+    ' An index outside the list throws here, since nothing catches it. The entry at Index is
+    ' removed by position, even when the same instance was added more than once.
     Dim col As CRTextColumn = CType(Me.InnerList(Index), CRTextColumn)
     If col Is Nothing = False Then
-      Me.InnerList.Remove(col)
+      Me.InnerList.RemoveAt(Index)
       ret = True
     End If
     Return (ret)
@@ -347,7 +346,7 @@ Public Class CRTextColumn
       Case "Integer"
         Return (0I)
       Case "Number"
-        Return (0R)
+        Return (0D)
       Case "SmallInt"
         Return (CType(0, Short))
       Case "Varchar"
@@ -535,6 +534,7 @@ Public Class CRTextFileStructure : Inherits System.Collections.CollectionBase
       str = CType(Me.InnerList(idx), TextFileStructure)
       If str Is Nothing = False Then
         Me.InnerList.Remove(str)
+        ret = str
       End If
     End If
     Return (ret)
@@ -542,7 +542,7 @@ Public Class CRTextFileStructure : Inherits System.Collections.CollectionBase
   Public Sub Remove(ByVal Index As Integer)
     Dim str As TextFileStructure = CType(Me.InnerList(Index), TextFileStructure)
     If str Is Nothing = False Then
-      Me.InnerList.Remove(str)
+      Me.InnerList.RemoveAt(Index)
     End If
   End Sub
 
