@@ -89,7 +89,7 @@ Public Class CRServerInitFile
         Catch ex As Exception
             'some error happened with the serialization
             retval = False 'just return an empty initfile
-            m_ConfigSettings = New CRInit
+            m_ConfigSettings = Nothing
             Cleanup()
         Finally
             ' After a read, ConfigSettings is never Nothing.
