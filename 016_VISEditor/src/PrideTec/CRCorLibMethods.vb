@@ -31,6 +31,7 @@ Namespace PrideTec
         Private MethodList As Methods
 
         Private m_DoneLoading As Boolean
+        Private m_LoadingFiles As Boolean
         Private m_Path As String
         Private m_LoadOnNewThread As Boolean
         Private m_language As SyntaxLanguages
@@ -87,6 +88,7 @@ Namespace PrideTec
             ' Runs on the calling thread before the load starts, so the cache files exist when
             ' LoadStandardAssemblyFiles looks for them.
             Call CreateStandardAssemblyFiles()
+            m_DoneLoading = False
             If m_LoadOnNewThread Then
 
                 Dim thread1 As New Threading.Thread(New ThreadStart(AddressOf LoadStandardAssemblyFiles))
@@ -184,8 +186,8 @@ Namespace PrideTec
 
         ''' <summary>
         ''' MethodList is only created when Nothing, so reading several cache files in a row feeds
-        ''' them all into the same list. DoneLoading is set True after every call, even when the
-        ''' read failed.
+        ''' them all into the same list. Outside LoadStandardAssemblyFiles, DoneLoading is set True
+        ''' after every call, even when the read failed.
         ''' </summary>
         Public Sub ReadFile(ByVal fname As String)
 
@@ -216,7 +218,7 @@ Namespace PrideTec
 
             Finally
 
-                m_DoneLoading = True
+                If Not m_LoadingFiles Then m_DoneLoading = True
 
                 If Not m Is Nothing Then
                     m.Clear()
@@ -362,6 +364,8 @@ Namespace PrideTec
             Dim sRoot As String
             Dim sFileName As String = "DefaultLibs.txt"
 
+            m_LoadingFiles = True
+
             ' "C:\meta" becomes "C:\meta\". A path that is Nothing or empty leaves the file names
             ' relative to the working directory.
             sRoot = m_Path
@@ -423,6 +427,7 @@ Namespace PrideTec
             End Try
 
             RaiseEvent LoadMessage(Me, "Done")
+            m_LoadingFiles = False
             m_DoneLoading = True
 
         End Sub
@@ -848,8 +853,7 @@ Namespace PrideTec
             End Try
 
             ' DoneLoading is already True when this returns, before LoadStandardAssemblyFiles has
-            ' run. When InitControl loads on a new thread, the flag does not show that the cached
-            ' entries are in the list.
+            ' run. InitControl clears it again, so the flag waits for the cached entries.
             m_DoneLoading = True
 
         End Sub
@@ -877,7 +881,6 @@ Namespace PrideTec
                 Else
                     MetaDataFileName = sAssemblyPath
                 End If
-                MetaDataFileName = ExtractAssemblyName(sAssemblyPath)
                 MetaDataFullPath = MetaDataPath & MetaDataFileName.Trim & ".xml"
                 Call Initialize(sAssemblyPath)
                 If Not MethodList Is Nothing Then
@@ -896,8 +899,8 @@ Namespace PrideTec
         End Function
 
         ''' <summary>
-        ''' The file is decoded by StreamReader and re-encoded with Encoding.Default, the system
-        ''' ANSI code page. Non-ASCII characters may therefore give different bytes from the file.
+        ''' The file is decoded by StreamReader and re-encoded in the encoding the reader detected,
+        ''' so the bytes match the encoding the XML declares.
         ''' Returns Nothing for a missing file or on error.
         ''' </summary>
         Public Function ReadFileIntoMemoryStream(ByVal MetaDataFilePath As String) As MemoryStream
@@ -917,7 +920,7 @@ Namespace PrideTec
                 data = sr.ReadToEnd()
                 fs.Close()
                 sr.Close()
-                m = New MemoryStream(System.Text.Encoding.Default.GetBytes(data))
+                m = New MemoryStream(sr.CurrentEncoding.GetBytes(data))
 
             Catch ex As Exception
 
@@ -1255,6 +1258,7 @@ Namespace PrideTec
             Dim [Namespace] As String
             Dim ClassMethod As String
             Dim sPieces() As String
+            SyncLock m_ParseLock
             Try
 
                 If IsNew Then
@@ -1270,13 +1274,9 @@ Namespace PrideTec
                         If Not sPieces Is Nothing Then
                             If sPieces.GetUpperBound(0) > 0 Then
                                 ClassMethod = CType(sPieces.GetValue(sPieces.GetUpperBound(0)), String)
-                                ' InStr is 1-based and finds the first occurrence.
-                                ' "System.IO.File.Open" finds "Open" at 16, so Substring(0, 14)
-                                ' gives "System.IO.File", which drops the dot. If the last piece
-                                ' also occurs earlier in the text, the length is wrong or
-                                ' negative. The exception is then swallowed, and an empty list is
-                                ' returned.
-                                [Namespace] = UserCode.Substring(0, InStr(UserCode, ClassMethod) - 2)
+                                ' The namespace is the text before the last dot.
+                                ' "System.IO.File.Open" gives "System.IO.File".
+                                [Namespace] = UserCode.Substring(0, UserCode.LastIndexOf("."c))
                                 l = MethodList.ByClassMethod([Namespace], ClassMethod)
                             End If
                         End If
@@ -1299,6 +1299,7 @@ Namespace PrideTec
                     l = New ArrayList
                 End If
             End Try
+            End SyncLock
 
             Return l
 
@@ -1312,6 +1313,7 @@ Namespace PrideTec
             Dim ClassMethod As String
             Dim [Namespace] As String
             Dim sPieces() As String
+            SyncLock m_ParseLock
             Try
 
                 l = MethodList.ClassArray(UserCode)
@@ -1323,7 +1325,7 @@ Namespace PrideTec
                         If Not sPieces Is Nothing Then
                             If sPieces.GetUpperBound(0) > 0 Then
                                 ClassMethod = CType(sPieces.GetValue(sPieces.GetUpperBound(0)), String)
-                                [Namespace] = UserCode.Substring(0, InStr(UserCode, ClassMethod) - 2)
+                                [Namespace] = UserCode.Substring(0, UserCode.LastIndexOf("."c))
                                 l = MethodList.ByNamespaceClass([Namespace], ClassMethod)
                             End If
                         End If
@@ -1342,6 +1344,7 @@ Namespace PrideTec
                 End If
 
             End Try
+            End SyncLock
 
             Return l
         End Function
@@ -1359,6 +1362,7 @@ Namespace PrideTec
             Dim [Namespace] As String
             Dim sPieces() As String
             Dim ReturnType As String
+            SyncLock m_ParseLock
             Try
 
                 l = Preloads.Item(UserCode)
@@ -1378,7 +1382,7 @@ Namespace PrideTec
                         If Not sPieces Is Nothing Then
                             If sPieces.GetUpperBound(0) > 0 Then
                                 ClassMethod = CType(sPieces.GetValue(sPieces.GetUpperBound(0)), String)
-                                [Namespace] = UserCode.Substring(0, InStr(UserCode, ClassMethod) - 2)
+                                [Namespace] = UserCode.Substring(0, UserCode.LastIndexOf("."c))
                                 l = MethodList.ByNamespaceClassTriggerList([Namespace], ClassMethod)
                             End If
                         End If
@@ -1407,6 +1411,7 @@ Namespace PrideTec
                     l = New ArrayList
                 End If
             End Try
+            End SyncLock
 
             Return l
 
@@ -1565,39 +1570,40 @@ Namespace PrideTec
 
         Public Sub ParseVBCodeBlockNonThreaded(ByVal Code As String, ByVal LineDelimiter As Char, ByVal sVISCodeType As Short)
 
-            m_ThreadCode = Code
-            m_ThreadDelimiter = LineDelimiter
-            m_ThreadVISType = sVISCodeType
-            _ParseVBCodeBlock()
+            Call RunParse(Code, LineDelimiter, sVISCodeType)
 
         End Sub
 
         Public Sub ParseVBCodeBlock(ByVal Code As String, ByVal LineDelimiter As Char, ByVal sVISCodeType As Short)
 
-            m_ThreadCode = Code
-            m_ThreadDelimiter = LineDelimiter
-            m_ThreadVISType = sVISCodeType
-            Dim thread2 As New Threading.Thread(New ThreadStart(AddressOf _ParseVBCodeBlock))
+            Dim thread2 As New Threading.Thread(New ThreadStart(Sub() RunParse(Code, LineDelimiter, sVISCodeType)))
             thread2.Start()
 
         End Sub
 
         Public Sub ParseVBCodeBlock(ByVal Code As String, ByVal LineDelimiter As Char)
 
-            m_ThreadCode = Code
-            m_ThreadDelimiter = LineDelimiter
             ' This overload always uses VISType 10, so every call clears the previous VISType 10
             ' variables before adding new ones.
-            m_ThreadVISType = 10
-            Dim thread2 As New Threading.Thread(New ThreadStart(AddressOf _ParseVBCodeBlock))
+            Dim thread2 As New Threading.Thread(New ThreadStart(Sub() RunParse(Code, LineDelimiter, 10)))
             thread2.Start()
 
         End Sub
 
+        Private ReadOnly m_ParseLock As New Object()
+
+        Private Sub RunParse(ByVal Code As String, ByVal LineDelimiter As Char, ByVal sVISCodeType As Short)
+            SyncLock m_ParseLock
+                m_ThreadCode = Code
+                m_ThreadDelimiter = LineDelimiter
+                m_ThreadVISType = sVISCodeType
+                _ParseVBCodeBlock()
+            End SyncLock
+        End Sub
+
         ''' <summary>
-        ''' The threaded and non-threaded parse entry points pass their input through these shared
-        ''' fields. The worker thread reads them only when it starts, so another call before then
-        ''' replaces its input.
+        ''' The parse entry points pass their input through these shared fields. They are set and
+        ''' read under m_ParseLock, so each parse sees its own values.
         ''' </summary>
         Private m_ThreadCode As String
         Private m_ThreadDelimiter As Char
@@ -1623,17 +1629,19 @@ Namespace PrideTec
                 Dim Lines() As String
                 Dim sline As String
                 If Not s Is Nothing Then
-                    ' Blank code leaves before the VISType 10 removal below, so the variables from
-                    ' the previous parse stay registered. Code that is Nothing still reaches the
-                    ' removal.
-                    If s.Trim = "" Then Exit Sub
+                    ' Blank code removes the VISType 10 variables from the previous parse and then
+                    ' leaves. Code that is Nothing reaches the removal below.
+                    If s.Trim = "" Then
+                        If m_ThreadVISType = 10 Then
+                            Call MethodList.RemoveCodeVars(False)
+                        End If
+                        Exit Sub
+                    End If
                     Lines = s.Split(LineDelimiter)
                     If Not Lines Is Nothing Then
                         For Each sline In Lines
-                            ' Leading spaces are trimmed first and tabs second. A tab followed by
-                            ' spaces therefore leaves an empty first token, and the line is not
-                            ' recognised.
-                            sline = sline.TrimStart(" "c)
+                            ' Leading spaces and tabs are trimmed together, in any order.
+                            sline = sline.TrimStart(" "c, Chr(9))
                             sline = sline.TrimStart(Chr(9))
                             Dim CurrentLine() As String = sline.Split(" "c)
 
