@@ -65,9 +65,9 @@ Public Class Methods
 
                 h = New Hashtable
                 For Each m In Me.InnerList
-                    ' A record with Namespace Nothing makes the Hashtable throw; the list so far
-                    ' is returned. Order is first appearance in InnerList.
-                    If h(m.Namespace) Is Nothing Then
+                    ' A record with Namespace Nothing is skipped. Order is first appearance in
+                    ' InnerList.
+                    If Not m.Namespace Is Nothing AndAlso h(m.Namespace) Is Nothing Then
                         h.Add(m.Namespace, 1)
                         A.Add(m.Namespace)
                     End If
@@ -125,10 +125,9 @@ Public Class Methods
                 For Each m In Me.InnerList
                     If Not m.Namespace Is Nothing AndAlso Not m.asmClass Is Nothing Then
                         If (m.Namespace = ns) And (m.asmClass = c) Then
-                            ' A record whose Name is Nothing makes the Hashtable lookup throw; the
-                            ' empty Catch then returns the items gathered so far. Only the first
+                            ' A record whose Name is Nothing is skipped. Only the first
                             ' record per Name is shown, with its icon.
-                            If h(m.Name) Is Nothing Then
+                            If Not m.Name Is Nothing AndAlso h(m.Name) Is Nothing Then
                                 h.Add(m.Name, 1)
                                 A.Add(BuildTriggerListItem(m.Name, m.TriggerIcon))
                             End If
@@ -304,12 +303,11 @@ Public Class Methods
             Try
                 Dim i As Method
                 For Each i In Me.InnerList
-                    If i.CanonicalName.StartsWith(Code) Then
+                    If Not i.CanonicalName Is Nothing AndAlso i.CanonicalName.StartsWith(Code) AndAlso i.CanonicalName.Length > Code.Length Then
                         mName = i.CanonicalName
                         ' Skips the prefix and the one separator after it. Code "System" with
                         ' CanonicalName "System.IO.File" gives "IO.File", then "IO" below. A name
-                        ' equal to Code with nothing after it makes Substring throw, and the catch
-                        ' returns an empty list, not a partial one.
+                        ' equal to Code with nothing after it, or a missing name, is skipped.
                         sProp = mName.Substring(Code.Length + 1)
                         s = sProp.Split(".")
                         If s.Length > 0 Then
