@@ -59,7 +59,6 @@ Public Class CylaVo
         trimmed = trimmed.TrimStart(CType(vbTab, Char()))
 
         If trimmed.Length >= 6 AndAlso trimmed.Substring(0, 6) = "Return" Then
-            NumTabs -= 1
         End If
 
         ' End Class 
@@ -72,7 +71,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
         End If
         ' End Enum
         If Trim(line) <> "End Enum" Then
@@ -80,7 +78,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -92,7 +89,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -103,7 +99,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -114,7 +109,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -218,7 +212,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
         End If
 
 
@@ -310,16 +303,12 @@ Public Class CylaVo
         End If
 
         If Trim(line) = "Exit Sub" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Exit Function" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Exit For" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Exit Do" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Finally" Then
             NumTabs -= 1
