@@ -22,6 +22,7 @@ Namespace ValteTia
 		Public PeriodPressed As Boolean
 
 		Private _Enabled As Boolean = True
+		Private m_TipFont As Font
 
 		Public Sub New(ByRef rtf As VIS.CodingWindow.TextArea)
 			Me.rtf = rtf
@@ -116,7 +117,10 @@ Namespace ValteTia
 
 			m_CurrentPoint = pt
 			Dim xChange As Integer
-			_text.Font = New Font(FontFamily.GenericSansSerif, 8, FontStyle.Regular)
+			If m_TipFont Is Nothing Then
+				m_TipFont = New Font(FontFamily.GenericSansSerif, 8, FontStyle.Regular)
+			End If
+			_text.Font = m_TipFont
 			_text.Text = BuildString()
 			' With no methods the form is neither resized nor shown, and IsHidden keeps its old
 			' value.
@@ -206,15 +210,17 @@ Namespace ValteTia
 		End Function
 
 		Private Function CalcTipSize() As SizeF
-			Dim g As Graphics = _text.CreateGraphics()
-			Dim MySize As SizeF = g.MeasureString(_text.Text, _text.Font)
-			Return MySize
+			Using g As Graphics = _text.CreateGraphics()
+				Dim MySize As SizeF = g.MeasureString(_text.Text, _text.Font)
+				Return MySize
+			End Using
 		End Function
 
 		Private Function CalcStringSize(ByVal str As String) As SizeF
-			Dim g As Graphics = _text.CreateGraphics()
-			Dim MySize As SizeF = g.MeasureString(str, _text.Font)
-			Return MySize
+			Using g As Graphics = _text.CreateGraphics()
+				Dim MySize As SizeF = g.MeasureString(str, _text.Font)
+				Return MySize
+			End Using
 		End Function
 
 
@@ -350,6 +356,7 @@ Namespace ValteTia
 			' while this handler draws the visible colored text.
 			Dim b As LinearGradientBrush = New LinearGradientBrush(rect, Color.LightGoldenrodYellow, Color.White, LinearGradientMode.Vertical)
 			g.FillRectangle(b, rect)
+			b.Dispose()
 
 			Dim NewLine As String = Chr(13) & Chr(10)
 
@@ -370,18 +377,18 @@ Namespace ValteTia
 
 				s = CalcStringSize(str)
 
-				e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Gray), x, 0)
+				e.Graphics.DrawString(str, _text.Font, Brushes.Gray, x, 0)
 				x += CInt(s.Width)
 
 				str = name
 				s = CalcStringSize(str)
 
-				e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Blue), x, 0)
+				e.Graphics.DrawString(str, _text.Font, Brushes.Blue, x, 0)
 				x += CInt(s.Width)
 
 				str = "("
 				s = CalcStringSize(str)
-				e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), x, 0)
+				e.Graphics.DrawString(str, _text.Font, Brushes.Black, x, 0)
 				x += CInt(s.Width)
 
 				'get params
@@ -402,7 +409,7 @@ Namespace ValteTia
 
 				str = params
 				s = CalcStringSize(str)
-				e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), x, 0)
+				e.Graphics.DrawString(str, _text.Font, Brushes.Black, x, 0)
 				x += CInt(s.Width)
 
 				' The return line starts a second row at x 0, one text height down.
@@ -410,18 +417,18 @@ Namespace ValteTia
 				str = "Returns: "
 				s = CalcStringSize(str)
 
-				e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Blue), x, s.Height)
+				e.Graphics.DrawString(str, _text.Font, Brushes.Blue, x, s.Height)
 				x += CInt(s.Width)
 
 				If Meth.IsConstructor Then
 					str = "Instance of " + Meth.asmClass & NewLine
 					s = CalcStringSize(str)
-					e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), x, s.Height)
+					e.Graphics.DrawString(str, _text.Font, Brushes.Black, x, s.Height)
 					x += CInt(s.Width)
 				Else
 					str = Meth.ReturnType & NewLine
 					s = CalcStringSize(str)
-					e.Graphics.DrawString(str, _text.Font, New SolidBrush(Color.Black), x, s.Height)
+					e.Graphics.DrawString(str, _text.Font, Brushes.Black, x, s.Height)
 					x += CInt(s.Width)
 				End If
 			Catch ex As Exception
