@@ -73,7 +73,7 @@ Public Class CRConfigFile
       End If
     Catch ex As Exception
       retCode = False
-      m_ConfigSettings = New CRConfig
+      m_ConfigSettings = Nothing
       Cleanup()
     Finally
       ' Whatever happened above, settings are never left Nothing, and the result is True only when
