@@ -118,10 +118,15 @@ Imports System.Runtime.Serialization
             If Not sAssembly Is Nothing AndAlso sAssembly.Trim <> "" Then
                 ' An existing file path is loaded from disk. Anything else is treated as an
                 ' assembly name, and Nothing means it was not found, so that entry is skipped.
-                If File.Exists(sAssembly) Then
-                    ass = Assembly.LoadFrom(sAssembly)
-                Else : ass = [Assembly].LoadWithPartialName(sAssembly)
-                End If
+                Try
+                    If File.Exists(sAssembly) Then
+                        ass = Assembly.LoadFrom(sAssembly)
+                    Else : ass = [Assembly].LoadWithPartialName(sAssembly)
+                    End If
+                Catch ex
+                    LastError = ex.Message
+                    ass = Nothing
+                End Try
 
                 If Not ass Is Nothing Then
                     Try
@@ -212,8 +217,8 @@ Imports System.Runtime.Serialization
 
         For Each ns In Me.NamespaceArray           'build trigger for each element in assembly namespace array
             NTI = New ArrayList
-            tsa = ns.Split(".")
-            If ns.Trim <> "" Then
+            If Not ns Is Nothing AndAlso ns.Trim <> "" Then
+                tsa = ns.Split(".")
                 ' Walks from the last segment back to the first. Each pass joins the segments
                 ' before sx into a prefix ending in a dot.
                 For sx = tsa.GetUpperBound(0) To 0 Step -1
@@ -469,7 +474,7 @@ Public Class CRAssemblyCollection
         If iret < 0 Then Return assr
         ass = CType(Me.InnerList(iret), CRAssembly)
         If Not ass Is Nothing Then Me.InnerList.Remove(ass)
-        Return assr
+        Return ass
     End Function
 
     Public Sub Remove(ByVal Index As Integer)
@@ -563,12 +568,12 @@ Public Class CRAssemblyFunctions
                                         "Microsoft.VisualBasic, Version=7.0.5000.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a", True)
             m_Assemblies.Add(ass)
 
-            Me.WriteAssemblyFile()
+            Dim bWritten As Boolean = Me.WriteAssemblyFile()
             Me.Cleanup()
-            ' Success is judged by the file existing afterwards, not by the return value of
-            ' WriteAssemblyFile.
-            If Not File.Exists(m_Filename) Then
-                m_LastError = "Error Creating file"
+            ' Success requires both the return value of WriteAssemblyFile and the file
+            ' existing afterwards.
+            If Not bWritten OrElse Not File.Exists(m_Filename) Then
+                If m_LastError = "" Then m_LastError = "Error Creating file"
                 bOK = False
             End If
         Catch ex As Exception
