@@ -127,6 +127,7 @@ End Class
 
     Public Function ItemData(ByVal ci As CRCodeItem) As CRCodeItem
         Dim idx As Integer = InnerList.IndexOf(ci)
+        If idx = -1 Then Return Nothing
         Return CType(InnerList(idx), CRCodeItem)
     End Function
 
