@@ -142,7 +142,10 @@ Public Class CRJobStatusFunctions
         m_JobStatus(idx).RunFromTime = RunFromTime
         m_JobStatus(idx).RunToDate = RunToDate
         m_JobStatus(idx).RunToTime = RunToTime
-        WriteJobStatusFile()
+        If Not WriteJobStatusFile() Then
+          m_JobStatus = Nothing
+          Return False
+        End If
         ' The list is dropped after each write, so the next call reads the file again rather than
         ' an old copy.
         m_JobStatus = Nothing
@@ -161,7 +164,10 @@ Public Class CRJobStatusFunctions
         jsTest.RunToDate = RunToDate
         jsTest.RunToTime = RunToTime
         m_JobStatus.Add(jsTest)
-        WriteJobStatusFile()
+        If Not WriteJobStatusFile() Then
+          m_JobStatus = Nothing
+          Return False
+        End If
         m_JobStatus = Nothing
       End If
     End If
@@ -221,7 +227,10 @@ Public Class CRJobStatusFunctions
             m_JobStatus(idx).RunToDate = TheDate
             m_JobStatus(idx).RunToTime = TheTime
         End Select
-        WriteJobStatusFile()
+        If Not WriteJobStatusFile() Then
+          m_JobStatus = Nothing
+          Return False
+        End If
         m_JobStatus = Nothing
       Else
 
@@ -250,7 +259,10 @@ Public Class CRJobStatusFunctions
         End Select
 
         m_JobStatus.Add(jsTest)
-        WriteJobStatusFile()
+        If Not WriteJobStatusFile() Then
+          m_JobStatus = Nothing
+          Return False
+        End If
         m_JobStatus = Nothing
       End If
     End If
