@@ -59,15 +59,15 @@ Public Class CRLogEventFunctions
                 End Try
             End If
 
-            'Initialize the text file structure
-            InitTextFileStructure()
-            'Initialize the Text Class
-            InitTextClass(CRTextClass.InitTypes.Append)
             If inFileTimeout < 30 Then
                 m_FileTimeout = 30
             Else
                 m_FileTimeout = inFileTimeout
             End If
+            'Initialize the text file structure
+            InitTextFileStructure()
+            'Initialize the Text Class
+            InitTextClass(CRTextClass.InitTypes.Append)
             m_WriteCounter = 0
         Catch ex As Exception
             RaiseEvent LogErrorIssue(Me, "CRLogEventFunctions New(): " & ex.Message)
@@ -112,27 +112,27 @@ Public Class CRLogEventFunctions
                 m_LogEvent = Nothing
                 'Each log instance will start from 1 and gets incremented
                 m_InstanceCounter = 1
+                m_FileTimeout = 30
                 'Initialize the text file structure
                 InitTextFileStructure()
                 'Initialize the Text Class
                 InitTextClass(CRTextClass.InitTypes.ReadOnly)
-                m_FileTimeout = 30
                 m_WriteCounter = 0
             Else
                 'The insert requires an existing datatable
                 m_Filename = filename
                 'there wont be any data created yet
                 m_LogEvent = Nothing
-                'initialize the text file structure
-                InitTextFileStructure()
-                'Initialize the Text Class
-                InitTextClass(CRTextClass.InitTypes.Append)
                 ' m_FileTimeout is still 0 at this point, so this branch always sets 30.
                 If Me.FileTimeout < 30 Then
                     m_FileTimeout = 30
                 Else
                     m_FileTimeout = Me.FileTimeout
                 End If
+                'initialize the text file structure
+                InitTextFileStructure()
+                'Initialize the Text Class
+                InitTextClass(CRTextClass.InitTypes.Append)
                 m_WriteCounter = 0
             End If
         Catch ex As Exception
@@ -359,7 +359,7 @@ Public Class CRLogEventFunctions
             ' The text class must release the file before the delete, or the delete can fail
             ' because the file is still open.
             Cleanup()
-            DeletePossibleLockedFile()
+            If Not DeletePossibleLockedFile() Then Return False
             m_InstanceCounter = 1
         Catch ex As Exception
             RaiseEvent LogErrorIssue(Me, "CRLogEventFunctions ClearLogEvents: " & ex.Message)
@@ -403,7 +403,7 @@ Public Class CRLogEventFunctions
     End Function
 
     Public Function ClearLogEvents() As Boolean
-        ClearLogEvents("FULLLOG")
+        Return ClearLogEvents("FULLLOG")
     End Function
 
     ''' <summary>
@@ -418,7 +418,7 @@ Public Class CRLogEventFunctions
             'clear out the text events
             If System.IO.File.Exists(m_Filename) Then
                 If LoadLogEventList() = False Then
-                    m_LogEvent = New CRLogEventCollection
+                    Return False
                 End If
             Else
                 m_LogEvent = New CRLogEventCollection
@@ -446,7 +446,7 @@ Public Class CRLogEventFunctions
                 Next
                 ' The kept events must be in memory before this point, because ClearLogEvents
                 ' deletes the file.
-                ClearLogEvents()
+                If Not ClearLogEvents() Then Return False
                 For Each tmpEvent In tmpList
                     AddLogEvent(tmpEvent.LogEventJobName, tmpEvent.LogEventType, tmpEvent.LogEventDateTime, tmpEvent.LogEventMessage, tmpEvent.LogEventPID, tmpEvent.LogEventID)
                 Next
@@ -479,8 +479,9 @@ Public Class CRLogEventFunctions
             ' Must run before ClearLogEvents deletes the file. A numLines of zero or less keeps
             ' every line.
             dtTable = GetDataTable(numLines)
+            If dtTable Is Nothing OrElse dtTable.Columns.Count = 0 OrElse m_LastError <> "" Then Return False
             'empty out old records
-            ClearLogEvents()
+            If Not ClearLogEvents() Then Return False
             If dtTable IsNot Nothing AndAlso dtTable.Rows IsNot Nothing AndAlso dtTable.Rows.Count > 0 Then
                 For Each tRow In dtTable.Rows
                     jPID = tRow("LogEventPID")
@@ -550,6 +551,11 @@ Public Class CRLogEventFunctions
 
                 Dim tVal As Date = Nothing
                 mostRecentDate = tVal
+                For Each tmpEvent In m_LogEvent
+                    If tmpEvent.LogEventPID = Process.GetCurrentProcess.Id AndAlso tmpEvent.LogEventDateTime > mostRecentDate Then
+                        mostRecentDate = tmpEvent.LogEventDateTime
+                    End If
+                Next
                 For Each tmpEvent In m_LogEvent
                     'last log only contains the last processes log events
                     If tmpEvent.LogEventPID = Process.GetCurrentProcess.Id Then
