@@ -78,8 +78,8 @@ Public Class CRPagingMath
 
     Public Sub PageEnd()
         pEnd = pTotal
-        ' Start is End minus Increment, and Validate below may still move either bound.
-        pStart = pEnd - pIncrement
+        ' Start is End minus Increment plus one, and Validate below may still move either bound.
+        pStart = pEnd - pIncrement + 1
         Validate()
     End Sub
 
