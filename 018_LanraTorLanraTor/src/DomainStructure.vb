@@ -95,11 +95,12 @@ Public Class Server_ApplicationDomainFunctions
         aDomArray(0) = New CRApplicationDomain(m_ServerDirectory, "SharedDomain", m_CurrentVersion.ToString, Now, "Administrator")
         Try
             xDoc = New XmlSerializer(GetType(CRApplicationDomain()))
-            ' CreateNew throws if the file already exists. Any failure in this block is dropped,
-            ' and the default domain is still configured below.
+            ' CreateNew throws if the file already exists. Any failure in this block is passed to
+            ' the caller, and the default domain is then not configured below.
             fs = New FileStream(m_ServerAppDomainFile, FileMode.CreateNew)
             xDoc.Serialize(fs, aDomArray)
         Catch ex As Exception
+            Throw
         Finally
             If Not fs Is Nothing Then
                 fs.Close()
@@ -166,6 +167,7 @@ Public Class Server_ApplicationDomainFunctions
 
         IsLocked = True
 
+        Try
         ' The list is re-read from disk so the duplicate check and the append work on the current
         ' file, not on an earlier copy.
         m_CurrentAppDomains = Nothing
@@ -191,6 +193,10 @@ Public Class Server_ApplicationDomainFunctions
 
         ' Create a directory
         ConfigureAppDomain(AppDomain)
+        Catch ex As Exception
+            IsLocked = False
+            Throw
+        End Try
 
         Dim xDoc As XmlSerializer
         Dim fs As FileStream
@@ -202,6 +208,11 @@ Public Class Server_ApplicationDomainFunctions
             fs = New FileStream(m_ServerAppDomainFile, FileMode.Open)
             xDoc.Serialize(fs, m_CurrentAppDomains)
         Catch ex As Exception
+            m_ErrorState = ErrorState.WriteError
+            m_CurrentErrorCode = ErrorCodes.ErrorCreatingDomainFile
+            m_CurrentErrorMsg = ex.Message
+            IsLocked = False
+            Return False
         Finally
             If Not fs Is Nothing Then
                 fs.Close()
@@ -266,10 +277,13 @@ Public Class Server_ApplicationDomainFunctions
         fs = New FileStream(m_ServerAppDomainFile, FileMode.Open, FileAccess.Read, FileShare.Read)
         m_CurrentAppDomains = Nothing
 
-        ' No Try here: a missing or malformed file throws to the caller, and the success flags are
-        ' set only after a full read.
-        m_CurrentAppDomains = CType(xDoc.Deserialize(fs), CRApplicationDomain())
-        fs.Close()
+        ' A missing or malformed file throws to the caller, and the success flags are
+        ' set only after a full read. The file is closed in either case.
+        Try
+            m_CurrentAppDomains = CType(xDoc.Deserialize(fs), CRApplicationDomain())
+        Finally
+            fs.Close()
+        End Try
         m_ReadSuccessful = True
         m_ErrorState = ErrorState.NoError
     End Sub
@@ -282,8 +296,11 @@ Public Class Server_ApplicationDomainFunctions
 
         Dim xDoc As XmlSerializer = New XmlSerializer(GetType(CRApplicationDomain()))
         fs = New FileStream(m_ServerAppDomainFile, FileMode.Open, FileAccess.Read, FileShare.Read)
-        ads = CType(xDoc.Deserialize(fs), CRApplicationDomain())
-        fs.Close()
+        Try
+            ads = CType(xDoc.Deserialize(fs), CRApplicationDomain())
+        Finally
+            fs.Close()
+        End Try
         ' The loop does not stop at a match, so the last entry with this name is returned, and
         ' Nothing when none matches.
         For Each AppDom In ads
@@ -308,7 +325,12 @@ Public Class Server_ApplicationDomainFunctions
             Dim bFound As Boolean = False
 
             m_CurrentAppDomains = Nothing
-            ReadAppDomainFile()
+            Try
+                ReadAppDomainFile()
+            Catch ex As Exception
+                IsLocked = False
+                Throw
+            End Try
 
 
             For Each ad In m_CurrentAppDomains
@@ -347,13 +369,13 @@ Public Class Server_ApplicationDomainFunctions
 
             fa = System.IO.File.GetAttributes(m_ServerAppDomainFile)
             ' Compare file attributes with FileAttributes.ReadOnly set. 
-            If ((fa = FileAttributes.Offline) Or (fa = FileAttributes.ReadOnly)) Then
-                If fa = FileAttributes.Offline Then
+            If (((fa And FileAttributes.Offline) = FileAttributes.Offline) Or ((fa And FileAttributes.ReadOnly) = FileAttributes.ReadOnly)) Then
+                If (fa And FileAttributes.Offline) = FileAttributes.Offline Then
                     m_ErrorState = ErrorState.OtherError
                     m_CurrentErrorCode = ErrorCodes.FileIsOffline
                     m_CurrentErrorMsg = "The Application Domain File is currently unavailable and may be locked by another user"
                 End If
-                If fa = FileAttributes.ReadOnly Then
+                If (fa And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
                     m_ErrorState = ErrorState.OtherError
                     m_CurrentErrorCode = ErrorCodes.FileIsReadOnly
                     m_CurrentErrorMsg = "The Application Domain File is currently set to read-only"
@@ -400,7 +422,12 @@ Public Class Server_ApplicationDomainFunctions
             Dim bFound As Boolean = False
 
             m_CurrentAppDomains = Nothing
-            ReadAppDomainFile()
+            Try
+                ReadAppDomainFile()
+            Catch ex As Exception
+                IsLocked = False
+                Throw
+            End Try
 
 
             ' Every entry with this name gets the new path. Only the register changes; no folders
@@ -426,13 +453,13 @@ Public Class Server_ApplicationDomainFunctions
 
             fa = System.IO.File.GetAttributes(m_ServerAppDomainFile)
             ' Compare file attributes with FileAttributes.ReadOnly set. 
-            If ((fa = FileAttributes.Offline) Or (fa = FileAttributes.ReadOnly)) Then
-                If fa = FileAttributes.Offline Then
+            If (((fa And FileAttributes.Offline) = FileAttributes.Offline) Or ((fa And FileAttributes.ReadOnly) = FileAttributes.ReadOnly)) Then
+                If (fa And FileAttributes.Offline) = FileAttributes.Offline Then
                     m_ErrorState = ErrorState.OtherError
                     m_CurrentErrorCode = ErrorCodes.FileIsOffline
                     m_CurrentErrorMsg = "The Application Domain File is currently unavailable and may be locked by another user"
                 End If
-                If fa = FileAttributes.ReadOnly Then
+                If (fa And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
                     m_ErrorState = ErrorState.OtherError
                     m_CurrentErrorCode = ErrorCodes.FileIsReadOnly
                     m_CurrentErrorMsg = "The Application Domain File is currently set to read-only"
@@ -482,9 +509,12 @@ Public Class Server_ApplicationDomainFunctions
 
     Private Sub CreateAppDomainDirectories(ByVal crDom As CRApplicationDomain)
 
-        ' No separator is added here, so m_FilePath must already end in "\": "C:\Data\" and
-        ' "Sales" give "C:\Data\Sales". The default domain meets this because m_ServerDirectory
-        ' always ends in "\".
+        ' A "\" is added to the domain's path when it lacks one, so the register and every reader
+        ' that joins path and name see "C:\Data\": "C:\Data" or "C:\Data\" and "Sales" give
+        ' "C:\Data\Sales". The default domain's m_ServerDirectory always ends in "\".
+        If crDom.m_FilePath.Chars(crDom.m_FilePath.Length - 1) <> "\" Then
+            crDom.m_FilePath += "\"
+        End If
         Dim sPath As String = crDom.m_FilePath & crDom.m_ApplicationDomainName
         If Not Directory.Exists(sPath) Then
             Directory.CreateDirectory(sPath)
@@ -563,7 +593,7 @@ Public Class CRFileStructureMetaData
 
 
     ''' <summary>
-    ''' An empty collection leaves Fs as it was. The Int16 index limits this to 32,767 entries
+    ''' An empty collection leaves Fs as Nothing. The Int16 index limits this to 32,767 entries
     ''' before it overflows.
     ''' </summary>
     Public Sub BuildFsArray()
@@ -575,6 +605,7 @@ Public Class CRFileStructureMetaData
         Dim fsFileStructure As FileStructure
         Dim intI As Int16 = 0
 
+        Fs = Nothing
         For Each fsFileStructure In m_FileStruct
             ReDim Preserve Fs(intI)
             Fs(intI) = fsFileStructure
