@@ -439,10 +439,11 @@ Public Class CRJobStatisticsFunctions
                 End If
             Next
             'Write out this statistics files
-            WriteJobStatisticsFile()
+            Dim bWritten As Boolean = WriteJobStatisticsFile()
             ' The collection is dropped after writing, so the next call reloads from the file
             ' rather than using in-memory data.
             m_JobStatistics = Nothing
+            If Not bWritten Then Return False
         End If
 
         Cleanup()
@@ -489,9 +490,10 @@ Public Class CRJobStatisticsFunctions
                 js = New CRJobStatistics
                 js.JobName = JobName
                 js.JobObj = JobObj
-                ' Both times come from Now, a moment apart, so the elapsed seconds round to
-                ' zero and the stored rate equals the record count.
-                js.JobObjCurTime = Now
+                js.JobObjType = JobObjType
+                ' The start time comes from Now, so the elapsed seconds run from this call to
+                ' the caller's current time.
+                js.JobObjCurTime = JobObjCurTime
                 js.JobObjRecordCount = JobObjRecordCount
                 js.JobObjStartTime = Now
                 js.JobObjStatus = JobObjStatus
@@ -507,8 +509,9 @@ Public Class CRJobStatisticsFunctions
                 m_JobStatistics.Add(js)
             End If
             'Write out this statistics files
-            WriteJobStatisticsFile()
+            Dim bWritten As Boolean = WriteJobStatisticsFile()
             m_JobStatistics = Nothing
+            If Not bWritten Then Return False
         End If
 
         Cleanup()
@@ -524,7 +527,7 @@ Public Class CRJobStatisticsFunctions
         Cleanup()
         Try
             'Attempt to get a file handle - it won't happen if another is being processed
-            If GetLockedFileHandle(FileMode.Open, FileAccess.Read) Then
+            If GetLockedFileHandle(FileMode.Open, FileAccess.ReadWrite) Then
                 If Not infile_stream Is Nothing Then
                     Dim ser As New XmlSerializer(GetType(CRJobStatisticsCollection))
                     m_JobStatistics = CType(ser.Deserialize(infile_stream), CRJobStatisticsCollection)
@@ -555,12 +558,19 @@ Public Class CRJobStatisticsFunctions
         Dim bResult As Boolean = False
 
         Try
-            ' The read handle left by LoadJobStatisticsList must be closed before the file can
-            ' be reopened for writing, since both are opened with FileShare.None.
-            Cleanup()
-            ' FileMode.Create truncates an existing file, so the whole collection in
-            ' m_JobStatistics replaces the previous contents.
-            If GetLockedFileHandle(FileMode.Create, FileAccess.Write) Then
+            ' A handle left open by LoadJobStatisticsList is kept and emptied, so the lock held
+            ' since the read is not released before the write. Otherwise FileMode.Create
+            ' truncates an existing file. Either way the whole collection in m_JobStatistics
+            ' replaces the previous contents.
+            Dim bOpen As Boolean = Not infile_stream Is Nothing AndAlso infile_stream.CanWrite
+            If bOpen Then
+                infile_stream.SetLength(0)
+                infile_stream.Position = 0
+            Else
+                Cleanup()
+                bOpen = GetLockedFileHandle(FileMode.Create, FileAccess.Write)
+            End If
+            If bOpen Then
                 Dim ser As New XmlSerializer(GetType(CRJobStatisticsCollection))
                 ser.Serialize(infile_stream, m_JobStatistics)
                 bResult = True
@@ -638,6 +648,7 @@ Public Class CRJobStatisticsFunctions
         If Not LoadJobStatisticsList() Then
             Return dt
         End If
+        Cleanup()
 
         If Not m_JobStatistics Is Nothing Then
             For Each js As CRJobStatistics In m_JobStatistics
