@@ -608,6 +608,7 @@ Public Class CRImageListBox : Inherits ListBox
         ea.DrawFocusRectangle()
         Dim bounds As Rectangle = ea.Bounds
         Dim iSize As System.Drawing.Size
+        Dim textBrush As New SolidBrush(ea.ForeColor)
         Try
             If Not Me.ImageList Is Nothing Then
                 iSize = Me.ImageList.ImageSize
@@ -620,10 +621,10 @@ Public Class CRImageListBox : Inherits ListBox
                 ' alone.
                 ImageList.Draw(ea.Graphics, bounds.Left, bounds.Top, itemImageIndex)
                 ea.Graphics.DrawString(itemText, ea.Font, _
-                    New SolidBrush(ea.ForeColor), bounds.Left + iSize.Width, bounds.Top)
+                    textBrush, bounds.Left + iSize.Width, bounds.Top)
             Else
                 ea.Graphics.DrawString(itemText, ea.Font, _
-                    New SolidBrush(ea.ForeColor), bounds.Left, bounds.Top)
+                    textBrush, bounds.Left, bounds.Top)
 
             End If
         Catch ex As Exception
@@ -631,12 +632,13 @@ Public Class CRImageListBox : Inherits ListBox
             ' instead of an item.
             If ea.Index <> -1 Then
                 ea.Graphics.DrawString(CType(Items(ea.Index), CRImageListItem).ToString(), ea.Font, _
-                    New SolidBrush(ea.ForeColor), bounds.Left, bounds.Top)
+                    textBrush, bounds.Left, bounds.Top)
             Else
                 ea.Graphics.DrawString(Me.Text, ea.Font, _
-                    New SolidBrush(ea.ForeColor), bounds.Left, bounds.Top)
+                    textBrush, bounds.Left, bounds.Top)
             End If
         Finally
+            textBrush.Dispose()
             MyBase.OnDrawItem(ea)
         End Try
     End Sub
@@ -675,7 +677,7 @@ Public Class CRImageListBox : Inherits ListBox
         Me.Size = lbo.Size
         Me.TabIndex = lbo.TabIndex
         Me.DrawMode = DrawMode.OwnerDrawFixed
-        lbo.ItemHeight = Me.ImageList.ImageSize.Height
+        Me.ItemHeight = lbo.ItemHeight
         Dim lboParent As Object
         lboParent = lbo.Parent
         lboParent.Controls.Remove(lbo)
