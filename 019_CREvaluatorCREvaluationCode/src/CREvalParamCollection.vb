@@ -66,7 +66,7 @@ End Class
     Public Function ItemData(ByVal Index As String) As CREvalParam
         'get the parameter from the collection assuming that the string name of the parameter is known
         Dim parm As CREvalParam
-        Dim i As Integer
+        Dim i As Integer = -1
 
         For Each parm In InnerList
             If parm.ParameterName = Index Then
@@ -136,7 +136,9 @@ End Class
             If Not parm Is Nothing Then
                 InnerList.Remove(parm)
             End If
+            Return parm
         End If
+        Return Nothing
     End Function
     ''' <summary>
     ''' An index outside the list throws.
