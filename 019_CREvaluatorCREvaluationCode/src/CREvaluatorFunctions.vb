@@ -448,17 +448,16 @@ Imports System.Xml.Serialization
             Try
                 ' FileShare.None makes every other open of the file fail, including from
                 ' another instance, until this handle is closed.
+                retry = False
                 infile_stream = New FileStream(Me.m_Filename, fm, fa, FileShare.None)
                 fileLocked = True
 
-                retry = False
-
-            Catch ex As Exception
+            Catch ex As IOException When Not (TypeOf ex Is FileNotFoundException OrElse TypeOf ex Is DirectoryNotFoundException)
                 infile_stream = Nothing
                 retry = True
 
             Finally
-                If fileLocked = False Then
+                If fileLocked = False AndAlso retry = True Then
 
                     tries += 1
                     System.Threading.Thread.Sleep(1000)
