@@ -84,8 +84,9 @@ Public Class CRCodeStoreFunctions
 
         Result = m_CodeStoreItems.Remove(FunctionName)
         If Result = True Then
-            WriteCodeStoreItems()
+            Result = WriteCodeStoreItems()
         End If
+        Me.Cleanup()
         Return Result
 
     End Function
@@ -96,6 +97,7 @@ Public Class CRCodeStoreFunctions
     ''' </summary>
     Public Function CreateOrReplaceCodeStoreItem(ByVal cs As CREvaluatorInterface) As Boolean
         Dim idx As Integer = -1
+        Dim written As Boolean = True
 
         If cs Is Nothing Then
             Return True
@@ -142,7 +144,7 @@ Public Class CRCodeStoreFunctions
             End If
 
             'save the db here (xml file)
-            WriteCodeStoreItems()
+            written = WriteCodeStoreItems()
 
             'make sure the obect is removed
             m_CodeStoreItems = Nothing
@@ -151,7 +153,7 @@ Public Class CRCodeStoreFunctions
 
         'PURPOSE: each operation does an open and close (to help with simplified file access)
         Me.Cleanup()
-        Return True 'say it was successful
+        Return written 'report whether the save succeeded
 
     End Function
 
@@ -316,12 +318,15 @@ End Class
 
     Public Function ItemData(ByVal Index As String) As CREvaluatorInterface
         Dim item As CREvaluatorInterface
-        Dim idx As Integer
+        Dim idx As Integer = -1
         For Each item In InnerList
             If item.FunctionName = Index Then
                 idx = InnerList.IndexOf(item)
             End If
         Next
+        If idx < 0 Then
+            Return Nothing
+        End If
 
         'Cast to CREvaluatorInterface makes the compiler choose the correct Property
         ItemData = CType(InnerList.Item(idx), CREvaluatorInterface)
