@@ -195,10 +195,13 @@ End Class
     Public Sub Serialize(ByVal Path As String)
         Dim ser As New System.Xml.Serialization.XmlSerializer(GetType(Message))
         Dim writer As New System.IO.StreamWriter(Path)
-        ser.Serialize(writer, Me)
-        ' path is updated only after Serialize returns, so a failed write keeps the previous path.
-        Me.path = Path
-        writer.Close()
+        Try
+            ser.Serialize(writer, Me)
+            ' path is updated only after Serialize returns, so a failed write keeps the previous path.
+            Me.path = Path
+        Finally
+            writer.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -207,18 +210,25 @@ End Class
     Public Function Deserialize(ByVal Path As String) As PelroDor.EvmeLio.Message
         Dim ds As New System.Xml.Serialization.XmlSerializer(GetType(Message))
         Dim reader As New System.IO.StreamReader(Path)
-        Dim settings As New System.Xml.XmlReaderSettings
-        ' A DOCTYPE in the file makes reading throw, and with no resolver nothing outside the file
-        ' is fetched.
-        settings.DtdProcessing = System.Xml.DtdProcessing.Prohibit
-        settings.XmlResolver = Nothing
-        Dim xmlIn As System.Xml.XmlReader = System.Xml.XmlReader.Create(reader, settings)
-        Dim tmp As PelroDor.EvmeLio.Message
-        tmp = ds.Deserialize(xmlIn)
-        ' path is XmlIgnore, so it must be set here after loading.
-        tmp.path = Path
-        reader.Close()
-        Return tmp
+        Dim xmlIn As System.Xml.XmlReader = Nothing
+        Try
+            Dim settings As New System.Xml.XmlReaderSettings
+            ' A DOCTYPE in the file makes reading throw, and with no resolver nothing outside the file
+            ' is fetched.
+            settings.DtdProcessing = System.Xml.DtdProcessing.Prohibit
+            settings.XmlResolver = Nothing
+            xmlIn = System.Xml.XmlReader.Create(reader, settings)
+            Dim tmp As PelroDor.EvmeLio.Message
+            tmp = ds.Deserialize(xmlIn)
+            ' path is XmlIgnore, so it must be set here after loading.
+            tmp.path = Path
+            Return tmp
+        Finally
+            If Not (xmlIn Is Nothing) Then
+                xmlIn.Close()
+            End If
+            reader.Close()
+        End Try
     End Function
 #End Region
 
