@@ -84,7 +84,7 @@ Public Class EDITextParser
             If GetLockedFileHandle(FileMode.Open, FileAccess.Read) Then
 
                 ' Create a new instance of the streamreader class for this stream
-                stream_reader = New StreamReader(file_stream)
+                stream_reader = New StreamReader(file_stream, If(m_encoding, System.Text.Encoding.UTF8))
 
             Else
                 Call CleanUpFileStream(file_stream)
@@ -472,6 +472,21 @@ Public Class EDITextParser
 
     End Function
 
+    Private Function DelimiterChar() As Char
+        Select Case Me.m_delimiter
+            Case DelimiterTypes.Comma
+                Return ","c
+            Case DelimiterTypes.Other
+                Return Chr(CInt(m_delimiterother))
+            Case DelimiterTypes.Space
+                Return " "c
+            Case DelimiterTypes.Star
+                Return "*"c
+            Case Else
+                Return ControlChars.Tab
+        End Select
+    End Function
+
     ''' <summary>
     ''' Overwrites this parser's path, delimiter and marker settings with the arguments and
     ''' closes the file when done.
@@ -493,7 +508,9 @@ Public Class EDITextParser
         Me.m_delimiter = Delimiter
         Me.m_delimiterother = DelimiterOther
         'Now Initialize the class after all property changes have been made.
-        Call Me.Initialize()
+        If Not Me.Initialize() Then
+            Return ""
+        End If
 
         ' Non-Nothing so the loop runs at least once.
         ReDim line(1)
@@ -510,10 +527,10 @@ Public Class EDITextParser
 
                 For Each strElement In line
 
-                    ' Always rejoins with Chr(DelimiterOther), whatever Delimiter is. With
+                    ' Rejoins with the character chosen by Delimiter. With
                     ' DOS/UNIX each segment keeps its appended marker, while with Other
                     ' segments run together.
-                    strSingleLine = strSingleLine & strElement & CStr(Chr(Me.m_delimiterother))
+                    strSingleLine = strSingleLine & strElement & CStr(DelimiterChar())
 
                 Next
                 If (strSingleLine.Length > 0) Then
