@@ -339,8 +339,13 @@ Public Class MessageTransformer
             End Try
 
             'we've got a message, a filestructure, and readers and writers, good to go
-            InitializeParentSegments()
-            _RunConversion()
+            Try
+                InitializeParentSegments()
+                _RunConversion()
+            Catch ex As Exception
+                CleanUpAll(True, ParseException(ex, "RunConversion->_RunConversion"))
+                Return False
+            End Try
             ' Passing False here leaves the error flag untouched and only releases the parser,
             ' writer and message.
             CleanUpAll(False, "")
