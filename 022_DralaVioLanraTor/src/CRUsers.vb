@@ -116,7 +116,7 @@ Public Class DranoZoFunctions
             u = New CRUser(Username, Pwd, eValidateMe)
             u.IsAdmin = IsAdmin
             rc = cU.Add(u)
-            WriteUserFile(cU)
+            If Not WriteUserFile(cU) Then rc = False
         End If
         Return rc
 
@@ -137,7 +137,7 @@ Public Class DranoZoFunctions
             u = New CRUser(Username, Pwd, eValidateMe, Company, Email, Dept)
             u.IsAdmin = False
             rc = cU.Add(u)
-            WriteUserFile(cU)
+            If Not WriteUserFile(cU) Then rc = False
         End If
         Return rc
 
@@ -185,7 +185,7 @@ Public Class DranoZoFunctions
         Dim cU As CRUsers = ReadUserFile()
         If Not cU Is Nothing
             rc = cU.Remove(Username)
-            WriteUserFile(cU)
+            If Not WriteUserFile(cU) Then rc = False
         End If
         Return rc
 
@@ -204,10 +204,10 @@ Public Class DranoZoFunctions
         If Not cU Is Nothing
             If Pwd.Trim = ""
                 Dim user As CrUser = cU.Item(Username)
-                Pwd = user.GetDecryptedPassword(eValidateMe)
+                If Not user Is Nothing Then Pwd = user.GetDecryptedPassword(eValidateMe)
             End If
             rc = cU.UpdateUser(Username, Pwd, eValidateMe, Company, Email, Dept)
-            WriteUserFile(cU)
+            If Not WriteUserFile(cU) Then rc = False
         End If
         Return rc
 
@@ -221,7 +221,7 @@ Public Class DranoZoFunctions
         Dim cU As CRUsers = ReadUserFile()
         If Not cU Is Nothing
             rc = cU.ChangeUserPassword(Username, Pwd, eValidateMe)
-            WriteUserFile(cU)
+            If Not WriteUserFile(cU) Then rc = False
         End If
         Return rc
 
@@ -235,7 +235,7 @@ Public Class DranoZoFunctions
         Dim cU As CRUsers = ReadUserFile()
         If Not cU Is Nothing
             rc = cU.SetAdminBit(Username, IsAdmin)
-            WriteUserFile(cU)
+            If Not WriteUserFile(cU) Then rc = False
         End If
         Return rc
 
