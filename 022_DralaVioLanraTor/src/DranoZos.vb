@@ -62,9 +62,9 @@ Public Class DranoZos
     role.Rolename = Rolename
     role.AppDomainName = sAppDomain
 
-    ' Unlike Add(DranoZo), a link that already exists leaves this True, so this overload returns
-    ' True for duplicates and False only when the list add throws.
-    bSuccess = True
+    ' Like Add(DranoZo), a link that already exists leaves this False, so this overload returns
+    ' True only when the link is added, and False for duplicates or when the list add throws.
+    bSuccess = False
     If Not IsUserInRole(Username, Rolename, sAppDomain) Then
       Try
         InnerList.Add(role)
