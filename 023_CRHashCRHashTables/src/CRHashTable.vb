@@ -128,7 +128,7 @@ Imports System.IO
     End Property
 
     Public Sub Initialize(ByVal HashType As HashTypes)
-        If htType = HashTypes.CaseInSensitive Then
+        If HashType = HashTypes.CaseInSensitive Then
             ht = Collections.Specialized.CollectionsUtil.CreateCaseInsensitiveHashtable()
         Else
             ht = New Hashtable()
@@ -357,7 +357,7 @@ Imports System.IO
 
     Public Function Write(ByVal sFilePath As String)
         m_FilePath = sFilePath
-        Call Write()
+        Return Write()
     End Function
 
     Public Function Read() As CRHashTable
@@ -449,7 +449,7 @@ Public NotInheritable Class CRHashTableBinder
     Public Overloads Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
         Dim m_assemblyDate As String
         Dim m_self_version As String = System.AppDomain.CurrentDomain.FriendlyName
-        m_assemblyDate = m_self_version.Substring(0, InStr(m_self_version, ".") - 1)
+        If InStr(m_self_version, ".") > 0 Then m_assemblyDate = m_self_version.Substring(0, InStr(m_self_version, ".") - 1)
 
         If typeName = "System.Collections.Hashtable" Then
             Return Type.GetType("System.Collections.Hashtable")
@@ -551,7 +551,7 @@ End Class
     End Function
 
     Public Function Item(ByVal Index As String) As CRHashColumn
-        Dim riValue As Integer
+        Dim riValue As Integer = -1
         Dim s As CRHashColumn
         Dim cc As CRHashColumn
         For Each s In InnerList
@@ -559,6 +559,7 @@ End Class
                 riValue = InnerList.IndexOf(s)
             End If
         Next
+        If riValue < 0 Then Return Nothing
         cc = CType(InnerList.Item(riValue), CRHashColumn)
         If Not cc Is Nothing Then
             Return cc
@@ -629,7 +630,7 @@ End Class
         Dim s As CRHashColumn
         s = CType(InnerList.Item(Index), CRHashColumn)
         If Not s Is Nothing Then
-            InnerList.Remove(s)
+            InnerList.RemoveAt(Index)
             Remove = True
         End If
     End Function
@@ -649,7 +650,7 @@ End Class
     Public Function ConvertValueToString(ByVal Value As Object, ByVal fs As HashFileStructure) As String
         Select Case fs.Datatype
             Case "BigInt"
-                Return CType(Value, String).Trim
+                Return Trim(CType(Value, String))
             Case "Boolean"
                 Return CType(Value, String).Trim
             Case "Char"
