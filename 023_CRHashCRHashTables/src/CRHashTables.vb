@@ -95,7 +95,7 @@ Imports System.Runtime.Serialization
             Case "Integer"
                 Return 0
             Case "Number"
-                Return 0.0
+                Return 0D
             Case "SmallInt"
                 Return 0S
             Case "Varchar"
@@ -291,10 +291,11 @@ End Class
         Dim tempObj As HashFileStructure
         tempObj = CType(InnerList.Item(Index), HashFileStructure)
         If tempObj Is Nothing Then
+            InnerList.RemoveAt(Index)
         Else
-            ' The removal is by reference, not by position. If this object also sits at a lower
-            ' index, that copy goes instead of the one at Index.
-            InnerList.Remove(tempObj)
+            ' The removal is by position, not by reference. If this object also sits at a lower
+            ' index, only the one at Index goes.
+            InnerList.RemoveAt(Index)
         End If
     End Sub
 
