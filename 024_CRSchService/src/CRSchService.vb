@@ -284,24 +284,34 @@ Public Class CRSchService
                             End If
                         End If
 
-                        If SyncType = SyncTypes.Delete Then
-                            If Not bFound = False Then
-                                'Stop the scheduler and set the timer to nothing
-                                foundSch.Scheduler.StopTimer = True
-
-                                msg = "Removed VISEnterpriseScheduler" & " for: " & foundSch.AppDomain.m_ApplicationDomainName & NewLine
-                                msg += "Config file located at: " & foundSch.AppDomain.m_FilePath & foundSch.AppDomain.m_ApplicationDomainName & "\" & "CRScheduler.xml"
-                                EventLog1.WriteEntry(msg)
-
-                                'Remove from the collection
-                                m_Schedulers.Remove(foundSch)
-                                'Set the object to nothing
-                                foundSch = Nothing
-                            End If
-                        End If
+                        ' Deletions are handled after this loop, once every area in the file is known.
 
 
                     Next
+
+                    ' A scheduler whose area is no longer in the file is stopped and removed. A copy
+                    ' of the list is walked so entries can be removed from m_Schedulers.
+                    If SyncType = SyncTypes.Delete Then
+                        For Each sch In New ArrayList(m_Schedulers)
+                            bFound = False
+                            For Each cad In m_AppDomains
+                                If sch.AppDomain.m_ApplicationDomainName.ToUpper = cad.m_ApplicationDomainName.ToUpper Then
+                                    bFound = True
+                                End If
+                            Next
+                            If bFound = False Then
+                                'Stop the scheduler and set the timer to nothing
+                                sch.Scheduler.StopTimer = True
+
+                                msg = "Removed VISEnterpriseScheduler" & " for: " & sch.AppDomain.m_ApplicationDomainName & NewLine
+                                msg += "Config file located at: " & sch.AppDomain.m_FilePath & sch.AppDomain.m_ApplicationDomainName & "\" & "CRScheduler.xml"
+                                EventLog1.WriteEntry(msg)
+
+                                'Remove from the collection
+                                m_Schedulers.Remove(sch)
+                            End If
+                        Next
+                    End If
 
                 End If
             End If
