@@ -70,9 +70,8 @@ Public Class VISEnterpriseServer
     Private m_Port As String
     Private m_ServerWaitTime As Integer
     ''' <summary>
-    ''' Every startup failure, including a missing or bad port, ends in the outer Catch and is only
-    ''' logged. OnStart then returns normally, so the service reports as started even when nothing
-    ''' is listening.
+    ''' Every startup failure, including a missing or bad port, ends in the outer Catch, is logged
+    ''' and is thrown again, so the service reports a failed start when nothing is listening.
     ''' </summary>
     Protected Overrides Sub OnStart(ByVal args() As String)
         Try
@@ -129,7 +128,7 @@ Public Class VISEnterpriseServer
                     Dim strEx As String = ""
                 End Try
             Else
-                str1 = pCRInit.GetDefaultCacheDirectory
+                str1 = pServerInit.ConfigSettings.GetDefaultCacheDirectory
                 m_Port = "7570"
                 m_ServerWaitTime = 10 * 60 'Wait 10 Minutes For A Command To Finish
                 Try
@@ -221,6 +220,7 @@ Public Class VISEnterpriseServer
             Finally
                 Dim strEx As String = ""
             End Try
+            Throw
         End Try
     End Sub
 
