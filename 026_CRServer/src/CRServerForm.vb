@@ -83,9 +83,15 @@ Public Class CRServerForm
                 If Not MyPrevInstance Is Nothing Then
                     ' 1 shows the other instance's window normally, because that window may be
                     ' hidden in the tray.
-                    ShowWindow(MyPrevInstance.MainWindowHandle, 1)
-                    AppActivate(MyPrevInstance.Id)
+                    ' This copy exits even when the other window cannot be shown or activated.
+                    Try
+                        ShowWindow(MyPrevInstance.MainWindowHandle, 1)
+                        AppActivate(MyPrevInstance.Id)
+                    Catch
+                    End Try
+                    ExitApp = True
                     Application.Exit()
+                    Exit Sub
                 End If
             Catch ex As Exception
             End Try
@@ -226,12 +232,14 @@ Public Class CRServerForm
     End Function
 
     ' The program a process runs. Under Mono the main module of every program is the runtime
-    ' itself, so the program is the first .exe on the process's command line.
+    ' itself, so the program is the runtime with the first .exe on the process's command line;
+    ' the runtime keeps a wrapper (xvfb-run, a shell) whose command line names the .exe from
+    ' matching.
     Private Function ProgramPath(ByVal proc As Process) As String
         Dim cmdline As String = "/proc/" & proc.Id & "/cmdline"
         If System.IO.File.Exists(cmdline) Then
             For Each arg As String In System.IO.File.ReadAllText(cmdline).Split(Chr(0))
-                If arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return arg
+                If arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return proc.MainModule.FileName & " " & arg
             Next
         End If
         Return proc.MainModule.FileName
@@ -254,8 +262,9 @@ Public Class CRServerForm
             ' port twice.
             If MyListener Is Nothing Then
                 MyCRServer = New CRKernel.CRServerObjects.CRServer
-                MyListener = New PelreTo.PririRia.SmartListener(MyCRServer, "PERSONAL")
-                MyListener.ListenOn(CInt(txtPort.Text))
+                Dim NewListener As New PelreTo.PririRia.SmartListener(MyCRServer, "PERSONAL")
+                NewListener.ListenOn(CInt(txtPort.Text))
+                MyListener = NewListener
             End If
         Catch ex As Exception
             MsgBox(ex.Message(), MsgBoxStyle.Exclamation, "Error")
@@ -329,6 +338,10 @@ Public Class CRServerForm
         ' Guarded by the image index, so starting twice does nothing.
         If Not lblRun.ImageIndex = RUNNING Then
             StartService()
+            If MyListener Is Nothing Then
+                lblRun.ImageIndex = STARTUP
+                Exit Sub
+            End If
             lblRun.ImageIndex = RUNNING
             lblStop.ImageIndex = STOPUP
             mnuStartStop.Text = "Stop Personal Server"
@@ -430,7 +443,7 @@ Public Class CRServerForm
         ' changing one of them breaks the toggle.
         If mnuStartStop.Text = "Start Personal Server" Then
             StartServer()
-            mnuStartStop.Text = "Stop Personal Server"
+            If Not MyListener Is Nothing Then mnuStartStop.Text = "Stop Personal Server"
         Else
             StopServer()
             mnuStartStop.Text = "Start Personal Server"
