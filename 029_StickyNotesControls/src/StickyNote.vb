@@ -73,6 +73,7 @@ Imports System.ComponentModel
     ''' </summary>
     Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
         MyBase.New()
+        InitializeComponent()
         Try
             xmlStickyNote = New xmlStickyNoteObject
             xmlStickyNote = CType(info.GetValue("xmlStickyNote", GetType(xmlStickyNoteObject)), xmlStickyNoteObject)
@@ -492,7 +493,7 @@ Imports System.ComponentModel
     ''' </summary>
     Private Sub SkinPainter(ByRef e As Graphics, ByVal w As Integer, ByVal h As Integer, ByVal mode As LinearGradientMode, ByVal Type As ControlType)
         Dim g As Graphics = e
-        Dim Gradient As LinearGradientBrush
+        Dim Gradient As LinearGradientBrush = Nothing
         Dim rect As System.Drawing.Rectangle = New Rectangle(0, 0, w, h)
         Dim sBrush As Brush = New SolidBrush(Color.Black)
 
@@ -501,6 +502,8 @@ Imports System.ComponentModel
             Gradient = New LinearGradientBrush(rect, SystemColors.Control, SystemColors.ControlLightLight, mode)
             g.FillRectangle(Gradient, rect)
             ControlPaint.DrawBorder3D(g, rect, Border3DStyle.RaisedOuter)
+            Gradient.Dispose()
+            sBrush.Dispose()
             Exit Sub
         End If
 
@@ -513,6 +516,8 @@ Imports System.ComponentModel
                     Gradient = New LinearGradientBrush(rect, Color.White, DefaultColor, mode)
                     g.FillRectangle(Gradient, rect)
                     ControlPaint.DrawBorder3D(g, rect, Border3DStyle.RaisedInner)
+                    Gradient.Dispose()
+                    sBrush.Dispose()
                     Exit Sub
                 End If
 
@@ -543,6 +548,8 @@ Imports System.ComponentModel
                 g.FillRectangle(Gradient, rect)
 
         End Select
+        If Gradient IsNot Nothing Then Gradient.Dispose()
+        sBrush.Dispose()
     End Sub
     ''' <summary>
     ''' Keep these colours in step with SkinPainter and the header text brush in Header_Paint,
@@ -638,6 +645,8 @@ Imports System.ComponentModel
         End If
 
         g.DrawString(sHeaderText, onFont, pBrush, 2, 2)
+        onFont.Dispose()
+        pBrush.Dispose()
     End Sub
 
 #End Region
@@ -854,6 +863,7 @@ Imports System.ComponentModel
             Me.Width = PropertyEditor.StickyNoteWidth
             Me.HeaderToolTip = PropertyEditor.BubbleHelpText
         End If
+        PropertyEditor.Dispose()
     End Sub
 #End Region
 
@@ -866,11 +876,24 @@ Imports System.ComponentModel
         If MsgBox("This will permanently remove this sticky note" & Chr(13) & Chr(10) & "Continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Close Sticky Note") = MsgBoxResult.No Then Exit Sub
         Try
             If TypeOf m_Parent Is Form Then
+                ' Both Load and AddToParent may have attached the parent handlers.
+                RemoveHandler CType(m_Parent, Form).MouseUp, AddressOf BottomRightResizer_MouseUp
+                RemoveHandler CType(m_Parent, Form).MouseDown, AddressOf Container_MouseDown
+                RemoveHandler CType(m_Parent, Form).MouseUp, AddressOf BottomRightResizer_MouseUp
+                RemoveHandler CType(m_Parent, Form).MouseDown, AddressOf Container_MouseDown
                 CType(m_Parent, Form).Controls.Remove(Me)
             ElseIf TypeOf m_Parent Is Panel Then
+                RemoveHandler CType(m_Parent, Panel).MouseUp, AddressOf BottomRightResizer_MouseUp
+                RemoveHandler CType(m_Parent, Panel).MouseDown, AddressOf Container_MouseDown
+                RemoveHandler CType(m_Parent, Panel).MouseUp, AddressOf BottomRightResizer_MouseUp
+                RemoveHandler CType(m_Parent, Panel).MouseDown, AddressOf Container_MouseDown
                 CType(m_Parent, Panel).Controls.Remove(Me)
             Else
                 Try
+                    RemoveHandler CType(m_Parent, ContainerControl).MouseUp, AddressOf BottomRightResizer_MouseUp
+                    RemoveHandler CType(m_Parent, ContainerControl).MouseDown, AddressOf Container_MouseDown
+                    RemoveHandler CType(m_Parent, ContainerControl).MouseUp, AddressOf BottomRightResizer_MouseUp
+                    RemoveHandler CType(m_Parent, ContainerControl).MouseDown, AddressOf Container_MouseDown
                     CType(m_Parent, ContainerControl).Controls.Remove(Me)
                 Catch ex As Exception
 
