@@ -202,6 +202,9 @@ Public Class StickyNoteEditor
 
         'And then put a raised border around it
         ControlPaint.DrawBorder3D(grfx, oRectangle, Border3DStyle.RaisedOuter)
+        lgBrush.Dispose()
+        oForeBrush.Dispose()
+        oFont.Dispose()
 
     End Sub
 
