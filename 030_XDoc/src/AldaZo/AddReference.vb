@@ -138,13 +138,15 @@ Public Class AddReference
         Dim _Col As ColumnHeader
         Dim _LstItem As ListViewItem
         ' The loop variable is the field m_Include, so afterwards it holds the last assembly.
-        For Each m_Include In m_SelectedAssemblies
-            _LstItem = New ListViewItem(m_Include.AssemblyName, 0)
-            _LstItem.UseItemStyleForSubItems = False
-            _LstItem.SubItems.Add(m_Include.FromGAC.ToString)
-            _LstItem.SubItems.Add(m_Include.AssemblyFullName)
-            SelectedItemsListView.Items.Add(_LstItem)
-        Next
+        If Not m_SelectedAssemblies Is Nothing Then
+            For Each m_Include In m_SelectedAssemblies
+                _LstItem = New ListViewItem(m_Include.AssemblyName, 0)
+                _LstItem.UseItemStyleForSubItems = False
+                _LstItem.SubItems.Add(m_Include.FromGAC.ToString)
+                _LstItem.SubItems.Add(m_Include.AssemblyFullName)
+                SelectedItemsListView.Items.Add(_LstItem)
+            Next
+        End If
 
         _Col = New ColumnHeader
         _Col.Text = "Component Name"
@@ -609,6 +611,8 @@ Public Class AddReference
             _Item.SubItems.Add(_SelectedPath)
             Me.SelectedItemsListView.Items.Add(_Item)
         End If
+        _SelectDialog.Dispose()
+        _FileDialog.Dispose()
     End Sub
 
     Private Function ExtractAssemblyName(ByVal FullPathAndName As String) As String
