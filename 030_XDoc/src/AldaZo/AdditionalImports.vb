@@ -180,7 +180,7 @@ Public Class AdditionalImports
         If IO.File.Exists(sBaseDirectory & "tIntellisenseLoads.txt") Then
             Try
                 ' FileShare.ReadWrite lets the list be read while another process has it open.
-                fStream = New FileStream(sBaseDirectory & "tIntellisenseLoads.txt", FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+                fStream = New FileStream(sBaseDirectory & "tIntellisenseLoads.txt", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 sReader = New StreamReader(fStream)
 
                 ' Each non-blank line names an assembly and also becomes an Imports line. For
