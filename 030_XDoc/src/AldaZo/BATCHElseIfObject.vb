@@ -58,9 +58,8 @@ Namespace AldaZo
             Try
                 xmlElseIfLogic = CType(info.GetValue("xmlElseIfLogic", GetType(xmlElseIfLogicCRObject)), xmlElseIfLogicCRObject)
             Catch objException As Exception
-                ' A missing or unreadable entry leaves the field Nothing, not the default set by
-                ' Me.New().
-                xmlElseIfLogic = Nothing
+                ' A missing or unreadable entry gives the same default as Me.New().
+                xmlElseIfLogic = New xmlElseIfLogicCRObject
             End Try
             Deserialize(info, context)
         End Sub
@@ -207,6 +206,8 @@ Namespace AldaZo
                 If pWin.Status = True Then
                     m_Code = pWin.CodeText
                 End If
+                RemoveHandler pWin.CodeStoreClick, AddressOf CodeStore_Click
+                pWin.Dispose()
             Catch ex As Exception
                 ' Any error here is shown to the user and not passed on.
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
