@@ -57,9 +57,8 @@ Namespace AldaZo
             Try
                 xmlEndIfLogic = CType(info.GetValue("xmlEndIfLogic", GetType(xmlEndIfLogicCRObject)), xmlEndIfLogicCRObject)
             Catch objException As Exception
-                ' A missing or unreadable entry leaves the field Nothing, not the default from
-                ' Me.New().
-                xmlEndIfLogic = Nothing
+                ' A missing or unreadable entry gives the same default as Me.New().
+                xmlEndIfLogic = New xmlEndIfLogicCRObject
             End Try
             Deserialize(info, context)
         End Sub
