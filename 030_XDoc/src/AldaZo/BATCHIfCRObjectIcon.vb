@@ -83,12 +83,13 @@ Namespace AldaZo
         Me.New()
 
         Try
-            ' A missing or unreadable "xmlIfLogic" value leaves the field Nothing, replacing the
-            ' empty holder that Initialize created through Me.New().
+            ' A missing or unreadable "xmlIfLogic" value leaves the field holding a new empty
+            ' holder, like the one Initialize created through Me.New().
             xmlIfLogic = CType(info.GetValue("xmlIfLogic", GetType(xmlIfLogicCRObject)), xmlIfLogicCRObject)
         Catch ex As Exception
            xmlIfLogic = Nothing
         End Try
+        If xmlIfLogic Is Nothing Then xmlIfLogic = New xmlIfLogicCRObject()
 
         ' Base state is read after xmlIfLogic, the same order GetObjectData writes it.
         Deserialize(info, context)
@@ -184,7 +185,7 @@ Namespace AldaZo
     ''' <param name="pContainer">Container to be assigned at the Document level.</param>
     ''' <param name="ptrConn">Connection passed by Reference.</param>
     ''' <param name="WaitTime">New Timeout value for server calls.</param>
-    Public Sub SetExternalMembers(ByRef pDoc As XDocument, ByVal pContainer As System.Windows.Forms.UserControl, ByRef ptrConn As SmartConnection, ByVal WaitTime As Integer, ByVal LargeImageList As ImageList, ByVal SmallImageList As ImageList)
+    Public Overloads Sub SetExternalMembers(ByRef pDoc As XDocument, ByVal pContainer As System.Windows.Forms.UserControl, ByRef ptrConn As SmartConnection, ByVal WaitTime As Integer, ByVal LargeImageList As ImageList, ByVal SmallImageList As ImageList)
         ' The base overload sets the document, container and images. This overload also refreshes
         ' the connection and wait time that the code editor uses.
         MyBase.SetExternalMembers(pDoc, pContainer, LargeImageList, SmallImageList)
@@ -212,7 +213,7 @@ Namespace AldaZo
     End Sub
 
     Private Sub ShowCodeEditor()
-        Dim MyCodeWindow As CRJoin.CRJoiner.CodeWindow
+        Dim MyCodeWindow As CRJoin.CRJoiner.CodeWindow = Nothing
         Try
             Dim tempCode As String
             Dim tempName As String
@@ -261,6 +262,8 @@ Namespace AldaZo
             ' Any failure while building or showing the editor ends here, and m_Code keeps its
             ' previous value.
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        Finally
+            If MyCodeWindow IsNot Nothing Then MyCodeWindow.Dispose()
         End Try
 
     End Sub
