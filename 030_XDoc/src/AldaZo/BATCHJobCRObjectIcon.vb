@@ -377,10 +377,12 @@ Namespace AldaZo
             Finally
                 ' Puts the send form back on the current connection with this icon's wait time
                 ' before it is disposed.
-                frmGet.Reset(XDocument.ConnectionPointer(), ServerWaitTime)
-                frmGet.UnHookEvents()
-                frmGet.Dispose()
-                frmGet = Nothing
+                If Not frmGet Is Nothing Then
+                    frmGet.Reset(XDocument.ConnectionPointer(), ServerWaitTime)
+                    frmGet.UnHookEvents()
+                    frmGet.Dispose()
+                    frmGet = Nothing
+                End If
             End Try
             If Not JobParamsFromFile Is Nothing Then
                 ' New names are gathered first and added after the scan, so they are never matched
@@ -432,10 +434,12 @@ Namespace AldaZo
                 Catch oex As Exception
                     MsgBox(oex.Message, MsgBoxStyle.Information, "Error")
                 Finally
-                    frmGet.Reset(XDocument.ConnectionPointer(), ServerWaitTime)
-                    frmGet.UnHookEvents()
-                    frmGet.Dispose()
-                    frmGet = Nothing
+                    If Not frmGet Is Nothing Then
+                        frmGet.Reset(XDocument.ConnectionPointer(), ServerWaitTime)
+                        frmGet.UnHookEvents()
+                        frmGet.Dispose()
+                        frmGet = Nothing
+                    End If
                 End Try
             End If
         End If
