@@ -114,8 +114,9 @@ Public Class BISSearch
                                 'being sure to add a leading and trailing wildcard
                                 SearchMode = m_SearchText
                             End If
-                            ' The pattern goes to Like, so "?", "#" and "[...]" in the search text
-                            ' act as pattern characters, not literals. Text without "*" is wrapped
+                            SearchMode = SearchMode.Replace("[", "[[]").Replace("?", "[?]").Replace("#", "[#]")
+                            ' The pattern goes to Like; "?", "#" and "[" in the search text are
+                            ' bracketed so they match literally. Text without "*" is wrapped
                             ' on both sides: "abc" becomes "*abc*".
                             If InStr(SearchMode, "*") > 0 Then
                                 If SearchMode.Length > 0 Then
@@ -189,6 +190,9 @@ Public Class BISSearch
 
         Catch ex As Exception
             Throw ex
+        Finally
+            If sr Is Nothing = False Then sr.Close() : sr = Nothing
+            If fs Is Nothing = False Then fs.Close() : fs = Nothing
         End Try
 
         Return dt
