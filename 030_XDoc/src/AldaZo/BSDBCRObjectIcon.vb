@@ -96,9 +96,9 @@ Public Class BSDBCRObjectIcon
     ''' <remarks></remarks>
     Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
 
-        ' This path does not run Initialize. Private fields keep their type defaults and no F4 or
-        ' Selected handlers are attached until InitializeSerializedMembers copies state out of the
-        ' snapshot. If the key cannot be read, xmlBSDBCRObject stays Nothing, and
+        ' This path does not run Initialize. Private fields keep their type defaults until
+        ' InitializeSerializedMembers copies state out of the snapshot. The F4 and Selected
+        ' handlers are attached at the end of this constructor. If the key cannot be read, xmlBSDBCRObject stays Nothing, and
         ' InitializeSerializedMembers dereferences it.
         Try
             Me.xmlBSDBCRObject = New xmlBSDBCRObjectIcon
@@ -114,6 +114,10 @@ Public Class BSDBCRObjectIcon
         Catch ex As System.Exception
             Me.xmlCRObjectIconObject = Nothing
         End Try
+
+        ' Add Events listener for on select (show properties click)
+        AddHandler Me.CRObjectF4, AddressOf Me.BSDBCRObjectIcon_F4
+        AddHandler Me.CRObjectSelected, AddressOf Me.BSDBCRObjectIcon_Selected
 
     End Sub
 
@@ -779,6 +783,7 @@ Public Class BSDBCRObjectIcon
             Dim frm As FileStructureForm
             frm = New FileStructureForm(Me, rls)
             frm.ShowDialog()
+            frm.Dispose()
             frm = Nothing
         Else
             Call Me.BSDBCRObjectIcon_F4()
