@@ -157,22 +157,23 @@ Namespace AldaZo
                                     ' Non-GAC assemblies are referenced from the output folder, so
                                     ' the built file finds them beside it at run time.
                                     CompParams.ReferencedAssemblies.Add(m_OutputToPath + Assembly.AssemblyName + ".dll")
-                                    If System.IO.File.Exists(m_OutputToPath + Assembly.AssemblyName + ".dll") Then
+                                    Dim SameFile As Boolean = String.Equals(System.IO.Path.GetFullPath(Assembly.AssemblyFullName), System.IO.Path.GetFullPath(m_OutputToPath + Assembly.AssemblyName + ".dll"), StringComparison.OrdinalIgnoreCase)
+                                    If Not SameFile AndAlso System.IO.File.Exists(m_OutputToPath + Assembly.AssemblyName + ".dll") Then
                                         Try
                                             ' File.Copy below does not overwrite, so an existing
-                                            ' copy is deleted first. Failures in this delete and
-                                            ' the copy are ignored. A file that is still missing
-                                            ' then shows up as a compile error.
+                                            ' copy is deleted first. A failure in this delete or
+                                            ' the copy stops the compile, and the failure comes
+                                            ' back as the one error in Errors.
                                             System.IO.File.Delete(m_OutputToPath + Assembly.AssemblyName + ".dll")
                                         Catch ex As Exception
-
+                                            Throw
                                         End Try
                                     End If
-                                    If System.IO.File.Exists(Assembly.AssemblyFullName) Then
+                                    If Not SameFile AndAlso System.IO.File.Exists(Assembly.AssemblyFullName) Then
                                         Try
                                             System.IO.File.Copy(Assembly.AssemblyFullName, m_OutputToPath + Assembly.AssemblyName + ".dll")
                                         Catch ex As Exception
-
+                                            Throw
                                         End Try
                                     End If
                                 End If
