@@ -160,7 +160,12 @@ Partial Public Class CRCompiler
         For Each fs In CType(s, SAPTBLCRObjectIcon).ColumnLayout
           'Trap the non-null and non-blank coluimn name.
           If Not fs.ActualColumnName Is Nothing AndAlso fs.ActualColumnName.Trim <> "" Then
+            params.Clear()
+            pf.Parameters = Nothing
             params.Add(New LanraTor.LanraTor.CRParameter("FIELDNAME", fs.ActualColumnName))
+            pf.Parameters = params
+            codeitemstring = pf.Replace(codeitem.GetCode)
+            codesb.Append(codeitemstring & crlf)
           End If
         Next
       End If
