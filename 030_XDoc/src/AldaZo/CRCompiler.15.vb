@@ -183,11 +183,11 @@ Partial Public Class CRCompiler
         For Each fs In fsc
             If fs.IsKey Then
                 If c > 0 Then
-                    CompileBuffer = CompileBuffer + " + "
+                    CompileBuffer = CompileBuffer + " + ChrW(31) + "
                 End If
                 ' Worked example: keys CustID (String) and OrderNo (Integer) give "v_CustID.Value
-                ' + CStr(v_OrderNo.Value)". The parts are joined with no separator. With no key
-                ' fields, only the template text is emitted.
+                ' + ChrW(31) + CStr(v_OrderNo.Value)". The parts are joined with a ChrW(31)
+                ' separator. With no key fields, only the template text is emitted.
                 If fs.MapDataTypeToVB = "String" Then
                     CompileBuffer = CompileBuffer + "v_" + fs.AliasColumnName.Trim() + ".Value"
                 Else
@@ -434,7 +434,7 @@ Partial Public Class CRCompiler
             ' side so both keys match.
             If fs.IsKey Then
                 If c > 0 Then
-                    CompileBuffer = CompileBuffer + " + "
+                    CompileBuffer = CompileBuffer + " + ChrW(31) + "
                 End If
                 If fs.MapDataTypeToVB = "String" Then
                     CompileBuffer = CompileBuffer + "m_" + fs.AliasColumnName.Trim() + ".Value"
