@@ -69,6 +69,9 @@ Namespace System.Management
             m_Query = query.QueryString
         End Sub
 
+        Public Sub Dispose()
+        End Sub
+
         Public Function [Get]() As ManagementObjectCollection
             Dim m As Match = Regex.Match(m_Query, "\bFROM\s+(\w+)", RegexOptions.IgnoreCase)
             Dim result As New ManagementObjectCollection
