@@ -128,4 +128,20 @@ Public Class AdminTests
         Assert.True(inRole, "the user is not shown in the role")
         Assert.Contains(MyUserRoles.UserRoles.Cast(Of DralaVio.LanraTor.DranoZo), Function(r) r.Username = "newuser" AndAlso r.Rolename = "Administer")
     End Sub
+
+    <Fact>
+    Public Sub DesignAccess_BeforeTheDomainsAreListed_CountsTheAdministrator()
+        Using main As New MainForm
+            LogOnAdmin(main, S.Port)
+            Dim listed = AppDomains
+            AppDomains = Nothing
+            Try
+                Using admin As New Admin
+                    Assert.Equal(1L, admin.NumAppDomainsWithDesignAccess())
+                End Using
+            Finally
+                AppDomains = listed
+            End Try
+        End Using
+    End Sub
 End Class

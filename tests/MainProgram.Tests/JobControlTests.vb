@@ -103,4 +103,39 @@ Public Class JobControlTests
         Assert.Equal("", Stalled)
         Assert.Equal("True 15", schedule)
     End Sub
+
+    <Fact>
+    Public Sub JobDocumentation_ShowsJoinCodeWithComparisons()
+        Dim html As String
+        Using main As New MainForm
+            ShowMain(main)
+            LogOnAdmin(main, S.Port)
+            Dim doc As XFormDoc = NewDesign(main)
+            Dim join As JoinCRObjectIcon = Drop(doc, "XFORM")
+            join.InternalPreJoinCode = "If a < b Then"
+            html = BuildJobDocumentationHTML(doc.WorkArea.Handle, doc.xDoc)
+        End Using
+        Assert.Contains("If a &lt; b Then", html)
+    End Sub
+
+    <Fact>
+    Public Sub LogViewer_ShowsAMessageWithBareLineFeedsOnOneLine()
+        Dim shown As String = ""
+        Using main As New MainForm
+            LogOnAdmin(main, S.Port)
+            Dim events As New LanraTor.LanraTor.CRLogEventCollection
+            events.Add(New LanraTor.LanraTor.CRLogEvent With {.LogEventMessage = "first" & vbLf & "second"})
+            WhenShown(Of LogViewer)(Sub(f)
+                                        Dim row As ListViewItem = Find(Of ListView)(f, "LogList").Items(0)
+                                        shown = row.SubItems(row.SubItems.Count - 1).Text
+                                        f.Close()
+                                    End Sub)
+            Using lv As New LogViewer("CopyNames", "CopyNames.log", MyConnection, 30)
+                lv.LogEvents = events
+                lv.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal("", Stalled)
+        Assert.Equal("first >> second", shown)
+    End Sub
 End Class
