@@ -476,7 +476,8 @@ Partial Public Class MainForm
         Try
             SetCurrentDesigner(CType(sender, XFormDoc))
             fDesigner.Activate()
-            SaveDesign(SaveType.Save)
+            SaveDesignAndWait(SaveType.Save)
+            If CType(sender, XFormDoc).XDoc.DocumentChanged Then Exit Sub
             KillDesigner()
         Catch ex As Exception
             MsgBox(StreamHelper.ParseException(ex), MsgBoxStyle.Exclamation, "Error")
