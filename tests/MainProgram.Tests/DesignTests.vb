@@ -35,6 +35,23 @@ Public Class DesignTests
     End Sub
 
     <Fact>
+    Public Sub FileClose_SaveAskedThenCancelled_KeepsTheDesignOpen()
+        Using main As New MainForm
+            ShowMain(main)
+            LogOnAdmin(main, S.Port)
+            Dim answers = WhenShownMessageBox() ' Yes to "Save Changes?"
+            Dim doc As XFormDoc = NewDesign(main)
+            Drop(doc, "Text")
+            doc.xDoc.DocumentChanged = True
+            WhenShown(Of XDoc.AldaZo.ServerFileOpenSave)(Sub(f) Find(Of Button)(f, "btnCancel").PerformClick())
+            ClickTool(main, "FileClose")
+            answers.Stop()
+            Assert.Same(doc, main.MdiChildren.OfType(Of XFormDoc).SingleOrDefault)
+            Assert.True(doc.xDoc.DocumentChanged)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DeleteKey_RemovesOnlyTheSelectedIcon()
         Using main As New MainForm
             ShowMain(main)

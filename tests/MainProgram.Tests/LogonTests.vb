@@ -27,6 +27,18 @@ Public Class LogonTests
     End Sub
 
     <Fact>
+    Public Sub Start_DeletesTheLastRunsFilesInTemp()
+        Dim stale As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Temp", "Stale.vb")
+        Directory.CreateDirectory(Path.GetDirectoryName(stale))
+        File.WriteAllText(stale, "")
+        ClientTempDirectory = Nothing ' as at a program's start
+        Using main As New MainForm
+            ShowMain(main)
+        End Using
+        Assert.False(File.Exists(stale))
+    End Sub
+
+    <Fact>
     Public Sub WrongPassword_IsRefusedAndDisconnects()
         Using main As New MainForm
             Dim closer = WhenShownMessageBox()
