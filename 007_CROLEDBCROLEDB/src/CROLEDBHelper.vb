@@ -369,16 +369,18 @@ Public Class CROLEDBHelper
     End Function 'BuildTablesDataTable
 
     ''' <summary>
-    ''' Returns the schema from the latest successful build, or Nothing if none has succeeded. A
-    ''' failure here is visible only through ErrorMessage.
+    ''' Returns the schema of the named table, or Nothing when this build fails; the reason is in
+    ''' ErrorMessage.
     ''' </summary>
     Public Function BuildTableSchema(ByVal ConnString As String, ByVal TableName As String) As DataTable
 
         m_ConnectString = ConnString
 
-        BuildTableSchema(TableName)
-
-        BuildTableSchema = m_TableSchemaDataTable
+        If BuildTableSchema(TableName) Then
+            BuildTableSchema = m_TableSchemaDataTable
+        Else
+            BuildTableSchema = Nothing
+        End If
 
     End Function 'BuildTableSchema
 
