@@ -154,6 +154,10 @@ Partial Public Class CRServer
                         Exit For
                     End If
                 Next
+                If ad Is Nothing Then
+                    CRServer_SendError("Application Domain not found", 0, "ProcessMoveJob", "b. Locating Application Domain in ProcessMoveJob", sPath)
+                    Exit Sub
+                End If
                 jw = New CRJobWorld
                 Dim relPath As String = jw.BuildRelativePathFromJobPath(jod)
                 jw.JobName = id

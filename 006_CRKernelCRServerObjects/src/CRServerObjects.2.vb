@@ -380,6 +380,11 @@ cont:
                 End If
             Next
 
+            If appfunc Is Nothing Then
+                CRServer_SendError("Application Domain not found", 0, "ProcessPackageJob", "b. Locating Application Domain in ProcessPackageJob", sAppDomain)
+                Exit Sub
+            End If
+
 
             cr = New LanraTor.LanraTor.CRJobWorld
             Dim sNewPath As String = cr.BuildRelativePathFromJobPath(sJobPath)
