@@ -178,4 +178,41 @@ Public Class ServerCommandTests
             Assert.DoesNotContain("SchedJob", File.ReadAllText(S.DomainFile("CRScheduler.xml")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MetaData_DuplicateOntoAnExistingName_IsRefusedAndKeepsTheFile()
+        Dim folder As String = S.Root & ServerFixture.Domain & "\MetaData"
+        Directory.CreateDirectory(S.DomainFile("MetaData"))
+        Using c As New TestClient(S.Port)
+            For Each name As String In New String() {"DupSource", "DupTarget"}
+                Dim md As New CRFileStructureMetaData
+                md.Name = name
+                md.Tablename = name & "Table"
+                md.ApplicationDomain = ServerFixture.Domain
+                md.FilePath = folder & "\"
+                c.Request("ADMIN_SAVEFSMETADATA", md, "PROCESSSAVEMETADATASTATUS")
+            Next
+
+            'the folder as given without its trailing backslash
+            Dim dup As New CRSimpleMessage("DupSource")
+            dup.UDF1 = folder
+            dup.UDF2 = folder & "\DupSource.xml"
+            dup.UDF3 = ServerFixture.Domain
+            dup.UDF4 = "DupTarget"
+            Dim cmd As New CRProcessCommand("ADMIN_DUPLICATEFSMETADATA", CRProcessCommand.CRCommandState.Request)
+            cmd.ObjectToProcess = dup
+            c.Conn.Send(cmd)
+            Assert.Equal("PROCESSSERVERERROR", c.WaitFor("PROCESSDUPLICATEFSMETADATA").Command)
+            Assert.Contains("DupTargetTable", File.ReadAllText(S.DomainFile("MetaData", "DupTarget.xml")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CacheBlock_ReturnsTheRecordsAndNothingMore()
+        Dim cacheFile As String = Path.Combine(S.RootDir, "Block.cache")
+        File.WriteAllText(cacheFile, "AB" & vbCrLf & "CD" & vbCrLf & "EF")
+        Dim ccw As New CRKernel.CRServerObjects.CRCacheWorker
+        ccw.JobCacheFile = cacheFile
+        Assert.Equal("AB" & vbCrLf & "CD", System.Text.Encoding.ASCII.GetString(ccw.ReadBlock(1, 2).ToArray()))
+    End Sub
 End Class
