@@ -49,9 +49,8 @@ Namespace AldaZo
 		Try
 			xmlElseLogic = CType(info.GetValue("xmlElseLogic", GetType(xmlElseLogicCRObject)), xmlElseLogicCRObject)
 		Catch ex As System.Exception
-			' A missing entry leaves xmlElseLogic as Nothing rather than the default made by
-			' Initialize.
-			xmlElseLogic = Nothing
+			' A missing entry gives the same default as Initialize.
+			xmlElseLogic = New xmlElseLogicCRObject()
 		End Try
 		
 		Call Me.Deserialize(info, context)
