@@ -341,7 +341,7 @@ Public Class CodeStoreItem
         'next, include system assemblies
         If System.IO.File.Exists(tPath & "tIntellisenseLoads.txt") Then
             Try
-                fs = New System.IO.FileStream(tPath & "tIntellisenseLoads.txt", IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite)
+                fs = New System.IO.FileStream(tPath & "tIntellisenseLoads.txt", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                 sr = New System.IO.StreamReader(fs)
 
                 Dim line As String

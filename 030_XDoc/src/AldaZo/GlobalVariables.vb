@@ -248,7 +248,7 @@ Public Class GlobalVariables
 
             Try
 
-                fs = New FileStream(appPath & "tIntellisenseLoads.txt", FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+                fs = New FileStream(appPath & "tIntellisenseLoads.txt", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 r = New StreamReader(fs)
 
                 Dim token As String = ""
