@@ -195,6 +195,75 @@ Public Class JobCompilerTests
         Assert.Equal(New String() {"7,Ann", "9,O'Neil"}, File.ReadAllLines(Path.Combine(m_Dir, "oslo.csv")))
     End Sub
 
+    ' A memory table with two keys, loaded from SQLite, is read by key (SetReadKey) for rows
+    ' (1,"23") and (12,"3"): each must find its own row, though the key parts run together read
+    ' the same.
+    <Fact>
+    Public Sub MemoryTableTwoKeyLookupFindsEachRow()
+        Directory.CreateDirectory(m_Dir)
+        Dim db As String = Path.Combine(m_Dir, "mt.db")
+        Dim t As Type = Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")
+        Using conn As System.Data.Common.DbConnection = CType(Activator.CreateInstance(t), System.Data.Common.DbConnection)
+            conn.ConnectionString = "Data Source=" & db
+            conn.Open()
+            Using cmd As System.Data.Common.DbCommand = conn.CreateCommand()
+                cmd.CommandText = "CREATE TABLE mt (a int, b varchar(10), name varchar(10)); INSERT INTO mt VALUES (1, '23', 'first'); INSERT INTO mt VALUES (12, '3', 'second')"
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        File.WriteAllText(Path.Combine(m_Dir, "pairs.csv"), "1,23" & vbLf & "12,3" & vbLf)
+        Dim doc As New XDocument()
+        doc.DesignName = "MtJob"
+        Dim pairs As TextCRObjectIcon = Place(Of TextCRObjectIcon)(doc, "pairs", CRObjectIcon.DataTypes.Text, CRObjectIcon.IOTypes.PrimaryInput)
+        pairs.PathAndFilename = Path.Combine(m_Dir, "pairs.csv")
+        pairs.ColumnLayout = Layout("A:Integer", "B:String")
+        Dim mt As MemoryTableCRObjectIcon = Place(Of MemoryTableCRObjectIcon)(doc, "mt", CRObjectIcon.DataTypes.MEMORYTABLE, CRObjectIcon.IOTypes.Reference)
+        mt.ConnectionType = "SQLITE"
+        mt.DSN = "SQLite"
+        mt.Server = db
+        mt.QueryForCompiler = "SELECT a, b, name FROM mt"
+        mt.ColumnLayout = Layout("a:Integer:key", "b:String:key", "name:String")
+        Place(Of JoinCRObjectIcon)(doc, "J3", CRObjectIcon.DataTypes.Transfomer, CRObjectIcon.IOTypes.Transformer)
+        Dim keys As CRFileStructure = Layout("a:Integer:key", "b:String:key", "name:String")
+        keys(0).Code = "Return pairs.A"
+        keys(1).Code = "Return pairs.B"
+        mt.SetJoinFileStructure("J3", keys)
+        Dim found As TextCRObjectIcon = Place(Of TextCRObjectIcon)(doc, "found", CRObjectIcon.DataTypes.Text, CRObjectIcon.IOTypes.Output)
+        found.PathAndFilename = Path.Combine(m_Dir, "found.csv")
+        found.ColumnLayout = Layout("A:Integer", "Name:String")
+        found.ColumnLayout(0).Code = "Return pairs.A"
+        found.ColumnLayout(1).Code = "If mt.SetReadKey(New nInteger(CInt(pairs.A)), New nString(CStr(pairs.B))) Then Return mt.name" & vbLf & "Return ""(none)"""
+        Link(doc, "pairs", "J3", cLine.cIOTypes.PrimaryInput)
+        Link(doc, "mt", "J3", cLine.cIOTypes.Reference)
+        Link(doc, "J3", "found", cLine.cIOTypes.Output)
+
+        RunJob(Compile(doc, "MtJob"), "MtJob")
+        Assert.Equal(New String() {"1,first", "12,second"}, File.ReadAllLines(Path.Combine(m_Dir, "found.csv")))
+    End Sub
+
+    ' An SAP table read asks for the columns of its layout.
+    <Fact>
+    Public Sub SAPTableJobSelectsItsColumns()
+        Directory.CreateDirectory(m_Dir)
+        Dim doc As New XDocument()
+        doc.DesignName = "SapTblJob"
+        Dim tbl As SAPTBLCRObjectIcon = Place(Of SAPTBLCRObjectIcon)(doc, "tbl", CRObjectIcon.DataTypes.SAPTBL, CRObjectIcon.IOTypes.PrimaryInput)
+        tbl.TableName = "KNA1"
+        tbl.ColumnLayout = Layout("KUNNR:String", "NAME1:String")
+        Place(Of JoinCRObjectIcon)(doc, "J4", CRObjectIcon.DataTypes.Transfomer, CRObjectIcon.IOTypes.Transformer)
+        Dim out As TextCRObjectIcon = Place(Of TextCRObjectIcon)(doc, "out", CRObjectIcon.DataTypes.Text, CRObjectIcon.IOTypes.Output)
+        out.PathAndFilename = Path.Combine(m_Dir, "out.csv")
+        out.ColumnLayout = Layout("Id:String")
+        out.ColumnLayout(0).Code = "Return tbl.KUNNR"
+        Link(doc, "tbl", "J4", cLine.cIOTypes.PrimaryInput)
+        Link(doc, "J4", "out", cLine.cIOTypes.Output)
+
+        Assert.False(Compile(doc, "SapTblJob", {"ERPConnect"}).Errors.HasErrors)
+        Dim src As String = File.ReadAllText(Path.Combine(m_Dir, "SapTblJob.vb"))
+        Assert.Contains("rt.AddField(""KUNNR"")", src)
+        Assert.Contains("rt.AddField(""NAME1"")", src)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
             Directory.Delete(m_Dir, True)
