@@ -38,4 +38,22 @@ Public Class ConfigTests
             Next
         End Try
     End Sub
+
+    <Fact>
+    Public Sub MalformedFileIsReportedAsUnread()
+        Dim cfg As New CRConfigFile
+        Try
+            Assert.True(cfg.WriteConfigFile())
+            For Each f As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*CRConfig.xml")
+                File.WriteAllText(f, "<CRConfig><ServerTimeout>")
+            Next
+            Assert.False(cfg.ReadConfigfile())
+            Assert.NotNull(cfg.ConfigSettings)
+        Finally
+            cfg.Cleanup()
+            For Each f As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*CRConfig.xml")
+                File.Delete(f)
+            Next
+        End Try
+    End Sub
 End Class

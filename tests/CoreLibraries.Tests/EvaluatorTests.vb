@@ -75,6 +75,8 @@ Public Class EvaluatorTests
             Dim back As CREvaluatorInterface = fns.CodeStoreItems.ItemData("Twice")
             Assert.Equal("Return x + x", back.Code)
             Assert.Equal("x", back.Params(0).ParameterName)
+            ' The store window says "Function not found" for a name the store lacks.
+            Assert.Null(fns.CodeStoreItems.ItemData("Thrice"))
         Finally
             File.Delete(store)
         End Try

@@ -48,6 +48,43 @@ Public Class JobFilesTests
     End Sub
 
     <Fact>
+    Public Sub LastLogHoldsThisProcessEvents()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Log_" & Guid.NewGuid.ToString("N") & ".crf")
+        Dim lastLog As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & "\LastLog.crf"
+        Try
+            Dim log As New CRLogEventFunctions(path, 30)
+            log.AddLogEvent("Load", CRLogEvent.LogEventTypes.Information, "started")
+            log.AddLogEvent("Load", CRLogEvent.LogEventTypes.Information, "finished")
+            Assert.True(log.WriteLastLog())
+            log.Cleanup()
+
+            Dim reader As New CRLogEventFunctions(lastLog, True)
+            Assert.True(reader.LoadLogEventList())
+            Dim events As CRLogEventCollection = reader.LogEvents
+            reader.Cleanup()
+            Assert.Equal(2, events.LogEventCount())
+            Assert.Equal("finished", events(1).LogEventMessage)
+        Finally
+            File.Delete(path)
+            File.Delete(lastLog)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NewStatisticsEntryKeepsItsType()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "CRJobStatistics_" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            Dim fns As New CRJobStatisticsFunctions(path, 30)
+            Assert.True(fns.AddOrUpdateStatistics("Load", "Orders", "Table", CRJobStatistics.StatusTypes.Running, 500, Now))
+            Dim dt As DataTable = New CRJobStatisticsFunctions(path, 30).GetDataTable()
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal("Table", dt.Rows(0)("JobObjType"))
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PagingStaysWithinTheRows()
         Dim pm As New CRPagingMath(1000, 100)
         pm.PageForward()
@@ -59,6 +96,7 @@ Public Class JobFilesTests
         Assert.Equal(100L, pm.End)
         pm.PageEnd()
         Assert.Equal(1000L, pm.End)
+        Assert.Equal(901L, pm.Start)
 
         ' A total that is at most one and a half pages is shown whole.
         Dim small As New CRPagingMath(140, 100)
