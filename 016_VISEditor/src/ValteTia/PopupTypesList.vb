@@ -200,6 +200,7 @@ Namespace ValteTia
                 ea.DrawFocusRectangle()
 
                 Dim bounds As Rectangle = ea.Bounds
+                Dim br As New SolidBrush(ea.ForeColor)
 
                 'Try to draw the image, if we failed because of a yucky index, draw it without the image
                 Try
@@ -211,22 +212,23 @@ Namespace ValteTia
                     ' An image index of -1 draws the text at the left edge with no icon indent.
                     If index <> -1 Then
                         Me.ImageList.Draw(ea.Graphics, bounds.Left, bounds.Top, index)
-                        ea.Graphics.DrawString(txt, ea.Font, New SolidBrush(ea.ForeColor), bounds.Left + imageSize.Width, bounds.Top)
+                        ea.Graphics.DrawString(txt, ea.Font, br, bounds.Left + imageSize.Width, bounds.Top)
                     Else
-                        ea.Graphics.DrawString(txt, ea.Font, New SolidBrush(ea.ForeColor), bounds.Left, bounds.Top)
+                        ea.Graphics.DrawString(txt, ea.Font, br, bounds.Left, bounds.Top)
                     End If
 
                 Catch ex As Exception
                     'Draw without the image
                     If Not ea.Index = -1 Then
-                        ea.Graphics.DrawString(Me.Items(ea.Index).ToString(), ea.Font, New SolidBrush(ea.ForeColor), bounds.Left, bounds.Top)
+                        ea.Graphics.DrawString(Me.Items(ea.Index).ToString(), ea.Font, br, bounds.Left, bounds.Top)
                     Else
-                        ea.Graphics.DrawString(Me.Text, ea.Font, New SolidBrush(ea.ForeColor), bounds.Left, bounds.Top)
+                        ea.Graphics.DrawString(Me.Text, ea.Font, br, bounds.Left, bounds.Top)
                     End If
 
                 Finally
                     ' Runs in Finally so that the DrawItem event is raised even when custom
                     ' drawing fails.
+                    br.Dispose()
                     MyBase.OnDrawItem(ea)
 
                 End Try
@@ -273,7 +275,7 @@ Namespace ValteTia
                 Me.DrawMode = DrawMode.OwnerDrawFixed
 
                 Dim myParent As Control
-                lbo.ItemHeight = Me.ImageList.ImageSize.Height
+                Me.ItemHeight = lbo.ItemHeight
                 myParent = lbo.Parent
                 myParent.Controls.Remove(lbo)
                 myParent.Controls.Add(Me)
@@ -548,6 +550,7 @@ Namespace ValteTia
                 If newSize.Width > maxWidth Then maxWidth = newSize.Width
                 If newSize.Height > maxHeight Then maxHeight = newSize.Height
             Next
+            gr.Dispose()
 
             Me.frm.MinimumSize = New Size(New Point(1, 1))
 
