@@ -38,4 +38,20 @@ Public Class VISEditorTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PrettyCodeKeepsMembersAtClassDepthAfterReturnAndEndSub()
+        Dim pc As New CylaVo
+        pc.TextIn = String.Join(vbLf, "Public Class A", "Public Enum E", "Red", "End Enum",
+                                "Public Sub One()", "If x Then", "Return", "End If", "End Sub",
+                                "Public Sub Two()", "End Sub", "End Class")
+        pc.PrettyCode()
+        Dim expected As String = String.Join(vbLf, "Public Class A", vbTab & "Public Enum E",
+                                             vbTab & vbTab & "Red", vbTab & "End Enum",
+                                             vbTab & "Public Sub One()", vbTab & vbTab & "If x Then",
+                                             vbTab & vbTab & vbTab & "Return", vbTab & vbTab & "End If",
+                                             vbTab & "End Sub", vbTab & "Public Sub Two()",
+                                             vbTab & "End Sub", "End Class") & vbLf
+        Assert.Equal(expected, pc.TextOut.ToString)
+    End Sub
+
 End Class

@@ -26,4 +26,16 @@ Public Class StickyNoteTests
             Assert.Equal("Todo", copy.xmlStickyNote.m_HeaderText)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub NoteMadeByTheSerializationConstructorRestoresItsMembers()
+        Dim stored As New xmlStickyNoteObject
+        stored.m_StickyNoteText = "first<NL>second"
+        stored.m_FontSize = 9
+        Dim info As New Runtime.Serialization.SerializationInfo(GetType(StickyNote), New Runtime.Serialization.FormatterConverter())
+        info.AddValue("xmlStickyNote", stored)
+        Dim note As New StickyNote(info, New Runtime.Serialization.StreamingContext())
+        note.InitializeSerializedMembers()
+        Assert.Equal("first" & vbCrLf & "second", note.Text)
+    End Sub
 End Class
