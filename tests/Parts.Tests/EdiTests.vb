@@ -79,4 +79,26 @@ Public Class EdiTests
         Assert.True(t.IsError)
         Assert.Equal("Specified EDI file does not exist", t.LastError)
     End Sub
+
+    <Fact>
+    Public Sub ElementErrorEndsTheRunWithFalseAndAnError()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "edi" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim msg As New Message With {.name = "Order"}
+        Dim line As New Segment("Line", "PO1")
+        line.Elements.Add(New Element("Qty", "PO102", 2, "Qty", 1, "String", 5, False, False, ""))
+        line.Elements.Add(New Element("QtyCopy", "PO102", 2, "QtyCopy", 2, "String", 5, True, False, ""))
+        msg.Segments.Add(line)
+        msg.Serialize(IO.Path.Combine(dir, "schema.xml"))
+        File.WriteAllText(IO.Path.Combine(dir, "in.edi"), "PO1*1*4*EA*W1~")
+        Dim t As New MessageTransformer(IO.Path.Combine(dir, "schema.xml"), IO.Path.Combine(dir, "in.edi"), IO.Path.Combine(dir, "out.txt"))
+        t.EDIDelimiter = EDITextParser.DelimiterTypes.Star
+        t.EDIEOLMarker = EDITextParser.EOLMarkers.Other
+        t.EDIEOLMarkerOther = AscW("~"c)
+        Dim ok As Boolean = t.RunConversion()
+        Directory.Delete(dir, True)
+        Assert.False(ok)
+        Assert.True(t.IsError)
+        Assert.Contains("RunConversion->_RunConversion", t.LastError)
+    End Sub
 End Class

@@ -27,4 +27,21 @@ Public Class HashTablesTests
         Assert.Equal(2L, back.Count)
         Assert.Equal(1, CInt(back.KeyRow("ab").Column("Qty")))
     End Sub
+
+    <Fact>
+    Public Sub InitializeWriteAndColumnLookupGiveTheRightResults()
+        Dim fs As New CRHashFileStructure
+        fs.Add("Code", "Code", True, "String", 10, 0)
+        Dim ht As New CRHashTable()
+        ht.FileStructure = fs
+        ht.Initialize(CRHashTable.HashTypes.CaseInSensitive)
+        Dim row As CRHashRow = ht.GetNewRow()
+        row.SetValue("Code", "ab")
+        Assert.True(ht.Add(row))
+        Assert.True(ht.DoesKeyExist("AB"))
+        Assert.Null(row.Item("Missing"))
+        Dim path As String = IO.Path.GetTempFileName()
+        Assert.True(ht.Write(path), ht.LastError)
+        File.Delete(path)
+    End Sub
 End Class

@@ -10,4 +10,12 @@ Public Class SystemInfoTests
         Assert.Contains("Computer Name: " & Environment.MachineName, info.SystemInformation)
         Assert.Equal("Server Processes", CType(info.ActiveProcessDataTable, DataTable).Rows(0)("Processes"))
     End Sub
+
+    <Fact>
+    Public Sub ProcessListHandedOutKeepsItsDataAfterCleanup()
+        Dim f As New ValviNorFunctions()
+        Dim procs As CRProcessInfoCollection = f.ProcessCollection
+        f.Cleanup()
+        Assert.NotNull(procs.ItemData(Process.GetCurrentProcess().Id.ToString()))
+    End Sub
 End Class
