@@ -208,4 +208,16 @@ Partial Public Class JobCompilerTests
         Assert.Equal(New String() {"Ann Smith,1,12.5", "Ann Smith,2,3.75", "Bob,1,20"}, File.ReadAllLines(Path.Combine(m_Dir, "lines.csv")))
     End Sub
 
+    <Fact>
+    Public Sub UntickedWriteColumnStaysUntickedAfterTheLayoutIsStoredAndRead()
+        Dim f As CRFileStructure = Layout("Id:Integer:key", "Note:String")
+        f(1).ShouldWrite = False
+        Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        Dim ms As New MemoryStream()
+        bf.Serialize(ms, f)
+        ms.Position = 0
+        Dim back As CRFileStructure = CType(bf.Deserialize(ms), CRFileStructure)
+        Assert.True(back(0).ShouldWrite)
+        Assert.False(back(1).ShouldWrite)
+    End Sub
 End Class
