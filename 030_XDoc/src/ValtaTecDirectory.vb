@@ -532,8 +532,8 @@ Public Class ValtaTecDirectory
     End Function
 
     ''' <summary>
-    ''' Ends the name at the first "." in the whole string, not the last, so "C:\A\f.tar.gz"
-    ''' gives "f". The example "C:\A\f.txt" has the slash at index 4 and J = 7, which is
+    ''' Ends the name at the last "." in the whole string, so "C:\A\f.tar.gz"
+    ''' gives "f.tar". The example "C:\A\f.txt" has the slash at index 4 and J = 7, which is
     ''' 1-based, so Substring(5, 1) gives "f". A dot earlier in the path makes the length
     ''' negative, and the catch then returns "".
     ''' </summary>
@@ -547,7 +547,7 @@ Public Class ValtaTecDirectory
         Try
             Dim sTemp As String
             Dim I As Integer
-            Dim J As Integer = InStr(FullPathAndName, ".")
+            Dim J As Integer = InStrRev(FullPathAndName, ".")
             Dim iSlashLoc As Integer
             sTemp = FullPathAndName
             For I = sTemp.Length - 1 To 0 Step -1

@@ -1292,8 +1292,8 @@ Public Class FSMetaData
     End Function
 
     ''' <summary>
-    ''' Returns the text between the last "\" and the first ".". Example: for "D:\Meta\Orders.xml",
-    ''' InStr gives 15 and lastSlash is 7, so Substring(8, 6) is "Orders". With no dot the length is
+    ''' Returns the text between the last "\" and the last ".". Example: for "D:\Meta\Orders.xml",
+    ''' InStrRev gives 15 and lastSlash is 7, so Substring(8, 6) is "Orders". With no dot the length is
     ''' negative, Substring throws and "" is returned.
     ''' </summary>
     Public Function ExtractFileNameNoExt(ByVal FullPathAndName As String) As String
@@ -1303,7 +1303,7 @@ Public Class FSMetaData
         Dim i As Integer
         Dim lastSlash As Integer
         Try
-            Dim dotIndex As String = InStr(FullPathAndName, ".")
+            Dim dotIndex As String = InStrRev(FullPathAndName, ".")
             sReturn = FullPathAndName
             For i = sReturn.Length - 1 To 0 Step -1
                 If sReturn.Chars(i) = "\" Then

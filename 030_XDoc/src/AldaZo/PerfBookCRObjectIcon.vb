@@ -483,7 +483,7 @@ Public Class PerfBookCRObjectIcon
     End Function
 
     ''' <summary>
-    ''' Uses the first "." in the whole string (InStr, 1-based) and the last backslash. For
+    ''' Uses the last "." in the whole string (InStrRev, 1-based) and the last backslash. For
     ''' "C:\a\b.txt", LastBackSlashIndex = 4 and LastPointIndex = 7, so the length is 7-1-5 = 1 and
     ''' the result is "b". With no dot the length goes negative, Substring throws and the catch
     ''' returns "".
@@ -502,7 +502,7 @@ Public Class PerfBookCRObjectIcon
         End If
 
         Try
-            LastPointIndex = InStr(FullPathAndName, ".")
+            LastPointIndex = InStrRev(FullPathAndName, ".")
             bufStr = FullPathAndName
             For counter = bufStr.Length - 1 To 0 Step -1
                 If bufStr.Chars(counter) = "\" Then
