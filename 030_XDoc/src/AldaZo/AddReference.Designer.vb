@@ -10,6 +10,9 @@ Partial Class AddReference
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            If Not (FakeForm Is Nothing) Then
+                FakeForm.Dispose()
+            End If
         End If
         MyBase.Dispose(disposing)
     End Sub

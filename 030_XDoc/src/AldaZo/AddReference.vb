@@ -20,6 +20,7 @@ Public Class AddReference
     Private m_Include As LanraTor.LanraTor.CRAssembly
     Private m_Status As Boolean
     Private HelpPath As String
+    Private FakeForm As Form
 
 
     Public Sub New(ByVal Conn As PelreTo.PririRia.SmartConnection, ByVal WaitTime As Int32, ByVal MDPath As String)
@@ -640,9 +641,11 @@ Public Class AddReference
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            Dim FakeForm As New Form
-            FakeForm.CreateControl()
-            FakeForm.FormBorderStyle = FormBorderStyle.Sizable
+            If FakeForm Is Nothing Then
+                FakeForm = New Form
+                FakeForm.CreateControl()
+                FakeForm.FormBorderStyle = FormBorderStyle.Sizable
+            End If
             Help.ShowHelp(FakeForm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "References.htm")
         Catch ex As Exception
         End Try
