@@ -61,7 +61,6 @@ Public Class CylaVo
 
         If tmpline.Length >= 6 Then
             If tmpline.Substring(0, 6) = "Return" Then
-                NumTabs -= 1
             End If
         End If
 
@@ -73,7 +72,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
         End If
 
         If Trim(line) <> "End Enum" Then
@@ -81,7 +79,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -92,7 +89,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -103,7 +99,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -114,7 +109,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then
                 NumTabs = 0
             End If
@@ -220,7 +214,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
         End If
 
         If line.Length >= 4 Then
@@ -320,19 +313,15 @@ Public Class CylaVo
         End If
 
         If Trim(line) = "Exit Sub" Then
-            NumTabs -= 1
         End If
 
         If Trim(line) = "Exit Function" Then
-            NumTabs -= 1
         End If
 
         If Trim(line) = "Exit For" Then
-            NumTabs -= 1
         End If
 
         If Trim(line) = "Exit Do" Then
-            NumTabs -= 1
         End If
 
         If Trim(line) = "Finally" Then
