@@ -392,6 +392,8 @@ Public Class SmartListener
         End If
         _Port = port
         _Listener = New System.Net.Sockets.TcpListener(GetListenAddress(), port)
+        ' The port is bound here, so a port that is taken throws to the caller.
+        _Listener.Start()
         _ListenThread = New Thread(AddressOf Me.DoListen)
         _ListenThread.Start()
     End Sub
@@ -422,7 +424,6 @@ Public Class SmartListener
     Private Sub DoListen()
         Dim Client As TcpClient, Server As IServer
         Thread.CurrentThread.Name = "SmartListener:" & _Port
-        _Listener.Start()
         If _Servers Is Nothing Then
             _Servers = New ArrayList
         End If
