@@ -50,6 +50,22 @@ Public Class VISServerTests
         Assert.False(v.IsConnected)
     End Sub
 
+    ''' <summary>A program on the port that accepts the connection and never answers.</summary>
+    <Fact>
+    Public Sub Connect_ToAPortThatNeverAnswers_GivesUpAfterTheTimeout()
+        Dim silent As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        silent.Start()
+        Try
+            Dim v As New VISServer("127.0.0.1", CStr(CType(silent.LocalEndpoint, Net.IPEndPoint).Port), ServerFixture.User, ServerFixture.Password)
+            v.ServerTimeout = 2
+            Dim attempt = Threading.Tasks.Task.Run(Sub() Assert.Throws(Of VISException)(Function() v.Connect()))
+            Assert.True(attempt.Wait(30000), "Connect never returned")
+            Assert.False(v.IsConnected)
+        Finally
+            silent.Stop()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub GetAppDomains_ListsTheServerDomains()
         Dim v = Connected()

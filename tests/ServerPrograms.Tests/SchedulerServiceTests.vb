@@ -18,6 +18,9 @@ Public Class SchedulerServiceTests
         Public Sub [Stop]()
             OnStop()
         End Sub
+        Public Sub Command(ByVal code As Integer)
+            OnCustomCommand(code)
+        End Sub
     End Class
 
     <Fact>
@@ -64,6 +67,38 @@ Public Class SchedulerServiceTests
         Finally
             svc.Stop()
             adf.DeleteApplicationDomain(domain)
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
+    ''' <summary>The delete command (203), sent once a domain is gone from AppDomains.xml.</summary>
+    <Fact>
+    Public Sub DeleteCommandRemovesOnlyTheDeletedDomainsScheduler()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "schtest" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(root)
+        Dim kept As String = "Sch" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim gone As String = "Sch" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim adf As New Server_ApplicationDomainFunctions
+        Assert.True(adf.CreateNew(kept, "administrator", root & "\"))
+        Assert.True(adf.CreateNew(gone, "administrator", root & "\"))
+
+        Dim svc As New TestService
+        svc.Start()
+        Try
+            adf.DeleteApplicationDomain(gone)
+            svc.Command(203)
+            Dim names As New List(Of String)
+            For Each sp As CRSchService.SchedulerProcess In CType(GetType(CRSchService.CRSchService).GetField("m_Schedulers", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(svc), ArrayList)
+                names.Add(sp.AppDomain.m_ApplicationDomainName)
+            Next
+            Assert.Contains(kept, names)
+            Assert.DoesNotContain(gone, names)
+        Finally
+            svc.Stop()
+            adf.DeleteApplicationDomain(kept)
             Try
                 Directory.Delete(root, True)
             Catch
