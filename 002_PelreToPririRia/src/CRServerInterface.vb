@@ -426,13 +426,13 @@ Public Class CRServerInterface
                 ' timer started by Send.
                 If CType(obj, CRProcessCommand).Command = m_ExpectedReturnCommand Then
                     If m_WithMessage Then System.Threading.Thread.Sleep(1000)
-                    m_RecFlag = True
                     m_Object = obj
+                    m_RecFlag = True
                 ElseIf CType(obj, CRProcessCommand).Command = "PROCESSSERVERERROR" Then
                     BuildServerErrorMessage(CType(obj, CRProcessCommand).ObjectToProcess)
                     m_Timer.Enabled = True
-                    m_RecFlag = True
                     m_Object = Nothing
+                    m_RecFlag = True
                 ElseIf CType(obj, CRProcessCommand).Command = "SENDCLIENTINFO" Then
                     SendClientInfoToServer(CType(obj, CRProcessCommand).ObjectToProcess)
                     'Make sure that we set proper flags so that the object won't be returned
@@ -446,8 +446,8 @@ Public Class CRServerInterface
         Else
             'if no expected return command is sent (empty string), then we assume that ANY response is good
             m_Timer.Enabled = True
-            m_RecFlag = True
             m_Object = obj
+            m_RecFlag = True
         End If
 
     End Sub
