@@ -595,12 +595,8 @@ Partial Public Class MainForm
                                             If msg.Message = "OK" Then
                                                 MsgBox("Job has been sucessfully unpacked", MsgBoxStyle.Information, "Information")
                                             ElseIf msg.Message = "ERROR" Then
-                                                If Not msg.UDF1 Is Nothing Then
-                                                    If msg.UDF1.Trim() <> "" Then
-                                                        MsgBox(ProcessException(New System.Exception(msg.UDF1), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
-                                                    Else
-                                                        MsgBox(ProcessException(New System.Exception("Undefined Error occured during unpacking"), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
-                                                    End If
+                                                If Not msg.UDF1 Is Nothing AndAlso msg.UDF1.Trim() <> "" Then
+                                                    MsgBox(ProcessException(New System.Exception(msg.UDF1), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
                                                 Else
                                                     MsgBox(ProcessException(New System.Exception("Undefined Error occured during unpacking"), "Unpacking Job"), MsgBoxStyle.Exclamation, "Error")
                                                 End If
