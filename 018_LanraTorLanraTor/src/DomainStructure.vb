@@ -288,6 +288,19 @@ Public Class Server_ApplicationDomainFunctions
         m_ErrorState = ErrorState.NoError
     End Sub
 
+    ''' <summary>
+    ''' Reads the register while this instance holds its lock; a failed read releases the lock
+    ''' before the error goes on to the caller.
+    ''' </summary>
+    Private Sub ReadAppDomainFileWhileLocked()
+        Try
+            ReadAppDomainFile()
+        Catch ex As Exception
+            IsLocked = False
+            Throw
+        End Try
+    End Sub
+
     Public Function GetAppDomain(ByVal AppDomain As String) As CRApplicationDomain
         Dim AppDom As CRApplicationDomain
         Dim ads As CRApplicationDomain()
@@ -325,12 +338,7 @@ Public Class Server_ApplicationDomainFunctions
             Dim bFound As Boolean = False
 
             m_CurrentAppDomains = Nothing
-            Try
-                ReadAppDomainFile()
-            Catch ex As Exception
-                IsLocked = False
-                Throw
-            End Try
+            ReadAppDomainFileWhileLocked()
 
 
             For Each ad In m_CurrentAppDomains
@@ -422,12 +430,7 @@ Public Class Server_ApplicationDomainFunctions
             Dim bFound As Boolean = False
 
             m_CurrentAppDomains = Nothing
-            Try
-                ReadAppDomainFile()
-            Catch ex As Exception
-                IsLocked = False
-                Throw
-            End Try
+            ReadAppDomainFileWhileLocked()
 
 
             ' Every entry with this name gets the new path. Only the register changes; no folders
