@@ -125,8 +125,7 @@ Partial Public Class CRCompiler
                 ' Only the local branch reports a job missing from the server list. The non-local
                 ' branch silently falls back to RelativePath.
                 If jfound = False Then
-                    MsgBox("The job " & DirectCast(s, BATCHJobCRObjectIcon).JobName & " is referenced, but it cannot be found on the server.  Please resolve this by re-selecting the job in the properties, and then re-compiling the job", MsgBoxStyle.Information, "Error")
-                    Return False
+                    Throw New ApplicationException("The job " & DirectCast(s, BATCHJobCRObjectIcon).JobName & " is referenced, but it cannot be found on the server.  Please resolve this by re-selecting the job in the properties, and then re-compiling the job")
                 Else
                     If s2 Is Nothing Then
                         s2 = ""
@@ -176,6 +175,7 @@ Partial Public Class CRCompiler
                 If Me.m_InstanceLocation = InstanceLocations.Local Then
                     MsgBox(ex.Message, MsgBoxStyle.Information, "Error")
                 End If
+                Throw
             Finally
                 smf.Reset(s.XDocument.ConnectionPointer, s.XDocument.ServerWaitTime)
                 smf.UnHookEvents()
@@ -348,11 +348,11 @@ Quit:
             Dim sMemoVarName As String = "MailMemo"
             ' The memo is split on LF, and each line becomes one statement in the generated code.
             ' For example, memo "A" LF "B" gives MailMemo = MailMemo + "A" + Environment.Newline
-            ' followed by the same statement for "B". A CR before the LF stays inside the quotes.
+            ' followed by the same statement for "B". A CR is dropped and a double quote is doubled.
             Dim lines() As String = DirectCast(s, BATCHJobCRObjectIcon).NotifyOnAbortInternal.m_Memo.Split(ControlChars.Lf)
             Dim MailObjectBuildMemo As String = ""
             For Each line As String In lines
-                MailObjectBuildMemo &= sMemoVarName & " = " & sMemoVarName & " + " & Chr(34) & line & Chr(34) & " + Environment.Newline" + Environment.NewLine
+                MailObjectBuildMemo &= sMemoVarName & " = " & sMemoVarName & " + " & Chr(34) & line.Replace(vbCr, "").Replace("""", """""") & Chr(34) & " + Environment.Newline" + Environment.NewLine
             Next
 
             xps.Add(New CRParameter("MAILOBJECTBUILDMEMO", MailObjectBuildMemo))
@@ -425,7 +425,7 @@ Quit:
             Dim lines() As String = DirectCast(s, BATCHJobCRObjectIcon).NotifyOnCompletionInternal.m_Memo.Split(ControlChars.Lf)
             Dim MailObjectBuildMemo As String = ""
             For Each line As String In lines
-                MailObjectBuildMemo &= sMemoVarName & " = " & sMemoVarName & " + " & Chr(34) & line & Chr(34) & " + Environment.Newline" + Environment.NewLine
+                MailObjectBuildMemo &= sMemoVarName & " = " & sMemoVarName & " + " & Chr(34) & line.Replace(vbCr, "").Replace("""", """""") & Chr(34) & " + Environment.Newline" + Environment.NewLine
             Next
 
             xps.Add(New CRParameter("MAILOBJECTBUILDMEMO", MailObjectBuildMemo))
