@@ -495,7 +495,8 @@ Partial Public Class CRCompiler
             Return ret
 
         Catch ex As Exception
-            ' An exception also yields the empty list, with nothing added to ErrorStrings.
+            ' An exception also yields the empty list, with its message added to ErrorStrings.
+            ErrorStrings.Add(ex.Message)
             Return ret
         Finally
 
@@ -527,6 +528,7 @@ Partial Public Class CRCompiler
             ' First already at the front, or already ahead of Second, needs no move.
             If Pos = 0 Then Exit Sub
             If Pos < PosSecond Then Exit Sub
+            If PosSecond < 0 Then Exit Sub
             ' if you get here, remove and add to the correct spot in the array'
             s = ExecutionPath.Item(Pos)
             ExecutionPath.Remove(s)
