@@ -443,7 +443,7 @@ Partial Public Class CRCompiler
       Case "BIGINT"
         strRet = "Int64"
       Case "INT8"
-        strRet = "Int32"
+        strRet = "Int64"
       Case "TINYINT"
         strRet = "Int32"
       Case "NUMBER"
@@ -480,8 +480,8 @@ Partial Public Class CRCompiler
       strMailObjectBuf = "Mail" & s.Alias.Trim & "Buf"
       P.Add(New LanraTor.LanraTor.CRParameter("MAILOBJECTBUF", strMailObjectBuf))
       P.Add(New LanraTor.LanraTor.CRParameter("MAILNAME", s.Name))
-      ' If s is not a MailCRObjectIcon the cast fails here; the Catch swallows it and the
-      ' collection returned holds only the parameters added so far.
+      ' If s is not a MailCRObjectIcon the cast fails here; the Catch passes the error on to
+      ' the caller.
       P.Add(New LanraTor.LanraTor.CRParameter("MAILTO", CType(s, MailCRObjectIcon).To))
       P.Add(New LanraTor.LanraTor.CRParameter("MAILCC", CType(s, MailCRObjectIcon).CC))
       P.Add(New LanraTor.LanraTor.CRParameter("MAILBCC", CType(s, MailCRObjectIcon).BCC))
@@ -512,6 +512,7 @@ Partial Public Class CRCompiler
       End If
       P.Add(New LanraTor.LanraTor.CRParameter("MAILOBJECTFILEATTACHMENTS", strAttach))
     Catch ex As Exception
+      Throw
     End Try
     Return P
   End Function
