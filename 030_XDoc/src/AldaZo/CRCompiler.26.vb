@@ -70,12 +70,13 @@ Namespace AldaZo
                 ssText = sr.ReadToEnd()
 
             Catch ex As Exception
+                Throw
 
             Finally
 
                 '###################################################################
                 If Not (sr Is Nothing) Then
-                    ' Any error while opening or reading ends up here and returns an empty string.
+                    ' Any error while opening or reading still closes the reader here before it is rethrown.
                     sr.Close()
                     sr = Nothing
                 End If
