@@ -307,16 +307,16 @@ Namespace AldaZo
             'Loop through to build the keys
             tmpssKey = ""
             bFirst = True
-            ' SETCURRENTKEY is a VB expression that joins the key members with " + ". DateTime is
+            ' SETCURRENTKEY is a VB expression that joins the key members with " + vbNullChar + ". DateTime is
             ' tested before the VB type mapping, so a DateTime key goes through .Value.ToUpper
             ' rather than CStr. Keys Cust (String) and Qty (Integer) give "m_Cust.Value +
-            ' CStr(m_Qty.Value)".
+            ' vbNullChar + CStr(m_Qty.Value)".
             For Each fs In fss
                 If fs.IsKey = True Then
                     If bFirst = True Then
                         bFirst = False
                     Else
-                        tmpssKey = tmpssKey & " + "
+                        tmpssKey = tmpssKey & " + vbNullChar + "
                     End If
                     If fs.Datatype = "DateTime" Then
                         tmpssKey = tmpssKey & "m_" & fs.AliasColumnName.Trim() & ".Value.ToUpper"
@@ -506,16 +506,16 @@ Namespace AldaZo
             tmpssKey = ""
             bFirst = True
             ' BUILDKEYSCODE has to be built exactly like SETCURRENTKEY above. Keep the same key
-            ' order, the same " + " joining and the same per-type conversion, using v_ parameters
+            ' order, the same " + vbNullChar + " joining and the same per-type conversion, using v_ parameters
             ' instead of m_ members. If the two drift apart, a key made from SetReadKey arguments
             ' or preloaded keys will not equal the key of the current row. Keys Cust (String) and
-            ' Qty (Integer) give "v_Cust + CStr(v_Qty)".
+            ' Qty (Integer) give "v_Cust + vbNullChar + CStr(v_Qty)".
             For Each fs In fss
                 If fs.IsKey = True Then
                     If bFirst = True Then
                         bFirst = False
                     Else
-                        tmpssKey = tmpssKey & " + "
+                        tmpssKey = tmpssKey & " + vbNullChar + "
                     End If
                     If fs.Datatype = "DateTime" Then
                         tmpssKey = tmpssKey & "v_" & fs.AliasColumnName.Trim() & ".ToUpper()"
