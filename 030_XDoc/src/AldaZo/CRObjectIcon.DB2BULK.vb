@@ -388,7 +388,7 @@ Namespace AldaZo
         ''' </summary>
         Public Function ValidateObject(ByVal IsOutput As Boolean) As System.Collections.ArrayList
             Dim lvalidation As New System.Collections.ArrayList
-            If Me.ColumnLayout Is Nothing Or Me.ColumnLayout.Count = 0 Then
+            If Me.ColumnLayout Is Nothing OrElse Me.ColumnLayout.Count = 0 Then
                 Dim wc As New ValidationWarningClass
                 wc.WarningType = ValidationWarningClass.WarningTypes.Warning
                 wc.ObjectName = Name & " (" & [Alias] & ")"
@@ -712,6 +712,7 @@ Namespace AldaZo
                 Dim lcurroles As System.Collections.ArrayList = Me.XDocument.CurrentRoles
                 Dim sfrmFileStruct As New FileStructureForm(CType(Me, Object), lcurroles)
                 sfrmFileStruct.ShowDialog()
+                sfrmFileStruct.Dispose()
                 sfrmFileStruct = Nothing
             Else
                 'Normal behaviour
