@@ -388,6 +388,7 @@ Public Class DBSwitcherCRObjectIcon
         xmlDBSwitcherCRObject.m_DatabaseType = m_DatabaseType
         xmlDBSwitcherCRObject.m_CacheObject = m_CacheObject
         xmlDBSwitcherCRObject.m_UseStoredProcedures = m_UseStoredProcedures
+        xmlDBSwitcherCRObject.m_StoredProcedureName = m_StoredProcedureName
         'sync the base class
         MyBase.SyncronizeSerializedMembers()
     End Sub
@@ -438,6 +439,7 @@ Public Class DBSwitcherCRObjectIcon
         m_DatabaseType = xmlDBSwitcherCRObject.m_DatabaseType
         m_CacheObject = xmlDBSwitcherCRObject.m_CacheObject
         m_UseStoredProcedures = xmlDBSwitcherCRObject.m_UseStoredProcedures
+        m_StoredProcedureName = xmlDBSwitcherCRObject.m_StoredProcedureName
 
         ' A saved document without a cache object restores it as Nothing. The Cache property
         ' getter dereferences it, so it must never be left Nothing.
@@ -631,11 +633,11 @@ Public Class DBSwitcherCRObjectIcon
         Dim currentDesignName As String = Me.XDocument.DesignName
         ' Keeps the generated name within the 30-character limit checked in ValidateObject.
         ' Example: a 20-character design name and a 12-character alias give 32, so 4 characters
-        ' are cut; "sp" plus 16 plus 12 is 30. An alias longer than 28 characters makes the
-        ' Substring length negative and throws.
+        ' are cut; "sp" plus 16 plus 12 is 30. An alias longer than 28 characters drops the
+        ' whole design name.
         If currentDesignName.Length + Me.Alias.Length > 28 Then
             Dim truncateCount As Integer = currentDesignName.Length + Me.Alias.Length - 28
-            currentDesignName = currentDesignName.Substring(0, currentDesignName.Length - truncateCount)
+            currentDesignName = currentDesignName.Substring(0, Math.Max(0, currentDesignName.Length - truncateCount))
             currentDesignName = "sp" & currentDesignName
         End If
         Dim newSPName As String
