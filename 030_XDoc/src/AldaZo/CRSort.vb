@@ -135,14 +135,14 @@ Namespace AldaZo
 			MyBase.New()
 
 
-			' A missing or unreadable entry leaves xmlParamCRObject as Nothing instead of failing
+			' A missing or unreadable entry leaves xmlParamCRObject as a default holder instead of failing
 			' the whole load; base members are restored by Deserialize.
 			Try
 				xmlParamCRObject = New xmlParamCRObjectIcon
 				xmlParamCRObject = CType(info.GetValue("xmlParamCRObject", GetType(xmlParamCRObjectIcon)), xmlParamCRObjectIcon)
 
 			Catch ex As Exception
-				xmlParamCRObject = Nothing
+				xmlParamCRObject = New xmlParamCRObjectIcon
 			End Try
 
 
@@ -365,7 +365,8 @@ Namespace AldaZo
 			End If
             m_ParamCollection = pc
 			Dim fs As FileStructure
-			Dim temp As CRFileStructure = Me.ColumnLayout.Clone
+			Dim temp As CRFileStructure
+			If Me.ColumnLayout Is Nothing Then temp = New CRFileStructure Else temp = Me.ColumnLayout.Clone
 			' The collection is already stored at this point, so a Nothing clone leaves the new
 			' collection beside the old layout.
 			If temp Is Nothing = True Then Exit Sub
