@@ -71,12 +71,13 @@ Namespace AldaZo
             End Set
         End Property
         Public Function ItemData(ByVal Index As String) As DataBeaconExclude
-            Dim intItem As Int32
+            Dim intItem As Int32 = -1
             For Each qbe As DataBeaconExclude In Me.InnerList
                 If qbe.ExcludeName = Index Then
                     intItem = CInt(Me.InnerList.IndexOf(qbe))
                 End If
             Next
+            If intItem < 0 Then Return Nothing
             ItemData = DirectCast(Me.InnerList(intItem), DataBeaconExclude)
         End Function
 
