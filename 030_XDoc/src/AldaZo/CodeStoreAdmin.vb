@@ -42,6 +42,7 @@ Public Class CodeStoreAdmin
         If m_Conn Is Nothing Then
             MsgBox("Not connected to server, local or remote", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Error")
             Me.Close()
+            Exit Sub
         End If
 
         ' Server replies go to ServerResponse and expiry goes to ServerTimeout. The handlers are
@@ -101,7 +102,7 @@ Public Class CodeStoreAdmin
 
         Try
 
-            list = New SortedList
+            list = New SortedList(StringComparer.Ordinal)
 
             If TypeOf obj Is CRCodeStoreItems Then
 
@@ -120,7 +121,7 @@ Public Class CodeStoreAdmin
                     ' A second item with the same trimmed group and function names throws here.
                     ' The outer Catch then shows the message, and the tree keeps only its root
                     ' node.
-                    list.Add(item.GroupName.Trim & item.FunctionName.Trim, item)
+                    list.Add(item.GroupName.Trim & vbNullChar & item.FunctionName.Trim, item)
                 Next
 
                 ' A new group node opens whenever the group name differs from the previous item's,
@@ -192,9 +193,11 @@ Public Class CodeStoreAdmin
         While gotone
             gotone = False
             i += 1
-            For Each existingItem In m_CodeStoreItems
-                If existingItem.FunctionName = "newFunction" & CStr(i).Trim Then gotone = True
-            Next
+            If Not m_CodeStoreItems Is Nothing Then
+                For Each existingItem In m_CodeStoreItems
+                    If existingItem.FunctionName = "newFunction" & CStr(i).Trim Then gotone = True
+                Next
+            End If
         End While
         obj.FunctionName = "newFunction" & CStr(i).Trim
 
@@ -215,6 +218,7 @@ Public Class CodeStoreAdmin
                 Me.Cursor = Cursors.WaitCursor
             End If
         End If
+        item.Dispose()
     End Sub
 
 
@@ -253,6 +257,7 @@ Public Class CodeStoreAdmin
 
                     End If
                 End If
+                item.Dispose()
             End If
         End If
     End Sub
