@@ -599,14 +599,15 @@ Namespace AldaZo
                 m_Code = ""
             End Try
             Try
-                ' Any stored value other than 0 or 1 loads as JobFinished, including 2
-                ' (WithinSequence). The value was written as the enum and is read back here as an
-                ' Integer.
+                ' Any stored value other than 0, 1 or 2 loads as JobFinished. The value was
+                ' written as the enum and is read back here as an Integer.
                 Select Case CInt(info.GetValue("m_SendWhen", GetType(Integer)))
                     Case 0
                         m_SendWhen = BatchCRObjectIcon.BatchSendWhenTypes.JobStarts
                     Case 1
                         m_SendWhen = BatchCRObjectIcon.BatchSendWhenTypes.JobFinished
+                    Case 2
+                        m_SendWhen = BatchCRObjectIcon.BatchSendWhenTypes.WithinSequence
                     Case Else
                         m_SendWhen = BatchCRObjectIcon.BatchSendWhenTypes.JobFinished
                 End Select
