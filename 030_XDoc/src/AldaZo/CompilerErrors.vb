@@ -280,7 +280,7 @@ Public Class CompilerErrors
                 intEndAt = allLines.GetUpperBound(0) - 1
             End If
 
-            ReDim tmpArray(intEndAt - intStartAt + 1)
+            ReDim tmpArray(intEndAt - intStartAt)
 
             intStartFrom = 0
             For I = intStartAt To intEndAt
@@ -302,7 +302,7 @@ Public Class CompilerErrors
 
             ' Resets colour first so an earlier highlight does not carry over to the new snippet.
             txtCode.SelectionStart = 0
-            txtCode.SelectionLength = txtCode.Text.Length - 1
+            txtCode.SelectionLength = txtCode.Text.Length
             txtCode.SelectionColor = System.Drawing.Color.Black
 
             If allLines.GetUpperBound(0) > tmpLine Then
