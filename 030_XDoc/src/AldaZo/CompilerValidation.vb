@@ -156,6 +156,7 @@ Public Class CompilerValidation
             If m_Conn Is Nothing Then
                 MsgBox("Not connected to server, local or remote", MsgBoxStyle.Information, "Error")
                 Me.Close()
+                Exit Sub
             End If
 
             If m_ValidationType = ValidationTypes.PreCompile Then
@@ -196,18 +197,20 @@ Public Class CompilerValidation
             ' Blocks until the expected reply arrives or the wait time runs out. On timeout or an
             ' empty reply, ProcessJobValidationInfo never runs, so btnOK keeps the Enabled = False
             ' set in the designer.
-            p.ShowDialog()
-            If p.TimedOutFlag = False Then
-                If Not p.ReturnObject Is Nothing Then
-                    ProcessJobValidationInfo(p.ReturnObject)
+            Try
+                p.ShowDialog()
+                If p.TimedOutFlag = False Then
+                    If Not p.ReturnObject Is Nothing Then
+                        ProcessJobValidationInfo(p.ReturnObject)
+                    End If
                 End If
-            End If
-
-            ' We are done with the form - release internal resources
-            p.Reset(m_Conn, ServerWaitTime)
-            p.UnHookEvents()
-            p.Dispose()
-            p = Nothing
+            Finally
+                ' We are done with the form - release internal resources
+                p.Reset(m_Conn, ServerWaitTime)
+                p.UnHookEvents()
+                p.Dispose()
+                p = Nothing
+            End Try
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
@@ -399,7 +402,7 @@ Public Class CompilerValidation
 
 
         ' Run validations for batch processes
-        If Me.pDoc.JobType = XDocument.JobTypes.BatchProcess Then
+        If Not pDoc Is Nothing AndAlso Me.pDoc.JobType = XDocument.JobTypes.BatchProcess Then
 
             ' Call sequence generator to verify object order
             pCompiler = New CRCompiler
@@ -538,6 +541,7 @@ Public Class CompilerValidation
         Progress.Value = 100
         Application.DoEvents()
 
+        m_ValidationStatus = bSuccess
         Return bSuccess
 
     End Function
