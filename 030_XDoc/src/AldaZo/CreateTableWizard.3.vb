@@ -354,7 +354,9 @@ Namespace AldaZo
                             ' just the leading one.
                             strSql = strSql.Replace("CREATE TABLE", "CREATE MULTISET TABLE")
                         End If
+                        TdTbType.Dispose()
                     Else
+                        TdTbType.Dispose()
                         Exit Sub
                     End If
                 End If
