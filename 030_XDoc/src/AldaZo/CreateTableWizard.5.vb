@@ -154,6 +154,7 @@ Partial Public Class CreateTableWizard
 			MsgBox(ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Error")
 		Finally
 			If Not DistCO Is Nothing Then
+				DistCO.Dispose()
 				DistCO = Nothing
 			End If
 
@@ -290,8 +291,11 @@ Partial Public Class CreateTableWizard
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Error")
         Finally
+            If Not myServerFileSelect Is Nothing Then
+                myServerFileSelect.Dispose()
+            End If
             myServerFileSelect = Nothing
         End Try
     End Sub
