@@ -141,6 +141,9 @@ Public Class DB2CRObjectIcon
             xmlCRObjectIconObject = Nothing
         End Try
 
+        AddHandler CRObjectF4, AddressOf DB2CRObjectIcon_F4
+        AddHandler CRObjectSelected, AddressOf DB2CRObjectIcon_Selected
+
     End Sub
 
 #End Region
@@ -240,7 +243,7 @@ Public Class DB2CRObjectIcon
 		m_CacheObject = New CacheObject
 		xmlDB2CRObject = New xmlDB2CRObjectIcon
 
-		' Handlers are attached here and not in the deserialization constructor.
+		' Handlers are attached here and also in the deserialization constructor.
 		AddHandler CRObjectF4, AddressOf DB2CRObjectIcon_F4
 		AddHandler CRObjectSelected, AddressOf DB2CRObjectIcon_Selected
 
