@@ -78,6 +78,7 @@ Namespace AldaZo
     ''' them out of xmlDB2SPCRObject.
     ''' </summary>
     Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        Initialize()
         Try
             Me.xmlDB2SPCRObject = New xmlDB2SPCRObjectIcon
             Me.xmlDB2SPCRObject = info.GetValue("xmlDB2SPCRObject", GetType(xmlDB2SPCRObjectIcon))
