@@ -142,7 +142,7 @@ Namespace AldaZo
 
     ''' <summary>
     ''' Binary deserialization uses this constructor. Initialize is not called here, so the private
-    ''' fields keep type defaults and the F4 and selection handlers are not attached. The settings
+    ''' fields keep type defaults; the F4 and selection handlers are attached directly. The settings
     ''' arrive later through InitializeSerializedMembers.
     ''' </summary>
     Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
@@ -164,6 +164,8 @@ Namespace AldaZo
             xmlCRObjectIconObject = Nothing
         End Try
 
+        AddHandler CRObjectF4, AddressOf Me.DBSwitchCRObjectIcon_F4
+        AddHandler CRObjectSelected, AddressOf Me.DBSwitchCRObjectIcon_Selected
     End Sub
 
     Public Shadows Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
@@ -227,7 +229,7 @@ Namespace AldaZo
         ' SyncronizeSerializedMembers has run.
         xmlDBSwitchCRObject = New xmlDBSwitchCRObjectIcon
 
-        ' Attached once per construction, but only through the two non-serialization constructors.
+        ' Attached once per construction; the serialization constructor attaches them itself.
         AddHandler CRObjectF4, AddressOf Me.DBSwitchCRObjectIcon_F4
         AddHandler CRObjectSelected, AddressOf Me.DBSwitchCRObjectIcon_Selected
     End Sub
@@ -479,10 +481,9 @@ Namespace AldaZo
                 warn.ObjectType = "DBSwitchProvider"
                 warn.Comment = "Invalid DatabaseType, must be ODBC, OLEDB, MSSQL or ODPNET"
                 objRet.Add(warn)
-            End If
             ' The comparison ignores case, so "odbc" passes. Any value containing "<CRP>" is
             ' accepted without further checking.
-            If m_DatabaseType.ToUpper <> "ODBC" And m_DatabaseType.ToUpper <> "OLEDB" And m_DatabaseType.ToUpper <> "MSSQL" And m_DatabaseType.ToUpper <> "ODPNET" Then
+            ElseIf m_DatabaseType.ToUpper <> "ODBC" And m_DatabaseType.ToUpper <> "OLEDB" And m_DatabaseType.ToUpper <> "MSSQL" And m_DatabaseType.ToUpper <> "ODPNET" Then
                 If InStr(m_DatabaseType, "<CRP>") <= 0 Then
                     warn = New ValidationWarningClass
                     warn.WarningType = ValidationWarningClass.WarningTypes.Error
@@ -546,12 +547,14 @@ Namespace AldaZo
                 Dim bKeyFound As Boolean = False
 
                 'Check if there are any keys defined
+                If Me.ColumnLayout IsNot Nothing Then
                 For Each compfs In Me.ColumnLayout
                     If compfs.IsKey = True Then
                         bKeyFound = True
                         Exit For
                     End If
                 Next
+                End If
 
                 'Flag the error if we did not find a key
                 If bKeyFound = False Then
