@@ -317,11 +317,11 @@ Public Class DataBeaconCRObjectIcon
             Return m_CubeFileOutputName
         Else
             If (Not m_ProfileLocation Is Nothing AndAlso m_ProfileLocation.Trim() <> "") Then
-                Dim Loc As Integer = InStr(m_ProfileLocation, ".")
-                If (Loc > 0) Then
-                    ' InStr is 1-based, so Loc - 1 is the number of characters before the first
-                    ' dot anywhere in the path. Example: "C:\cubes\sales.prf" gives
-                    ' "C:\cubes\sales.cb4". A profile with no dot gives "".
+                Dim Loc As Integer = InStrRev(m_ProfileLocation, ".")
+                If (Loc > 0 AndAlso Loc > InStrRev(m_ProfileLocation, "\")) Then
+                    ' InStrRev is 1-based, so Loc - 1 is the number of characters before the last
+                    ' dot in the file name. Example: "C:\cubes\sales.prf" gives
+                    ' "C:\cubes\sales.cb4". A profile file name with no dot gives "".
                     Dim CubeFileName As String = m_ProfileLocation.Substring(0, Loc - 1)
                     Return CubeFileName & ".cb4"
                 End If
@@ -544,6 +544,11 @@ Public Class DataBeaconCRObjectIcon
             'Set the runtime
             If (IsConnected() And XDocument.JobType = XDoc.AldaZo.XDocument.JobTypes.BatchProcess) Then
                 'This is connected on the sequence - it will run within the sequence
+                If (m_Runtime <> DataBeaconRuntimes.WithinSequence) Then
+                    Dim tmpSeqExecOrd As New ExecutionOrder()
+                    m_ExecutionOrder = tmpSeqExecOrd.GetNextExecutionOrder(XDocument, DataBeaconRuntimes.WithinSequence.ToString())
+                    tmpSeqExecOrd = Nothing
+                End If
                 m_Runtime = DataBeaconRuntimes.WithinSequence
                 SetDocChanged(True)
             ElseIf (Not IsConnected() And Value = DataBeaconRuntimes.WithinSequence And XDocument.JobType = XDoc.AldaZo.XDocument.JobTypes.BatchProcess) Then
