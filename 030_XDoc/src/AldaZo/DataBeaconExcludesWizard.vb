@@ -15,6 +15,7 @@ Public Class DataBeaconExcludesWizard
     Public Sub New(ByVal ExcludesCollection As DataBeaconExcludeCollection)
         MyBase.New()
         InitializeComponent()
+        m_Editable = True
         ' Both fields refer to the same collection. Edits go to dtExcludes only, and the result is
         ' a new collection exposed through ExcludeObject.
         m_Excludes = ExcludesCollection
@@ -24,10 +25,9 @@ Public Class DataBeaconExcludesWizard
 
     Private Sub DataBeaconExcludesWizard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         m_Status = False
-        ' This resets Editable to True, so a value set through Editable before the form loads is
-        ' overwritten.
-        m_Editable = True
+        ' A value set through Editable before the form loads is applied once the grid is bound.
         SetUpExcludesDataGrid()
+        If Not m_Editable Then SetEditable()
     End Sub
 
     Private m_Status As Boolean
@@ -172,7 +172,9 @@ Public Class DataBeaconExcludesWizard
         htName = Nothing
 
         If bNotUniqueError = True Then
-            MsgBox("Excludes Name name must be unique", MsgBoxStyle.Information, "Warning!")
+            If ShowErrors = True Then
+                MsgBox("Excludes Name name must be unique", MsgBoxStyle.Information, "Warning!")
+            End If
             Result = False
             Return Result
         End If
