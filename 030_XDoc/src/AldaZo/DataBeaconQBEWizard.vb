@@ -29,16 +29,17 @@ Public Class DataBeaconQBEWizard
         m_QBE = qbeCollection
         ' Both fields refer to the same collection object that was passed in.
         m_OrigQBE = qbeCollection
+        m_Editable = True
 
     End Sub
     ''' <summary>
-    ''' Load sets m_Editable back to True, so a value given to Editable before the form loads does
-    ''' not last.
+    ''' Load applies the current m_Editable value, so a value given to Editable before the form
+    ''' loads lasts.
     ''' </summary>
     Private Sub DataBeaconQBEWizard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         m_Status = False
-        m_Editable = True
         SetUpQBEDataGrid()
+        SetEditable()
     End Sub
 
 
@@ -286,7 +287,11 @@ Public Class DataBeaconQBEWizard
             Dim col As UltraGridColumn
             For Each col In QBEGrid.DisplayLayout.Bands(0).Columns
                 If (m_Editable) Then
-                    col.CellActivation = Activation.AllowEdit
+                    If col.Key = "ASQBE" Or col.Key = "DATABEACONCOMMAND" Then
+                        col.CellActivation = Activation.Disabled
+                    Else
+                        col.CellActivation = Activation.AllowEdit
+                    End If
                 Else
                     col.CellActivation = Activation.ActivateOnly
                 End If
@@ -563,9 +568,8 @@ Public Class DataBeaconQBEWizard
 
     Private Sub QBEGrid_AfterCellUpdate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellEventArgs) Handles QBEGrid.AfterCellUpdate
         Try
-            ' Only Expression (index 1) and Value (index 2) edits rebuild the strings. A name edit
-            ' shows up in the command line only after the next rebuild.
-            If Not QBEGrid.ActiveRow Is Nothing AndAlso (e.Cell.Column.Index = 1 Or e.Cell.Column.Index = 2) Then
+            ' Name (index 0), Expression (index 1) and Value (index 2) edits rebuild the strings.
+            If Not QBEGrid.ActiveRow Is Nothing AndAlso (e.Cell.Column.Index = 0 Or e.Cell.Column.Index = 1 Or e.Cell.Column.Index = 2) Then
                 BuildQBE()
             End If
         Catch ex As Exception
