@@ -485,9 +485,9 @@ Public Class DatasetJobCompiler
 
             strUpdateAlertExeName = SystemDirectory & "UpdateAlertCount.exe"
             ' Example: ReportId "12", AlertUserId "34" and FilePath "C:\Jobs\" give 12 34
-            ' ""C:\Jobs\"". If the template places this inside a VB string literal, each doubled
+            ' ""C:\Jobs\\"". If the template places this inside a VB string literal, each doubled
             ' quote reads as one quote there.
-            strUpdateAlertCommandLine = ReportId & " " & AlertUserId & " """"" & FilePath & """"""
+            strUpdateAlertCommandLine = ReportId & " " & AlertUserId & " """"" & FilePath & "\"""""
             ' Both ids are converted even when the first test already decides, so an empty or
             ' non-numeric id in either one throws here and ends generation through the outer
             ' Catch. Zero or a negative value in either id turns the alert update off.
@@ -895,8 +895,8 @@ Public Class DatasetJobCompiler
     End Function
     ''' <summary>
     ''' Matching ignores case but not surrounding spaces, so a name such as " INT" with a leading
-    ''' space falls to the String default. Date and time types map to String, and INT8 and TINYINT
-    ''' both map to Integer. A Nothing argument throws on ToUpper.
+    ''' space falls to the String default. Date and time types map to String, INT8 maps to Int64,
+    ''' and TINYINT maps to Integer. A Nothing argument throws on ToUpper.
     ''' </summary>
     Public Function MapTypicalDatabaseTypesToVB(ByVal DatabaseType As String) As String
         Select Case DatabaseType.ToUpper
@@ -933,7 +933,7 @@ Public Class DatasetJobCompiler
             Case "BIGINT"
                 Return "Int64"
             Case "INT8"
-                Return "Integer"
+                Return "Int64"
             Case "TINYINT"
                 Return "Integer"
             Case "NUMBER"
