@@ -30,7 +30,7 @@ Public Class DateCompareBuilder
 		Dim dt As DateTime = Nothing
 		Dim PMval As String
 
-		If cboPlusMinus.Items(cboPlusMinus.SelectedIndex).ToString = "Plus" Then
+		If cboPlusMinus.Text = "Plus" Then
 			PMval = ""
 		Else
 			PMval = "-"
@@ -38,6 +38,10 @@ Public Class DateCompareBuilder
 
 		' For Minus, 3 and Months, the result is "Now.Date.AddMonths(-3)". Now.Date starts at
 		' midnight, so hours, minutes and seconds count from midnight.
+		If txtNumber.Text.Trim = "" Then
+			txtNumber.Focus()
+			Exit Sub
+		End If
 		dtPost = "Now.Date."
 		Select Case cboIncrement.SelectedIndex
 			Case 0
@@ -70,7 +74,7 @@ Public Class DateCompareBuilder
 	Private Sub txtNumber_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNumber.KeyPress
 
 		' Only digit keys are accepted, so the sign comes from cboPlusMinus.
-		If Not IsNumeric(e.KeyChar) Then
+		If Not IsNumeric(e.KeyChar) AndAlso e.KeyChar <> ControlChars.Back Then
 			e.Handled = True
 		End If
 
