@@ -45,14 +45,12 @@ Public Class DateFormatBuilder
         l.Items.Add("MM/dd/yyyy HH:mm:ss")
         l.Items.Add("MM/dd/yyyy hh:mm:ss tt")
 
-        l.Items.Add("dd-MM-yyyy")
         l.Items.Add("dd-MM-yy")
         l.Items.Add("dd-MM-yyyy")
         l.Items.Add("dd-MM-yyyy hh:mm:ss")
         l.Items.Add("dd-MM-yyyy HH:mm:ss")
         l.Items.Add("dd-MM-yyyy hh:mm:ss tt")
 
-        l.Items.Add("MM-dd-yyyy")
         l.Items.Add("MM-dd-yy")
         l.Items.Add("MM-dd-yyyy")
         l.Items.Add("MM-dd-yyyy hh:mm:ss")
