@@ -32,7 +32,7 @@ Public Class UITypeServerEDIFileDialog
 
         '*--- Instantiate a new ServerFileDialog, passing it the object's smartconnection ---*
         ptrServerFileDialog = New ServerFileDialog(CType(context.Instance, EDICRObjectIcon).MyConnection)
-        Dim FilePath As String = ""
+        Dim FilePath As String = CType(value, String)
 
         '*--- Show ServerFileDialog using Form.ShowDialog method (different from other UITypeEditors) ---*
         ptrServerFileDialog.ShowDialog()
@@ -40,6 +40,7 @@ Public Class UITypeServerEDIFileDialog
         '*--- If ServerFileDialog was CANCELED, retain previous FilePath ---*
         '*--- NOTE: Value is typed to String only to avoid breaking changes ---*
         If ptrServerFileDialog.SelectedPath <> "CANCEL" Then FilePath = ptrServerFileDialog.SelectedPath
+        ptrServerFileDialog.Dispose()
 
         Return FilePath
 
