@@ -231,6 +231,15 @@ Partial Public Class EDIParser
         ' to m_EDIInstance and closes only when SaveCurrentSchema returns True. Otherwise the form
         ' stays open and the instance is left unchanged.
         If RunEngineAs = RunAsTypes.AsJob Then
+            Try
+                Dim code As Integer
+                If cboEOLMarker.Text = "Other" Then code = CInt(txtEOLMarkerOther.Text)
+                If cboDelimiters.Text = "Other" Then code = CInt(txtDelimiterOther.Text)
+                If cboTextDelimiter.Text = "Other" Then code = CInt(txtTextDelimiterOther.Text)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Error")
+                Exit Sub
+            End Try
             If SaveCurrentSchema() = True Then
                 With m_EDIInstance
                     ' If the combo text matches no case, the instance keeps its previous EOL
@@ -373,6 +382,7 @@ Partial Public Class EDIParser
         e.Handled = True
     End Sub
     Private Sub txtEOLMarkerOther_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtEOLMarkerOther.Leave
+        Try
         If txtEOLMarkerOther.Text.Trim <> "" Then
             ' Code 9 is shown as the word "tab" because a tab character would be invisible in the
             ' label. The property setters do not have this special case.
@@ -382,6 +392,9 @@ Partial Public Class EDIParser
                 lblEOLChar.Text = Chr(CInt(txtEOLMarkerOther.Text.Trim))
             End If
         End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Error")
+        End Try
     End Sub
     Private Sub cboEOLMarker_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboEOLMarker.SelectedIndexChanged
         ValidateEDIEOLDelimiter()
@@ -421,6 +434,7 @@ Partial Public Class EDIParser
         End If
     End Sub
     Private Sub txtDelimiterOther_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDelimiterOther.Leave
+        Try
         If txtDelimiterOther.Text.Trim <> "" Then
             If CInt(txtDelimiterOther.Text.Trim) = 9 Then
                 lblDelimiterChar.Text = "tab"
@@ -428,8 +442,12 @@ Partial Public Class EDIParser
                 lblDelimiterChar.Text = Chr(CInt(txtDelimiterOther.Text.Trim))
             End If
         End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Error")
+        End Try
     End Sub
     Private Sub txtTextDelimiterOther_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTextDelimiterOther.Leave
+        Try
         If txtTextDelimiterOther.Text.Trim <> "" Then
             If CInt(txtTextDelimiterOther.Text.Trim) = 9 Then
                 lblTextDelimiterChar.Text = "tab"
@@ -437,6 +455,9 @@ Partial Public Class EDIParser
                 lblTextDelimiterChar.Text = Chr(CInt(txtTextDelimiterOther.Text.Trim))
             End If
         End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Error")
+        End Try
     End Sub
     Private Sub cboTextDelimiter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTextDelimiter.SelectedIndexChanged
         ValidateTextDelimiter()
