@@ -47,8 +47,9 @@ Partial Public Class EDIParser
             Me.Text = _AppName & " - " & _currentSchemaPath
             txtSchemaFile.Text = _currentSchemaPath
             Try
-                _message = New Message
-                _message = _message.Deserialize(_currentSchemaPath)
+                Dim loadedMessage As New Message
+                loadedMessage = loadedMessage.Deserialize(_currentSchemaPath)
+                _message = loadedMessage
                 LoadMessageIntoTree()
             Catch ex As Exception
                 Dim eMsg As String
@@ -159,7 +160,7 @@ Partial Public Class EDIParser
         parentNode.Nodes.Add(treeSegmentNode)
         ' Changing SelectedNode raises AfterSelect, which reloads the element list for the new
         ' segment.
-        sTree.SelectedNode.EnsureVisible()
+        treeSegmentNode.EnsureVisible()
         sTree.SelectedNode = treeSegmentNode
     End Sub
 
@@ -192,6 +193,7 @@ Partial Public Class EDIParser
 
     Private Sub cmnuEditSegment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuEditSegment.Click
         Dim f As New SegmentForm
+        If clickedNode Is Nothing OrElse Not TypeOf clickedNode.Tag Is Segment Then Exit Sub
         Dim segment As Segment = CType(clickedNode.Tag, Segment)
         f.SegmentName = segment.Name
         f.StartTag = segment.StartTag
@@ -203,8 +205,8 @@ Partial Public Class EDIParser
             segment.startTag = newSegment.startTag
 
             If Not clickedNode Is Nothing Then
-                sTree.SelectedNode.Text = segment.Name
-                sTree.SelectedNode.Tag = segment
+                clickedNode.Text = segment.Name
+                clickedNode.Tag = segment
             End If
         End If
     End Sub
@@ -280,7 +282,9 @@ Partial Public Class EDIParser
         ' The state is tested by name because DrawItemState is a flag set. Selected items are
         ' drawn white on dark blue and skip the mapped and write colouring.
         If InStr(e.State.ToString, "Selected") > 0 Then
-            e.Graphics.FillRectangle(New SolidBrush(Color.DarkBlue), New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+            Using selBrush As New SolidBrush(Color.DarkBlue)
+                e.Graphics.FillRectangle(selBrush, New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+            End Using
             brush = Brushes.White
             e.Graphics.DrawString(eList.Items(e.Index).ToString, e.Font, brush, New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
             e.DrawFocusRectangle()
@@ -300,10 +304,13 @@ Partial Public Class EDIParser
             If ismapped Then
                 If iswrite Then
                     Dim myRect As New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
-                    Dim lineargrad As New System.Drawing.Drawing2D.LinearGradientBrush(myRect, Color.LightGoldenrodYellow, Color.White, Drawing2D.LinearGradientMode.Horizontal)
-                    e.Graphics.FillRectangle(lineargrad, myRect)
+                    Using lineargrad As New System.Drawing.Drawing2D.LinearGradientBrush(myRect, Color.LightGoldenrodYellow, Color.White, Drawing2D.LinearGradientMode.Horizontal)
+                        e.Graphics.FillRectangle(lineargrad, myRect)
+                    End Using
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(Color.LightGoldenrodYellow), New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+                    Using mapBrush As New SolidBrush(Color.LightGoldenrodYellow)
+                        e.Graphics.FillRectangle(mapBrush, New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+                    End Using
                 End If
             End If
             If iswrite Then
@@ -325,7 +332,7 @@ Partial Public Class EDIParser
     End Sub
 
     Private Sub cmnuAddElement_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuAddElement.Click
-        If Not sTree.SelectedNode Is Nothing Then
+        If Not sTree.SelectedNode Is Nothing AndAlso TypeOf sTree.SelectedNode.Tag Is Segment Then
             Dim f As New frmElement
             If f.ShowDialog = DialogResult.OK Then
                 Dim newElement As Element = f.newElement
@@ -538,9 +545,9 @@ Partial Public Class EDIParser
         If Not mapArray Is Nothing Then
             mapArray.Clear()
             mapArray = Nothing
-            mapArray = New SortedList
+            mapArray = New SortedList(StringComparer.Ordinal)
         Else
-            mapArray = New SortedList
+            mapArray = New SortedList(StringComparer.Ordinal)
         End If
         Dim s As Segment
         For Each s In _message.Segments
@@ -576,10 +583,9 @@ Partial Public Class EDIParser
                         mapEntry.mapColumn = e.mappedColumnName
                         mapEntry.ediColumn = e.elementID
                         mapEntry.ediColumnDesc = e.name
-                        ' The key is the trimmed column plus the element ID, so entries sort by
-                        ' column and stay grouped. The same column and element ID in two segments
-                        ' makes SortedList.Add throw ArgumentException.
-                        mapKey = e.mappedColumnName.Trim & e.elementID.Trim
+                        ' The key is the trimmed column, a separator, the element ID and a running
+                        ' count, so entries sort by column, stay grouped and never repeat.
+                        mapKey = e.mappedColumnName.Trim & vbNullChar & e.elementID.Trim & vbNullChar & mapArray.Count.ToString()
                         mapArray.Add(mapKey, mapEntry)
                     End If
                 End If
