@@ -91,12 +91,20 @@ Partial Public Class EDIParser
                 Exit Sub
             End If
             If cboTextDelimiter.Text = "Other" Then
-                ' OrElse keeps CInt from running on blank text. The value is an ASCII code, for
-                ' example 9 for a tab or 124 for "|". Zero is refused.
-                If txtTextDelimiterOther.Text.Trim = "" OrElse CInt(txtTextDelimiterOther.Text) = 0 Then
+                ' OrElse keeps CInt from running on blank or non-numeric text. The value is an
+                ' ASCII code, for example 9 for a tab or 124 for "|". Zero is refused.
+                If Not IsNumeric(txtTextDelimiterOther.Text) OrElse CInt(txtTextDelimiterOther.Text) = 0 Then
                     MsgBox("Output Text Delimiter is Other but no Ascii value has been specified or it is 0 (zero), please specify the ascii value of the character to use for the text output delimiter", MsgBoxStyle.Information, "Warning")
                     Exit Sub
                 End If
+            End If
+            If cboEOLMarker.Text = "Other" AndAlso Not IsNumeric(txtEOLMarkerOther.Text) Then
+                MsgBox("EDI Line End is Other but no valid Ascii value has been specified, please specify the ascii value of the character that ends each EDI line", MsgBoxStyle.Information, "Warning")
+                Exit Sub
+            End If
+            If cboDelimiters.Text = "Other" AndAlso Not IsNumeric(txtDelimiterOther.Text) Then
+                MsgBox("EDI Delimiter is Other but no valid Ascii value has been specified, please specify the ascii value of the character to use for the EDI delimiter", MsgBoxStyle.Information, "Warning")
+                Exit Sub
             End If
             ' Answering Yes saves before the transformer is built from _currentSchemaPath, so the
             ' conversion reads the schema file as it stands after that save. Answering No converts
@@ -317,7 +325,7 @@ Partial Public Class EDIParser
     Private Sub LoadCurrentSchema()
 
         If RunEngineAs = RunAsTypes.AsLocal Then Exit Sub
-        Dim bErr As Boolean = False
+        Dim bErr As Boolean = True
 
         Dim oMessage As PririRia.CRSimpleMessage
         Dim oDFO As PririRia.DownloadFileObject
@@ -363,6 +371,7 @@ Partial Public Class EDIParser
                                 MsgBox("Unable to load local EDI Schema - [" & _currentSchemaPath & "] in LoadCurrentSchema", MsgBoxStyle.OkOnly, "Client Error")
                             End If
                         Else
+                            bErr = False
                             xDocGlobals.TraceLog("bisEDIWizardStartUp.log", "EDI file exists at location")
                         End If
                     End If
@@ -389,8 +398,8 @@ Partial Public Class EDIParser
         oFrm.Dispose()
         oFrm = Nothing
 
-        ' bErr is set only by a failed write or a server message. A timeout or a reply of another
-        ' type leaves it False, and the file already at _currentSchemaPath is then deserialized.
+        ' bErr is cleared only once the downloaded schema has been written. A timeout or a reply of
+        ' another type leaves it True, and the file at _currentSchemaPath is then not deserialized.
         If bErr = False Then
 
             ' Set the correct titlebar text for this schema
@@ -474,6 +483,7 @@ Partial Public Class EDIParser
         oFrm.SendObject = oCP
         oFrm.SendOnShowDialog = True
         oFrm.ExpectedReturnCommand = "PROCESSSAVELOCALEDISCHEMA"
+        bErr = True
         oFrm.ShowDialog()
         If Not oFrm.TimedOutFlag Then
             If oFrm.ReturnObject IsNot Nothing AndAlso TypeOf oFrm.ReturnObject Is PririRia.CRProcessCommand Then
@@ -574,6 +584,7 @@ Partial Public Class EDIParser
         oFrm.SendObject = oCP
         oFrm.SendOnShowDialog = True
         oFrm.ExpectedReturnCommand = "PROCESSSAVEREPOSITORYEDISCHEMA"
+        bErr = True
         oFrm.ShowDialog()
         If Not oFrm.TimedOutFlag Then
             If oFrm.ReturnObject IsNot Nothing AndAlso TypeOf oFrm.ReturnObject Is PririRia.CRProcessCommand Then
