@@ -94,12 +94,16 @@ Partial Public Class EDIParser
             TraceLog("bisEDIWizardStartUp.log", "   at Path: " & TempPath)
 
             If System.IO.Directory.Exists(TempPath) = False Then
-                ' Any error while creating the folder is swallowed, so the constructor carries on
-                ' and still builds the schema path under Temp\.
+                ' Any error while creating the folder is logged, shown and passed on to the caller,
+                ' so no schema path is built under a missing Temp\ folder. (The property grid that
+                ' opens this wizard may drop the exception without a word.)
                 Try
                     TraceLog("bisEDIWizardStartUp.log", "     * Folder did not exist, creating it")
                     System.IO.Directory.CreateDirectory(TempPath)
-                Catch
+                Catch ex As Exception
+                    TraceLog("bisEDIWizardStartUp.log", "     * Folder could not be created: " & ex.Message)
+                    MsgBox("Unable to create the folder " & TempPath & " for the EDI schema: " & ex.Message, MsgBoxStyle.Exclamation, "Error")
+                    Throw
                 End Try
             Else
                 TraceLog("bisEDIWizardStartUp.log", "     * Folder already exists")
