@@ -339,11 +339,11 @@ Public Class FSMetaDataListBox
         Try
             'Clear listview display
             ListViewMgr.Clear()
-            LastFullPathRequestNode = e.Node
             NodeParts = e.Node.FullPath.Split("\")
             ' The root and the domain nodes have no file listing; only subfolder nodes request
             ' their files.
             If NodeParts.GetUpperBound(0) < 2 Then Exit Sub
+            LastFullPathRequestNode = e.Node
 
             JustFilesFlag = True
             Cursor = Cursors.WaitCursor
@@ -362,8 +362,8 @@ Public Class FSMetaDataListBox
 	End Sub
 
     ''' <summary>
-    ''' Builds the server folder path for a node, always ending in "\". It returns "" for Nothing,
-    ''' for the root node and for domain nodes.
+    ''' Builds the server folder path for a node, always ending in "\". It returns "" for Nothing
+    ''' and for the root node.
     ''' </summary>
     Public Function GetPathForSelectedNode(ByVal Node As TreeNode) As String
         Dim AppDomainFilePath As String = ""
@@ -374,7 +374,7 @@ Public Class FSMetaDataListBox
 
         If Node Is Nothing Then Return AppDomainFilePath
         NodeParts = Node.FullPath.Split("\")
-        If NodeParts.GetUpperBound(0) <= 1 Then Return AppDomainFilePath
+        If NodeParts.GetUpperBound(0) < 1 Then Return AppDomainFilePath
 
         AppDomainName = NodeParts(1)
         For Each TempAppDomain In m_AppDomains
