@@ -601,9 +601,9 @@ Namespace AldaZo
             Return m_PreFTPOpSysCommands
         End Get
         Set(ByVal Value As String)
-            ' These setters do not call BuildScripts, so the batch script picks up this text only
-            ' on the next rebuild.
+            ' These setters call BuildScripts, so the batch script picks up this text at once.
             m_PreFTPOpSysCommands = Value
+            BuildScripts()
             SetDocChanged(True)
         End Set
     End Property
@@ -616,6 +616,7 @@ Namespace AldaZo
         End Get
         Set(ByVal Value As String)
             m_PostFTPOpSysCommands = Value
+            BuildScripts()
             SetDocChanged(True)
         End Set
     End Property
