@@ -60,6 +60,7 @@ Namespace AldaZo
             MyConnection = Nothing
             ServerWaitTime = 0
             m_Comments = ""
+            m_WizardText = "Wizard..."
             m_DestObject = New CRObjectIcon
             m_SourceObject = New CRObjectIcon
             Me.Initialize()
