@@ -39,6 +39,7 @@ Namespace AldaZo
             txtPassword.Text = Password
             txtCatalog.Text = Catalog
             txtServer.Text = Server
+            txtOtherConnectStringParams.Text = OtherInfo
 
             If TypeOf obj Is TextCRObjectIcon Then
                 LoadSourceTextSettings(CType(obj, TextCRObjectIcon))
@@ -54,6 +55,7 @@ Namespace AldaZo
                 txtPassword.Text = Password
                 txtCatalog.Text = Catalog
                 txtServer.Text = Server
+                txtOtherConnectStringParams.Text = OtherInfo
             End If
         End Sub
 
