@@ -102,7 +102,7 @@ Partial Public Class FastCopyWizard
                 Me.Cursor = Cursors.Default
                 If Not obj Is Nothing Then
                     ' If obj is not a String array, this cast throws, and the outer Catch ends the
-                    ' method with no message.
+                    ' method with a message.
                     strResults = CType(obj, String())
                 Else
                     ' ReDim (1) gives two elements, so the error text sits at index 0 and index 1
@@ -174,6 +174,7 @@ Partial Public Class FastCopyWizard
 
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             Me.Cursor = Cursors.Default
             If Not oStreamWriter Is Nothing Then
@@ -190,6 +191,12 @@ Partial Public Class FastCopyWizard
                 Catch skipex As Exception
                 Finally
                     fsTemp = Nothing
+                End Try
+            End If
+            If IO.File.Exists(strTempFilename) Then
+                Try
+                    IO.File.Delete(strTempFilename)
+                Catch skipex As Exception
                 End Try
             End If
         End Try
