@@ -230,9 +230,10 @@ Partial Public Class FileStructureForm
             oImportWizard.ShowDialog()
             blnOptionAccepted = oImportWizard.Status
             If blnOptionAccepted = False Then
+                oImportWizard.Dispose()
                 oImportWizard = Nothing
                 ' Exiting here still runs Finally. SendForm is still Nothing at this point, so
-                ' only the wizard reference is cleared.
+                ' only the wizard is disposed and its reference cleared.
                 Exit Sub
             End If
 
@@ -531,6 +532,9 @@ Partial Public Class FileStructureForm
                 Finally
                     SendForm = Nothing
                 End Try
+            End If
+            If Not oImportWizard Is Nothing Then
+                oImportWizard.Dispose()
             End If
             oImportWizard = Nothing
         End Try
