@@ -83,6 +83,7 @@ Partial Public Class FileStructureForm
                 m_FsGrid.FileStructure = fs
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             ColWrapper = Nothing
         End Try
