@@ -256,8 +256,9 @@ Partial Public Class FileStructureForm
             'Confirm the user pressed ok.
             TmpConfirmImportedTables = t.Status
             ' Leaving here still runs the Finally block; SmartComm is still Nothing, so only the
-            ' wizard reference is cleared.
+            ' wizard is released.
             If TmpConfirmImportedTables = False Then
+                t.Dispose()
                 t = Nothing
                 Exit Sub
             End If
@@ -391,6 +392,7 @@ Partial Public Class FileStructureForm
                 End Try
             End If
 
+            If Not t Is Nothing Then t.Dispose()
             t = Nothing
         End Try
 
