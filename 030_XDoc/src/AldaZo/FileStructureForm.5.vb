@@ -19,6 +19,8 @@ Partial Public Class FileStructureForm
         ' ToolsPanel use the same colours, so change all three together.
         brush = New System.Drawing.Drawing2D.LinearGradientBrush(Rec, Color.FromArgb(239, 239, 239), Color.FromArgb(214, 214, 214), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         g.FillRectangle(brush, Rec)
+        brush.Dispose()
+        drawBrush.Dispose()
     End Sub
 
     Private Sub Panel4_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel4.Paint
@@ -28,6 +30,8 @@ Partial Public Class FileStructureForm
         Dim brush As System.Drawing.Drawing2D.LinearGradientBrush
         brush = New System.Drawing.Drawing2D.LinearGradientBrush(Rec, Color.FromArgb(239, 239, 239), Color.FromArgb(214, 214, 214), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         g.FillRectangle(brush, Rec)
+        brush.Dispose()
+        drawBrush.Dispose()
     End Sub
 
     Private Sub ToolsPanel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ToolsPanel.Paint
@@ -37,6 +41,8 @@ Partial Public Class FileStructureForm
         Dim brush As System.Drawing.Drawing2D.LinearGradientBrush
         brush = New System.Drawing.Drawing2D.LinearGradientBrush(Rec, Color.FromArgb(239, 239, 239), Color.FromArgb(214, 214, 214), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         g.FillRectangle(brush, Rec)
+        brush.Dispose()
+        drawBrush.Dispose()
     End Sub
 
     ''' <summary>
@@ -62,7 +68,7 @@ Partial Public Class FileStructureForm
 
         Dim BrushText As Brush
         ' set proper background color (with highlighting for active tab)
-        If e.State = DrawItemState.Selected Then
+        If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
             e.Graphics.FillRectangle(brush1, tabRect)
             e.DrawFocusRectangle()
             BrushText = Brushes.Black
@@ -84,6 +90,10 @@ Partial Public Class FileStructureForm
         ' draw text
         e.Graphics.DrawString(TabControl1.TabPages(e.Index).Text, font, BrushText, tabRectF, sf)
         sf.Dispose()
+        font.Dispose()
+        brush.Dispose()
+        brush1.Dispose()
+        If BrushText IsNot Brushes.Black Then BrushText.Dispose()
     End Sub
 
     ''' <summary>
