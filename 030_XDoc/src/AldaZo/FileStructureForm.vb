@@ -50,16 +50,19 @@ Partial Public Class FileStructureForm
 
 
             ' This copies each existing column's AsExpression into the grid's structure, matched
-            ' by AliasColumnName, so expressions survive the grid edit. The first exception ends
-            ' the copy for the remaining columns, and it is ignored, so the write-back below still
-            ' runs.
+            ' by AliasColumnName, so expressions survive the grid edit. A column that cannot be
+            ' matched is skipped and the copy continues for the remaining columns, and errors are
+            ' ignored, so the write-back below still runs.
             If ptrCRObjectIcon.ColumnLayout IsNot Nothing Then
                 'Save the grids contents into the imported field structures column layout it's mapped to.
 
                 FsBase = ptrCRObjectIcon.ColumnLayout
                 If (FsBase IsNot Nothing) Then
                     For Each CurrentColumn In FsBase
-                        If myFs IsNot Nothing Then myFs.ItemData(CurrentColumn.AliasColumnName).AsExpression = CurrentColumn.AsExpression
+                        Try
+                            If myFs IsNot Nothing Then myFs.ItemData(CurrentColumn.AliasColumnName).AsExpression = CurrentColumn.AsExpression
+                        Catch ex As Exception
+                        End Try
                     Next
                 End If
             End If
@@ -255,10 +258,10 @@ Partial Public Class FileStructureForm
 
 
         Catch ex As Exception
-            ' After this message execution continues past the Try, so ReturnValue still becomes
-            ' True and the form closes.
+            ' After this message the handler returns, so ReturnValue is not set True and the
+            ' form stays open.
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
-            Exit Try
+            Exit Sub
         End Try
 
         m_Return = True
@@ -286,7 +289,7 @@ Partial Public Class FileStructureForm
             myDialog.ShowDialog()
 
             If myDialog.SomethingSelected = True Then
-                Dim FieldSelector As FieldSelector = New FieldSelector(myDialog.SelectedItem, myDialog.SelectedItemPath, myDialog.SelectedItemFullPath, MyConnection, ServerWaitTime)
+                Using FieldSelector As FieldSelector = New FieldSelector(myDialog.SelectedItem, myDialog.SelectedItemPath, myDialog.SelectedItemFullPath, MyConnection, ServerWaitTime)
                 FieldSelector.ShowDialog()
                 If FieldSelector.Status = True Then
                     ' This is stored before the empty check, so it is set even when no fields were
@@ -326,11 +329,13 @@ Partial Public Class FileStructureForm
                         MsgBox("Spaces in Alias column name have been converted to underscores", MsgBoxStyle.Information, "Information")
                     End If
                 End If
-                FieldSelector = Nothing
+                End Using
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        Finally
+            myDialog.Dispose()
         End Try
 
     End Sub
@@ -344,6 +349,7 @@ Partial Public Class FileStructureForm
 
             Dim SaveDialog As SaveUDFMetadata = New SaveUDFMetadata(m_FsGrid.FileStructure, "", RepositoryPath, MyConnection, ServerWaitTime)
             SaveDialog.ShowDialog()
+            SaveDialog.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
             Exit Sub
@@ -389,6 +395,7 @@ Partial Public Class FileStructureForm
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
             Finally
+                If TextBestGuess IsNot Nothing Then TextBestGuess.Dispose()
                 TextBestGuess = Nothing
             End Try
         End If
@@ -424,6 +431,7 @@ Partial Public Class FileStructureForm
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
             Finally
+                If TeradataFileHelper IsNot Nothing Then TeradataFileHelper.Dispose()
                 TeradataFileHelper = Nothing
             End Try
         End If
@@ -495,7 +503,8 @@ Partial Public Class FileStructureForm
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
             Exit Sub
         Finally
-            If MyGrid IsNot Nothing Then MyGrid = Nothing
+            If MyGrid IsNot Nothing Then MyGrid.Dispose()
+            MyGrid = Nothing
         End Try
     End Sub
 
