@@ -42,7 +42,7 @@ Public Class FolderNameInfo
 
     Public Property FolderName() As String
         Get
-            Return txtFolderName.Text
+            Return txtFolderName.Text.Trim
         End Get
         Set(ByVal Value As String)
             txtFolderName.Text = Value
@@ -50,11 +50,11 @@ Public Class FolderNameInfo
     End Property
 
     ''' <summary>
-    ''' Same text box as FolderName, and the value is returned untrimmed.
+    ''' Same text box as FolderName, and the value is returned trimmed, as validated.
     ''' </summary>
     Public Property ReturnText() As String
         Get
-            Return txtFolderName.Text
+            Return txtFolderName.Text.Trim
         End Get
         Set(ByVal Value As String)
             txtFolderName.Text = Value
