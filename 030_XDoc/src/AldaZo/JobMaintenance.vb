@@ -32,6 +32,7 @@ Partial Public Class JobMaintenance
     Private m_CurAppDomain As CRApplicationDomain
     Private m_JobWasMoved As Boolean
     Private m_DragFromNode As TreeNode 'stores the node where drag operation originated
+    Private m_DraggingJob As Boolean 'true while a job drag started from JobsList is in progress
 
 #End Region
 
@@ -235,7 +236,7 @@ Partial Public Class JobMaintenance
 
                 'Set the current appdomain object
                 For Each AppDomain In AppDomains
-                    If AppDomain.m_ApplicationDomainName.ToUpper = cboAppDomain.SelectedText.ToUpper Then
+                    If AppDomain.m_ApplicationDomainName.ToUpper = CStr(cboAppDomain.SelectedItem).ToUpper Then
                         m_CurAppDomain = AppDomain
                     End If
                 Next
@@ -536,8 +537,11 @@ Partial Public Class JobMaintenance
             ' DoDragDrop blocks until the drag ends, so DirTree_DragDrop runs while this call is
             ' still on the stack. The payload is only the list index as text, for example "3". It
             ' is -1 when no item is selected.
+            m_DraggingJob = True
             sender.DoDragDrop(nodevalue, DragDropEffects.Copy Or DragDropEffects.Move)
+            m_DraggingJob = False
         Catch ex As Exception
+            m_DraggingJob = False
         End Try
     End Sub
 
@@ -548,6 +552,7 @@ Partial Public Class JobMaintenance
         Dim DropNode As TreeNode
         Dim SourceNode As String = ""
         Dim TargetNode As String = ""
+        If Not m_DraggingJob Then Exit Sub
         DropNodeString = e.Data.GetData(DataFormats.Text).ToString()
         ' The index refers to JobsList as it is now. The list is not changed during the drag, so
         ' it still points at the dragged item. A negative index means nothing was selected.
@@ -659,6 +664,7 @@ Partial Public Class JobMaintenance
             br = New LinearGradientBrush(rec, Color.White, Color.LightBlue, LinearGradientMode.Horizontal)
         End If
         e.Graphics.FillRectangle(br, rec)
+        br.Dispose()
         ControlPaint.DrawBorder3D(e.Graphics, rec, Border3DStyle.RaisedInner)
         e.DrawFocusRectangle()
 
@@ -679,22 +685,22 @@ Partial Public Class JobMaintenance
                 strTextArray = strText.Split(Chr(10))
                 stringheight = 0
                 StatusSize = e.Graphics.MeasureString("Status: ", e.Font)
-                e.Graphics.DrawString(strTextArray(0), e.Font, New SolidBrush(Color.Black), rec.Left + TextWidth, rec.Top + stringheight)
+                e.Graphics.DrawString(strTextArray(0), e.Font, Brushes.Black, rec.Left + TextWidth, rec.Top + stringheight)
                 ' The second line starts one pixel below the font height. With a Font.Height of
                 ' 13, the status line is drawn at rec.Top + 14.
                 stringheight = stringheight + e.Font.Height + 1
-                e.Graphics.DrawString("Status: ", e.Font, New SolidBrush(Color.Black), rec.Left + TextWidth, rec.Top + stringheight)
+                e.Graphics.DrawString("Status: ", e.Font, Brushes.Black, rec.Left + TextWidth, rec.Top + stringheight)
                 If strTextArray(1) = "Running" Then
                     ' The status value is offset by the measured width of "Status: ", so it
                     ' follows the label in a different colour.
-                    e.Graphics.DrawString(strTextArray(1), e.Font, New SolidBrush(Color.Blue), rec.Left + TextWidth + StatusSize.Width, rec.Top + stringheight)
+                    e.Graphics.DrawString(strTextArray(1), e.Font, Brushes.Blue, rec.Left + TextWidth + StatusSize.Width, rec.Top + stringheight)
                 ElseIf strTextArray(1) = "Aborted" Then
-                    e.Graphics.DrawString(strTextArray(1), e.Font, New SolidBrush(Color.Red), rec.Left + TextWidth + StatusSize.Width, rec.Top + stringheight)
+                    e.Graphics.DrawString(strTextArray(1), e.Font, Brushes.Red, rec.Left + TextWidth + StatusSize.Width, rec.Top + stringheight)
                 Else
-                    e.Graphics.DrawString(strTextArray(1), e.Font, New SolidBrush(Color.Black), rec.Left + TextWidth + StatusSize.Width, rec.Top + stringheight)
+                    e.Graphics.DrawString(strTextArray(1), e.Font, Brushes.Black, rec.Left + TextWidth + StatusSize.Width, rec.Top + stringheight)
                 End If
             Else
-                e.Graphics.DrawString(strText, e.Font, New SolidBrush(Color.Black), rec.Left + TextWidth, rec.Top)
+                e.Graphics.DrawString(strText, e.Font, Brushes.Black, rec.Left + TextWidth, rec.Top)
             End If
         End If
 
@@ -711,10 +717,12 @@ Partial Public Class JobMaintenance
 
         If m_CurAppDomain Is Nothing Then Exit Sub
 
-        ' No separator is added between m_FilePath and the domain name here, unlike the other path
-        ' builders, so m_FilePath has to end with one. Example: "D:\Data\" + "Sales" + "\" +
+        ' A separator is added after m_FilePath when it lacks one, as in the other path
+        ' builders. Example: "D:\Data\" + "Sales" + "\" +
         ' "Jobs\Monthly" + "\" + "Q1" gives "D:\Data\Sales\Jobs\Monthly\Q1".
-        CurrentPath = Me.m_CurAppDomain.m_FilePath & Me.m_CurAppDomain.m_ApplicationDomainName
+        CurrentPath = Me.m_CurAppDomain.m_FilePath
+        If CurrentPath(CurrentPath.Length - 1) <> "\" Then CurrentPath = CurrentPath & "\"
+        CurrentPath = CurrentPath & Me.m_CurAppDomain.m_ApplicationDomainName
         If CurrentPath(CurrentPath.Length - 1) <> "\" Then CurrentPath = CurrentPath & "\"
 
         If Not IsNothing(Me.DirTree.SelectedNode) Then
@@ -779,6 +787,8 @@ Partial Public Class JobMaintenance
                 End Try
 
             End If
+
+            fnif.Dispose()
 
         End If
 
@@ -890,9 +900,11 @@ Partial Public Class JobMaintenance
 
         If m_CurAppDomain Is Nothing Then Exit Sub
 
-        ' This builds the path the same way as btnCreateFolder_Click and relies on the same
-        ' trailing separator in m_FilePath.
-        CurrentPath = Me.m_CurAppDomain.m_FilePath & Me.m_CurAppDomain.m_ApplicationDomainName
+        ' This builds the path the same way as btnCreateFolder_Click, adding the same
+        ' trailing separator to m_FilePath when it lacks one.
+        CurrentPath = Me.m_CurAppDomain.m_FilePath
+        If CurrentPath(CurrentPath.Length - 1) <> "\" Then CurrentPath = CurrentPath & "\"
+        CurrentPath = CurrentPath & Me.m_CurAppDomain.m_ApplicationDomainName
         If CurrentPath(CurrentPath.Length - 1) <> "\" Then CurrentPath = CurrentPath & "\"
 
         If Not IsNothing(Me.DirTree.SelectedNode) Then
