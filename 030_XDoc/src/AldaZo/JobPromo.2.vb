@@ -288,6 +288,7 @@ Partial Public Class JobPromo
             If Not l_ServerConnection Is Nothing Then
                 If l_ServerConnection.ConnectionValid = False Then
                     l_ServerConnection = Nothing
+                    MsgBox("Unable to connect to server", MsgBoxStyle.OkOnly, "Error")
                 End If
             Else
                 MsgBox("Unable to connect to server", MsgBoxStyle.OkOnly, "Error")
@@ -415,6 +416,7 @@ Partial Public Class JobPromo
                 UserRoles = Nothing
             End If
         Catch ex As Exception
+            l_SignOnState = SignonStates.Invalid
             ErrorMsg = ProcessException(ex, "lsProcessUserRoles")
             MsgBox(ErrorMsg, MsgBoxStyle.Exclamation, "Error")
         End Try
@@ -539,6 +541,8 @@ Partial Public Class JobPromo
 
         Try
             RightTree.BeginUpdate()
+
+            If r_AppDomains Is Nothing Then Exit Try
 
             For X As Integer = 0 To r_AppDomains.GetUpperBound(0)
                 If r_AppDomains(X).m_ApplicationDomainName.ToUpper = CStr(cboAppDomainsRight.Items(cboAppDomainsRight.SelectedIndex)).ToUpper Then
@@ -667,7 +671,7 @@ Partial Public Class JobPromo
             Catch ex As Exception
                 'do nothing
             Finally
-                oCR.Cleanup()
+                If Not oCR Is Nothing Then oCR.Cleanup()
                 oCR = Nothing
             End Try
 
