@@ -261,7 +261,9 @@ Partial Public Class JobPromo
 
         Catch ex As Exception
         Finally
-            sysobjConfigFile.Cleanup()
+            If sysobjConfigFile IsNot Nothing Then
+                sysobjConfigFile.Cleanup()
+            End If
             sysobjConfigFile = Nothing
         End Try
 
