@@ -30,21 +30,22 @@ Partial Public Class JobPromo
 
                 'nothing was selected, try and drop it on the top node...
                 If DestinationNode Is Nothing Then
-                    If Me.LeftTree.Nodes(0) Is Nothing = False Then
+                    If Me.LeftTree.Nodes.Count > 0 Then
                         DestinationNode = Me.LeftTree.Nodes(0)
                     End If
                 End If
                 ' Capture the drop folder's path before the move. The tree is reloaded afterwards,
                 ' so node references go stale and only the path string can be used to re-expand
                 ' it.
-                Dim ReSelectPath As String = DestinationNode.FullPath
+                Dim ReSelectPath As String = ""
+                If DestinationNode Is Nothing = False Then ReSelectPath = DestinationNode.FullPath
 
                 ' A drop on the left tree always moves jobs from the right side to the left.
                 Me.MoveJobs(JobPromo.MoveDirections.RightToLeft, al, DestinationNode)
                 Me.lsRefreshJobsDirectory()
 
                 If Me.LeftTree.Nodes Is Nothing = False Then
-                    If Me.LeftTree.Nodes(0) Is Nothing = False Then
+                    If Me.LeftTree.Nodes.Count > 0 AndAlso Me.LeftTree.Nodes(0) Is Nothing = False Then
                         'expand the appropriate paths
                         Me.ExpandFullTreePath(Me.LeftTree.Nodes(0), ReSelectPath)
                     End If
@@ -390,6 +391,10 @@ Partial Public Class JobPromo
                                         ' compile request points at RightJob.JobDesignFile on the
                                         ' destination server.
                                         ValidateDirectoryOK = SaveDesignDocument(r_svrConn, Me.ServerWaitTime, d, RightJob)
+                                        If ValidateDirectoryOK = False Then
+                                            UpdateStatusBar("Job Not Promoted: " & LeftJob.JobName, c, p)
+                                            Continue For
+                                        End If
 
                                         'copy the job parameters
                                         UpdateStatusBar("Syncronizing Parameters: " & LeftJob.JobName, c, p)
@@ -415,10 +420,9 @@ Partial Public Class JobPromo
                                             If EDISchemaReturnObject Is Nothing = False Then
 
                                                 For Each EDIFileObject In EDISchemaReturnObject
-                                                    ' Blank text is sent instead of Nothing, so a schema
-                                                    ' whose read failed is still created, as an empty
-                                                    ' file.
-                                                    If EDIFileObject.EDIFileText Is Nothing = True Then EDIFileObject.EDIFileText = ""
+                                                    ' A schema whose read failed has no text and is
+                                                    ' skipped, so no empty file is written for it.
+                                                    If EDIFileObject.EDIFileText Is Nothing = True Then Continue For
                                                     If EDIFileObject.EDIFileName.Trim() <> "" Then
                                                         SaveEDISchemaFile(r_svrConn, Me.ServerWaitTime, RightJob.ExePathOnly & EDIFileObject.EDIFileName, EDIFileObject.EDIFileText)
                                                     End If
