@@ -404,6 +404,7 @@ Partial Public Class JobPromo
         Dim bFlag As Boolean = False
         Dim job As LanraTor.LanraTor.CRJobStatus
         Dim jsc As LanraTor.LanraTor.CRJobStatusCollection
+        Dim snw As PelreTo.PririRia.CRSendAndWaitForm = Nothing
 
         Try
 
@@ -422,7 +423,7 @@ Partial Public Class JobPromo
             DupJobRelativePath = ""
             bFlag = False
 
-            Dim snw As New PelreTo.PririRia.CRSendAndWaitForm(svr, WaitTime)
+            snw = New PelreTo.PririRia.CRSendAndWaitForm(svr, WaitTime)
             Dim pc As New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE")
             pc.ObjectToProcess = sm
             jsc = Nothing
@@ -438,13 +439,6 @@ Partial Public Class JobPromo
 
                     End If
                 End If
-            End If
-
-            If Not snw Is Nothing Then
-                snw.Reset(svr, WaitTime)
-                snw.UnHookEvents()
-                snw.Dispose()
-                snw = Nothing
             End If
 
             ExistsButSameLocation = False
@@ -469,6 +463,12 @@ Partial Public Class JobPromo
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
+            If Not snw Is Nothing Then
+                snw.Reset(svr, WaitTime)
+                snw.UnHookEvents()
+                snw.Dispose()
+                snw = Nothing
+            End If
             jsc = Nothing
             job = Nothing
         End Try
@@ -550,7 +550,7 @@ Partial Public Class JobPromo
 
         Dim snw As PelreTo.PririRia.CRSendAndWaitForm
         Dim pc As PelreTo.PririRia.CRProcessCommand
-        Dim bFlag As Boolean = True
+        Dim bFlag As Boolean = False
         Dim rdoTemp As PelreTo.PririRia.RemoteDesignObject
 
         Try
@@ -696,7 +696,7 @@ Partial Public Class JobPromo
         Dim fn As FolderNameInfo
         Dim snw As PelreTo.PririRia.CRSendAndWaitForm
         Dim pc As PelreTo.PririRia.CRProcessCommand
-        Dim bFlag As Boolean = True
+        Dim bFlag As Boolean = False
         Dim DestPath As String
         Dim sm As PelreTo.PririRia.CRSimpleMessage
 
@@ -763,6 +763,7 @@ Partial Public Class JobPromo
 
         End If
 
+        fn.Dispose()
         Return bFlag
 
     End Function
@@ -776,7 +777,7 @@ Partial Public Class JobPromo
 
         Dim snw As PelreTo.PririRia.CRSendAndWaitForm
         Dim pc As PelreTo.PririRia.CRProcessCommand
-        Dim bFlag As Boolean = True
+        Dim bFlag As Boolean = False
         Dim DestPath As String
         Dim sm As PelreTo.PririRia.CRSimpleMessage
 
