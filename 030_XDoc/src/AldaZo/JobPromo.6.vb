@@ -33,14 +33,14 @@ Partial Public Class JobPromo
 
     ''' <summary>
     ''' Sends ADMIN_DELETEJOB and blocks in a modal wait form until PROCESSDELETEJOBRETURN arrives
-    ''' or WaitTime runs out. The result starts True and becomes False only on an exception or when
-    ''' the reply message is anything other than "OK".
+    ''' or WaitTime runs out. The result starts False and becomes True only when the reply message
+    ''' is "OK".
     ''' </summary>
     Public Function DeleteJob(ByVal svr As PelreTo.PririRia.SmartConnection, ByVal WaitTime As Integer, ByVal JobWorld As LanraTor.LanraTor.CRJobWorld) As Boolean
         Dim fWait As PelreTo.PririRia.CRSendAndWaitForm
         Dim m_send As PelreTo.PririRia.CRProcessCommand
         Dim m_return As PelreTo.PririRia.CRSimpleMessage
-        Dim RetVal As Boolean = True
+        Dim RetVal As Boolean = False
         Try
             fWait = New PelreTo.PririRia.CRSendAndWaitForm(svr, WaitTime)
             m_send = New PelreTo.PririRia.CRProcessCommand("ADMIN_DELETEJOB", PelreTo.PririRia.CRProcessCommand.CRCommandState.Send)
@@ -224,7 +224,7 @@ Partial Public Class JobPromo
         Dim m_send As PelreTo.PririRia.CRProcessCommand
         Dim m_return As PelreTo.PririRia.CRSimpleMessage
         Dim m_sendsimple As PelreTo.PririRia.CRSimpleMessage
-        Dim RetVal As Boolean = True
+        Dim RetVal As Boolean = False
         Try
             fWait = New PelreTo.PririRia.CRSendAndWaitForm(svr, ServerWaitTime)
             m_send = New PelreTo.PririRia.CRProcessCommand("FILEIO_CREATEDIRECTORY", PelreTo.PririRia.CRProcessCommand.CRCommandState.Send)
