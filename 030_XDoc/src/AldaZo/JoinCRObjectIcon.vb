@@ -75,16 +75,17 @@ Namespace AldaZo
         End Sub
 
         Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            Initialize()
             Try
                 m_InMappingWindow = False
                 If xmlJoin Is Nothing Then
                     xmlJoin = New xmlJoinCRObject
                 End If
 
-                ' If the entry is missing or cannot be read, the Catch leaves xmlJoin as Nothing.
+                ' If the entry is missing or cannot be read, the Catch leaves xmlJoin as a new empty object.
                 xmlJoin = CType(info.GetValue("xmlJoin", GetType(xmlJoinCRObject)), xmlJoinCRObject)
             Catch ex As Exception
-                xmlJoin = Nothing
+                xmlJoin = New xmlJoinCRObject
             End Try
 
             Deserialize(info, context)
@@ -362,7 +363,8 @@ Namespace AldaZo
                 myForm.ConfigureSyntaxEditorForVB()
                 myForm.ShowDialog()
 
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
             Finally
                 m_InMappingWindow = False
                 If Not myForm Is Nothing Then
