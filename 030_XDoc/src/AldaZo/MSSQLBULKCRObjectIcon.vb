@@ -158,7 +158,7 @@ Namespace AldaZo
             '
             Try
                 ' Initialize is not run by this constructor, so the F4 and Selected handlers are
-                ' not attached here.
+                ' attached at the end of it instead.
                 xmlCRObjectIconObject = New xmlCRObjectIcon
                 'Try to get the xmlCRObjectObject object from the dataset
                 '  This will fail unless the object existed and was saved
@@ -166,6 +166,9 @@ Namespace AldaZo
             Catch ex As System.Exception
                 xmlCRObjectIconObject = Nothing
             End Try
+            '
+            AddHandler Me.CRObjectF4, AddressOf MSSQLBULKCRObjectIcon_F4
+            AddHandler Me.CRObjectSelected, AddressOf MSSQLBULKCRObjectIcon_Selected
             '
         End Sub
         '
@@ -882,6 +885,7 @@ Namespace AldaZo
                 Dim frmFS As FileStructureForm
                 frmFS = New FileStructureForm(Me, CurrRoles)
                 frmFS.ShowDialog()
+                frmFS.Dispose()
                 frmFS = Nothing
             Else
                 MSSQLBULKCRObjectIcon_F4()
