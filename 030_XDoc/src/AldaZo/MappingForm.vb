@@ -89,7 +89,7 @@ Public Class MappingForm
             ' there.
             InitializeIntellisense()
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -411,7 +411,7 @@ Public Class MappingForm
 
             For Each iJoin In JoinArray
                 If iJoin.Type = JoinItem.JoinTypes.Output Then
-
+                  Try
                     iJoin.Join.CodeWindow.GlobalVariables = pxDoc.GlobalVarCode
                     iJoin.Join.CodeWindow.InitializeIntellisenseForVB()
 
@@ -443,7 +443,9 @@ Public Class MappingForm
 
                     ' Called only after every input's triggers have been added.
                     iJoin.Join.CodeWindow.ConfigureSyntaxEditorForVB()
-
+                  Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+                  End Try
                 End If
             Next
         Catch ex As Exception
