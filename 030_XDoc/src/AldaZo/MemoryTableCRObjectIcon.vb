@@ -72,8 +72,8 @@ Namespace AldaZo
         ''' <summary>
         ''' Deserialization path. A missing or unreadable xmlMemoryTable entry leaves the field
         ''' Nothing instead of failing, so later code that reads it has to allow for that.
-        ''' Initialize is not called on this path, so the F4 and Selected handlers are not attached
-        ''' here and MyConnection stays Nothing.
+        ''' Initialize is not called on this path, so the F4 and Selected handlers are attached
+        ''' here directly and MyConnection stays Nothing.
         ''' </summary>
         Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             Try
@@ -82,6 +82,8 @@ Namespace AldaZo
                 xmlMemoryTable = Nothing
             End Try
             Deserialize(info, context)
+            AddHandler CRObjectF4, AddressOf MemoryTableCRObjectIcon_F4
+            AddHandler CRObjectSelected, AddressOf MemoryTableCRObjectIcon_Selected
         End Sub
         ''' <summary>
         ''' Writes the same "xmlMemoryTable" key that the deserialization constructor reads; the two
