@@ -20,6 +20,7 @@ Public Class MetaDataViewer
     Private ThePath As String
     Private m_Connection As SmartConnection
     Private m_ServerWaitTime As Integer
+    Private m_HelpForm As Form
 
     ''' <summary>
     ''' EditType is not a parameter here. If it is never set, it keeps the enum default NewMetaData,
@@ -226,6 +227,8 @@ Public Class MetaDataViewer
         ' This must name the same handler that Load added.
         RemoveHandler m_SendAndWait.ServerClosed, AddressOf Me.ServerConnectionClosed
         m_SendAndWait = Nothing
+        If Not m_HelpForm Is Nothing Then m_HelpForm.Dispose()
+        m_HelpForm = Nothing
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -253,6 +256,7 @@ Public Class MetaDataViewer
 
         ' m_FsGrid exists only after a new-mode load or a successful metadata return; before that
         ' it is Nothing.
+        If m_FsGrid Is Nothing Then Exit Sub
         cMetaData.SetFileStructureCollection(m_FsGrid.FileStructure)
         cMetaData.BuildFsArray()
 
@@ -264,7 +268,8 @@ Public Class MetaDataViewer
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         ' Any exception while showing help is ignored, so a failure shows nothing.
         Try
-            Dim frm As New Form
+            If m_HelpForm Is Nothing Then m_HelpForm = New Form
+            Dim frm As Form = m_HelpForm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Help.ShowHelp(frm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
