@@ -149,13 +149,13 @@ Namespace AldaZo
 
             Try
                 xmlODBCCRObject = New xmlODBCCRObjectIcon
-                ' If the entry is missing or unreadable, GetValue throws. The field is then left
-                ' Nothing and only the base data is restored by Deserialize.
+                ' If the entry is missing or unreadable, GetValue throws. The field is then given
+                ' an empty settings object and only the base data is restored by Deserialize.
                 xmlODBCCRObject = CType(info.GetValue("xmlODBCCRObject", GetType(xmlODBCCRObjectIcon)), xmlODBCCRObjectIcon)
 
             Catch ex As Exception
                 'Possibly old document
-                xmlODBCCRObject = Nothing
+                xmlODBCCRObject = New xmlODBCCRObjectIcon
             End Try
 
             Deserialize(info, context)
