@@ -69,8 +69,8 @@ Namespace AldaZo
     End Sub
     'We would then de-serialize the class using the following constructor and public routine.
     Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
-        ' This constructor does not call Initialize. Fields keep their type defaults and the F4
-        ' and Selected handlers are not attached until other code restores them. Each entry is
+        ' This constructor does not call Initialize. Fields keep their type defaults; the F4
+        ' and Selected handlers are attached at the end. Each entry is
         ' read in its own Try, so a missing entry leaves that holder Nothing instead of failing
         ' the whole load.
         Try
@@ -89,6 +89,8 @@ Namespace AldaZo
             'no members were saved
             xmlCRObjectIconObject = Nothing
         End Try
+        AddHandler CRObjectF4, AddressOf ODPNETCRObjectIcon_F4
+        AddHandler CRObjectSelected, AddressOf ODPNETCRObjectIcon_Selected
     End Sub
 
     Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
@@ -500,14 +502,15 @@ Namespace AldaZo
                     'must have at least 1 key
                     'loop throught to verify that we have at least 1 key set
                     HasKeyMember = False
-                    ' If ColumnLayout is Nothing the loop throws. The Catch below swallows it, so
-                    ' no key error is reported in that case.
-                    For Each oFS In MyBase.ColumnLayout
-                        If oFS.IsKey Then
-                            HasKeyMember = True
-                            Exit For
-                        End If
-                    Next
+                    ' If ColumnLayout is Nothing no key can be set, so the key error is reported.
+                    If MyBase.ColumnLayout IsNot Nothing Then
+                        For Each oFS In MyBase.ColumnLayout
+                            If oFS.IsKey Then
+                                HasKeyMember = True
+                                Exit For
+                            End If
+                        Next
+                    End If
                     If Not HasKeyMember Then
                         ValidationError = New ValidationWarningClass
                         ValidationError.WarningType = ValidationWarningClass.WarningTypes.Error
@@ -572,7 +575,7 @@ Namespace AldaZo
         If DesignName.Length + [Alias].Length > 28 Then
             Dim lenDiff As Integer
             lenDiff = DesignName.Length + [Alias].Length - 28
-            DesignName = DesignName.Substring(0, DesignName.Length - lenDiff)
+            DesignName = DesignName.Substring(0, Math.Max(0, DesignName.Length - lenDiff))
             DesignName = "sp" & DesignName
         End If
 
@@ -775,6 +778,7 @@ Namespace AldaZo
             ' The column layout dialog is modal and gets the document's current roles.
             oFSF = New FileStructureForm(Me, oRoles)
             oFSF.ShowDialog()
+            oFSF.Dispose()
             oFSF = Nothing
         Else
             ODPNETCRObjectIcon_F4()
