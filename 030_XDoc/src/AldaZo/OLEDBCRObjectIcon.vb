@@ -1276,6 +1276,7 @@ Namespace AldaZo
                 Dim frm As FileStructureForm
                 frm = New FileStructureForm(Me, XDocument.CurrentRoles)
                 frm.ShowDialog()
+                frm.Dispose()
                 frm = Nothing
             Else
                 OLEDBCRObjectIcon_F4()
