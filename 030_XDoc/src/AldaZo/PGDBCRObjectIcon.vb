@@ -470,12 +470,14 @@ Public Class PGDBCRObjectIcon : Inherits CRObjectIcon : Implements System.Runtim
                 Or (m_Action = PGDBActions.UpdateOrInsertNew) _
                 Or (m_Action = PGDBActions.DeleteOnKeyMatch) Then
                     KeyExists = False
-                    For Each fsCol In ColumnLayout
-                        If fsCol.IsKey Then
-                            KeyExists = True
-                            Exit For
-                        End If
-                    Next
+                    If ColumnLayout IsNot Nothing Then
+                        For Each fsCol In ColumnLayout
+                            If fsCol.IsKey Then
+                                KeyExists = True
+                                Exit For
+                            End If
+                        Next
+                    End If
                     If Not KeyExists Then
                         vwc = New ValidationWarningClass
                         vwc.WarningType = ValidationWarningClass.WarningTypes.Error
