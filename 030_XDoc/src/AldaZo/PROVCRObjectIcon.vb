@@ -124,6 +124,8 @@ Namespace AldaZo
         Catch ex As Exception
             xmlCRObjectIconObject = Nothing
         End Try
+        AddHandler CRObjectF4, AddressOf PROVCRObjectIcon_F4
+        AddHandler CRObjectSelected, AddressOf PROVCRObjectIcon_Selected
     End Sub
     ''' <summary>
     ''' Only the holder is written here, so SyncronizeSerializedMembers must run first or the stream
@@ -704,6 +706,7 @@ Namespace AldaZo
             Dim frmStructure As New FileStructureForm(Me, ra)
 
             frmStructure.ShowDialog()
+            frmStructure.Dispose()
             frmStructure = Nothing
         Else
             PROVCRObjectIcon_F4()
