@@ -29,6 +29,7 @@ Public Class ParametersInterface
 	Private m_CurrentServerPath As String
 	Private HelpPath As String
 	Private m_IsLoading As Boolean
+	Private m_SyncFailed As Boolean
 
 	Public Sub New(ByVal FromParamFile As String, ByVal ToParamFile As String, ByVal conn As PelreTo.PririRia.SmartConnection, ByVal WaitTime As Integer)
 
@@ -66,6 +67,7 @@ Public Class ParametersInterface
 		If m_Conn Is Nothing Then
 			MsgBox("Not connected to server, local or remote", MsgBoxStyle.Information, "Error")
 			Me.Close()
+			Return
 		End If
 
 		ug.DisplayLayout.ScrollStyle = Infragistics.Win.UltraWinGrid.ScrollStyle.Immediate
@@ -192,10 +194,12 @@ Public Class ParametersInterface
 		Finally
 
 			Timer1.Enabled = False
-			SendAndWait.Reset(m_Conn, ServerWaitTime)
-			SendAndWait.UnHookEvents()
-			SendAndWait.Dispose()
-			SendAndWait = Nothing
+			If (Not SendAndWait Is Nothing) Then
+				SendAndWait.Reset(m_Conn, ServerWaitTime)
+				SendAndWait.UnHookEvents()
+				SendAndWait.Dispose()
+				SendAndWait = Nothing
+			End If
 
 		End Try
 
@@ -209,12 +213,13 @@ Public Class ParametersInterface
 		Dim Status As Boolean
 		Dim oCmd As PelreTo.PririRia.CRProcessCommand
 
-		Status = True
+		Status = False
 
 		Try
 
 			' Grid edits must be copied into m_Parameters before the collection is sent.
 			SyncParams()
+			If m_SyncFailed Then Return False
 			oParams = New PelreTo.PririRia.CRSimpleMessage(m_ToFileName)
 			oParams.Obj = m_Parameters
 			Timer1.Enabled = False
@@ -379,7 +384,7 @@ Public Class ParametersInterface
 
 				' GetChanges returns Nothing when no row was added, modified or deleted. The save
 				' prompt appears only when there are real edits.
-				changes = dtParams.GetChanges()
+				If Not dtParams Is Nothing Then changes = dtParams.GetChanges()
 				If changes Is Nothing Then
 
 					continueWithChange = False
@@ -398,7 +403,7 @@ Public Class ParametersInterface
 
 					If (MsgBox("Save the current parameter settings?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Question") = MsgBoxResult.Yes) Then
 
-						Me.SaveParameters()
+						If Not Me.SaveParameters() Then Return
 
 					End If
 
@@ -510,6 +515,7 @@ Public Class ParametersInterface
 		Dim PName As String
 		Dim PValue As String
 
+		m_SyncFailed = False
 		Try
 
 			' m_Parameters must already be set. It is cleared and rebuilt in grid order, so the
@@ -567,7 +573,7 @@ Public Class ParametersInterface
 
 				Catch ex As Exception
 
-					MsgBox(ex, MsgBoxStyle.Exclamation, "Error")
+					MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
 
 				End Try
 
@@ -575,6 +581,7 @@ Public Class ParametersInterface
 
 		Catch ex As Exception
 
+			m_SyncFailed = True
 			MsgBox(ex.Message, MsgBoxStyle.Information, "Error")
 
 		End Try
@@ -684,7 +691,7 @@ Public Class ParametersInterface
 		Dim name As String	'Object name
 
 		'Check if password
-		name = CType(e.Row.Cells.Item("NAME").Value, String)
+		name = TryCast(e.Row.Cells.Item("NAME").Value, String)
 		If name IsNot Nothing Then
 
 			' Any name containing "password" in any casing gets white text on a white to light
