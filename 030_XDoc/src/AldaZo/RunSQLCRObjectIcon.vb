@@ -74,12 +74,12 @@ Public Class RunSQLCRObjectIcon
     Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
         Me.New() ' required for serialization
         Try
-            ' An older stream without this entry leaves xmlRunSQL as Nothing, replacing the
-            ' instance Initialize created. The active fields keep their constructor defaults until
+            ' An older stream without this entry gets a new empty xmlRunSQL. The active fields
+            ' keep their constructor defaults until
             ' InitializeSerializedMembers runs.
             xmlRunSQL = DirectCast(info.GetValue("xmlRunSQL", GetType(xmlRunSQLCRObject)), xmlRunSQLCRObject)
         Catch ex As Exception
-            xmlRunSQL = Nothing
+            xmlRunSQL = New xmlRunSQLCRObject
         End Try
         Deserialize(info, context)
     End Sub
@@ -184,6 +184,7 @@ Public Class RunSQLCRObjectIcon
         myArrayList = New ArrayList
 
         Dim mySQLstatement As SQLStatement
+        If m_SQL IsNot Nothing Then
         For Each mySQLstatement In m_SQL
             ' A null statement is replaced with an empty string in the collection itself, so
             ' validating changes the stored statements.
@@ -196,6 +197,7 @@ Public Class RunSQLCRObjectIcon
                 count = count + 1
             End If
         Next
+        End If
         If count = 0 Then
             myWarning = New ValidationWarningClass
             myWarning.WarningType = ValidationWarningClass.WarningTypes.Error
