@@ -58,6 +58,7 @@ Public Class SAPGetLists
     If (m_Utils IsNot Nothing) Then
       ' This handler is removed in Cleanup when the form closes, so the utilities object stops
       ' calling into a closed form.
+      RemoveHandler m_Utils.UpdateStatus, AddressOf UpdateStatus
       AddHandler m_Utils.UpdateStatus, AddressOf UpdateStatus
     End If
   End Sub
