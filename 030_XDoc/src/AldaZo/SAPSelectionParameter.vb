@@ -5,6 +5,7 @@ Namespace AldaZo
     ''' A single selection condition: name, data type, include or exclude, operator and up to two
     ''' values. Between and NotBetween use both values.
     ''' </summary>
+    <Serializable()> _
     Public Class SAPSelectionParameter
         Implements System.Runtime.Serialization.ISerializable
 
@@ -556,7 +557,7 @@ Namespace AldaZo
                     Else
                         ' This is the branch taken when OPERATOR is DBNull. The operator keeps its
                         ' default of Equals.
-                        p.Sign = SAPSelectionParameter.SAPSelectionParameterSigns.Include
+                        p.Operator = SAPSelectionParameter.SAPSelectionParameterOperators.Equals
                     End If
 
                     If Not IsDBNull(row("VALUE1")) Then
