@@ -377,10 +377,15 @@ Namespace AldaZo
                 m_Parameters = New SAPSelectionParameterCollection
                 m_Columns = Nothing
                 m_Columns = New CRFs.CRStructure.CRFileStructure
+                m_Imports = New SAPSelectionParameterCollection
                 m_FunctionName = FunctionName
                 RaiseEvent UpdateStatus("Creating Function: " & m_FunctionName, 40)
                 ' con must have been opened by Connect. Without it this call fails, and the
                 ' exception is rethrown after the status line is cleared.
+                If func IsNot Nothing Then
+                    func.Dispose()
+                    func = Nothing
+                End If
                 func = con.CreateFunction(m_FunctionName)
                 RaiseEvent UpdateStatus("Extracting Function Parameters...", 60)
                 If func IsNot Nothing Then
