@@ -564,7 +564,7 @@ Partial Public Class SAPWizard
                     MsgBox("Connection Successful!", MsgBoxStyle.Information, "Information")
                 End If
             Else
-                If strError.Trim = "" Then
+                If strError.Trim <> "" Then
                     strMsg = "Unable to connnect..." & CRLF & CRLF
                     strMsg &= strError
                     Me.Cursor = System.Windows.Forms.Cursors.Default
