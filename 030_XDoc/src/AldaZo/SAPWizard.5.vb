@@ -258,6 +258,7 @@ Partial Public Class SAPWizard
             If frmLists.Status Then
                 txtFunctionName.Text = frmLists.SelectedValue
             End If
+            frmLists.Dispose()
             frmLists = Nothing
         End If
     End Sub
@@ -399,6 +400,7 @@ Partial Public Class SAPWizard
                         cboQueryWorkspace.SelectedIndex = 1
                 End Select
             End If
+            frmLists.Dispose()
             frmLists = Nothing
         End If
     End Sub
@@ -470,6 +472,7 @@ Partial Public Class SAPWizard
                     ' to another object.
                     m_CurrentFileStructure = frmSelector.SelectedFileStructure.Clone()
                 End If
+                frmSelector.Dispose()
 
                 If Not m_SelectionParametersDT Is Nothing Then
                     If m_SelectionParametersDT.Rows.Count = 0 Then
@@ -508,6 +511,7 @@ Partial Public Class SAPWizard
             If frmLists.Status Then
                 txtCubeName.Text = frmLists.SelectedValue
             End If
+            frmLists.Dispose()
             frmLists = Nothing
         End If
     End Sub
@@ -566,6 +570,7 @@ Partial Public Class SAPWizard
                 If frmSelector.Status Then
                     m_CurrentFileStructure = frmSelector.SelectedFileStructure.Clone()
                 End If
+                frmSelector.Dispose()
             End If
 
         Catch ex As Exception
