@@ -552,7 +552,7 @@ Public Class SPParametersForm
   ''' </summary>
   Private Sub SyncParametersFromDatabase()
 
-    Dim SWF As CRSendAndWaitForm
+    Dim SWF As CRSendAndWaitForm = Nothing
 
     Try
 
@@ -614,10 +614,12 @@ Public Class SPParametersForm
     Catch ex As Exception
       MsgBox(ex.Message, MsgBoxStyle.Information, "Error")
     Finally
-      SWF.Reset(m_Conn, ServerWaitTime)
-      SWF.UnHookEvents()
-      SWF.Dispose()
-      SWF = Nothing
+      If Not (SWF Is Nothing) Then
+        SWF.Reset(m_Conn, ServerWaitTime)
+        SWF.UnHookEvents()
+        SWF.Dispose()
+        SWF = Nothing
+      End If
     End Try
 
   End Sub
@@ -655,7 +657,7 @@ Public Class SPParametersForm
 
   ''' <summary>
   ''' Only the size column is checked. An edit is rejected if it is Nothing, blank, non-numeric, or
-  ''' converts to 0. Note that CInt rounds first, so "0.4" becomes 0 and is rejected, while "1.5"
+  ''' converts to 0 or less. Note that CInt rounds first, so "0.4" becomes 0 and is rejected, while "1.5"
   ''' becomes 2 and is accepted.
   ''' </summary>
   Private Sub ug_BeforeCellUpdate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.BeforeCellUpdateEventArgs) Handles ug.BeforeCellUpdate
@@ -680,7 +682,7 @@ Public Class SPParametersForm
                 e.Cancel = True
                 Exit Sub
               Else
-                If CInt(e.NewValue.ToString.Trim) = 0 Then
+                If CInt(e.NewValue.ToString.Trim) <= 0 Then
                   MsgBox("Size must be a numeric value and greater than 0 (zero)", MsgBoxStyle.Information, "Validation")
                   e.Cancel = True
                   Exit Sub
