@@ -917,7 +917,7 @@ Public Class SQLBuilder
         If vFs IsNot Nothing AndAlso vFs.Count > 0 Then
             rec = vFs(vFs.Count - 1)
             If rec IsNot Nothing Then
-                If rec.ShouldWrite = False Then
+                If rec.ShouldWrite = False AndAlso rec.IsKey = False Then
                     lastStringHasComma = True
                 End If
             End If
@@ -1636,6 +1636,10 @@ Public Class SQLBuilder
             End If
         End If
 
+        If ts.EndsWith(", ") Then
+            ts = ts.Substring(0, ts.Length - 2)
+            ts = ts + " "
+        End If
 
         ' The column list's trailing ", " is trimmed for the same case.
         If fs.EndsWith(", ") Then
@@ -1818,6 +1822,11 @@ Public Class SQLBuilder
             End If
         End If
 
+        If fs.EndsWith(", ") Then
+            fs = fs.Substring(0, fs.Length - 2)
+            fs = fs + " "
+        End If
+
         outstr.Append(Chr(34))
         outstr.Append("INSERT INTO ")
         outstr.Append(vTbl)
@@ -1854,7 +1863,7 @@ Public Class SQLBuilder
             ' last one.
             returnstring = returnstring & " + " & Chr(34) & " ON DUPLICATE KEY UPDATE " & UpdatePart & Chr(34)
         Else
-            returnstring = returnstring & " ON DUPLICATE KEY UPDATE " & UpdatePart
+            returnstring = returnstring.Substring(0, returnstring.Length - 1) & " ON DUPLICATE KEY UPDATE " & UpdatePart & Chr(34)
         End If
         Return returnstring
     End Function
