@@ -660,8 +660,6 @@ Public Class SQLWindow
     ''' get the new clauses written back to them here.
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' This is set before any rebuild, so Status is already True if a build below throws.
-        m_Status = True
 
         If m_Type = "ODBC" Then
 
@@ -870,6 +868,14 @@ Public Class SQLWindow
 
         End If
 
+        If m_Type = "PGCP" Then
+
+            m_SQLText = txtSQL.Text
+            m_WhereText = txtWhere.Text
+            m_HavingText = txtHaving.Text
+
+        End If
+
         If m_Type = "PROV" Then
 
             If m_PROVCRObject.GenerateSQL = PROVCRObjectIcon.PROVSQLGenerate.Yes Then
@@ -950,7 +956,8 @@ Public Class SQLWindow
 
         End If
 
-        ' The form closes only when no exception occurred above.
+        ' Status is set and the form closes only when no exception occurred above.
+        m_Status = True
         Me.Close()
     End Sub
 
