@@ -109,6 +109,7 @@ Public Class SelectCompilerErrorsByJob
                         End If
                         ' Modal, so this list waits until the error window is closed.
                         frmViewError.ShowDialog()
+                        frmViewError.Dispose()
                     End If
                 End If
             End If
