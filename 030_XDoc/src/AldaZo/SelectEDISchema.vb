@@ -157,7 +157,7 @@ Public Class SelectEDISchema
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim blnError As Boolean = False
+        Dim blnError As Boolean = True
 
         If cboEDISchema.Text.Trim = "" Then
             MsgBox("Please select an EDI Schema from the list", MsgBoxStyle.OkOnly, "Warning")
@@ -205,6 +205,7 @@ Public Class SelectEDISchema
                     Else
                         ' Get the file structure object from the return command
                         m_Fs = CType(ret.Obj, CRFs.CRStructure.CRFileStructure)
+                        blnError = False
                     End If
                 End If
             End If
