@@ -18,6 +18,7 @@ Public Class SelectODBCInfo
 
     Private m_Connection As SmartConnection
     Private m_ServerWaitTime As Integer
+    Private m_HelpOwner As Form
 
     Public Sub New(ByVal sConn As SmartConnection, ByVal WaitTime As Integer, ByVal sImportType As String)
         MyBase.New()
@@ -453,6 +454,10 @@ Public Class SelectODBCInfo
 
     Private Sub SelectODBCInfo_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         Cursor = System.Windows.Forms.Cursors.Default
+        If Not m_HelpOwner Is Nothing Then
+            m_HelpOwner.Dispose()
+            m_HelpOwner = Nothing
+        End If
         ' Events are unhooked before the reference is dropped so no late reply reaches the closed
         ' form.
         m_SendAndWait.UnHookEvents()
@@ -471,7 +476,8 @@ Public Class SelectODBCInfo
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            Dim x As New Form
+            If m_HelpOwner Is Nothing Then m_HelpOwner = New Form
+            Dim x As Form = m_HelpOwner
             x.CreateControl()
             x.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
             System.Windows.Forms.Help.ShowHelp(x, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
