@@ -804,6 +804,7 @@ Namespace AldaZo
             Dim fsf As New FileStructureForm(Me, userRoles)
 
             fsf.ShowDialog()
+            fsf.Dispose()
             fsf = Nothing
          Else
             TDFLCRObjectIcon_F4()
