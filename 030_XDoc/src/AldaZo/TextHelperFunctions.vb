@@ -130,7 +130,7 @@ Namespace AldaZo
                 ReDim BA(CInt(MemStream.Length))
                 BA = MemStream.ToArray
 
-                err = en.GetString(BA, 0, BA.Length - 1)
+                err = en.GetString(BA, 0, BA.Length)
 
                 ' The bytes are decoded with en and encoded again by the writer with the same
                 ' encoding. For an encoding with a preamble, such as Encoding.UTF8, the writer
@@ -293,7 +293,7 @@ Namespace AldaZo
                     lineCount = lineCount + 1
 
                     ' get the first line and create the structure
-                    If lineCount = 1 And blnSkipLine = False Then
+                    If BuildBestGuessStructure Is Nothing And blnSkipLine = False Then
                         ' record column count
                         beginColCount = aryAllDataBuff.GetUpperBound(0) + 1
                         If Ts.FirstRowColumnHeaders = True Then
@@ -322,12 +322,11 @@ Namespace AldaZo
                             BuildBestGuessStructure.Add(Fs)
                             colCount = colCount + 1
                         Next
-                    End If
 
 
-                    ' The first line only sets names and the column count. Its values never feed
-                    ' the type and size guess, even when it is data.
-                    If lineCount > 1 And blnSkipLine = False Then
+                        ' The first line only sets names and the column count. Its values never feed
+                        ' the type and size guess, even when it is data.
+                    ElseIf blnSkipLine = False Then
                         ' each row should have same number of columns as first, this
                         ' just gives the user a clue as to what is expected
                         avgColCounte = aryAllDataBuff.GetUpperBound(0) + 1
@@ -412,15 +411,18 @@ Namespace AldaZo
                 Fs.AliasColumnName = "Column0"
                 Fs.Datatype = "Unknown"
                 BuildBestGuessStructure.Add(Fs)
+                buff.Close()
             End If
 
             ' datatype size
-            For Each Fs In BuildBestGuessStructure
-                If Fs.ColumnSize = 0 Then
-                    Fs.ColumnSize = 100
-                    Fs.Comments = "Defaulted to 100, no data found to measure"
-                End If
-            Next
+            If BuildBestGuessStructure IsNot Nothing Then
+                For Each Fs In BuildBestGuessStructure
+                    If Fs.ColumnSize = 0 Then
+                        Fs.ColumnSize = 100
+                        Fs.Comments = "Defaulted to 100, no data found to measure"
+                    End If
+                Next
+            End If
         End Function
 
         Public Function BuildBestGuessStructure(ByVal DelimiterTypeChar As String, ByVal FirstRowColumnHeaders As Boolean, ByVal useFilename As String) As CRFs.CRStructure.CRFileStructure
@@ -559,12 +561,14 @@ Namespace AldaZo
             buff.Close()
 
             ' datatype size
-            For Each Fs In BuildBestGuessStructure
-                If Fs.ColumnSize = 0 Then
-                    Fs.ColumnSize = 100
-                    Fs.Comments = "Defaulted to 100, no data found to measure"
-                End If
-            Next
+            If BuildBestGuessStructure IsNot Nothing Then
+                For Each Fs In BuildBestGuessStructure
+                    If Fs.ColumnSize = 0 Then
+                        Fs.ColumnSize = 100
+                        Fs.Comments = "Defaulted to 100, no data found to measure"
+                    End If
+                Next
+            End If
         End Function
 
         ''' <summary>
