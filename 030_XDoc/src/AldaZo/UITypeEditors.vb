@@ -61,6 +61,7 @@ Public Class UITypePreJoinCode
             If myCode.Status = True Then
                 DirectCast(context.Instance, JoinCRObjectIcon).InternalPreJoinCode = myCode.CodeText
             End If
+            myCode.Dispose()
         End If
 
         ' The returned text becomes the property's value, so the grid shows this fixed label while
@@ -346,6 +347,7 @@ Public Class UITypePreTransactionSQLEditor
 
         End If
 
+        dmlWindoe.Dispose()
         ' Unlike the other editors here, this returns the SQL text itself rather than a label.
         Return strT
 
@@ -496,6 +498,7 @@ Public Class UITypeRunSQLDialog
             End If
         End If
 
+        RunSQLWindow.Dispose()
         ' Fixed label. The statements themselves live in the icon's SQL property.
         Return "SQL Dialog..."
 
