@@ -122,6 +122,7 @@ Namespace AldaZo
                 If TypeOf (context.Instance) Is NZBULKCRObjectIcon Then IC = CType(context.Instance, NZBULKCRObjectIcon).PreDML : CType(context.Instance, NZBULKCRObjectIcon).UpdateDMLExists()
                 If TypeOf (context.Instance) Is NZBULKSACRObjectIcon Then IC = CType(context.Instance, NZBULKSACRObjectIcon).PreDML : CType(context.Instance, NZBULKSACRObjectIcon).UpdateDMLExists()
             End If
+            DMLS.Dispose()
             ' The returned value is what the grid receives. On accept it equals the text already
             ' written to the icon.
             Return IC
