@@ -384,6 +384,7 @@ Namespace AldaZo
                 End If
 
             End If
+            m.Dispose()
             ' The property grid assigns the returned value to the edited property. Returning the
             ' same text that was written directly to the icon keeps the two in step.
             Return temp
@@ -486,6 +487,7 @@ Namespace AldaZo
                 If template.Status = True Then
                     CType(context.Instance, BatchCRObjectIcon).NonVisibleCode = template.CodeText
                 End If
+                template.Dispose()
             End If
 
             If TypeOf context.Instance Is BATCHIfCRObjectIcon Then
@@ -516,6 +518,7 @@ Namespace AldaZo
                 If template.Status = True Then
                     CType(context.Instance, BATCHIfCRObjectIcon).NonVisibleCode = template.CodeText
                 End If
+                template.Dispose()
             End If
 
             If TypeOf context.Instance Is BATCHElseIfCRObjectIcon Then
@@ -544,6 +547,7 @@ Namespace AldaZo
                 If template.Status = True Then
                     CType(context.Instance, BATCHElseIfCRObjectIcon).NonVisibleCode = template.CodeText
                 End If
+                template.Dispose()
             End If
 
             If TypeOf context.Instance Is BATCHLoopLogicCRObjectIcon Then
@@ -574,6 +578,7 @@ Namespace AldaZo
                 If template.Status = True Then
                     CType(context.Instance, BATCHLoopLogicCRObjectIcon).NonVisibleCode = template.CodeText
                 End If
+                template.Dispose()
             End If
 
             If TypeOf context.Instance Is BATCHJobCRObjectIcon Then
@@ -602,6 +607,7 @@ Namespace AldaZo
                 If template.Status = True Then
                     CType(context.Instance, BATCHJobCRObjectIcon).NonVisibleCode = template.CodeText
                 End If
+                template.Dispose()
             End If
 
             ' The code itself lives in NonVisibleCode. The property grid always receives this
@@ -690,6 +696,7 @@ Namespace AldaZo
                     End If
                 End If
             End If
+            cf.Dispose()
 
             Return result
         End Function
