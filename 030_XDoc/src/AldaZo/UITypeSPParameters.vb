@@ -116,6 +116,7 @@ Namespace AldaZo
                         theCurrentSPParameterCollection = DirectCast(context.Instance, NZSPCRObjectIcon).ParameterValues
                     End If
                 End If
+                theForm.Dispose()
             End If
 
             Return theCurrentSPParameterCollection
