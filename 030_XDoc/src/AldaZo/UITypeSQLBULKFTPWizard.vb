@@ -10,7 +10,7 @@ Namespace AldaZo
         End Function
 
         Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
-            Dim theForm As New GenericFTPWizard
+            Using theForm As New GenericFTPWizard
 
             ' Only MSSQLBULKCRObjectIcon prefills the wizard. Any other instance opens it with its
             ' defaults, and nothing is written back.
@@ -31,6 +31,7 @@ Namespace AldaZo
                     DirectCast(context.Instance, MSSQLBULKCRObjectIcon).FTPObject = theForm.FTPInfoObject
                 End If
             End If
+            End Using
             ' The grid always gets this fixed text, whether the dialog was accepted or not. The
             ' settings themselves live in FTPObject.
             Return "FTP Wizard..."
