@@ -346,6 +346,7 @@ Namespace AldaZo
                     theReturnValue = DirectCast(context.Instance, DBSwitcherCRObjectIcon).SQLSelect
                 End If
             End If
+            theForm.Dispose()
             Return theReturnValue
         End Function
 
