@@ -163,6 +163,7 @@ Namespace AldaZo
                 End If
 
             End If
+            theForm.Dispose()
             Return theReturnValue
 
         End Function
