@@ -62,6 +62,8 @@ Namespace AldaZo
                 End If
             End If
 
+            theForm.Dispose()
+
             ' -- Return the import tasks
             Return theFormValue
         End Function 'EditValue
