@@ -47,6 +47,8 @@ Public Class UITypeTextEditorWindow
             End If
         End If
 
+        oFrm.Dispose()
+
         Return sRet
 
     End Function
