@@ -310,7 +310,7 @@ Public Class VBCodeTemplateWizard
                 End If
 
                 GenCode = GenCode + "If " + AliasVar + " " + cboOperators.Text + " " + _
-                                    Quote + txtValue.Text + Quote + " Then" + EOL
+                                    Quote + CStr(IIf(Quote = "", txtValue.Text, txtValue.Text.Replace("""", """"""))) + Quote + " Then" + EOL
                 GenCode = GenCode + Tab + "Return True" + EOL
                 GenCode = GenCode + "Else" + EOL
                 GenCode = GenCode + Tab + "Return False" + EOL
@@ -332,6 +332,7 @@ Public Class VBCodeTemplateWizard
         If dcb.Status = True Then
             txtValue.Text = dcb.DateCalc
         End If
+        dcb.Dispose()
         dcb = Nothing
 
     End Sub
