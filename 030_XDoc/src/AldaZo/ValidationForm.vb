@@ -4,6 +4,7 @@ Namespace AldaZo
 Public Class ValidationForm
 
     Private HelpPath As String
+    Private helpForm As Form
 
     Public Sub New()
         InitializeComponent()
@@ -47,6 +48,13 @@ Public Class ValidationForm
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Me.Close()
+    End Sub
+
+    Private Sub ValidationForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If helpForm IsNot Nothing Then
+            helpForm.Dispose()
+            helpForm = Nothing
+        End If
     End Sub
 
     ''' <summary>
@@ -101,8 +109,10 @@ Public Class ValidationForm
         Try
             ' This form is never shown. Its handle, created by CreateControl, gives ShowHelp a
             ' parent control.
-            Dim helpForm As New Form
-            helpForm.CreateControl()
+            If helpForm Is Nothing OrElse helpForm.IsDisposed Then
+                helpForm = New Form
+                helpForm.CreateControl()
+            End If
             helpForm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
             Windows.Forms.Help.ShowHelp(helpForm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Compiling_jobs.htm")
         Catch ex As Exception
