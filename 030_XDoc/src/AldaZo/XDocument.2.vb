@@ -464,7 +464,7 @@ Partial Public Class XDocument
                         Dim bFound As Boolean = False
                         For Each ctl As Control In Me.m_Container.Controls
                             If (TypeOf (ctl) Is StickyNotes.Controls.StickyNote) Then
-                                If CType(ctl, StickyNotes.Controls.StickyNote).Text = SN.Text Then
+                                If CType(ctl, StickyNotes.Controls.StickyNote) Is SN Then
                                     bFound = True
                                     Exit For
                                 End If
