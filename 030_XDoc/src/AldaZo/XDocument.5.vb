@@ -299,10 +299,16 @@ Namespace AldaZo
             Dim pBitMap As System.Drawing.Bitmap
             Dim pSize As New System.Drawing.Size
             Dim pRect As System.Drawing.Rectangle
+            Dim pContainerGraphics As System.Drawing.Graphics
 
             ' This Bitmap constructor takes its resolution from the Graphics passed in. A
             ' container with zero width or height makes it throw ArgumentException.
-            pBitMap = New System.Drawing.Bitmap(m_Container.Size.Width, m_Container.Size.Height, m_Container.CreateGraphics)
+            pContainerGraphics = m_Container.CreateGraphics
+            pBitMap = New System.Drawing.Bitmap(m_Container.Size.Width, m_Container.Size.Height, pContainerGraphics)
+            pContainerGraphics.Dispose()
+            If BufferGraphics IsNot Nothing Then
+                BufferGraphics.Dispose()
+            End If
             BufferGraphics = Drawing.Graphics.FromImage(pBitMap)
             BufferGraphics.Clear(m_Container.BackColor)
 
@@ -314,6 +320,7 @@ Namespace AldaZo
             ReDrawConnectors(BufferGraphics)
             If BufferBitmap IsNot Nothing Then
                 BufferGraphics.DrawImage(BufferBitmap, 0, 0)
+                BufferBitmap.Dispose()
             End If
             BufferBitmap = pBitMap
         End Sub
@@ -388,6 +395,9 @@ Namespace AldaZo
             ConnKey = FromCRObject.Tag & "2" & ToCRObject.Tag
 
             If ValidateConnection(FromCRObject, ToCRObject, ConnKey, rtnvalid) = False Then
+                If pGref IsNot Nothing Then
+                    pGref.Dispose()
+                End If
                 RaiseEvent ConnectorAttached()
                 Exit Sub
             Else
