@@ -275,7 +275,7 @@ Namespace AldaZo
                 '* 14) Remove connections to/from Teradata Multiload Bulk Loader
                 '   Note also need to check for TDMLSA data type in case of Stand-alone
                 '********************************************************
-                If (FromCRObject.DataType = CRObjectIcon.DataTypes.TDFL) Then
+                If (FromCRObject.DataType = CRObjectIcon.DataTypes.TDML) Then
 
                     '*****************************************
                     '* Message that the objects connect is not
@@ -406,7 +406,7 @@ Namespace AldaZo
                 '********************************************************
                 '* 23) Remove connection between Teradata Stored Procs and Exec objects
                 '********************************************************
-                If (FromCRObject.DataType = CRObjectIcon.DataTypes.PrePostJob Or ToCRObject.DataType = CRObjectIcon.DataTypes.PrePostJob) Then
+                If (TypeOf (FromCRObject) Is TDSPCRObjectIcon Or TypeOf (ToCRObject) Is TDSPCRObjectIcon) Then
                     '*****************************************
                     '* Message that the objects connect is not
                     '* valid
