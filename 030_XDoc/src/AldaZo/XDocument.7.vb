@@ -824,7 +824,7 @@ Partial Public Class XDocument
                         BulkODBCObj.Comments = MsSQLObj.Comments
                         BulkODBCObj.SignOn = MsSQLObj.SignOn
                         BulkODBCObj.Password = MsSQLObj.Password
-                        BulkODBCObj.BATCHSIZE = MsSQLObj.CommandTimeout.ToString
+                        BulkODBCObj.BATCHSIZE = MsSQLObj.RowsPerTransaction.ToString
                         BulkODBCObj.CommandTimeout = MsSQLObj.CommandTimeout
 
                         newCRObjIconAlias = MsSQLObj.Alias
