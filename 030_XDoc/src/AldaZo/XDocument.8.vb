@@ -67,11 +67,9 @@ Partial Public Class XDocument
 
             If doc.DesignName = "Untitled" Then
                 MsgBox("Please save your job first before applying parameters", MsgBoxStyle.Information, "Warning")
-            End If
-            If doc.DesignName.Trim = "" Then
+            ElseIf doc.DesignName.Trim = "" Then
                 MsgBox("Please save your job first before applying parameters", MsgBoxStyle.Information, "Warning")
-            End If
-            If Name.Trim = "" Then
+            ElseIf Name.Trim = "" Then
                 MsgBox("Please save your job first before applying parameters", MsgBoxStyle.Information, "Warning")
             Else
                 CurrentAppDomains = doc.CurrentAppDomains
@@ -93,6 +91,8 @@ Partial Public Class XDocument
                     ParamFileName = JobWorld.ParameterFileName
                 End If
             End If
+
+            If ParamFileName Is Nothing Then Exit Sub
 
             Try
                 'OK, we got the app domain and name
@@ -118,10 +118,12 @@ Partial Public Class XDocument
             Finally
                 ' The sender is reset, unhooked and disposed on every path, so the second send
                 ' starts from a new form.
-                CRSender.Reset(ConnectionPointer, ServerWaitTime)
-                CRSender.UnHookEvents()
-                CRSender.Dispose()
-                CRSender = Nothing
+                If CRSender IsNot Nothing Then
+                    CRSender.Reset(ConnectionPointer, ServerWaitTime)
+                    CRSender.UnHookEvents()
+                    CRSender.Dispose()
+                    CRSender = Nothing
+                End If
             End Try
 
             If Params IsNot Nothing Then
@@ -327,9 +329,11 @@ Partial Public Class XDocument
         Dim bytes() As Byte = Nothing
         Dim bytesStream As System.IO.FileStream = Nothing
 
+        Dim oScreen As Bitmap = Nothing
+
         Try
             Dim WindowRect As Rectangle = Me.GetJobRect()
-            Dim oScreen As Bitmap = CType(oScreenCapture.CaptureWindowRect(WindowHandle, WindowRect), Bitmap)
+            oScreen = CType(oScreenCapture.CaptureWindowRect(WindowHandle, WindowRect), Bitmap)
             ' The backslash is appended so plain concatenation gives a valid path. An empty
             ' TempDir makes Substring throw, and the Catch turns that into a Nothing result.
             If TempDir.Substring(TempDir.Length - 1, 1) <> "\" Then
@@ -360,6 +364,9 @@ Partial Public Class XDocument
                 bytesStream.Close()
                 bytesStream.Dispose()
                 bytesStream = Nothing
+            End If
+            If oScreen IsNot Nothing Then
+                oScreen.Dispose()
             End If
         End Try
 
@@ -495,7 +502,7 @@ Public Class CRCollectionCRObjectIcon
     ''' Looks an icon up by Tag. If several icons share a tag, the last one in the list is returned.
     ''' </summary>
     Function ItemData(ByVal Index As String) As CRObjectIcon                                   'Search for the correct object
-        Dim i As Integer
+        Dim i As Integer = -1
         Dim icon As CRObjectIcon
 
         For Each icon In Me.InnerList
@@ -503,6 +510,7 @@ Public Class CRCollectionCRObjectIcon
                 i = Me.InnerList.IndexOf(icon)
             End If
         Next
+        If i = -1 Then Return Nothing
         icon = DirectCast(Me.InnerList.Item(i), CRObjectIcon) 'cast to CRObjectIcon
         Return icon
     End Function
@@ -529,7 +537,7 @@ Public Class CRCollectionCRObjectIcon
     ''' Removes the icon whose Tag matches. With duplicate tags, only the last match is removed.
     ''' </summary>
     Sub Remove(ByVal index As String)                                                           'Remove by Index we added earlier
-        Dim i As Integer
+        Dim i As Integer = -1
         Dim icon As CRObjectIcon
 
         For Each icon In Me.InnerList
@@ -537,6 +545,8 @@ Public Class CRCollectionCRObjectIcon
                 i = Me.InnerList.IndexOf(icon)
             End If
         Next
+
+        If i = -1 Then Exit Sub
 
         icon = DirectCast(Me.InnerList.Item(i), CRObjectIcon)
 
@@ -638,7 +648,7 @@ Public Class CRCollectionConnections
     ''' Always returns Nothing, so callers cannot get the removed connection from this call.
     ''' </summary>
     Function Remove(ByVal Index As String) As Connections                           'Remove by Index we added earlier
-        Dim i As Integer
+        Dim i As Integer = -1
         Dim conn As Connections
 
         For Each conn In Me.InnerList
@@ -646,6 +656,8 @@ Public Class CRCollectionConnections
                 i = Me.InnerList.IndexOf(conn)
             End If
         Next
+
+        If i = -1 Then Return Nothing
 
         conn = DirectCast(Me.InnerList.Item(i), Connections)
 
@@ -753,7 +765,7 @@ Public Class CRCollectionStickyNotes
     ''' note was removed.
     ''' </summary>
     Function Remove(ByVal Index As String) As StickyNotes.Controls.StickyNote                             'Remove by Index we added earlier
-        Dim i As Integer
+        Dim i As Integer = -1
         Dim icon As StickyNotes.Controls.StickyNote
 
         Try
