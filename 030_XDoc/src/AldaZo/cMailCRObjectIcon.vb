@@ -800,8 +800,8 @@ Public Class xmlMailCRObject
         End Try
 
         Try
-            ' Stored values 0, 1 and 2 map to JobStarts, JobFinished and JobAborts. Any other
-            ' value, or a missing entry, loads as JobFinished.
+            ' Stored values 0, 1, 2 and 3 map to JobStarts, JobFinished, JobAborts and
+            ' WithinSequence. Any other value, or a missing entry, loads as JobFinished.
             Select Case CInt(info.GetValue("m_SendWhen", GetType(Integer)))
                 Case 0
                     m_SendWhen = XDoc.AldaZo.MailCRObjectIcon.MailSendWhenTypes.JobStarts
@@ -809,6 +809,8 @@ Public Class xmlMailCRObject
                     m_SendWhen = XDoc.AldaZo.MailCRObjectIcon.MailSendWhenTypes.JobFinished
                 Case 2
                     m_SendWhen = XDoc.AldaZo.MailCRObjectIcon.MailSendWhenTypes.JobAborts
+                Case 3
+                    m_SendWhen = XDoc.AldaZo.MailCRObjectIcon.MailSendWhenTypes.WithinSequence
                 Case Else
                     m_SendWhen = XDoc.AldaZo.MailCRObjectIcon.MailSendWhenTypes.JobFinished
             End Select
