@@ -189,7 +189,8 @@ Namespace AldaZo
         f.Comments = m_Comments
         f.ShowDialog()
         ' A cancelled dialog keeps the existing text.
-        If f.Status = True Then m_Comments = f.Comments
+        If f.Status = True Then Documentation = f.Comments
+        f.Dispose()
     End Sub
 
     <XmlIgnore(), Browsable(False)> _
