@@ -88,7 +88,7 @@ Public Class frmElement
     ''' Blank text passes here, and btnOK_Click then treats it as 0. Cancel skips validation, so a
     ''' bad number never blocks closing.
     ''' </summary>
-    Private Sub IntegerTextbox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtLineNumber.Validating, txtSize.Validating, txtPosition.Validating
+    Private Sub IntegerTextbox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtLineNumber.Validating, txtSize.Validating, txtPosition.Validating, txtIfPosition.Validating
         Dim txtbox As TextBox
         txtbox = sender
 
@@ -96,7 +96,7 @@ Public Class frmElement
             If IsNumeric(txtbox.Text) Then
                 ' IsNumeric accepts decimals, so a value containing "." is rejected to keep the
                 ' later integer conversion whole.
-                If InStr(txtbox.Text, ".") = 0 Then
+                If InStr(txtbox.Text, ".") = 0 AndAlso CDbl(txtbox.Text) >= Integer.MinValue AndAlso CDbl(txtbox.Text) <= Integer.MaxValue Then
                     e.Cancel = False
                 Else
                     MsgBox("Must be an integer value.")
