@@ -101,16 +101,16 @@ Public Class visFileExplorer
         If strLongDir.Chars(strLongDir.Length - 1) <> "\" Then strLongDir = strLongDir & "\"
 
         Dim strFileWithExt As String = FileItem.Name
-        Dim strFileNoExt As String = FileItem.Name.Replace(FileItem.Extension, "")
+        Dim strFileNoExt As String = System.IO.Path.GetFileNameWithoutExtension(FileItem.Name)
         Dim strExt As String = FileItem.Extension
 
         If System.IO.File.Exists(FileToMove) Then
             'Set strMoveToDir to be the MoveToBaseDir is keep directory structure is set to false.
             Dim strMoveToDir As String
             If KeepDirectoryStructure Then
-                ' String.Replace is case-sensitive. If BaseDir does not appear in the folder path,
+                ' The replacement ignores letter case. If BaseDir does not appear in the folder path,
                 ' the destination stays the source folder.
-                strMoveToDir = strLongDir.Replace(BaseDir, MoveToBaseDir)
+                strMoveToDir = Microsoft.VisualBasic.Strings.Replace(strLongDir, BaseDir, MoveToBaseDir, 1, -1, Microsoft.VisualBasic.CompareMethod.Text)
             Else
                 strMoveToDir = MoveToBaseDir
             End If
@@ -190,12 +190,17 @@ Public Class visFileExplorer
 
         diArray = diSource.GetDirectories()
 
+        Dim strRootPath As String = m_Path
         For Each diChild In diArray
             ' The recursive call takes its folder from m_Path, so m_Path is pointed at each
-            ' subfolder first and keeps the last one visited afterwards.
+            ' subfolder first and set back to this folder afterwards.
             m_Path = diChild.FullName
             Dim tfAL As New ArrayList
-            tfAL = CType(getFiles(), ArrayList)
+            Try
+                tfAL = CType(getFiles(), ArrayList)
+            Finally
+                m_Path = strRootPath
+            End Try
             Dim i As Integer
             For i = 0 To tfAL.Count - 1
                 Dim vFileData = CType(tfAL(i), visFileData)
