@@ -157,10 +157,10 @@ Public Class xDocumentIO
 
         Try
 
-            ' The text is read as ISO-8859-1, then turned back into bytes with the system default
-            ' code page before parsing.
+            ' The text is read as ISO-8859-1, then turned back into bytes as ISO-8859-1
+            ' before parsing.
             s = ReadTextFromFile(XMLJobPath)
-            ms = New MemoryStream(System.Text.Encoding.Default.GetBytes(s))
+            ms = New MemoryStream(System.Text.Encoding.GetEncoding("ISO-8859-1").GetBytes(s))
             DeserializeDocFromFile = DeserializeDocFromMemoryStream(ms)
             ' These post-load steps run only after deserialization succeeds; any exception reaches
             ' the caller and nothing is returned.
