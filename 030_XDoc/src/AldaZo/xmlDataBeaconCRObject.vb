@@ -59,7 +59,7 @@ Namespace AldaZo
 
             Try
                 tempWaitType = info.GetValue("m_WaitType", GetType(Integer))
-                m_WaitType = DataBeaconWaitTypes.Wait
+                m_WaitType = CType(tempWaitType, DataBeaconWaitTypes)
             Catch ex As Exception
                 m_WaitType = DataBeaconWaitTypes.Wait
             End Try
