@@ -370,17 +370,17 @@ Public Class HashCRObjectIcon
    End Sub
 
    ''' <summary>
-   ''' This calls MyBase.New() rather than Me.New(), so Initialize does not run. The F4 and
-   ''' selection handlers are not attached here, and xmlHash comes only from the stream, or is
-   ''' Nothing when that entry is absent.
+   ''' Me.New() runs Initialize first, so the F4 and selection handlers are attached and the
+   ''' defaults are set. xmlHash comes from the stream, or is a new empty instance when that
+   ''' entry is absent.
    ''' </summary>
    Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
-      MyBase.New()
+      Me.New()
 
       Try
          xmlHash = info.GetValue("xmlHash", GetType(xmlHashCRObject))
       Catch ex As Exception
-         xmlHash = Nothing
+         xmlHash = New xmlHashCRObject
       End Try
 
       Deserialize(info, context)
