@@ -451,11 +451,13 @@ Public Class DMLSql
             frm = New TeradataCreateTableType
             frm.ShowDialog()
             If Not frm.Status Then
+                frm.Dispose()
                 Return
             End If
             If frm.TeradataTableType = TeradataCreateTableType.TeradataTableTypes.MULTISET Then
                 sql = sql.Replace("CREATE TABLE", "CREATE MULTISET TABLE")
             End If
+            frm.Dispose()
         End If
         frm = Nothing
 
@@ -1001,6 +1003,9 @@ Public Class DMLSql
             End If
         Catch ex As Exception
         Finally
+            If Not frm Is Nothing Then
+                frm.Dispose()
+            End If
             frm = Nothing
         End Try
     End Sub
