@@ -205,6 +205,7 @@ Public Class DocumentationBuilder
                             Documenter = Nothing
 
                             JobDesignFileText = ReadTextFile(JW.JobDesignFile)
+                            ImageData = New DOCXImageData
                             If File.Exists(JW.ExePathOnly & "JobImage.jpg") = True Then
                                 msImage = ReadFileIntoMemoryStream(JW.ExePathOnly & "JobImage.jpg")
                                 ImageData = DOCX.AddImageReference(msImage, DOCXFramework.ImageTypes.jpeg)
@@ -321,6 +322,7 @@ Public Class DocumentationBuilder
                         Documenter = Nothing
 
                         JobDesignFileText = ReadTextFile(JW.JobDesignFile)
+                        ImageData = New DOCXImageData
                         If File.Exists(JW.ExePathOnly & "JobImage.jpg") = True Then
                             msImage = ReadFileIntoMemoryStream(JW.ExePathOnly & "JobImage.jpg")
                             ImageData = DOCX.AddImageReference(msImage, DOCXFramework.ImageTypes.jpeg)
