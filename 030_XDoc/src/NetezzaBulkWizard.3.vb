@@ -180,11 +180,11 @@ Partial Public Class NetezzaBulkWizard
         Dim EditSQL As DMLSql = Nothing
 
 
-        sqlOutput = ""
+        sqlOutput = SQL
 
         Try
-            ' sqlOutput stays "" until the constructor succeeds. If DMLSql throws here, "" is
-            ' returned and the caller's editor text is replaced with it.
+            ' sqlOutput starts as the incoming SQL. If DMLSql throws here, that SQL is
+            ' returned and the caller's editor text is kept.
             EditSQL = New DMLSql(SQL)
 
             sqlOutput = SQL
@@ -202,6 +202,7 @@ Partial Public Class NetezzaBulkWizard
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
+            If EditSQL IsNot Nothing Then EditSQL.Dispose()
             EditSQL = Nothing
         End Try
 
@@ -238,6 +239,7 @@ Partial Public Class NetezzaBulkWizard
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             If Not DSN Is Nothing Then
+                DSN.Dispose()
                 DSN = Nothing
             End If
         End Try
@@ -285,6 +287,8 @@ Partial Public Class NetezzaBulkWizard
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        Finally
+            If getPath IsNot Nothing Then getPath.Dispose()
         End Try
 
         Return RetVal
@@ -320,6 +324,8 @@ Partial Public Class NetezzaBulkWizard
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
+        Finally
+            If getPath IsNot Nothing Then getPath.Dispose()
         End Try
         Return RetVal
     End Function
