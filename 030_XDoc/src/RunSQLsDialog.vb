@@ -871,10 +871,18 @@ Public Class RunSQLsDialog
                 End If
             End If
 
-            ' On every path that is not cancelled, m_Parameters ends up as the collection returned
-            ' for ADMIN_REQUESTALLPARAMETERS. That is Nothing on a timeout or an unexpected reply.
+            ' When not cancelled, the collection returned for ADMIN_REQUESTALLPARAMETERS (Nothing
+            ' on a timeout or an unexpected reply) adds what the values selected in the parameter
+            ' form don't set, or is used alone when none were selected.
             If CancelFlag = False Then
-                m_Parameters = GetAllParametersFromServer(m_JobWorld)
+                Dim AllParameters As CRParametersCollection = GetAllParametersFromServer(m_JobWorld)
+                If m_Parameters Is Nothing Then
+                    m_Parameters = AllParameters
+                ElseIf AllParameters IsNot Nothing Then
+                    For Each p As CRParameter In AllParameters
+                        If m_Parameters.IndexOf(p.pName) = -1 Then m_Parameters.Add(p)
+                    Next
+                End If
             End If
         End If
     End Sub
@@ -1186,9 +1194,13 @@ Public Class RunSQLsDialog
                     ErrorString = ""
                 End If
 
+            Else
+                RowsAffected = -99
+                ErrorString = "Timed out waiting for the server to respond"
             End If
 
         Catch ex As Exception
+            RowsAffected = -99
             ErrorString = ex.Message
         Finally
             If SendAndWaitForm IsNot Nothing Then
