@@ -8,6 +8,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 ''' Holds one statement with its failure action, category and description. A new instance has empty
 ''' strings and AbortJob.
 ''' </summary>
+<Serializable()> _
 Public Class SQLStatement
     Implements ISerializable
     Private m_SQL As String
@@ -34,7 +35,7 @@ Public Class SQLStatement
             ' Nothing for an enum is 0, which is AbortJob, so an unreadable action means aborting
             ' the job.
             m_ErrorAction = Nothing
-            m_ErrorAction = CType(info.GetValue("m_ErrorAction", GetType(SQLErrorActions)), SQLErrorActions)
+            m_ErrorAction = CType(info.GetInt32("m_ErrorAction"), SQLErrorActions)
         Catch ex As Exception
             m_ErrorAction = Nothing
         End Try
