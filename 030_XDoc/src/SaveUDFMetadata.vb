@@ -134,6 +134,11 @@ Public Class SaveUDFMetadata
             Exit Sub
         End If
 
+        If txtName.Text.Length = 0 Then
+            MsgBox("Please enter a Name that consist of letters and/or digits, but no spaces or special characters", MsgBoxStyle.Information, "Error")
+            Exit Sub
+        End If
+
         For i = 0 To txtName.Text.Length - 1
             If Char.IsLetterOrDigit(txtName.Text.Chars(i)) = False Then
                 MsgBox("Please enter a Name that consist of letters and/or digits, but no spaces or special characters", MsgBoxStyle.Information, "Error")
