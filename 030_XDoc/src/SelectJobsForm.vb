@@ -221,6 +221,11 @@ Partial Public Class SelectJobsForm
             Exit Sub
         End If
 
+        If m_JobStatus Is Nothing Then
+            btnOK.Enabled = False
+            Exit Sub
+        End If
+
         Try
             lstSelectedJobs.BeginUpdate()
             ' Names with no entry in the job status collection are not shown. Because SaveChanges
@@ -392,6 +397,7 @@ Partial Public Class SelectJobsForm
             br = New Drawing2D.LinearGradientBrush(Rct, Color.White, Color.Silver, Drawing2D.LinearGradientMode.Horizontal)
         End If
         e.Graphics.FillRectangle(br, Rct)
+        br.Dispose()
         ControlPaint.DrawBorder3D(e.Graphics, Rct, Border3DStyle.RaisedInner)
         e.DrawFocusRectangle()
         If e.Index >= 0 And e.Index < lstSelectedJobs.Items.Count Then
@@ -405,7 +411,9 @@ Partial Public Class SelectJobsForm
             ' The text starts after the 16 px image. For example, with Rct.Left = 0 the name is
             ' drawn at x = 16.
             ImgOffs = TreeListImages.ImageSize.Width
-            e.Graphics.DrawString(tmpStr, e.Font, New SolidBrush(e.ForeColor), Rct.Left + ImgOffs, Rct.Top)
+            Using txtBr As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(tmpStr, e.Font, txtBr, Rct.Left + ImgOffs, Rct.Top)
+            End Using
         End If
     End Sub
 End Class
