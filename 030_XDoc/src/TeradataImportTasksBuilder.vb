@@ -110,7 +110,7 @@ Public Class TeradataImportTasksBuilder
         End If
         ' The box is rewritten even when nothing is added, so stray blank lines vanish on every
         ' Add.
-        txtImportTasks.Text = ImportTasks
+        txtImportTasks.Text = CleanImportTasks(ImportTasks)
     End Sub
 
     ' ##########################################################################################
