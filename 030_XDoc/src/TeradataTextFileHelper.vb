@@ -184,8 +184,8 @@ Public Class TeradataTextFileHelper
                 Exit Sub
             End If
 
-            ' The loop stops one short of the upper bound, so the last element is never written.
-            ' For a 4-element array, only elements 0 to 2 go to the file.
+            ' The server's sample array (GetSampleData) is one slot longer than the lines it read,
+            ' and that last slot is Nothing, so the loop stops one short of the upper bound.
             For BytePointer = 0 To TextArray.GetUpperBound(0) - 1
                 tmpWriter.WriteLine(TextArray(BytePointer))
             Next
@@ -242,6 +242,7 @@ Public Class TeradataTextFileHelper
                 End Try
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally
             Me.Cursor = Cursors.Default
             ' Runs on every path, including errors, so the link is re-armed after each reply.
@@ -262,6 +263,13 @@ Public Class TeradataTextFileHelper
                 Catch ex As Exception
                 Finally
                     tmpStream = Nothing
+                End Try
+            End If
+
+            If System.IO.File.Exists(tmpFile) Then
+                Try
+                    System.IO.File.Delete(tmpFile)
+                Catch
                 End Try
             End If
         End Try
