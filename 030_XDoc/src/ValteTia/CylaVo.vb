@@ -137,7 +137,7 @@ Public Class CylaVo
         End If
 
         If Trim(line) <> "End Set" Then
-            If InStr(line, "Set ") > 0 Or InStr(line, "Set(") > 0 And Not line(0) = "'" Then
+            If (InStr(line, "Set ") > 0 Or InStr(line, "Set(") > 0) And Not line(0) = "'" Then
                 NumTabs += 1
             End If
         Else
@@ -206,6 +206,12 @@ Public Class CylaVo
         Else
             If NumTabs < 0 Then
                 NumTabs = 0
+            End If
+        End If
+
+        If Trim(line) <> "End Structure" Then
+            If InStr(line, " Structure ") > 0 And Not line(0) = "'" Then
+                NumTabs += 1
             End If
         End If
 
