@@ -43,18 +43,11 @@ Public Class CylaVo
 
         If line.Length = 0 Then Exit Sub
 
-        Dim temp As String = line.TrimStart(" "c)
-        Dim fline As String = temp.TrimStart(ControlChars.Tab)
-        If fline.Length >= 6 AndAlso fline.Substring(0, 6) = "Return" Then NumTabs -= 1
-
         If Trim(line) <> "End Class" Then
             ' The spaces around the keyword mean "Class X" with no modifier does not count.
             If InStr(line, " Class ") > 0 And line.Chars(0) <> "'"c Then
                 NumTabs += 1
             End If
-        Else
-            ' This comes on top of the decrease AdjustTabsEndings already made for the same line.
-            NumTabs -= 1
         End If
 
         If Trim(line) <> "End Enum" Then
@@ -62,7 +55,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then NumTabs = 0
         End If
 
@@ -71,7 +63,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then NumTabs = 0
         End If
 
@@ -80,7 +71,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then NumTabs = 0
         End If
 
@@ -89,7 +79,6 @@ Public Class CylaVo
                 NumTabs += 1
             End If
         Else
-            NumTabs -= 1
             If NumTabs < 0 Then NumTabs = 0
         End If
 
@@ -114,7 +103,7 @@ Public Class CylaVo
         End If
 
         If Trim(line) <> "End Set" Then
-            If InStr(line, "Set ") > 0 Or InStr(line, "Set(") > 0 And line.Chars(0) <> "'"c Then
+            If (InStr(line, "Set ") > 0 Or InStr(line, "Set(") > 0) And line.Chars(0) <> "'"c Then
                 NumTabs += 1
             End If
         Else
@@ -135,7 +124,7 @@ Public Class CylaVo
         End If
 
         If Trim(line) <> "Loop" Then
-            If InStr(line, "Do Until ") > 0 Or InStr(line, "Do While ") > 0 And line.Chars(0) <> "'"c Then
+            If (InStr(line, "Do Until ") > 0 Or InStr(line, "Do While ") > 0) And line.Chars(0) <> "'"c Then
                 NumTabs += 1
             End If
         Else
@@ -169,12 +158,16 @@ Public Class CylaVo
             If NumTabs < 0 Then NumTabs = 0
         End If
 
+        If Trim(line) <> "End Structure" Then
+            If InStr(line, " Structure ") > 0 And line.Chars(0) <> "'"c Then
+                NumTabs += 1
+            End If
+        End If
+
         If Trim(line) <> "End Namespace" Then
             If InStr(line, "Namespace") > 0 And line.Chars(0) <> "'"c Then
                 NumTabs += 1
             End If
-        Else
-            NumTabs -= 1
         End If
 
         ' Case, Else, ElseIf, Catch and Finally were lowered by one in AdjustTabsEndings. Raising

@@ -137,9 +137,7 @@ Public Class CylaVo
         End If
         ' End Set
         If Trim(line) <> "End Set" Then
-            ' And binds tighter than Or, so the apostrophe test applies only to the "Set(" match;
-            ' a line containing "Set " counts even when it starts with a quote.
-            If InStr(line, "Set ") > 0 Or InStr(line, "Set(") > 0 And line.Chars(0) <> "'" Then
+            If (InStr(line, "Set ") > 0 Or InStr(line, "Set(") > 0) And line.Chars(0) <> "'" Then
                 NumTabs += 1
             End If
         Else
@@ -162,7 +160,7 @@ Public Class CylaVo
         End If
         ' Do While 
         If Trim(line) <> "Loop" Then
-            If InStr(line, "Do Until ") > 0 Or InStr(line, "Do While ") > 0 And line.Chars(0) <> "'" Then
+            If (InStr(line, "Do Until ") > 0 Or InStr(line, "Do While ") > 0) And line.Chars(0) <> "'" Then
                 NumTabs += 1
             End If
         Else
@@ -205,6 +203,11 @@ Public Class CylaVo
         Else
             If NumTabs < 0 Then
                 NumTabs = 0
+            End If
+        End If
+        If Trim(line) <> "End Structure" Then
+            If InStr(line, " Structure ") > 0 And line.Chars(0) <> "'" Then
+                NumTabs += 1
             End If
         End If
         If Trim(line) <> "End Namespace" Then

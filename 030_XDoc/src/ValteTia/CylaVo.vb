@@ -161,7 +161,7 @@ Public Class CylaVo
 
         If Trim(line) <> "Loop" Then
 
-            If InStr(line, "Do Until ") > 0 Or InStr(line, "Do While ") > 0 And Not line(0) = "'" Then
+            If (InStr(line, "Do Until ") > 0 Or InStr(line, "Do While ") > 0) And Not line(0) = "'" Then
                 NumTabs += 1
             End If
         Else
