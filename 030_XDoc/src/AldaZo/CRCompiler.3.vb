@@ -284,8 +284,8 @@ Namespace AldaZo
             'Build set current key code here
             CRFields = ExtractFileStructure(s)
             ' DeleteSQL is reused here to build a VB expression, not SQL, that joins the current
-            ' key values with " + ". With key CustID as String and Qty as Integer, it yields
-            ' "m_CustID.Value + CStr(m_Qty.Value)". DateTime keys are tested first and use
+            ' key values with " + vbNullChar + ". With key CustID as String and Qty as Integer, it
+            ' yields "m_CustID.Value + vbNullChar + CStr(m_Qty.Value)". DateTime keys are tested first and use
             ' .Value.ToUpper instead.
             DeleteSQL = ""
             bFirstPass = True
@@ -294,7 +294,7 @@ Namespace AldaZo
                     If bFirstPass = True Then
                         bFirstPass = False
                     Else
-                        DeleteSQL &= " + "
+                        DeleteSQL &= " + vbNullChar + "
                     End If
                     If tField.Datatype = "DateTime" Then
                         DeleteSQL &= "m_" & tField.AliasColumnName.Trim & ".Value.ToUpper"
@@ -453,7 +453,7 @@ Namespace AldaZo
             'Build set current key code
             CRFields = ExtractFileStructure(s)
             ' This has the same shape as SETCURRENTKEY but is built from the v_ parameters of
-            ' SetReadKey. Keys CustID as String and Qty as Integer give "v_CustID + CStr(v_Qty)".
+            ' SetReadKey. Keys CustID as String and Qty as Integer give "v_CustID + vbNullChar + CStr(v_Qty)".
             ' The field filter and order must match the SETCURRENTKEY loop so that both produce
             ' comparable key strings.
             DeleteSQL = ""
@@ -463,7 +463,7 @@ Namespace AldaZo
                     If bFirstPass = True Then
                         bFirstPass = False
                     Else
-                        DeleteSQL &= " + "
+                        DeleteSQL &= " + vbNullChar + "
                     End If
                     If tField.Datatype = "DateTime" Then
                         DeleteSQL &= "v_" & tField.AliasColumnName.Trim & ".ToUpper()"

@@ -337,14 +337,14 @@ Namespace AldaZo
             Dim tFirstTime As Boolean = True
             ' Builds a Visual Basic expression that joins all key variables into one string key.
             ' DateTime keys are upper-cased, String keys are used as they are, and any other type
-            ' goes through CStr. Keys ID (Integer) and CODE (String) give "CStr(v_ID) + v_CODE";
-            ' the parts are joined with no separator.
+            ' goes through CStr. Keys ID (Integer) and CODE (String) give "CStr(v_ID) + vbNullChar
+            ' + v_CODE"; the parts are joined with a vbNullChar separator.
             For Each FldItem In FldItems
                 If FldItem.IsKey Then
                     If tFirstTime Then
                         tFirstTime = False
                     Else
-                        SQL &= " + "
+                        SQL &= " + vbNullChar + "
                     End If
                     If FldItem.Datatype = "DateTime" Then
                         SQL &= "v_" & FldItem.AliasColumnName.Trim & ".ToUpper()"
@@ -574,7 +574,7 @@ Namespace AldaZo
             ' This loop must stay in step with the BUILDKEYSCODE loop: same key order, same
             ' conversions, with m_X.Value in place of v_X. Only then do both produce the same text
             ' for the same key values. Keys ID (Integer) and CODE (String) give "CStr(m_ID.Value)
-            ' + m_CODE.Value".
+            ' + vbNullChar + m_CODE.Value".
             SQL = ""
             tFirstTime = True
             For Each FldItem In FldItems
@@ -582,7 +582,7 @@ Namespace AldaZo
                     If tFirstTime Then
                         tFirstTime = False
                     Else
-                        SQL &= " + "
+                        SQL &= " + vbNullChar + "
                     End If
                     If FldItem.Datatype = "DateTime" Then
                         SQL &= "m_" & FldItem.AliasColumnName.Trim & ".Value.ToUpper"

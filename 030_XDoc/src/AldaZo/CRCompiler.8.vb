@@ -260,18 +260,18 @@ Partial Public Class CRCompiler
         ls = ExtractFileStructure(s)
         lcSQL = ""
         lcFirstColumn = True
-        ' SETCURRENTKEY is a code expression that joins the current key field values with " + "
-        ' and no separator. DateTime keys are chosen by the raw Datatype and upper-cased. String
+        ' SETCURRENTKEY is a code expression that joins the current key field values with a
+        ' vbNullChar separator. DateTime keys are chosen by the raw Datatype and upper-cased. String
         ' keys are used as they are, and every other type is wrapped in CStr. For keys Name
-        ' (String), Id (Integer) and Created (DateTime) this gives "m_Name.Value +
-        ' CStr(m_Id.Value) + m_Created.Value.ToUpper". BUILDKEYSCODE below is built the same way
+        ' (String), Id (Integer) and Created (DateTime) this gives "m_Name.Value + vbNullChar +
+        ' CStr(m_Id.Value) + vbNullChar + m_Created.Value.ToUpper". BUILDKEYSCODE below is built the same way
         ' from the v_ parameters. Change both together so the two key strings keep the same form.
         For Each lcColumn In ls
             If lcColumn.IsKey Then
                 If lcFirstColumn Then
                     lcFirstColumn = False
                 Else
-                    lcSQL &= " + "
+                    lcSQL &= " + vbNullChar + "
                 End If
 
                 'check for date datatypes
@@ -458,7 +458,7 @@ Partial Public Class CRCompiler
                 If lcFirstColumn Then
                     lcFirstColumn = False
                 Else
-                    lcSQL &= " + "
+                    lcSQL &= " + vbNullChar + "
                 End If
 
                 'check for date datatypes

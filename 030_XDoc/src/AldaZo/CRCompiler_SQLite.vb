@@ -305,18 +305,18 @@ Partial Public Class CRCompiler
         dbstruct = ExtractFileStructure(s)
         readsql = ""
         pOK = True
-        ' SETCURRENTKEY joins the key members with " + " and no separator, in structure order. For
-        ' keys Id (Int32) and Code (String) it reads "CStr(m_Id.Value) + m_Code.Value". The
+        ' SETCURRENTKEY joins the key members with a vbNullChar separator, in structure order. For
+        ' keys Id (Int32) and Code (String) it reads "CStr(m_Id.Value) + vbNullChar + m_Code.Value". The
         ' BUILDKEYSCODE loop further down builds the same shape from the v_ arguments, so key
         ' order and per-type conversion must stay identical in both loops.
         For Each fs In dbstruct
             If fs.IsKey Then
-                ' pOK stays True only until the first key is written, so " + " goes between keys
+                ' pOK stays True only until the first key is written, so the separator goes between keys
                 ' and never before the first one.
                 If pOK Then
                     pOK = False
                 Else
-                    readsql += " + "
+                    readsql += " + vbNullChar + "
                 End If
 
                 If fs.Datatype = "DateTime" Then
@@ -529,14 +529,14 @@ Partial Public Class CRCompiler
         readsql = ""
         pOK = True
         ' This loop mirrors the SETCURRENTKEY loop, using v_ arguments instead of m_ members. It
-        ' keeps the same key order and the same " + " joins, upper-cases DateTime keys and wraps
+        ' keeps the same key order and the same vbNullChar joins, upper-cases DateTime keys and wraps
         ' other non-String keys in CStr. Change both loops together.
         For Each fs In dbstruct
             If fs.IsKey Then
                 If pOK Then
                     pOK = False
                 Else
-                    readsql += " + "
+                    readsql += " + vbNullChar + "
                 End If
 
                 If fs.Datatype = "DateTime" Then
