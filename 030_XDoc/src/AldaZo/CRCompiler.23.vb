@@ -268,7 +268,7 @@ Partial Public Class CRCompiler
             Dim MemoLines As String() = CType(s, BATCHWaitForJobsCRObjectIcon).NotifyOnAbortInternal.m_Memo.Split(CType(Chr(10), Char))
             Dim Memo As String = ""
             For Each MemoLine As String In MemoLines
-                Memo &= rstr & " = " & rstr & " + """ & MemoLine.Replace("""", """""") & """ + Environment.Newline" & Environment.NewLine
+                Memo &= rstr & " = " & rstr & " + """ & MemoLine.Replace(vbCr, "").Replace("""", """""") & """ + Environment.Newline" & Environment.NewLine
             Next
 
             cParameters.Add(New CRParameter("MAILOBJECTBUILDMEMO", Memo))
@@ -357,7 +357,7 @@ Partial Public Class CRCompiler
             Dim MemoLines As String() = CType(s, BATCHStatusReportCRObjectIcon).MailToInternal.m_Memo.Split(CType(Chr(10), Char))
             Dim Memo As String = ""
             For Each MemoLine As String In MemoLines
-                Memo &= rstr & " = " & rstr & " + """ & MemoLine.Replace("""", """""") & """ + Environment.Newline" & Environment.NewLine
+                Memo &= rstr & " = " & rstr & " + """ & MemoLine.Replace(vbCr, "").Replace("""", """""") & """ + Environment.Newline" & Environment.NewLine
             Next
 
             cParameters.Add(New CRParameter("MAILOBJECTBUILDMEMO", Memo))

@@ -496,7 +496,7 @@ Partial Public Class CRCompiler
       For Each strLine In strLst
         ' Same quote splicing as in BuildTextToVariableCode, so each memo line stays one closed
         ' string literal in the generated code.
-        strLine = strLine.Replace("""", """ + Chr(34) + """)
+        strLine = strLine.Replace(vbCr, "").Replace("""", """ + Chr(34) + """)
         strBuildCode &= strMailObjectBuf & " = " & strMailObjectBuf & " + """ & strLine & """ + Environment.Newline" & System.Environment.NewLine
       Next
       P.Add(New LanraTor.LanraTor.CRParameter("MAILOBJECTBUILDMEMO", strBuildCode))
@@ -543,7 +543,7 @@ Partial Public Class CRCompiler
       strLst = CType(s, DataBeaconCRObjectIcon).MailObject.m_Memo.Split(Chr(10))
       strBuildCode = ""
       For Each strLine In strLst
-        strLine = strLine.Replace("""", """ + Chr(34) + """)
+        strLine = strLine.Replace(vbCr, "").Replace("""", """ + Chr(34) + """)
         strBuildCode &= strMailObjectBuf & " = " & strMailObjectBuf & " + """ & strLine & """ + Environment.Newline" & System.Environment.NewLine
       Next
       P.Add(New LanraTor.LanraTor.CRParameter("MAILOBJECTBUILDMEMO", strBuildCode))
