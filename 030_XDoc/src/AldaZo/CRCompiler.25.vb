@@ -552,6 +552,7 @@ Partial Public Class CRCompiler
       strAttach = ".AddFileAttachment = CRParam.Replace(""" & CType(s, DataBeaconCRObjectIcon).GetCubeFilename() & """)" & System.Environment.NewLine
       P.Add(New LanraTor.LanraTor.CRParameter("MAILOBJECTFILEATTACHMENTS", strAttach))
     Catch ex As Exception
+      Throw
     End Try
     Return P
   End Function
