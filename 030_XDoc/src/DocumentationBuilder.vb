@@ -211,8 +211,7 @@ Public Class DocumentationBuilder
                                 ImageData = DOCX.AddImageReference(msImage, DOCXFramework.ImageTypes.jpeg)
                             End If
                             ' ReadTextFile returns this text for a missing design file, and such a
-                            ' job gets no section. A read error returns an empty string instead,
-                            ' which passes this check.
+                            ' job gets no section.
                             If JobDesignFileText <> "No output found" Then
                                 Documenter = New JobDocumenter(JobDesignFileText, ImageData, DOCX, JobDocumenter.ReadFromTypes.XML, AppDomains)
                                 Documenter.BuildDocumentation()
@@ -688,8 +687,8 @@ Public Class DocumentationBuilder
         Return ms
     End Function
     ''' <summary>
-    ''' Returns "No output found" when the file is missing and an empty string when opening or
-    ''' decoding fails; callers test only for the first.
+    ''' Returns "No output found" when the file is missing; an error while opening or reading is
+    ''' passed on to the caller.
     ''' </summary>
     Public Function ReadTextFile(ByVal sFile As String) As String
         Dim sResult As String = ""
@@ -731,7 +730,7 @@ Public Class DocumentationBuilder
 
             sResult = sr.ReadToEnd()
         Catch ex As Exception
-
+            Throw
         Finally
             If Not sr Is Nothing Then
                 sr.Close()
