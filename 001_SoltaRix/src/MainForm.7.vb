@@ -554,6 +554,7 @@ Partial Public Class MainForm
                       ce.Output = cri.Output
                       ce.Code = Code
                       ce.ShowDialog()
+                      ce.Dispose()
                     Else
                       CompileCode = True
                     End If

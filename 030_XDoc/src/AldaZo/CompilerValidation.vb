@@ -601,6 +601,7 @@ Public Class CompilerValidation
             frm = New ValidationForm
             frm.SetDataTable(dt)
             frm.ShowDialog()
+            frm.Dispose()
         End If
         frm = Nothing
         dt = Nothing
