@@ -9,6 +9,7 @@ Public Class AdditionalImports
     Private m_ServerWaitTime As Integer
     Private m_Imports As LanraTor.LanraTor.CRImports
     Private HelpPath As String
+    Private helpForm As Form
     Private dotNetProjectResolver As ActiproSoftware.SyntaxEditor.Addons.DotNet.Dom.DotNetProjectResolver
     Private language As ActiproSoftware.SyntaxEditor.Addons.VB.VBSyntaxLanguage
     Private tHeaderCode As String
@@ -327,15 +328,24 @@ Public Class AdditionalImports
 
     End Sub
 
+    Private Sub AdditionalImports_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If helpForm IsNot Nothing Then
+            helpForm.Dispose()
+            helpForm = Nothing
+        End If
+    End Sub
+
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            ' Help is opened against a new form, and any failure is ignored so the dialog stays
-            ' usable.
-            Dim frm As Form = New Form
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
+            ' Help is opened against one hidden form, kept until the dialog closes, and any failure
+            ' is ignored so the dialog stays usable.
+            If helpForm Is Nothing OrElse helpForm.IsDisposed Then
+                helpForm = New Form
+                helpForm.CreateControl()
+            End If
+            helpForm.FormBorderStyle = FormBorderStyle.Sizable
 
-            Help.ShowHelp(frm, HelpPath & _
+            Help.ShowHelp(helpForm, HelpPath & _
                           "VISHelp.chm", HelpNavigator.Topic, "Imports.htm")
         Catch ex As Exception
 
