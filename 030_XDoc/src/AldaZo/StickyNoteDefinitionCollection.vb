@@ -65,7 +65,7 @@ Namespace AldaZo
     Public Function ItemData(ByVal Index As String) As StickyNotes.Controls.xmlStickyNoteObject
         Dim myCmp As StickyNotes.Controls.xmlStickyNoteObject
         Dim myRet As StickyNotes.Controls.xmlStickyNoteObject
-        Dim idx As Integer
+        Dim idx As Integer = -1
 
         ' The scan does not stop at the first hit, so when aliases repeat the last matching note
         ' is returned.
@@ -74,6 +74,7 @@ Namespace AldaZo
                 idx = Me.InnerList.IndexOf(myCmp)
             End If
         Next
+        If idx < 0 Then Return Nothing
         myRet = CType(Me.InnerList.Item(idx), StickyNotes.Controls.xmlStickyNoteObject)
         Return myRet
     End Function
