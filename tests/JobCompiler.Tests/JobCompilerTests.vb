@@ -72,7 +72,7 @@ Public Class JobCompilerTests
     End Function
 
     ' Generates and compiles the job into the test folder; returns the compiler.
-    Private Function Compile(ByVal doc As XDocument, Optional ByVal JobName As String = "OrdersJob", Optional ByVal Libraries As String() = Nothing) As CRCodeDom
+    Private Function Compile(ByVal doc As XDocument, Optional ByVal JobName As String = "OrdersJob", Optional ByVal Libraries As String() = Nothing, Optional ByVal Domain As CRApplicationDomain = Nothing) As CRCodeDom
         Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
         Dim up As String = bin
         While Not up Is Nothing AndAlso Not File.Exists(Path.Combine(up, "stubs", "vbnc", "vbnc"))
@@ -85,6 +85,7 @@ Public Class JobCompilerTests
         Dim compiler As New CRCompiler()
         compiler.Document = doc
         compiler.InstanceLocation = CRCompiler.InstanceLocations.Server
+        If Not Domain Is Nothing Then compiler.AppDomain = Domain
         Dim src As String = Path.Combine(m_Dir, JobName & ".vb")
         Assert.True(compiler.GenerateCode(src, Path.Combine(bin, "CRCodeStore.xml"), CRCompiler.CodeTypes.Exe, Path.Combine(m_Dir, "CRJobStatus.xml")), compiler.ErrorString)
 
@@ -269,6 +270,40 @@ Public Class JobCompilerTests
             Directory.Delete(m_Dir, True)
         Catch
         End Try
+    End Sub
+
+    ' A sequence whose Run Job step mails on completion, with a memo that quotes a word on its
+    ' first line: the generated sequence compiles.
+    <Fact>
+    Public Sub SequenceRunJobStepWithQuotedMemoCompiles()
+        Dim root As String = m_Dir & "\"
+        Dim jw As New CRJobWorld("SeqMemo", "\", "Dom", root)
+        Directory.CreateDirectory(jw.ExePathOnly)
+        ' as the server enters the sequence when it is built
+        Call New CRJobStatusFunctions(jw.JobStatusFileName, 30).AddOrUpdateStatus("SeqMemo", CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Batch, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", "\")
+        Dim doc As New XDocument With {.DesignName = "SeqMemo", .JobType = XDocument.JobTypes.BatchProcess}
+        Dim runJob As BATCHJobCRObjectIcon = Place(Of BATCHJobCRObjectIcon)(doc, "Nightly", CRObjectIcon.DataTypes.BATCHJOB, CRObjectIcon.IOTypes.Transformer)
+        runJob.SetJobInfo("Nightly", "\", "Dom", root)
+        runJob.NotifyOnCompletionInternal = New visMailObject With {.m_DoMail = True, .m_Memo = "Load ""Nightly"" done" & vbCrLf & "See the log"}
+
+        Assert.False(Compile(doc, "SeqMemo", Nothing, New CRApplicationDomain With {.m_ApplicationDomainName = "Dom", .m_FilePath = root}).Errors.HasErrors)
+    End Sub
+
+    ' A job whose second transform writes the job parameter a DataBeacon reads (the one link
+    ' between two data objects the designer allows) keeps that transform in its execution path.
+    <Fact>
+    Public Sub ExecutionPathKeepsTheTransformThatFeedsADataBeaconParameter()
+        Dim doc As New XDocument()
+        Place(Of JoinCRObjectIcon)(doc, "J1", CRObjectIcon.DataTypes.Transfomer, CRObjectIcon.IOTypes.Transformer)
+        Place(Of JoinCRObjectIcon)(doc, "J2", CRObjectIcon.DataTypes.Transfomer, CRObjectIcon.IOTypes.Transformer)
+        Place(Of ParamCRObjectIcon)(doc, "prm", CRObjectIcon.DataTypes.PARAM, CRObjectIcon.IOTypes.Output)
+        Place(Of DataBeaconCRObjectIcon)(doc, "beacon", CRObjectIcon.DataTypes.BEACON, CRObjectIcon.IOTypes.Output)
+        Link(doc, "J2", "prm", cLine.cIOTypes.Output)
+        Link(doc, "prm", "beacon", cLine.cIOTypes.Output)
+        Dim compiler As New CRCompiler()
+        compiler.Document = doc
+
+        Assert.Equal(New Object() {"J1", "J2"}, compiler.BuildExecutionPath().ToArray())
     End Sub
 
 End Class
