@@ -31,4 +31,34 @@ Public Class DocumentationBuilderTests
         Assert.Contains("CustomerFile", text)
         Assert.Contains("CustName", text)
     End Sub
+
+    ' A job with a screenshot listed before a job without one: only the first job's section
+    ' shows a picture.
+    <Fact>
+    Public Sub JobWithoutScreenshotShowsNoPicture()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "crdoc" & Guid.NewGuid.ToString("N")) & "\"
+        Dim domain As New CRApplicationDomain With {.m_ApplicationDomainName = "DocDom", .m_FilePath = root}
+        For Each name As String In {"ShotJob", "PlainJob"}
+            Dim jw As New CRJobWorld(name, "\", "DocDom", root)
+            Directory.CreateDirectory(jw.ExePathOnly)
+            Dim doc As XDocument = NewDocument(Nothing)
+            AddIcon(doc, "TEXT", 20)
+            doc.SyncronizeSerializedMembers()
+            File.WriteAllBytes(jw.JobDesignFile, New JobPromo().SerializeToMemoryStream(doc).ToArray())
+            If name = "ShotJob" Then
+                Using bmp As New System.Drawing.Bitmap(8, 8), jpg As New MemoryStream
+                    bmp.Save(jpg, System.Drawing.Imaging.ImageFormat.Jpeg)
+                    File.WriteAllBytes(jw.ExePathOnly & "JobImage.jpg", jpg.ToArray())
+                End Using
+            End If
+            Call New CRJobStatusFunctions(jw.JobStatusFileName, 30).AddOrUpdateStatus(name, CRJobStatus.StatusTypes.Stopped, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", "\")
+        Next
+        Dim errors As String = ""
+        Dim docx As MemoryStream = New XDoc.DocumentationBuilder().DoAllJobsDocumentation("DocDom", {domain}, "tester", Path.GetTempPath(), "", errors)
+        Directory.Delete(root, True)
+        Assert.Equal("", errors)
+        Using w = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(docx, False)
+            Assert.Single(w.MainDocumentPart.Document.Body.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Drawing)())
+        End Using
+    End Sub
 End Class
