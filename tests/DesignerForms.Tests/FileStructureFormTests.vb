@@ -25,4 +25,26 @@ Public Class FileStructureFormTests
             f.Close()
         End Using
     End Sub
+
+    ' A user renames one column in the grid and presses OK: the expressions of the other columns stay.
+    <Fact>
+    Public Sub OkKeepsExpressionsBesideARenamedColumn()
+        Dim icon As TextCRObjectIcon = CType(AddIcon(NewDocument(Nothing), "Text", 20), TextCRObjectIcon)
+        Dim fs As New CRFileStructure
+        fs.Add("Qty", "Qty", False, "Integer", 10, 0, "")
+        fs.Add("Amount", "Price * Qty", False, "Double", 20, 0, "")
+        fs(1).AsExpression = True
+        icon.ColumnLayout = fs
+        Using f As New FileStructureForm(icon, New ArrayList)
+            f.Show()
+            Dim g As DataGridView = Find(Of DataGridView)(f, "DataGrid1")
+            Assert.NotNull(g.BindingContext)
+            g.CurrentCell = g(g.Columns("ALIAS").Index, 0)
+            g.BeginEdit(True)
+            g.EditingControl.Text = "Quantity"
+            Find(Of Button)(f, "btnOK").PerformClick()
+        End Using
+        Assert.Equal("Quantity", icon.ColumnLayout(0).AliasColumnName)
+        Assert.True(icon.ColumnLayout.ItemData("Amount").AsExpression)
+    End Sub
 End Class
