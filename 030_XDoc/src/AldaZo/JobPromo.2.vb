@@ -684,6 +684,7 @@ Partial Public Class JobPromo
             If Not r_ServerConnection Is Nothing Then
                 If r_ServerConnection.ConnectionValid = False Then
                     r_ServerConnection = Nothing
+                    MsgBox("Unable to connect to server", MsgBoxStyle.OkOnly, "Error")
                 End If
             Else
                 MsgBox("Unable to connect to server", MsgBoxStyle.OkOnly, "Error")

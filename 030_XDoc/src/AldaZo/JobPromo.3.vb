@@ -149,6 +149,7 @@ Partial Public Class JobPromo
                 UserRolesData = Nothing
             End If
         Catch ex As Exception
+            r_SignOnState = SignonStates.Invalid
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         End Try
 
