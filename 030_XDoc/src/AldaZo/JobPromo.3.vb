@@ -787,18 +787,19 @@ Partial Public Class JobPromo
                 Dim dropPoint As Point = RightTree.PointToClient(New Point(e.X, e.Y))
                 Dim destinationNode As TreeNode = RightTree.GetNodeAt(dropPoint)
 
-                If (destinationNode Is Nothing) AndAlso (RightTree.Nodes(0) IsNot Nothing) Then
+                If (destinationNode Is Nothing) AndAlso (RightTree.Nodes.Count > 0) Then
                     destinationNode = RightTree.Nodes(0)
                 End If
 
-                Dim selectedPath As String = destinationNode.FullPath
+                Dim selectedPath As String = ""
+                If destinationNode IsNot Nothing Then selectedPath = destinationNode.FullPath
 
                 MoveJobs(MoveDirections.LeftToRight, destinationNodes, destinationNode)
 
                 rsRefreshJobsDirectory()
 
                 'get our destination tree at the same location
-                If RightTree.Nodes IsNot Nothing AndAlso RightTree.Nodes(0) IsNot Nothing Then
+                If RightTree.Nodes IsNot Nothing AndAlso RightTree.Nodes.Count > 0 Then
                     ExpandFullTreePath(RightTree.Nodes(0), selectedPath)
                 End If
 
