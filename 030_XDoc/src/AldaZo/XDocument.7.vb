@@ -1293,7 +1293,7 @@ Partial Public Class XDocument
                         BulkODBCObj.Comments = ODPNETObj.Comments
                         BulkODBCObj.SignOn = ODPNETObj.SignOn
                         BulkODBCObj.Password = ODPNETObj.Password
-                        BulkODBCObj.BATCHSIZE = ODPNETObj.CommandTimeout.ToString
+                        BulkODBCObj.BATCHSIZE = ODPNETObj.RowsPerTransaction.ToString
                         BulkODBCObj.CommandTimeout = ODPNETObj.CommandTimeout
 
                         newCRObjIconAlias = ODPNETObj.Alias
@@ -1555,7 +1555,7 @@ Partial Public Class XDocument
                         BulkODBCObj.Comments = MySQLObj.Comments
                         BulkODBCObj.SignOn = MySQLObj.SignOn
                         BulkODBCObj.Password = MySQLObj.Password
-                        BulkODBCObj.BATCHSIZE = MySQLObj.CommandTimeout.ToString
+                        BulkODBCObj.BATCHSIZE = MySQLObj.RowsPerTransaction.ToString
 
                         BulkODBCObj.CommandTimeout = MySQLObj.CommandTimeout
 
@@ -2124,7 +2124,7 @@ Partial Public Class XDocument
                         BulkODBCObj.Comments = PROVObj.Comments
                         BulkODBCObj.SignOn = PROVObj.SignOn
                         BulkODBCObj.Password = PROVObj.Password
-                        BulkODBCObj.BATCHSIZE = PROVObj.CommandTimeout.ToString
+                        BulkODBCObj.BATCHSIZE = PROVObj.RowsPerTransaction.ToString
                         BulkODBCObj.CommandTimeout = PROVObj.CommandTimeout
 
                         newCRObjIconAlias = PROVObj.Alias
