@@ -613,7 +613,7 @@ Public Class CRCollectionConnections
     ''' Looks a connection up by ConnectionKey. If several share a key, the last one is returned.
     ''' </summary>
     Function ItemData(ByVal Index As String) As Connections                           'Search for the correct object
-        Dim i As Integer
+        Dim i As Integer = -1
         Dim icon As Connections
 
         For Each icon In Me.InnerList
@@ -622,6 +622,7 @@ Public Class CRCollectionConnections
             End If
         Next
 
+        If i = -1 Then Return Nothing
         icon = DirectCast(Me.InnerList.Item(i), Connections)
         Return icon
     End Function
@@ -729,7 +730,7 @@ Public Class CRCollectionStickyNotes
     ''' returned.
     ''' </summary>
     Function ItemData(ByVal Index As String) As StickyNotes.Controls.StickyNote                           'Search for the correct object
-        Dim i As Integer
+        Dim i As Integer = -1
         Dim icon As StickyNotes.Controls.StickyNote
 
         For Each icon In Me.InnerList
@@ -738,6 +739,7 @@ Public Class CRCollectionStickyNotes
             End If
         Next
 
+        If i = -1 Then Return Nothing
         icon = DirectCast(Me.InnerList.Item(i), StickyNotes.Controls.StickyNote) 'cast to StickyNotes
         Return icon
     End Function
