@@ -413,9 +413,11 @@ Partial Public Class JobPromo
             End If
 
             Dim jsf As String
-            ' m_FilePath is joined without a separator, so it must end in a backslash. For example
-            ' "D:\Jobs\" + "Sales" gives "D:\Jobs\Sales\CRJobStatus.xml".
-            jsf = AppDom.m_FilePath & AppDom.m_ApplicationDomainName & "\" & "CRJobStatus.xml"
+            ' A separator is added after m_FilePath when it lacks one. For example
+            ' "D:\Jobs" + "Sales" gives "D:\Jobs\Sales\CRJobStatus.xml".
+            jsf = AppDom.m_FilePath
+            If jsf.Chars(jsf.Length - 1) <> "\" Then jsf &= "\"
+            jsf = jsf & AppDom.m_ApplicationDomainName & "\" & "CRJobStatus.xml"
 
             Dim sm As New PelreTo.PririRia.CRSimpleMessage(jsf)
 

@@ -806,7 +806,9 @@ Public Class ServerFileOpenSave
             End If
 
             If Appdomain IsNot Nothing Then
-                Dim JobStatusPath As String = Appdomain.m_FilePath & Appdomain.m_ApplicationDomainName & "\CRJobStatus.xml"
+                Dim JobStatusPath As String = Appdomain.m_FilePath
+                If JobStatusPath.Chars(JobStatusPath.Length - 1) <> "\" Then JobStatusPath &= "\"
+                JobStatusPath &= Appdomain.m_ApplicationDomainName & "\CRJobStatus.xml"
                 msg = New PelreTo.PririRia.CRSimpleMessage(JobStatusPath)
 
                 DoesJobExistInThisAppDomain = False
