@@ -314,7 +314,7 @@ Public Class VISServer
             m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
             pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
             ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-            pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+            pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
             pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
             pCmd.ObjectToProcess = pMsg
 
@@ -435,7 +435,7 @@ Public Class VISServer
             m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
             pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
             ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-            pFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+            pFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
             pMsg = New PelreTo.PririRia.CRSimpleMessage(pFilePath)
             pCmd.ObjectToProcess = pMsg
 
@@ -556,7 +556,7 @@ Public Class VISServer
             m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
             pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
             ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-            pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+            pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
             pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
             pCmd.ObjectToProcess = pMsg
 
@@ -684,7 +684,7 @@ Public Class VISServer
             m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
             pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
             ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-            pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+            pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
             pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
             pCmd.ObjectToProcess = pMsg
 
@@ -837,7 +837,7 @@ Public Class VISServer
                 m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
                 pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
                 ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-                pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+                pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
                 pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
                 pCmd.ObjectToProcess = pMsg
 
@@ -968,7 +968,7 @@ Public Class VISServer
                 m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
                 pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
                 ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-                pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+                pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
                 pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
                 pCmd.ObjectToProcess = pMsg
 
@@ -1107,7 +1107,7 @@ Public Class VISServer
                 m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
                 pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
                 ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-                TheFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+                TheFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
                 pMsg = New PelreTo.PririRia.CRSimpleMessage(TheFilePath)
                 pCmd.ObjectToProcess = pMsg
 
@@ -1325,7 +1325,7 @@ Public Class VISServer
                 m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
                 pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
                 ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-                pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+                pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
                 pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
                 pCmd.ObjectToProcess = pMsg
 
@@ -1498,7 +1498,7 @@ Public Class VISServer
                 m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
                 pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
                 ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-                pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+                pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
                 pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
                 pCmd.ObjectToProcess = pMsg
 
@@ -1678,7 +1678,7 @@ Public Class VISServer
                 m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
                 pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
                 ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-                pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+                pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
                 pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
                 pCmd.ObjectToProcess = pMsg
 
@@ -1832,7 +1832,7 @@ Public Class VISServer
             m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
             pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
             ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-            pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+            pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
             pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
             pCmd.ObjectToProcess = pMsg
 
@@ -1963,7 +1963,7 @@ Public Class VISServer
             m_Server.Reset(m_Server.ConnectionObject, m_ServerTimeout)
             pCmd = New PelreTo.PririRia.CRProcessCommand("ADMIN_REQUESTJOBSTATUSFILE", PelreTo.PririRia.CRProcessCommand.CRCommandState.None)
             ' Path to Job Status File is myad.GetFileName & "CRJobStatus.XML"
-            pJobFilePath = myAD.m_FilePath & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
+            pJobFilePath = myAD.m_FilePath.TrimEnd("\"c) & "\" & myAD.m_ApplicationDomainName & "\CRJobStatus.xml"
             pMsg = New PelreTo.PririRia.CRSimpleMessage(pJobFilePath)
             pCmd.ObjectToProcess = pMsg
 
