@@ -275,7 +275,7 @@ Public Class ServerFileOpenSave
             Catch ex As Exception
                 ADName = "SharedDomain"
             Finally
-                configfile.Cleanup()
+                If configfile IsNot Nothing Then configfile.Cleanup()
             End Try
             configfile = Nothing
             If cboAppDomain.Items.Count > 0 Then
@@ -643,7 +643,7 @@ Public Class ServerFileOpenSave
             Catch ex As Exception
                 'ignore and just don't write the config file
             Finally
-                configfile.Cleanup()
+                If configfile IsNot Nothing Then configfile.Cleanup()
             End Try
             configfile = Nothing
         Catch ex As Exception
