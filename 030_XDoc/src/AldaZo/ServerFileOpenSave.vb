@@ -669,6 +669,7 @@ Public Class ServerFileOpenSave
                 ' The same "Jobs" rule as design names applies here.
                 If InStr(dlgFolder.FolderName.ToUpper, "JOBS") > 0 Then
                     MsgBox("You cannot have the keyword ""Jobs"" in your Folder Name", MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, "Error")
+                    dlgFolder.Dispose()
                     Exit Sub
                 End If
 
@@ -693,6 +694,7 @@ Public Class ServerFileOpenSave
                 cmd.ObjectToProcess = simple
                 m_SendAndWait.Send(cmd)
             End If
+            dlgFolder.Dispose()
 
         End If
     End Sub
