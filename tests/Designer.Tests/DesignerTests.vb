@@ -147,4 +147,36 @@ Public Class DesignerTests
         End Try
     End Sub
 
+    ' Two notes dropped and left as they come (same text) are both on the canvas of the opened design.
+    <Fact>
+    Public Sub TwoNewStickyNotesBothShowWhenTheDesignIsOpened()
+        Dim doc As XDocument = NewDesign()
+        For Each x As Integer In {20, 300}
+            Dim p As Drawing.Point = m_Canvas.PointToScreen(New Drawing.Point(x, 50))
+            doc.AddStickyNote("STICKY", p.X, p.Y)
+        Next
+        Dim file As String = Path.Combine(m_Dir, "Notes.xml")
+        doc.SyncronizeSerializedMembers()
+        Using s As New FileStream(file, FileMode.Create)
+            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
+        End Using
+        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+        Dim canvas As New UserControl
+        m_Form.Controls.Add(canvas)
+        back.SetExternalMembers(canvas, Nothing, Nothing, 0, New ImageList, New ImageList)
+        Assert.Equal(2, canvas.Controls.Count)
+    End Sub
+
+    ' The text of a saved design, read for the job documentation, keeps an accented alias.
+    <Fact>
+    Public Sub DesignTextReadForDocumentationKeepsAccentedAlias()
+        Dim doc As XDocument = NewDesign()
+        Drop(doc, "Text", 20).Alias = "Caf" & ChrW(233)
+        doc.SyncronizeSerializedMembers()
+        Dim text As New StringWriter
+        Call New XmlSerializer(GetType(XDocument)).Serialize(text, doc)
+        Dim back As XDocument = New XDoc.JobDocumenter(text.ToString(), Nothing, Nothing, XDoc.JobDocumenter.ReadFromTypes.XML, Nothing).BISJob
+        Assert.Equal("Caf" & ChrW(233), back.CRObjectArray(0).Alias)
+    End Sub
+
 End Class
