@@ -736,6 +736,7 @@ Public Class DB2CRObjectIcon
 			Dim roles As ArrayList = Me.XDocument.CurrentRoles
             Dim frm As New FileStructureForm(Me, roles)
             frm.ShowDialog()
+            frm.Dispose()
             frm = Nothing
 		Else
 			DB2CRObjectIcon_F4()

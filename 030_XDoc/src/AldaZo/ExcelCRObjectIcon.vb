@@ -821,6 +821,7 @@ Namespace AldaZo
                     objCR = Me
                     fsFileChanges = New FileStructureForm(objCR, al)
                     fsFileChanges.ShowDialog()
+                    fsFileChanges.Dispose()
                     fsFileChanges = Nothing
                 Else
                     ExcelCRObjectIcon_F4()

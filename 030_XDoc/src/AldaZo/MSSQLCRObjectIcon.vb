@@ -804,6 +804,7 @@ Namespace AldaZo
                 roles = Me.XDocument.CurrentRoles
                 ff = New FileStructureForm(Me, roles)
                 ff.ShowDialog()
+                ff.Dispose()
                 ff = Nothing
             Else
                 MSSQLCRObjectIcon_F4()

@@ -651,6 +651,7 @@ Namespace AldaZo
                 Dim roles As ArrayList = XDocument.CurrentRoles
                 Dim frm As New FileStructureForm(Me, roles)
                 frm.ShowDialog()
+                frm.Dispose()
                 frm = Nothing
             Else
                 Me.MySQLCRObjectIcon_F4()

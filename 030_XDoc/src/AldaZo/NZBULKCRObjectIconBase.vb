@@ -465,6 +465,7 @@ Namespace AldaZo
             If Me.XDocument.DblClickObjectOpensColumnLayout Then
                 ff = New FileStructureForm(Me, Me.XDocument.CurrentRoles)
                 ff.ShowDialog()
+                ff.Dispose()
                 ff = Nothing
             Else
                 wiz = New NetezzaBulkWizard(Me, MyConnection, ServerWaitTime, m_WizardType)

@@ -829,6 +829,7 @@ Namespace AldaZo
                 roles = Me.XDocument.CurrentRoles
                 ff = New FileStructureForm(Me, roles)
                 ff.ShowDialog()
+                ff.Dispose()
                 ff = Nothing
             Else
                 ODBCCRObjectIcon_F4()

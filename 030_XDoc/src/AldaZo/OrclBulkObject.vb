@@ -558,6 +558,7 @@ Namespace AldaZo
             Roles = Me.XDocument.CurrentRoles
             frm = New FileStructureForm(Me, Roles)
             Call frm.ShowDialog()
+            Call frm.Dispose()
             frm = Nothing
         Else
             Call ORCLCRObjectIcon_F4()

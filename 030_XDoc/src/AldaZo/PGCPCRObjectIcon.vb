@@ -640,6 +640,7 @@ Namespace AldaZo
             Dim currentRoles As ArrayList = Me.XDocument.CurrentRoles
             Dim ColForm As New FileStructureForm(Me, currentRoles)
             ColForm.ShowDialog()
+            ColForm.Dispose()
             ColForm = Nothing
         Else
             PGCPCRObjectIcon_F4()

@@ -739,6 +739,7 @@ Public Class PGDBCRObjectIcon : Inherits CRObjectIcon : Implements System.Runtim
         If Me.XDocument.DblClickObjectOpensColumnLayout Then
             fsForm = New FileStructureForm(Me, Me.XDocument.CurrentRoles)
             fsForm.ShowDialog()
+            fsForm.Dispose()
             fsForm = Nothing
         Else
             PGDBCRObjectIcon_F4()

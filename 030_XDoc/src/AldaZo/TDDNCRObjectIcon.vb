@@ -625,6 +625,7 @@ Namespace AldaZo
                 frmFileStructureForm = New FileStructureForm(Me, flds)
                 ' This is modal and returns only after the form closes.
                 Call frmFileStructureForm.ShowDialog()
+                Call frmFileStructureForm.Dispose()
                 frmFileStructureForm = Nothing
             Else
                 '--Fire the F4 Hotkey

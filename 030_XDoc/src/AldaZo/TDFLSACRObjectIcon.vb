@@ -836,6 +836,7 @@ Namespace AldaZo
                 Dim frmFS As FileStructureForm
                 frmFS = New FileStructureForm(Me, rlist)
                 frmFS.ShowDialog()
+                frmFS.Dispose()
                 frmFS = Nothing
             Else
                 TDFLSACRObjectIcon_F4()

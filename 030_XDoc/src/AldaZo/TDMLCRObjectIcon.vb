@@ -899,6 +899,7 @@ Namespace AldaZo
             Dim Roles As ArrayList = XDocument.CurrentRoles
             Dim FileStructureForm As New FileStructureForm(Me, Roles)
             FileStructureForm.ShowDialog()
+            FileStructureForm.Dispose()
             FileStructureForm = Nothing
         Else
             TDMLCRObjectIcon_F4()

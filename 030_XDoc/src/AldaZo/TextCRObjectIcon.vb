@@ -329,6 +329,7 @@ Namespace AldaZo
             If Me.XDocument.DblClickObjectOpensColumnLayout Then
                 ff = New FileStructureForm(Me, Me.XDocument.CurrentRoles)
                 ff.ShowDialog()
+                ff.Dispose()
                 ff = Nothing
             Else
                 TextCRObjectIcon_F4()
