@@ -555,14 +555,15 @@ Namespace AldaZo
                 ' Only these three actions locate rows by key, so only they require a key column.
                 If m_Action = OLEDBCRObjectIcon.OleDbActions.UpdateOnly Or m_Action = OLEDBCRObjectIcon.OleDbActions.UpdateOrInsertNew Or m_Action = OLEDBCRObjectIcon.OleDbActions.DeleteOnKeyMatch Then
                     foundKey = False
-                    ' If ColumnLayout is Nothing this loop throws and the Catch skips the key
-                    ' check. The no-columns warning above already reports that case.
-                    For Each tCol In MyBase.ColumnLayout
-                        If tCol.IsKey = True Then
-                            foundKey = True
-                            Exit For
-                        End If
-                    Next
+                    ' If ColumnLayout is Nothing no key is found and the key error is added.
+                    If MyBase.ColumnLayout IsNot Nothing Then
+                        For Each tCol In MyBase.ColumnLayout
+                            If tCol.IsKey = True Then
+                                foundKey = True
+                                Exit For
+                            End If
+                        Next
+                    End If
                     If foundKey = False Then
                         ValidationEntry = New ValidationWarningClass
                         ValidationEntry.WarningType = ValidationWarningClass.WarningTypes.Error

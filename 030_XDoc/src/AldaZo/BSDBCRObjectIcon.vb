@@ -525,12 +525,14 @@ Public Class BSDBCRObjectIcon
             ' without a key column.
             If IsOutput AndAlso (Me.m_Action = BSDBActions.UpdateOnly Or Me.m_Action = BSDBActions.UpdateOrInsertNew Or Me.m_Action = BSDBActions.DeleteOnKeyMatch) Then
                 bFoundKey = False
-                For Each colFS In Me.ColumnLayout
-                    If colFS.IsKey Then
-                        bFoundKey = True
-                        Exit For
-                    End If
-                Next
+                If Me.ColumnLayout IsNot Nothing Then
+                    For Each colFS In Me.ColumnLayout
+                        If colFS.IsKey Then
+                            bFoundKey = True
+                            Exit For
+                        End If
+                    Next
+                End If
                 If bFoundKey = False Then
                     warn = New ValidationWarningClass
                     warn.WarningType = ValidationWarningClass.WarningTypes.Error

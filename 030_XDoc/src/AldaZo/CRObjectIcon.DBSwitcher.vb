@@ -542,17 +542,18 @@ Public Class DBSwitcherCRObjectIcon
             warningArray.Add(wObj)
         End If
 
-        ' If ColumnLayout is Nothing, the loop throws and the exception is swallowed, so no key
-        ' error is added. The empty-layout warning above already reports that case.
+        ' If ColumnLayout is Nothing no key can be set, so the key error is added too.
         Try
             If IsOutput AndAlso (m_Action = DBSwitcherActions.UpdateOnly Or m_Action = DBSwitcherActions.UpdateOrInsertNew Or m_Action = DBSwitcherActions.DeleteOnKeyMatch) Then
                 pkFound = False
-                For Each curFS In Me.ColumnLayout
-                    If curFS.IsKey Then
-                        pkFound = True
-                        Exit For
-                    End If
-                Next
+                If Me.ColumnLayout IsNot Nothing Then
+                    For Each curFS In Me.ColumnLayout
+                        If curFS.IsKey Then
+                            pkFound = True
+                            Exit For
+                        End If
+                    Next
+                End If
                 If Not pkFound Then
                     wObj = New ValidationWarningClass
                     wObj.WarningType = ValidationWarningClass.WarningTypes.Error

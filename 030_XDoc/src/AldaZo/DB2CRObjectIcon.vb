@@ -513,18 +513,19 @@ Public Class DB2CRObjectIcon
 
 		Try
 			' These actions match existing rows by key, so at least one IsKey column is required;
-			' ClearThenInsert and InsertOnly need none. If ColumnLayout is Nothing, the loop
-			' throws and the Catch adds no message; the earlier ColumnLayout check has already
-			' warned.
+			' ClearThenInsert and InsertOnly need none. If ColumnLayout is Nothing, no key is found
+			' and the key error is added.
 			If IsOutput AndAlso (m_Action = DB2Actions.UpdateOnly Or m_Action = DB2Actions.UpdateOrInsertNew Or _
 			m_Action = DB2Actions.DeleteOnKeyMatch) Then
 				keyExists = False
-				For Each fs In MyBase.ColumnLayout
-					If fs.IsKey = True Then
-						keyExists = True
-						Exit For
-					End If
-				Next
+				If MyBase.ColumnLayout IsNot Nothing Then
+					For Each fs In MyBase.ColumnLayout
+						If fs.IsKey = True Then
+							keyExists = True
+							Exit For
+						End If
+					Next
+				End If
 				If keyExists = False Then
 					valMsg = New ValidationWarningClass
 					valMsg.WarningType = ValidationWarningClass.WarningTypes.Error

@@ -542,15 +542,16 @@ Namespace AldaZo
                 If IsOutput = True Then
                     If m_Action = OLEDBCRObjectIcon.OleDbActions.UpdateOnly Or m_Action = OLEDBCRObjectIcon.OleDbActions.UpdateOrInsertNew Or m_Action = OLEDBCRObjectIcon.OleDbActions.DeleteOnKeyMatch Then
                         bHaveKeyColumn = False
-                        ' If ColumnLayout is Nothing, the loop throws and the Catch drops it, so
-                        ' no key error is added. The earlier ColumnLayout warning is the only
-                        ' report in that case. The loop stops at the first key column.
-                        For Each cc In ColumnLayout
-                            If cc.IsKey = True Then
-                                bHaveKeyColumn = True
-                                Exit For
-                            End If
-                        Next
+                        ' If ColumnLayout is Nothing, no key is found and the key error is added.
+                        ' The loop stops at the first key column.
+                        If ColumnLayout IsNot Nothing Then
+                            For Each cc In ColumnLayout
+                                If cc.IsKey = True Then
+                                    bHaveKeyColumn = True
+                                    Exit For
+                                End If
+                            Next
+                        End If
 
                         If bHaveKeyColumn = False Then
                             Dim wc As New ValidationWarningClass

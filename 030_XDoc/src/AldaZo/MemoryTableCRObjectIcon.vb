@@ -274,15 +274,15 @@ Namespace AldaZo
                 ' There has to be a key in the list for this object to compile
                 ' If this is not true an error item is added
                 bKeySet = False
-                ' An empty ColumnLayout runs no iterations and still gets the missing-key error. A
-                ' Nothing ColumnLayout throws here, is swallowed, and gets only the column warning
-                ' above.
-                For Each i In ColumnLayout
-                    If i.IsKey Then
-                        bKeySet = True
-                        Exit For
-                    End If
-                Next
+                ' An empty or Nothing ColumnLayout finds no key and gets the missing-key error.
+                If ColumnLayout IsNot Nothing Then
+                    For Each i In ColumnLayout
+                        If i.IsKey Then
+                            bKeySet = True
+                            Exit For
+                        End If
+                    Next
+                End If
                 If Not bKeySet Then
                     VItem = New ValidationWarningClass()
                     VItem.WarningType = ValidationWarningClass.WarningTypes.Error

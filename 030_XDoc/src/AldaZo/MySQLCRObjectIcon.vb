@@ -465,12 +465,14 @@ Namespace AldaZo
                 ' match rows on the key. InsertOnly and ClearThenInsert pass without one.
                 If IsOutput = True AndAlso (Me.m_Action = MySQLActions.UpdateOnly Or Me.m_Action = MySQLActions.UpdateOrInsertNew Or Me.m_Action = MySQLActions.DeleteOnKeyMatch) Then
                     keyFound = False
-                    For Each tmpCRFs In Me.ColumnLayout
-                        If tmpCRFs.IsKey = True Then
-                            keyFound = True
-                            Exit For
-                        End If
-                    Next
+                    If Me.ColumnLayout IsNot Nothing Then
+                        For Each tmpCRFs In Me.ColumnLayout
+                            If tmpCRFs.IsKey = True Then
+                                keyFound = True
+                                Exit For
+                            End If
+                        Next
+                    End If
                     If keyFound = False Then
                         tmpObj = New ValidationWarningClass
                         tmpObj.WarningType = ValidationWarningClass.WarningTypes.Error

@@ -536,16 +536,18 @@ Namespace AldaZo
             Try
                 If IsOutput Then
                     ' These actions locate rows by key, so at least one ColumnLayout column must
-                    ' have IsKey set. If ColumnLayout is Nothing, the loop throws and the Catch
-                    ' swallows it, so only the earlier layout warning is reported.
+                    ' have IsKey set. If ColumnLayout is Nothing, no key is found and the key error
+                    ' is reported too.
                     If m_Action = ODBCActions.UpdateOnly Or m_Action = ODBCActions.UpdateOrInsertNew Or m_Action = ODBCActions.DeleteOnKeyMatch Then
                         found_key = False
-                        For Each col In ColumnLayout
-                            If col.IsKey Then
-                                found_key = True
-                                Exit For
-                            End If
-                        Next
+                        If ColumnLayout IsNot Nothing Then
+                            For Each col In ColumnLayout
+                                If col.IsKey Then
+                                    found_key = True
+                                    Exit For
+                                End If
+                            Next
+                        End If
                         If Not found_key Then
                             twc = New ValidationWarningClass
                             twc.WarningType = ValidationWarningClass.WarningTypes.Error

@@ -1032,14 +1032,16 @@ Namespace AldaZo
 
                     KeyExists = False
 
-                    For Each FileStructureObject In Me.ColumnLayout
+                    If Me.ColumnLayout IsNot Nothing Then
+                        For Each FileStructureObject In Me.ColumnLayout
 
-                        If FileStructureObject.IsKey Then
-                            KeyExists = True
-                            Exit For
-                        End If
+                            If FileStructureObject.IsKey Then
+                                KeyExists = True
+                                Exit For
+                            End If
 
-                    Next
+                        Next
+                    End If
 
                     If KeyExists = False Then
 

@@ -454,17 +454,18 @@ Namespace AldaZo
         End If
 
         Try
-            ' Only these three actions match rows by key. If ColumnLayout is Nothing, the loop
-            ' throws and the Catch ends the check with no key error, so the warning above is then
-            ' the only report.
+            ' Only these three actions match rows by key. If ColumnLayout is Nothing, no key is
+            ' found and the key error is reported too.
             If IsOutput AndAlso (m_Action = PROVActions.UpdateOnly Or m_Action = PROVActions.UpdateOrInsertNew Or m_Action = PROVActions.DeleteOnKeyMatch) Then
                 FoundKey = False
-                For Each objColumn In Me.ColumnLayout
-                    If objColumn.IsKey = True Then
-                        FoundKey = True
-                        Exit For
-                    End If
-                Next
+                If Me.ColumnLayout IsNot Nothing Then
+                    For Each objColumn In Me.ColumnLayout
+                        If objColumn.IsKey = True Then
+                            FoundKey = True
+                            Exit For
+                        End If
+                    Next
+                End If
                 If FoundKey = False Then
                     objWarning = New ValidationWarningClass
                     objWarning.WarningType = ValidationWarningClass.WarningTypes.Error

@@ -436,14 +436,15 @@ Namespace AldaZo
                     Or Me.m_Action = TDDNActions.UpdateOrInsertNew _
                     Or Me.m_Action = TDDNActions.DeleteOnKeyMatch) Then
                     foundKey = False
-                    ' If ColumnLayout is Nothing, this loop throws and the Catch below swallows
-                    ' it. Only the ColumnLayout warning above is then reported for that case.
-                    For Each myStr In MyBase.ColumnLayout
-                        If myStr.IsKey = True Then
-                            foundKey = True
-                            Exit For
-                        End If
-                    Next
+                    ' If ColumnLayout is Nothing, no key is found and the key error is added.
+                    If MyBase.ColumnLayout IsNot Nothing Then
+                        For Each myStr In MyBase.ColumnLayout
+                            If myStr.IsKey = True Then
+                                foundKey = True
+                                Exit For
+                            End If
+                        Next
+                    End If
                     If foundKey = False Then
                         Dim NewItem As New ValidationWarningClass
                         NewItem.WarningType = ValidationWarningClass.WarningTypes.Error

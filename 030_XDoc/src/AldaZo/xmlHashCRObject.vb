@@ -559,12 +559,14 @@ Public Class HashCRObjectIcon
       'Validate that there is Key defined in the ColumnLayout
       Try
          KeyExists = False
-         For Each f In ColumnLayout
-            If f.IsKey Then
-               KeyExists = True
-               Exit For
-            End If
-         Next
+         If ColumnLayout IsNot Nothing Then
+            For Each f In ColumnLayout
+               If f.IsKey Then
+                  KeyExists = True
+                  Exit For
+               End If
+            Next
+         End If
          If Not KeyExists Then
             wObj = New ValidationWarningClass
             wObj.WarningType = ValidationWarningClass.WarningTypes.Error
