@@ -484,10 +484,9 @@ Public Class DBSwitcherCRObjectIcon
                 wObj.ObjectType = "DBSwitcherProvider"
                 wObj.Comment = "Invalid DatabaseType, must be ODBC, OLEDB, MSSQL or ODPNET"
                 warningArray.Add(wObj)
-            End If
             ' The comparison ignores case, so "odbc" passes. Any value containing "<CRP>" is also
             ' accepted without further checks.
-            If m_DatabaseType.ToUpper <> "ODBC" And m_DatabaseType.ToUpper <> "OLEDB" And m_DatabaseType.ToUpper <> "MSSQL" And m_DatabaseType.ToUpper <> "ODPNET" Then
+            ElseIf m_DatabaseType.ToUpper <> "ODBC" And m_DatabaseType.ToUpper <> "OLEDB" And m_DatabaseType.ToUpper <> "MSSQL" And m_DatabaseType.ToUpper <> "ODPNET" Then
                 If InStr(m_DatabaseType, "<CRP>") <= 0 Then
                     wObj = New ValidationWarningClass
                     wObj.WarningType = ValidationWarningClass.WarningTypes.Error
