@@ -179,4 +179,48 @@ Public Class DesignerTests
         Assert.Equal("Caf" & ChrW(233), back.CRObjectArray(0).Alias)
     End Sub
 
+    <Fact>
+    Public Sub DBSwitcherStoredProcedureNameSavedAndReadBack()
+        Dim doc As XDocument = NewDesign()
+        doc.DesignName = "Orders"
+        Dim sw As DBSwitcherCRObjectIcon = Drop(doc, "DBSWITCHER", 20)
+        sw.Alias = "orders_target_table_with_a_long_alias"
+        ' A generated name for an alias over 28 characters must not throw.
+        sw.UseStoredProcedures = True
+        sw.StoredProcedureName = "LOAD_ORDERS"
+
+        Dim file As String = Path.Combine(m_Dir, "Switcher.xml")
+        doc.SyncronizeSerializedMembers()
+        Using s As New FileStream(file, FileMode.Create)
+            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
+        End Using
+        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+
+        Dim sw2 As DBSwitcherCRObjectIcon = back.CRObjectArray.ItemData(sw.Tag)
+        Assert.True(sw2.UseStoredProcedures)
+        Assert.Equal("LOAD_ORDERS", sw2.StoredProcedureName)
+    End Sub
+
+    <Fact>
+    Public Sub NewRunSqlStepFailsJobValidationForMissingSql()
+        Dim doc As XDocument = NewDesign()
+        Drop(doc, "RUNSQL", 20)
+        Using v As New CompilerValidation(CompilerValidation.ValidationTypes.PreCompile, doc, Nothing, Nothing, 0)
+            Assert.False(v.ValidateJob())
+            Dim comments As New List(Of String)
+            For Each w As ValidationWarningClass In v.FinalValidationResults
+                comments.Add(w.Comment)
+            Next
+            Assert.Contains("No SQL has been defined for this object", comments)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DataBeaconCubeNameReplacesTheProfileExtensionInADottedFolder()
+        Dim doc As XDocument = NewDesign()
+        Dim beacon As DataBeaconCRObjectIcon = Drop(doc, "BEACON", 20)
+        beacon.ProfileLocation = "C:\cubes.2024\sales.prf"
+        Assert.Equal("C:\cubes.2024\sales.cb4", beacon.GetCubeFilename())
+    End Sub
+
 End Class
