@@ -1822,6 +1822,11 @@ Public Class SQLBuilder
             End If
         End If
 
+        If ts.EndsWith(", ") Then
+            ts = ts.Substring(0, ts.Length - 2)
+            ts = ts + " "
+        End If
+
         If fs.EndsWith(", ") Then
             fs = fs.Substring(0, fs.Length - 2)
             fs = fs + " "
