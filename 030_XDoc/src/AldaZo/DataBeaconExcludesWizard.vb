@@ -259,7 +259,11 @@ Public Class DataBeaconExcludesWizard
             For Each col In ExcludesGrid.DisplayLayout.Bands(0).Columns
 
                 If m_Editable Then
-                    col.CellActivation = UltraWinGrid.Activation.AllowEdit
+                    If col.Key = "DATABEACONCOMMAND" Then
+                        col.CellActivation = UltraWinGrid.Activation.Disabled
+                    Else
+                        col.CellActivation = UltraWinGrid.Activation.AllowEdit
+                    End If
                 Else
                     col.CellActivation = UltraWinGrid.Activation.ActivateOnly
                 End If
