@@ -79,6 +79,7 @@ Namespace AldaZo
             txtdPassword.Text = Password
             txtdCatalog.Text = Catalog
             txtdServer.Text = Server
+            txtdOtherConnectStringParams.Text = OtherInfo
 
             If TypeOf obj Is TextCRObjectIcon Then
                 LoadDestinationTextSettings(CType(obj, TextCRObjectIcon))
@@ -90,6 +91,7 @@ Namespace AldaZo
                 txtdPassword.Text = Password
                 txtdCatalog.Text = Catalog
                 txtdServer.Text = Server
+                txtdOtherConnectStringParams.Text = OtherInfo
             End If
         End Sub
 
