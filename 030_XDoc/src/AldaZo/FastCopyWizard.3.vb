@@ -596,6 +596,7 @@ Namespace AldaZo
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
             Finally
                 If Not dfColumnOrder Is Nothing Then
+                    dfColumnOrder.Dispose()
                     dfColumnOrder = Nothing
                 End If
             End Try
@@ -617,6 +618,7 @@ Namespace AldaZo
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
             Finally
                 If Not dfColumnOrder Is Nothing Then
+                    dfColumnOrder.Dispose()
                     dfColumnOrder = Nothing
                 End If
             End Try
