@@ -122,13 +122,13 @@ Namespace AldaZo
         End Sub
         Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             ' Runs Initialize first, so the event handlers are attached and defaults set, before
-            ' the stored xmlLoopLogicBatch replaces the fresh one. If the entry is missing it is
-            ' left Nothing rather than default.
+            ' the stored xmlLoopLogicBatch replaces the fresh one. If the entry is missing a
+            ' default one is left.
             MyClass.New()
             Try
                 xmlLoopLogicBatch = CType(info.GetValue("xmlLoopLogicBatch", GetType(xmlBatchLoopLogicCRObject)), xmlBatchLoopLogicCRObject)
             Catch ex As Exception
-                xmlLoopLogicBatch = Nothing
+                xmlLoopLogicBatch = New xmlBatchLoopLogicCRObject
             End Try
             ' The same info is passed to the base class so its own members are restored after this
             ' class's entry.
@@ -378,12 +378,12 @@ Namespace AldaZo
         End Sub
         Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             ' Same order as the loop logic object: Initialize runs first, then the stored xmlBatch
-            ' replaces the default one. A missing entry leaves xmlBatch Nothing.
+            ' replaces the default one. A missing entry leaves a default xmlBatch.
             MyClass.New()
             Try
                 xmlBatch = CType(info.GetValue("xmlBatch", GetType(xmlBatchCRObject)), xmlBatchCRObject)
             Catch ex As Exception
-                xmlBatch = Nothing
+                xmlBatch = New xmlBatchCRObject
             End Try
             Deserialize(info, context)
         End Sub
