@@ -1123,6 +1123,7 @@ Public Class CodeStoreItem
                                     cerrs.Output = cret.Output
                                     cerrs.Code = cret.TheCode
                                     cerrs.ShowDialog()
+                                    cerrs.Dispose()
                                 Else
                                     Me.m_Interface.IsValid = True
                                 End If
