@@ -1210,6 +1210,7 @@ Public Class CodeStoreItem
                                         cerrs.Output = cret.Output
                                         cerrs.Code = cret.TheCode
                                         cerrs.ShowDialog()
+                                        cerrs.Dispose()
                                     End If
 
                                 Else
