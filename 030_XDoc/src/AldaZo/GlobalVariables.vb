@@ -13,6 +13,7 @@ Public Class GlobalVariables
     Inherits System.Windows.Forms.Form
 
     Private HelpPath As String ' help file path
+    Private Shared helpOwnerFrm As System.Windows.Forms.Form
     Private m_status As Boolean
 
     Public Sub New()
@@ -110,8 +111,11 @@ Public Class GlobalVariables
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            ' The help viewer is parented to a new form that is never shown, not to this dialog.
-            Dim scheduleFrm As New System.Windows.Forms.Form
+            ' The help viewer is parented to one shared form that is never shown, not to this dialog.
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then
+                helpOwnerFrm = New System.Windows.Forms.Form
+            End If
+            Dim scheduleFrm As System.Windows.Forms.Form = helpOwnerFrm
             scheduleFrm.CreateControl()
 
             scheduleFrm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
