@@ -13,6 +13,7 @@ Imports System.Math
 ''' FileStructure.
 ''' </summary>
 Public Class DMLSql
+    Private Shared helpOwnerFrm As System.Windows.Forms.Form
 
     ''' <summary>
     ''' Member names are parsed from toolbar button Tag strings with Enum.Parse, so renaming a
@@ -395,11 +396,12 @@ Public Class DMLSql
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Shows the help topic with a throwaway form as parent. Any error is ignored.
+    ''' Shows the help topic with one shared hidden form as parent. Any error is ignored.
     ''' </summary>
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            Dim frm As New System.Windows.Forms.Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
+            Dim frm As System.Windows.Forms.Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 

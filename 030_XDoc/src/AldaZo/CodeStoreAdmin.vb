@@ -5,6 +5,7 @@ Imports System.IO
 Namespace AldaZo
 Public Class CodeStoreAdmin
     Inherits System.Windows.Forms.Form
+    Private Shared helpOwnerFrm As Form
 
     Private m_SendAndWait As CRSendAndWait
     Private m_Conn As SmartConnection
@@ -442,7 +443,8 @@ Public Class CodeStoreAdmin
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
 
         Try
-            Dim ctrl As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim ctrl As Form = helpOwnerFrm
 
             ctrl.CreateControl()
             ctrl.FormBorderStyle = FormBorderStyle.Sizable

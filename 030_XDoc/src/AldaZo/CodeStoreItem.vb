@@ -9,6 +9,7 @@ Imports PelreTo.PririRia
 Namespace AldaZo
 Public Class CodeStoreItem
     Inherits System.Windows.Forms.Form
+    Private Shared helpOwnerFrm As System.Windows.Forms.Form
 
     Private m_Conn As PelreTo.PririRia.SmartConnection
     Private m_ServerWaitTime As Integer
@@ -1403,7 +1404,8 @@ Public Class CodeStoreItem
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
 
         Try
-            Dim hform As New System.Windows.Forms.Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
+            Dim hform As System.Windows.Forms.Form = helpOwnerFrm
             hform.CreateControl()
             hform.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
 

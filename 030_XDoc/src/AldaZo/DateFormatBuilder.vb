@@ -1,6 +1,7 @@
 Namespace AldaZo
 Public Class DateFormatBuilder
     Inherits System.Windows.Forms.Form
+    Private Shared helpOwnerFrm As Form
     Private m_SelectedFormat As String
     Private m_Status As Boolean
     Private HelpPath As String
@@ -141,7 +142,8 @@ Public Class DateFormatBuilder
         Try
             ' The help owner is a separate form that is never shown; CreateControl gives it a
             ' handle. Any failure, such as a missing file, is ignored.
-            Dim frmHere As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frmHere As Form = helpOwnerFrm
             frmHere.CreateControl()
             frmHere.FormBorderStyle = FormBorderStyle.Sizable
             Help.ShowHelp(frmHere, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "index.htm")
