@@ -7,6 +7,7 @@ Imports Infragistics.Win.UltraWinGrid
 ''' txtMessage.
 ''' </summary>
 Public Class GroupedLogViewer
+    Private Shared helpOwnerFrm As System.Windows.Forms.Form
 
     Public Sub New(ByVal JobName As String, ByVal JobLogPath As String, ByVal conn As PelreTo.PririRia.SmartConnection, ByVal WaitTime As Integer)
         MyBase.New()
@@ -409,7 +410,8 @@ Public Class GroupedLogViewer
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         ' Help display handler
         Try
-            Dim frmTemp As New System.Windows.Forms.Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
+            Dim frmTemp As System.Windows.Forms.Form = helpOwnerFrm
             frmTemp.CreateControl()
             frmTemp.FormBorderStyle = FormBorderStyle.Sizable
             System.Windows.Forms.Help.ShowHelp(frmTemp, ThePath & "VISHelp.chm", HelpNavigator.TopicId, "Job_Control.htm")

@@ -1,6 +1,7 @@
 Imports LanraTor
 
 Public Class HelperWindow
+    Private Shared helpOwnerFrm As Form
 
     Public Sub New(ByVal ShowTheWindow As Boolean)
         MyBase.New()
@@ -147,7 +148,8 @@ Public Class HelperWindow
 
     Private Sub llHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            Dim aForm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim aForm As Form = helpOwnerFrm
             aForm.CreateControl()
             aForm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 

@@ -15,6 +15,7 @@ Imports PelreTo.PririRia
 ''' children.
 ''' </summary>
 Public Class JobControlForm
+    Private Shared helpOwnerFrm As Form
 
     Private CRServerConnection As SmartConnection
     Private m_ClientInfoSent As Boolean
@@ -2040,7 +2041,8 @@ Public Class JobControlForm
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             ' The hidden form serves only as the owner of the help window.
-            Dim fsHidden As New Form()
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim fsHidden As Form = helpOwnerFrm
             fsHidden.CreateControl()
             fsHidden.FormBorderStyle = FormBorderStyle.Sizable
             Help.ShowHelp(fsHidden, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")

@@ -4,6 +4,7 @@ Imports System
 Imports LanraTor.LanraTor
 Partial Public Class JobMonitorForm
     Inherits System.Windows.Forms.Form
+    Private Shared helpOwnerFrm As Form
     Const WM_SETREDRAW As Integer = &HB 'Constant for Redraw
     Private Declare Function SendMessageAPI Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
     ''' <summary>
@@ -731,9 +732,10 @@ Partial Public Class JobMonitorForm
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            ' A temporary form serves as the owner window for the help viewer. Help errors are
+            ' A shared hidden form serves as the owner window for the help viewer. Help errors are
             ' ignored.
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Help.ShowHelp(frm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")

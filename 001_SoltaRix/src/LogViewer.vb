@@ -4,6 +4,7 @@ Imports PelreTo.PririRia
 Imports LanraTor.LanraTor
 
 Public Class LogViewer
+    Private Shared helpOwnerFrm As Form
 
     Public Sub New(ByVal JobName As String, ByVal JobLogPath As String, ByVal conn As SmartConnection, ByVal WaitTime As Integer)
         MyBase.New()
@@ -303,9 +304,10 @@ Public Class LogViewer
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            ' The throwaway form serves as the parent for the help window. Any failure to open
+            ' The shared hidden form serves as the parent for the help window. Any failure to open
             ' help is ignored.
-            Dim f As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim f As Form = helpOwnerFrm
             f.CreateControl()
             f.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
             System.Windows.Forms.Help.ShowHelp(f, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")

@@ -9,6 +9,7 @@ Imports CRJoin
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
+    Private Shared helpOwnerFrm As Form
 
 #Region " Windows Form Designer generated code "
 #End Region
@@ -276,8 +277,9 @@ Partial Public Class MainForm
                 Case "WindowWindows"
                 Case "HelpContents"
                     Try
-                        Dim tmpForm As New Form
-                        ' A throwaway form with a created handle serves as the help window's
+                        If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+                        Dim tmpForm As Form = helpOwnerFrm
+                        ' A shared hidden form with a created handle serves as the help window's
                         ' parent. Errors are swallowed, so a missing help file simply shows
                         ' nothing.
                         tmpForm.CreateControl()
@@ -287,7 +289,8 @@ Partial Public Class MainForm
                     End Try
                 Case "HelpIndex"
                     Try
-                        Dim tmpForm As New Form
+                        If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+                        Dim tmpForm As Form = helpOwnerFrm
                         tmpForm.CreateControl()
                         tmpForm.FormBorderStyle = FormBorderStyle.Sizable
                         Help.ShowHelp(tmpForm, myAppPath & "VISHelp.chm", HelpNavigator.Index)
@@ -295,7 +298,8 @@ Partial Public Class MainForm
                     End Try
                 Case "HelpQuickStartGuide"
                     Try
-                        Dim tmpForm As New Form
+                        If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+                        Dim tmpForm As Form = helpOwnerFrm
                         tmpForm.CreateControl()
                         tmpForm.FormBorderStyle = FormBorderStyle.Sizable
                         Help.ShowHelp(tmpForm, myAppPath & "VISHelp.chm", HelpNavigator.Topic, "Quick_Start_Guide.htm")

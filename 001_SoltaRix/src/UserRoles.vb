@@ -4,6 +4,7 @@
 ''' </summary>
 Public Class UserRoles
     Inherits System.Windows.Forms.Form
+    Private Shared helpOwnerFrm As Form
     ''' <summary>
     ''' The designer sets rdoRoleUser.Checked, which raises CheckedChanged inside
     ''' InitializeComponent. This flag keeps those handlers from rebuilding before Load has run.
@@ -857,11 +858,12 @@ Public Class UserRoles
     End Sub
 
     ''' <summary>
-    ''' Help is shown against a throwaway form, and any failure to open it is ignored.
+    ''' Help is shown against a shared hidden form, and any failure to open it is ignored.
     ''' </summary>
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            Dim ThisForm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim ThisForm As Form = helpOwnerFrm
             ThisForm.CreateControl()
             ThisForm.FormBorderStyle = FormBorderStyle.Sizable
             Call Help.ShowHelp(ThisForm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "User_Administration.htm")

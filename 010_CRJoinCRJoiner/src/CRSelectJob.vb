@@ -15,6 +15,7 @@ Imports CRJoin.CRJoinerUtilities
 ''' know whether OK was accepted.
 ''' </summary>
 Public Class CRSelectJob
+    Private Shared helpOwnerFrm As System.Windows.Forms.Form
 
     Enum WaitTypes
         Wait
@@ -607,7 +608,8 @@ Public Class CRSelectJob
     Private HelpPath As String
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            Dim dummyform As New System.Windows.Forms.Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
+            Dim dummyform As System.Windows.Forms.Form = helpOwnerFrm
             dummyform.CreateControl()
             dummyform.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
 

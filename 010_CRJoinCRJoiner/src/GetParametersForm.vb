@@ -1,6 +1,7 @@
 Imports PelreTo.PririRia
 Imports LanraTor.LanraTor
 Public Class GetParametersForm
+    Private Shared helpOwnerFrm As Windows.Forms.Form
     Private m_AllowUpdate As Boolean
     Private dtParams As DataTable
     Private m_Filename As String
@@ -393,7 +394,8 @@ Public Class GetParametersForm
         Try
             'Pass the HelpProvider's component name or the name of the top level
             'parent of linked control
-            Dim frm As New Windows.Forms.Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Windows.Forms.Form
+            Dim frm As Windows.Forms.Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
 

@@ -1,5 +1,6 @@
 
 Public Class JoinTables
+    Private Shared helpOwnerFrm As Form
 
     'Global Variables
     Private OrigJoinTable As CRJoin                 'Original datadefinition
@@ -259,7 +260,8 @@ Public Class JoinTables
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
 
         Try
-            Dim f As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim f As Form = helpOwnerFrm
             f.CreateControl()
             f.FormBorderStyle = FormBorderStyle.Sizable
             ' The help file is opened with a new blank form as owner, and any failure to open it
