@@ -377,6 +377,7 @@ Public Class CodeStoreAdmin
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Unexpected Error")
         Finally
+            If Not vbi Is Nothing Then vbi.Dispose()
             vbi = Nothing
             If Not wait Is Nothing Then
                 wait.Reset(m_Conn, ServerWaitTime)
