@@ -91,4 +91,19 @@ Partial Public Class JobCompilerTests
         Assert.Contains("Unable to map drive X: to \\127.0.0.1\share: this system has no drive letters", File.ReadAllText(Path.Combine(m_Dir, "OrdersJobLog.crf")))
     End Sub
 
+    ' An Oracle table written through the .NET provider whose layout ends in two columns that are
+    ' not written: the job's insert binds only the written ones, with no comma left over.
+    <Fact>
+    Public Sub OracleInsertLeavesOutTrailingUnwrittenColumns()
+        Directory.CreateDirectory(m_Dir)
+        Dim doc As XDocument = FamilyDesign("ORACLE")
+        Dim orout As CRObjectIcon = doc.CRObjectArray.Cast(Of CRObjectIcon).Single(Function(o) o.Alias = "orout")
+        For Each c As FileStructure In Layout("Note:String", "Flag:String")
+            c.ShouldWrite = False
+            orout.ColumnLayout.Add(c)
+        Next
+        Compile(doc, "ORACLEJob")
+        Assert.Contains("Return ""INSERT INTO PEOPLE_OUT (Id, Name, Born ) VALUES( :Id,  :Name,  :Born )""", File.ReadAllText(Path.Combine(m_Dir, "ORACLEJob.vb")))
+    End Sub
+
 End Class
