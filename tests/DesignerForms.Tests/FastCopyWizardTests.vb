@@ -39,4 +39,47 @@ Public Class FastCopyWizardTests
         Assert.Equal("Jones", shown.Rows(1)("Customer"))
         Assert.Equal({"OrderId", "Customer", "Amount"}, layout.Cast(Of CRFs.CRStructure.FileStructure).Select(Function(c) c.AliasColumnName).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub EditingKeepsSourceExtraConnectionParameters()
+        Dim messages As New List(Of String)
+        Dim fc As FastCopyCRObjectIcon
+        Using server As New LocalServer
+            Dim doc As New XDocument("", New UserControl, Nothing, server.Connection, 60, Nothing)
+            doc.GridSize = 10
+            fc = doc.AddCRObjectIcon(New ImageList, New ImageList, True, "FASTCOPY", 20, 50)
+            ' First a new copy from an ODBC table with extra connection parameters to a text file,
+            ' then the same copy opened again and finished unchanged.
+            For Each editing As Boolean In {False, True}
+                Using w As New FastCopyWizard(fc), tm As Timer = AnswerMessages(messages)
+                    w.Show()
+                    If Not editing Then
+                        Dim sources As UltraComboEditor = Find(Of UltraComboEditor)(w, "lvSourceObjectsCombo")
+                        Dim dests As UltraComboEditor = Find(Of UltraComboEditor)(w, "lvDestinationObjectsCombo")
+                        For Each item As ValueListItem In sources.Items
+                            If CStr(item.Tag) = "ODBC" Then sources.SelectedItem = item
+                        Next
+                        For Each item As ValueListItem In dests.Items
+                            If CStr(item.Tag) = "Text" Then dests.SelectedItem = item
+                        Next
+                    End If
+                    Dim nextPage As Button = Find(Of Button)(w, "btnNext")
+                    nextPage.PerformClick()
+                    If Not editing Then
+                        Find(Of TextBox)(w, "cboDSNList").Text = "crtest"
+                        Find(Of TextBox)(w, "txtTableName").Text = "orders"
+                        Find(Of TextBox)(w, "txtOtherConnectStringParams").Text = "Timeout=5"
+                    End If
+                    For i As Integer = 1 To 8
+                        If w.Status Then Exit For
+                        nextPage.PerformClick()
+                    Next
+                    Assert.True(w.Status)
+                End Using
+            Next
+        End Using
+
+        Assert.Empty(messages)
+        Assert.Equal("Timeout=5", CType(fc.SourceObject, ODBCCRObjectIcon).ConnectStringOtherParams)
+    End Sub
 End Class
