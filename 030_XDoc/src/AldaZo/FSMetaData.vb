@@ -515,6 +515,7 @@ Public Class FSMetaData
                 ' Must be set before the request goes out, because ProcessDirectoryInfo and
                 ' EnumerateDirs put the returned folders and files under this node.
                 LastFullPathRequestNode = e.Node
+                JustFilesFlag = False
                 DirInfo = Nothing
                 ' FullPath uses the TreeView separator "\". Element 0 is always "Application
                 ' Domains", element 1 is the domain name and the rest are folders. Example:
@@ -580,12 +581,12 @@ Public Class FSMetaData
                 thisPath = GetPathForSelectedNode(e.Node)
                 RequestDirectoryInfo(thisPath)
             Catch ex As Exception
+                JustFilesFlag = False
                 MsgBox("Unable to expand files for " & e.Node.FullPath & ":" & ex.ToString)
             End Try
 
         Finally
-            ' JustFilesFlag is cleared as soon as this handler ends, on every path.
-            JustFilesFlag = False
+            ' JustFilesFlag stays set while the reply is pending; EnumerateDirs clears it.
         End Try
 
     End Sub
@@ -741,7 +742,9 @@ Public Class FSMetaData
     End Sub
 
     Private Sub FSMetaData_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Undoes the wiring made in FSMetaData_Load.
+        ' Undoes the wiring made in FSMetaData_Load and by an import still running.
+        RemoveHandler m_Connection.DataReceived, AddressOf ServerResponse
+        RemoveHandler m_Connection.ConnectionClosed, AddressOf ServerConnectionClosed
         m_SendAndWait.UnHookEvents()
         RemoveHandler m_SendAndWait.ServerClosed, AddressOf ServerConnectionClosed
         m_SendAndWait = Nothing
@@ -834,7 +837,10 @@ Public Class FSMetaData
                 sMsgObj.ObjectToProcess = sImportFromDBMsgContent
                 m_SendAndWait.Reset(m_Connection, m_ServerWaitTime)
                 ' These handlers stay attached until ProcessUpdateProgress sees a completed
-                ' status.
+                ' status or the form closes; any left by an import that never completed are
+                ' removed first.
+                RemoveHandler m_Connection.DataReceived, AddressOf ServerResponse
+                RemoveHandler m_Connection.ConnectionClosed, AddressOf ServerConnectionClosed
                 AddHandler m_Connection.DataReceived, AddressOf ServerResponse
                 AddHandler m_Connection.ConnectionClosed, AddressOf ServerConnectionClosed
                 m_SendAndWait.Send(sMsgObj)
@@ -1192,6 +1198,8 @@ Public Class FSMetaData
                 sMsgObj = New CRProcessCommand("ADMIN_IMPORTOLEDBTABLES", CRProcessCommand.CRCommandState.CmdRequest)
                 sMsgObj.ObjectToProcess = sImportFromDBMsgContent
                 m_SendAndWait.Reset(m_Connection, m_ServerWaitTime)
+                RemoveHandler m_Connection.DataReceived, AddressOf ServerResponse
+                RemoveHandler m_Connection.ConnectionClosed, AddressOf ServerConnectionClosed
                 AddHandler m_Connection.DataReceived, AddressOf ServerResponse
                 AddHandler m_Connection.ConnectionClosed, AddressOf ServerConnectionClosed
                 m_SendAndWait.Send(sMsgObj)
