@@ -298,6 +298,7 @@ Public Class FSMetaDataListBox
 				' ProcessDirectoryInfo adds the reply's folders to whichever node this holds when
 				' the reply arrives.
 				LastFullPathRequestNode = e.Node
+				JustFilesFlag = False
 				Me.Cursor = Cursors.WaitCursor
                 DirInfo = Nothing
 
@@ -353,10 +354,9 @@ Public Class FSMetaDataListBox
             RequestDirectoryInfo(NewPath)
 
         Catch ex As Exception
+            JustFilesFlag = False
             Cursor = Cursors.Default
             MsgBox("Unable to expand files for " & e.Node.FullPath & ":" & ex.ToString)
-        Finally
-            JustFilesFlag = False
         End Try
 
 	End Sub
