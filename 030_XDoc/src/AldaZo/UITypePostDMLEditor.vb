@@ -49,6 +49,7 @@ Namespace AldaZo
                 ' runs here even though nothing was written.
                 If IsEdited(context.Instance) Then IC = context.Instance.PostDML : context.Instance.UpdateDMLExists()
             End If
+            DMLS.Dispose()
             ' The returned value is what the grid receives. On accept it equals the text already
             ' written to the icon.
             Return IC

@@ -61,6 +61,7 @@ Namespace AldaZo
                     ' reports success.
                     CType(context.Instance, XDocument).InternalPostJobCode = CE.CodeText()
                 End If
+                CE.Dispose()
             End If
             ' This is always a fixed display string, never the code itself.
             Return "Code..."

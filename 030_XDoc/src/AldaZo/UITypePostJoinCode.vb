@@ -61,6 +61,7 @@ Public Class UITypePostJoinCode
             If myCode.Status = True Then
                 DirectCast(context.Instance, JoinCRObjectIcon).InternalPostJoinCode = myCode.CodeText
             End If
+            myCode.Dispose()
         End If
 
         ' The returned text becomes the property's value, so the grid shows this fixed label while

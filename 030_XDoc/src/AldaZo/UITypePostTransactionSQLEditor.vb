@@ -267,6 +267,7 @@ Public Class UITypePostTransactionSQLEditor
 
         End If
 
+        dmlWindoe.Dispose()
         ' Unlike the other editors here, this returns the SQL text itself rather than a label.
         Return strT
 
