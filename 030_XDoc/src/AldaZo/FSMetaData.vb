@@ -55,6 +55,7 @@ Public Class FSMetaData
     Private m_Connection As SmartConnection
     Private m_ServerWaitTime As Integer
     Private m_UserRoles As ArrayList
+    Private m_HelpForm As Form
 
     Public Sub New(ByVal sConn As SmartConnection, ByVal WaitTime As Integer, ByVal aUserRoles As ArrayList, ByVal SelectionList As Boolean)
         MyBase.New()
@@ -748,6 +749,8 @@ Public Class FSMetaData
         m_SendAndWait.UnHookEvents()
         RemoveHandler m_SendAndWait.ServerClosed, AddressOf ServerConnectionClosed
         m_SendAndWait = Nothing
+        If Not m_HelpForm Is Nothing Then m_HelpForm.Dispose()
+        m_HelpForm = Nothing
     End Sub
 
     Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
@@ -1332,9 +1335,10 @@ Public Class FSMetaData
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            ' Help.ShowHelp needs a parent control, so a throwaway form serves as one. Any failure
-            ' opening help is ignored.
-            Dim fooBar As New Form
+            ' Help.ShowHelp needs a parent control, so a form made on the first click, reused and
+            ' disposed when this window closes, serves as one. Any failure opening help is ignored.
+            If m_HelpForm Is Nothing Then m_HelpForm = New Form
+            Dim fooBar As Form = m_HelpForm
             fooBar.CreateControl()
             fooBar.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
             Help.ShowHelp(fooBar, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")

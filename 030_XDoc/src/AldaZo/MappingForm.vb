@@ -15,6 +15,7 @@ Public Class MappingForm
     Private JoinArray As Collection
     Private m_Status As Boolean
     Private HelpPath As String
+    Private m_HelpForm As Form
     Private dotNetProjectResolver As ActiproSoftware.SyntaxEditor.Addons.DotNet.Dom.DotNetProjectResolver
     Private language As ActiproSoftware.SyntaxEditor.Addons.VB.VBSyntaxLanguage
 
@@ -98,7 +99,8 @@ Public Class MappingForm
     End Sub
 
     Private Sub MappingForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-
+        If Not m_HelpForm Is Nothing Then m_HelpForm.Dispose()
+        m_HelpForm = Nothing
     End Sub
 
     Public ReadOnly Property Status() As Boolean
@@ -998,7 +1000,8 @@ Public Class MappingForm
         'the focus when Help is called so it now knows what help key to send to the help file.
 
         Try
-            Dim h As New Form
+            If m_HelpForm Is Nothing Then m_HelpForm = New Form
+            Dim h As Form = m_HelpForm
             h.CreateControl()
             h.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
             Help.ShowHelp(h, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Mapping.htm")

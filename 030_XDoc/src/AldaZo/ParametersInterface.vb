@@ -30,6 +30,7 @@ Public Class ParametersInterface
 	Private HelpPath As String
 	Private m_IsLoading As Boolean
 	Private m_SyncFailed As Boolean
+	Private m_HelpForm As Form
 
 	Public Sub New(ByVal FromParamFile As String, ByVal ToParamFile As String, ByVal conn As PelreTo.PririRia.SmartConnection, ByVal WaitTime As Integer)
 
@@ -850,6 +851,11 @@ Public Class ParametersInterface
 
 	End Sub
 
+	Private Sub ParametersInterface_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+		If Not m_HelpForm Is Nothing Then m_HelpForm.Dispose()
+		m_HelpForm = Nothing
+	End Sub
+
 	Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 
 		Try
@@ -888,7 +894,8 @@ Public Class ParametersInterface
 
 			Dim frmTemp As Form
 
-			frmTemp = New Form
+			If m_HelpForm Is Nothing Then m_HelpForm = New Form
+			frmTemp = m_HelpForm
 			frmTemp.CreateControl()
 			frmTemp.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 			Windows.Forms.Help.ShowHelp(frmTemp, HelpPath & "VISHelp.chm", Windows.Forms.HelpNavigator.Topic, "Parameters.htm")
