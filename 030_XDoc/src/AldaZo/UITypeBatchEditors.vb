@@ -37,6 +37,7 @@ Public Class UITypeEditorSelectBatchJob
                 End If
                 theIcon.SetJobInfo(theForm.SelectedDesignName, theForm.SelectedPath, theForm.SelectedAppDomain, theAppDomainPath)
             End If
+            theForm.Dispose()
         End If
         Return "Select Job..."
     End Function
@@ -76,6 +77,7 @@ Public Class UITypeEditorSelectJobs
             If theForm.Status Then
                 theIcon.InternalSelectedJobs = theForm.SelectedJobs
             End If
+            theForm.Dispose()
         End If
         Return "Jobs..."
     End Function
@@ -104,11 +106,12 @@ Public Class UITypeEditorSelectParameter
                 MsgBox("Please save your job first before selecting parameters", MsgBoxStyle.Information, "Warning")
                 Return value
             End If
-            Dim theForm As New SelectParameterForm(SelectParameterForm.ParameterListTypes.AllParameters, theJobWorld, theIcon.Connection, theIcon.WaitTime)
+            Using theForm As New SelectParameterForm(SelectParameterForm.ParameterListTypes.AllParameters, theJobWorld, theIcon.Connection, theIcon.WaitTime)
             theForm.ShowDialog()
             If theForm.Status Then
                 Return theForm.SelectedParameter
             End If
+            End Using
         End If
         Return value
     End Function
@@ -158,6 +161,7 @@ Public Class UITypeJobMailerOnAbort
                     DirectCast(context.Instance, BATCHStatusReportCRObjectIcon).MailToInternal = theForm.MailObject
                 End If
             End If
+            theForm.Dispose()
         End If
         Return "Email..."
     End Function
@@ -185,6 +189,7 @@ Public Class UITypeJobMailerOnCompletion
             If theForm.Status Then
                 DirectCast(context.Instance, BATCHJobCRObjectIcon).NotifyOnCompletionInternal = theForm.MailObject
             End If
+            theForm.Dispose()
         End If
         Return "Email..."
     End Function

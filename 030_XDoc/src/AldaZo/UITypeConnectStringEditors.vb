@@ -44,6 +44,7 @@ Public Class UITypeDatabaseConnectStringWizard
                 theIcon.Password = theForm.Password
                 theIcon.ConnectStringOtherParams = theForm.OtherParams
             End If
+            theForm.Dispose()
             Return theIcon.BuildViewableConnectString()
         End If
         Return value
@@ -91,7 +92,7 @@ Public Class UITypeEditorBuildConnectString
                 Return value
         End Select
 
-        Dim theForm As New DatabaseConnectionForm(CType(context.Instance, CRObjectIcon), theImportType)
+        Using theForm As New DatabaseConnectionForm(CType(context.Instance, CRObjectIcon), theImportType)
         theForm.DataProvider = theIcon.DataProvider
         theForm.Server = theIcon.Server
         theForm.Catalog = theIcon.Catalog
@@ -109,6 +110,7 @@ Public Class UITypeEditorBuildConnectString
         theIcon.ConnectStringOtherParams = theForm.OtherParams
         theBuilder.SetConnectionInfo("", theForm.DataProvider, theForm.UserName, theForm.Password, theForm.Catalog, theForm.OtherParams, theForm.Server)
         Return theBuilder.BuildConnectStringInternal()
+        End Using
     End Function
 
     Public Overrides Function GetPaintValueSupported(ByVal context As ITypeDescriptorContext) As Boolean

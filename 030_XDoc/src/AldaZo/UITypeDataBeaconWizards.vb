@@ -21,6 +21,7 @@ Public Class UITypeDataBeaconExcludeWizard
             If theForm.Status Then
                 DirectCast(context.Instance, DataBeaconCRObjectIcon).ExcludesObject = theForm.ExcludeObject
             End If
+            theForm.Dispose()
         End If
         ' Fixed label; the excludes themselves live in ExcludesObject.
         Return "Excludes..."
@@ -60,6 +61,7 @@ Public Class UITypeDataBeaconFTPWizard
                 DirectCast(context.Instance, DataBeaconCRObjectIcon).FTPObject = theForm.FTPInfoObject
             End If
         End If
+        theForm.Dispose()
         Return "FTP Wizard..."
     End Function
 
@@ -86,6 +88,7 @@ Public Class UITypeDataBeaconMailWizard
             If theForm.Status Then
                 theIcon.MailObject = theForm.MailObject
             End If
+            theForm.Dispose()
         End If
         Return "Email..."
     End Function
@@ -113,6 +116,7 @@ Public Class UITypeDataBeaconQBEWizard
             If theForm.Status Then
                 DirectCast(context.Instance, DataBeaconCRObjectIcon).QBEObject = theForm.QBEObject
             End If
+            theForm.Dispose()
         End If
         Return "Parameters..."
     End Function

@@ -22,6 +22,7 @@ Public Class UITypeEditorCacheWizard
         If theForm.Status Then
             theIcon.CacheObj = theForm.CacheObj
         End If
+        theForm.Dispose()
         ' The label follows the cache state ("Caching Enabled..." or "Cache Wizard...").
         Return theIcon.Cache
     End Function

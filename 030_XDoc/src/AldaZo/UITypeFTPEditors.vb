@@ -26,7 +26,7 @@ Public Class UITypeFTPFilesEditor
     ''' edited text, or the value unchanged when the window is cancelled.
     ''' </summary>
     Friend Shared Function EditFTPText(ByVal value As Object, ByVal Title As String) As Object
-        Dim oFrm As New TextEditorWindow
+        Using oFrm As New TextEditorWindow
         oFrm.WindowTitle = Title
         If value Is Nothing Then
             oFrm.EditorText = ""
@@ -37,6 +37,7 @@ Public Class UITypeFTPFilesEditor
         If oFrm.Status Then
             Return oFrm.EditorText
         End If
+        End Using
         Return value
     End Function
 End Class

@@ -15,11 +15,12 @@ Public Class UITypeFileAttachments
 
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
         If TypeOf context.Instance Is MailCRObjectIcon Then
-            Dim theForm As New MailAttachmentsForm(CType(value, MailFileCollection), DirectCast(context.Instance, MailCRObjectIcon).Connection)
+            Using theForm As New MailAttachmentsForm(CType(value, MailFileCollection), DirectCast(context.Instance, MailCRObjectIcon).Connection)
             theForm.ShowDialog()
             If theForm.Status Then
                 Return theForm.Files
             End If
+            End Using
         End If
         Return value
     End Function

@@ -40,6 +40,7 @@ Public Class UITypeParametersEditor
                 DirectCast(context.Instance, ParamCRObjectIcon).ParameterCollection = theForm.Parameters
             End If
         End If
+        theForm.Dispose()
         Return "Parameters ..."
     End Function
 
@@ -98,6 +99,7 @@ Public Class UITypeGlobalsCode
                 theDoc.GlobalVarCode = theForm.VariablesCode
                 theDoc.GlobalNewCode = theForm.NewCode
             End If
+            theForm.Dispose()
         End If
         Return "Code..."
     End Function

@@ -15,13 +15,14 @@ Public Class UITypeSelectFilePathEditor
     End Function
 
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
-        Dim theDialog As New ServerFileDialog(CType(context.Instance, CRObjectIcon).XDocument.ConnectionPointer)
+        Using theDialog As New ServerFileDialog(CType(context.Instance, CRObjectIcon).XDocument.ConnectionPointer)
         theDialog.ShowFiles = True
         theDialog.ShowDialog()
         ' "CANCEL" is the dialog's answer when nothing was chosen; the value then stays.
         If theDialog.SelectedPath <> "CANCEL" Then
             Return theDialog.SelectedPath
         End If
+        End Using
         Return value
     End Function
 
@@ -41,7 +42,7 @@ Public Class UITypeSelectPathEditor
     End Function
 
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
-        Dim theDialog As New ServerFileDialog(CType(context.Instance, CRObjectIcon).XDocument.ConnectionPointer)
+        Using theDialog As New ServerFileDialog(CType(context.Instance, CRObjectIcon).XDocument.ConnectionPointer)
         theDialog.ShowFiles = False
         theDialog.HeaderText = "Select folder"
         theDialog.HeaderDesc = "Select the folder in the tree below"
@@ -49,6 +50,7 @@ Public Class UITypeSelectPathEditor
         If theDialog.SelectedPath <> "CANCEL" Then
             Return theDialog.SelectedPath
         End If
+        End Using
         Return value
     End Function
 
@@ -85,11 +87,12 @@ Public Class UITypeSelectDSNEditor
                     theImportType = "OLEDB"
             End Select
         End If
-        Dim theForm As New SelectDataSource(theImportType, theIcon.XDocument.AppDomain, context.Instance)
+        Using theForm As New SelectDataSource(theImportType, theIcon.XDocument.AppDomain, context.Instance)
         theForm.ShowDialog()
         If theForm.ReturnValue Then
             Return theForm.DataSourceName
         End If
+        End Using
         Return value
     End Function
 
@@ -111,11 +114,12 @@ Public Class UITypeSelectDatabaseType
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
         Dim theCurrent As String = ""
         If value IsNot Nothing Then theCurrent = CStr(value)
-        Dim theForm As New SelectDBSwitchType(theCurrent)
+        Using theForm As New SelectDBSwitchType(theCurrent)
         theForm.ShowDialog()
         If theForm.Status Then
             Return theForm.SelectedDBType
         End If
+        End Using
         Return value
     End Function
 
@@ -207,6 +211,7 @@ Public Class UITypeSelectTableEditor
                 SendAndWait.UnHookEvents()
                 SendAndWait.Dispose()
             End If
+            If sl IsNot Nothing Then sl.Dispose()
         End Try
         Return value
     End Function

@@ -23,12 +23,13 @@ Public Class UITypeUserPassEditor
 
         If value IsNot Nothing Then theUser = CStr(value)
         If theIcon.Password IsNot Nothing Then thePassword = CStr(theIcon.Password)
-        Dim theForm As New UserPasswordForm(theUser, thePassword)
+        Using theForm As New UserPasswordForm(theUser, thePassword)
         theForm.ShowDialog()
         If theForm.Status Then
             theIcon.Password = theForm.Password
             Return theForm.UserName
         End If
+        End Using
         Return value
     End Function
 

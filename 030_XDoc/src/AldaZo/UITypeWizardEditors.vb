@@ -16,11 +16,12 @@ Public Class UITypeDateFormatBuilder
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
         Dim theCurrent As String = ""
         If value IsNot Nothing Then theCurrent = CStr(value)
-        Dim theForm As New DateFormatBuilder(theCurrent)
+        Using theForm As New DateFormatBuilder(theCurrent)
         theForm.ShowDialog()
         If theForm.Status Then
             Return theForm.SelectedFormat
         End If
+        End Using
         Return value
     End Function
 
@@ -82,6 +83,7 @@ Public Class UITypePerfBookFTPWizard
                 DirectCast(context.Instance, PerfBookCRObjectIcon).FTPObject = theForm.FTPInfoObject
             End If
         End If
+        theForm.Dispose()
         Return "FTP Wizard..."
     End Function
 
@@ -106,6 +108,7 @@ Public Class UITypeEDIWizard
             Dim theIcon As EDICRObjectIcon = DirectCast(context.Instance, EDICRObjectIcon)
             Dim theWizard As New EDIParser(theIcon, EDIParser.RunAsTypes.AsJob, theIcon.MyConnection, theIcon.ServerWaitTime)
             theWizard.ShowDialog()
+            theWizard.Dispose()
         End If
         Return value
     End Function
@@ -129,7 +132,7 @@ Public Class UITypeSelectEDISchema
     Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
         If TypeOf context.Instance Is EDICRObjectIcon Then
             Dim theIcon As EDICRObjectIcon = DirectCast(context.Instance, EDICRObjectIcon)
-            Dim theForm As New SelectEDISchema
+            Using theForm As New SelectEDISchema
             theForm.Connection = theIcon.MyConnection
             theForm.WaitTime = theIcon.ServerWaitTime
             theForm.JobPath = theIcon.XDocument.Filename
@@ -141,6 +144,7 @@ Public Class UITypeSelectEDISchema
                 theIcon.ColumnLayout = theForm.FileStructureFromEDISchema
                 Return theForm.EDISchema
             End If
+            End Using
         End If
         Return value
     End Function
