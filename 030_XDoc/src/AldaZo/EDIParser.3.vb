@@ -491,11 +491,13 @@ Partial Public Class EDIParser
         End Try
     End Function
 
+    Private Shared helpOwnerFrm As Form
     Private Sub btnHelp1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp1.Click
         Try
-            ' A new hidden form is passed as the owner of the help window. Any failure while
+            ' One shared hidden form is passed as the owner of the help window. Any failure while
             ' showing help is ignored, so the dialog keeps running.
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
@@ -505,7 +507,8 @@ Partial Public Class EDIParser
     End Sub
     Private Sub btnHelp2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp2.Click
         Try
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
@@ -515,7 +518,8 @@ Partial Public Class EDIParser
     End Sub
     Private Sub btnHelp3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp3.Click
         Try
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
@@ -525,7 +529,8 @@ Partial Public Class EDIParser
     End Sub
     Private Sub btnHelp4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp4.Click
         Try
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
@@ -535,7 +540,8 @@ Partial Public Class EDIParser
     End Sub
     Private Sub btnHelp5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp5.Click
         Try
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")

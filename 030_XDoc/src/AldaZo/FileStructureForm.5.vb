@@ -96,14 +96,16 @@ Partial Public Class FileStructureForm
         If BrushText IsNot Brushes.Black Then BrushText.Dispose()
     End Sub
 
+    Private Shared helpOwnerFrm As Form
+
     ''' <summary>
-    ''' Opens the Column_Layout_Options topic in VISHelp.chm. A new form with a created control
+    ''' Opens the Column_Layout_Options topic in VISHelp.chm. One shared form with a created control
     ''' handle is passed as the help parent. Any error is swallowed, so the click then does nothing.
     ''' </summary>
     Private Sub lblHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblHelp.Click
         Try
-            Dim dummyForm As Form
-            dummyForm = New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim dummyForm As Form = helpOwnerFrm
             dummyForm.CreateControl()
             dummyForm.FormBorderStyle = FormBorderStyle.Sizable
             ' HelpPath is joined directly to the file name, so it must end with a backslash.

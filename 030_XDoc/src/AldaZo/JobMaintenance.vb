@@ -970,13 +970,16 @@ Partial Public Class JobMaintenance
         lblStatus.Text = ""
     End Sub
 
+    Private Shared helpOwnerFrm As Form
+
     ''' <summary>
-    ''' ShowHelp is given a separate parent form built here. Any failure to open the help file is
+    ''' ShowHelp is given one shared hidden parent form. Any failure to open the help file is
     ''' ignored.
     ''' </summary>
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
             Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.TableOfContents)

@@ -35,9 +35,11 @@ Partial Public Class JobPromo
     '---------- MAKE CHANGES TO FORM ABOVE HERE -----------------------------------------------------------
 
 #Region " [ Help Button ] "
+    Private Shared helpOwnerFrm As Form
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
-            Dim frm As New Form
+            If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
+            Dim frm As Form = helpOwnerFrm
             frm.CreateControl()
             frm.FormBorderStyle = FormBorderStyle.Sizable
 
