@@ -938,6 +938,7 @@ Public Class FSMetaData
             ProcessDirParent = New TreeNode
             ProcessDirParent = TreeViewMgr.SelectedNode
             Dim folderpath As String = newFolder.FolderName
+            newFolder.Dispose()
 
             ' EnumerateDirs hides folders with these names.
             If folderpath.ToUpper = "JOBS" Or folderpath.ToUpper = "VERSIONING" Then
@@ -964,6 +965,8 @@ Public Class FSMetaData
             m_SendAndWait.Reset(m_Connection, NewServerWaitTime)
             MsgObj.ObjectToProcess = sMsgObjContent
             m_SendAndWait.Send(MsgObj)
+        Else
+            newFolder.Dispose()
         End If
     End Sub
 
@@ -1040,7 +1043,9 @@ Public Class FSMetaData
             fni.ShowDialog()
             If fni.Status = True Then
                 tmpPath = fni.ReturnText
+                fni.Dispose()
             Else
+                fni.Dispose()
                 Exit Sub
             End If
 
@@ -1139,7 +1144,9 @@ Public Class FSMetaData
                 fni.ShowDialog()
                 If fni.Status = True Then
                     tmpName = fni.ReturnText
+                    fni.Dispose()
                 Else
+                    fni.Dispose()
                     Exit Sub
                 End If
                 ' Text is the source name, UDF1 the folder, UDF2 the source file, UDF3 the domain
