@@ -234,13 +234,6 @@ Public Class TeradataTextFileHelper
             If TextFunctions.ErrorString.Trim <> "" Then
                 MsgBox(TextFunctions.ErrorString, MsgBoxStyle.Information, "Warning")
             End If
-
-            If System.IO.File.Exists(tmpFile) Then
-                Try
-                    System.IO.File.Delete(tmpFile)
-                Catch
-                End Try
-            End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
         Finally

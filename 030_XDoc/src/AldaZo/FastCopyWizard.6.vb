@@ -164,13 +164,6 @@ Partial Public Class FastCopyWizard
                 DefineGrid.DataSource = dt
 
                 If thf.ErrorString.Trim <> "" Then MsgBox(thf.ErrorString, MsgBoxStyle.Information, "Warning")
-                ' The temp file is deleted only after the DataTable has been read from it.
-                If IO.File.Exists(strTempFilename) Then
-                    Try
-                        IO.File.Delete(strTempFilename)
-                    Catch skipex As Exception
-                    End Try
-                End If
 
             End If
         Catch ex As Exception
@@ -193,6 +186,7 @@ Partial Public Class FastCopyWizard
                     fsTemp = Nothing
                 End Try
             End If
+            ' The temp file is deleted on every path, after the DataTable has been read from it.
             If IO.File.Exists(strTempFilename) Then
                 Try
                     IO.File.Delete(strTempFilename)
