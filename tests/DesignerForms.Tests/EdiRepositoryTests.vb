@@ -67,11 +67,15 @@ Public Class EdiRepositoryTests
         msg.Serialize(schema)
         Using form As New EDIParser(Nothing, EDIParser.RunAsTypes.AsLocal, Nothing, 30)
             form.Show()
-            ' The open dialog: the path typed into its file name box, then Open.
-            Using pick As Timer = WhenShown(Of Form)(Sub(d)
+            ' The open dialog: the home folder chosen in its places, the path typed into its file name
+            ' box, then Open. Mono's dialog starts in the folder it last used, or the desktop, tells
+            ' with a box when that folder is gone, and there opens nothing.
+            Using boxes As Timer = AnswerMessages(New List(Of String)), pick As Timer = WhenShown(Of Form)(Sub(d)
+                                                         Dim home As Control = d.Controls.Cast(Of Control)().SelectMany(Function(p) p.Controls.Cast(Of Control)()).First(Function(c) c.Text = "Personal")
+                                                         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(home, {EventArgs.Empty})
                                                          d.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = schema
                                                          d.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                                                     End Sub, Function(d) d.Text = "Select EDI Schema File")
+                                                     End Sub, Function(d) d.Text = "Select EDI Schema File" AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm"))
                 form.Menu.MenuItems(0).MenuItems(1).PerformClick()
             End Using
             Find(Of ComboBox)(form, "cboViewMappingsAs").SelectedIndex = 1
