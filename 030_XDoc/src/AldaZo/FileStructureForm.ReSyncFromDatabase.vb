@@ -477,8 +477,7 @@ Partial Public Class FileStructureForm
 
                 Dim TmpResult As MsgBoxResult
                 TmpResult = MsgBox("File exported.  Would you like to open the file?", MsgBoxStyle.ApplicationModal + MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Open?")
-                ' 6 is the value of MsgBoxResult.Yes.
-                If TmpResult = 6 Then
+                If TmpResult = MsgBoxResult.Yes Then
                     Dim TmpCrProcess As New LanraTor.LanraTor.CRProcess(objDialog.FileName, "")
                     TmpCrProcess.RunNoWaitNotHidden()
                 End If
