@@ -300,7 +300,7 @@ Namespace AldaZo
             Dim strSql As String
             Dim first As Boolean = True
             Dim Col As FileStructure
-            Dim col1 As CRFileStructure
+            Dim gridLayout As CRFileStructure
             Dim CrLf As String = vbCrLf
             Dim delimeter As String
 
@@ -320,14 +320,14 @@ Namespace AldaZo
                 Else
                     strSql = "CREATE TABLE " & txtTableName.Text & "(" & CrLf
                 End If
-                col1 = m_FsGrid.FileStructure
+                gridLayout = m_FsGrid.FileStructure
 
-                If Not col1 Is Nothing Then
+                If Not gridLayout Is Nothing Then
                     ' A delimiter goes before every column except the first, so there is no
                     ' trailing comma. For example, columns A and B give "CREATE TABLE T(", a line
                     ' break, A's definition, a comma and line break, then B's definition, a space,
                     ' a line break and ")".
-                    For Each Col In col1
+                    For Each Col In gridLayout
                         If first Then
                             first = False
                             delimeter = ""

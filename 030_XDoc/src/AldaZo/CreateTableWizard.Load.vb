@@ -120,9 +120,9 @@ Partial Public Class CreateTableWizard
                 lvSelectObject.Items(0).Selected = True
             End If
         End If
-        Dim alias1 As String = lvSelectObject.SelectedItems(0).Tag
+        Dim selectedAlias As String = lvSelectObject.SelectedItems(0).Tag
         For Each obj As CRObjectIcon In xDoc.CRObjectArray
-            If obj.Alias = alias1 Then
+            If obj.Alias = selectedAlias Then
                 m_SelectedObject = obj
                 Exit For
             End If
@@ -379,9 +379,9 @@ Partial Public Class CreateTableWizard
             End If
             chkRunEveryJobRun.Enabled = True
             chkDropTable.Enabled = True
-            Dim alias1 As String = lvSelectObject.SelectedItems(0).Tag
+            Dim selectedAlias As String = lvSelectObject.SelectedItems(0).Tag
             For Each crObj In xDoc.CRObjectArray
-                If crObj.Alias = alias1 Then
+                If crObj.Alias = selectedAlias Then
                     m_SelectedObject = crObj
                     ' crObjCast is typed as Object, so the GetConnectionInfo call below is bound
                     ' late, against the object's runtime type.

@@ -62,15 +62,15 @@ Partial Public Class EDIParser
                         ' The last child has no sibling below it. With 3 children, index 2 fails
                         ' this check and nothing moves.
                         If oldIndex < (CountNodes(newParent) - 1) Then
-                            Dim v1 As TreeNode = newParent.Nodes(oldIndex)
-                            Dim v2 As TreeNode = newParent.Nodes(oldIndex + 1)
+                            Dim movedNode As TreeNode = newParent.Nodes(oldIndex)
+                            Dim nextNode As TreeNode = newParent.Nodes(oldIndex + 1)
                             If Not newParent Is Nothing Then
                                 ' After removal the former next sibling sits at oldIndex, so
                                 ' inserting at oldIndex + 1 places the node after it. For example,
                                 ' moving A in [A, B, C] gives [B, C], then [B, A, C].
                                 newParent.Nodes.RemoveAt(oldIndex)
-                                newParent.Nodes.Insert(oldIndex + 1, v1)
-                                sTree.SelectedNode = v1
+                                newParent.Nodes.Insert(oldIndex + 1, movedNode)
+                                sTree.SelectedNode = movedNode
                             End If
                         End If
 

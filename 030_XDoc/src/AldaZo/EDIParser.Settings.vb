@@ -553,7 +553,7 @@ Partial Public Class EDIParser
         Dim str As String
         Dim ch As Char
         Dim i As Integer
-        Dim q As String = ""
+        Dim eolMarker As String = ""
         Dim fs As FileStream = Nothing
         Dim x As Integer
         Dim sb As StringBuilder
@@ -580,8 +580,8 @@ Partial Public Class EDIParser
             If chkEDIInsertCRLF.Checked = True Then
                 str = sr.ReadToEnd
                 If cboEOLMarker.Text = "Other" Then
-                    q = Chr(CInt(txtEOLMarkerOther.Text))
-                    str = str.Replace(q, q & vbCrLf)
+                    eolMarker = Chr(CInt(txtEOLMarkerOther.Text))
+                    str = str.Replace(eolMarker, eolMarker & vbCrLf)
                 End If
             Else
                 str = sr.ReadToEnd
