@@ -424,7 +424,7 @@ Namespace AldaZo
                 ' Index 0 makes the generated code compare with Is, and any other index with =. In
                 ' VB, Is compares object references and = compares values, so a change in
                 ' MapDataTypeToIndex changes the operator in the generated code.
-                If ff.MapDataTypeToIndex() = 0 Then
+                If ff.MapDataTypeToIndex() = eDataTypeIndex.iStringDataType Then
                     vbParams.Add(New CRParameter("COMPARETYPE", "Is"))
                 Else
                     vbParams.Add(New CRParameter("COMPARETYPE", "="))

@@ -325,7 +325,7 @@ Partial Public Class CRCompiler
             pl.Add(New LanraTor.LanraTor.CRParameter("DEFAULTTO", fs.MapDataTypeToDefaultValue))
             ' The generated comparison uses "Is" for type index 0 and "=" for every other index.
             ' In Visual Basic, "Is" compares references, while "=" compares values.
-            If fs.MapDataTypeToIndex = 0 Then
+            If fs.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 pl.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "Is"))
             Else
                 pl.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "="))
@@ -389,7 +389,7 @@ Partial Public Class CRCompiler
             cs_item = cs.ItemData("MemoryTableClassGetFieldCode")
             pl.Add(New LanraTor.LanraTor.CRParameter("FLDNAME", fs.AliasColumnName))
             pl.Add(New LanraTor.LanraTor.CRParameter("DEFAULTTO", fs.MapDataTypeToDefaultValue))
-            If fs.MapDataTypeToIndex = 0 Then
+            If fs.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 pl.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "Is"))
             Else
                 pl.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "="))

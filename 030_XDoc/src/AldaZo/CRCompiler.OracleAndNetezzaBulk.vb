@@ -247,7 +247,7 @@ Partial Public Class CRCompiler
             ps.Add(New CRParameter("DEFAULTTO", sf.MapDataTypeToDefaultValue))
             ' Fields whose type index is 0 get the Is operator in the generated comparison. Every
             ' other index gets =.
-            If sf.MapDataTypeToIndex = 0 Then
+            If sf.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 ps.Add(New CRParameter("COMPARETYPE", "Is"))
             Else
                 ps.Add(New CRParameter("COMPARETYPE", "="))
@@ -541,7 +541,7 @@ Partial Public Class CRCompiler
             ci = cs.ItemData("TextClassGetFieldCode")
             ps.Add(New CRParameter("FLDNAME", sf.AliasColumnName))
             ps.Add(New CRParameter("DEFAULTTO", sf.MapDataTypeToDefaultValue))
-            If sf.MapDataTypeToIndex = 0 Then
+            If sf.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 ps.Add(New CRParameter("COMPARETYPE", "Is"))
             Else
                 ps.Add(New CRParameter("COMPARETYPE", "="))

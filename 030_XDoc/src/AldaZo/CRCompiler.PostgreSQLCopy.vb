@@ -245,7 +245,7 @@ Partial Public Class CRCompiler
             ' In the generated code, a type with index 0 is compared with VB's Is, which compares
             ' references. Every other type uses =, which compares values. Changing this changes
             ' how the generated read code tests a field's value.
-            If fs.MapDataTypeToIndex = 0 Then
+            If fs.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 Parameters.Add(New CRParameter("COMPARETYPE", "Is"))
             Else
                 Parameters.Add(New CRParameter("COMPARETYPE", "="))

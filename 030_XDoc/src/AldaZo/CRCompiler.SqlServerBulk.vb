@@ -471,7 +471,7 @@ Partial Public Class CRCompiler
 			p.Add(New CRParameter("DEFAULTTO", fss.MapDataTypeToDefaultValue))
 			' A type index of 0 renders the comparison with Is, which compares references in VB.
 			' Every other index renders =.
-			If fss.MapDataTypeToIndex = 0 Then
+			If fss.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
 				p.Add(New CRParameter("COMPARETYPE", "Is"))
 			Else
 				p.Add(New CRParameter("COMPARETYPE", "="))

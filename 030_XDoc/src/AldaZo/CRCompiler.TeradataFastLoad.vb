@@ -260,7 +260,7 @@ Namespace AldaZo
         PP.Add(New CRParameter("DEFAULTTO", FieldDef.MapDataTypeToDefaultValue))
         ' Only type index 0 gets an "Is" comparison in the generated get code. Every other type
         ' uses "=", so this template must accept either operator.
-        If FieldDef.MapDataTypeToIndex = 0 Then
+        If FieldDef.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
           PP.Add(New CRParameter("COMPARETYPE", "Is"))
         Else
           PP.Add(New CRParameter("COMPARETYPE", "="))

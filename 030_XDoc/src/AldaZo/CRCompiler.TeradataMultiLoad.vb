@@ -329,7 +329,7 @@ Partial Public Class CRCompiler
             p.Add(New CRParameter("DEFAULTTO", c.MapDataTypeToDefaultValue()))
             ' A type index of 0 makes the generated code compare with the reference operator Is.
             ' Every other type compares with "=".
-            If c.MapDataTypeToIndex = 0 Then
+            If c.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 p.Add(New CRParameter("COMPARETYPE", "Is"))
             Else
                 p.Add(New CRParameter("COMPARETYPE", "="))

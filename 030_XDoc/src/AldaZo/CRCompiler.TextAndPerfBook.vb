@@ -228,7 +228,7 @@ Partial Public Class CRCompiler
             CodeMethod.Add(New CRParameter("DEFAULTTO", field.MapDataTypeToDefaultValue))
             ' Type index 0 gets the Is operator, which VB requires for reference comparisons.
             ' Every other index gets =.
-            If field.MapDataTypeToIndex() = 0 Then
+            If field.MapDataTypeToIndex() = eDataTypeIndex.iStringDataType Then
                 CodeMethod.Add(New CRParameter("COMPARETYPE", "Is"))
             Else
                 CodeMethod.Add(New CRParameter("COMPARETYPE", "="))
@@ -506,7 +506,7 @@ Partial Public Class CRCompiler
             CodeMethod.Add(New CRParameter("FLDNAME", field.AliasColumnName))
             CodeMethod.Add(New CRParameter("DEFAULTTO", field.MapDataTypeToDefaultValue))
             ' As in the text class, type index 0 gets Is and every other index gets =.
-            If field.MapDataTypeToIndex() = 0 Then
+            If field.MapDataTypeToIndex() = eDataTypeIndex.iStringDataType Then
                 CodeMethod.Add(New CRParameter("COMPARETYPE", "Is"))
             Else
                 CodeMethod.Add(New CRParameter("COMPARETYPE", "="))
