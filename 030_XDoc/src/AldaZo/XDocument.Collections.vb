@@ -152,9 +152,8 @@ Partial Public Class XDocument
                         MSG1 = New CRSimpleMessage(ParamFileName)
                         MSG1.Obj = Params
                         CRSender = New CRSendAndWaitForm(ConnectionPointer, ServerWaitTime)
-                        Dim msg As CRSimpleMessage = MSG1
                         Command = New CRProcessCommand("ADMIN_SAVEJOBPARAMETERS", CRProcessCommand.CRCommandState.REQUEST)
-                        Command.ObjectToProcess = msg
+                        Command.ObjectToProcess = MSG1
                         CRSender.SendObject = Command
                         CRSender.SendOnShowDialog = True
                         CRSender.ExpectedReturnCommand = "PROCESSSAVEJOBPARAMETERS"
