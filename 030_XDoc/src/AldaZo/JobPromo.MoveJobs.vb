@@ -529,9 +529,9 @@ CanceledNow:
             ' Each request is sent as soon as the hidden form is shown. ShowDialog blocks until
             ' the expected return command arrives or WaitTime runs out.
             qf = New CRSendAndWaitForm(svr, WaitTime)
-            Dim sm1 As New CRSimpleMessage(JobPath)
+            Dim requestMsg As New CRSimpleMessage(JobPath)
             cdo = New CRProcessCommand("SENDDIRECTORYINFO", CRProcessCommand.CRCommandState.InputData)
-            cdo.ObjectToProcess = sm1
+            cdo.ObjectToProcess = requestMsg
 
             qf.SendObject = cdo
             qf.SendOnShowDialog = True
@@ -580,9 +580,9 @@ CanceledNow:
                         qf = Nothing
                     End If
                     qf = New CRSendAndWaitForm(svr, WaitTime)
-                    sm1 = New CRSimpleMessage(f.EDIFileName)
+                    requestMsg = New CRSimpleMessage(f.EDIFileName)
                     cdo = New CRProcessCommand("FILEIO_READTEXTFILE", CRProcessCommand.CRCommandState.InputData)
-                    cdo.ObjectToProcess = sm1
+                    cdo.ObjectToProcess = requestMsg
 
                     qf.SendObject = cdo
                     qf.SendOnShowDialog = True
@@ -643,10 +643,10 @@ CanceledNow:
         Try
             qf = New CRSendAndWaitForm(svr, WaitTime)
             'the udf1 property will contain the xml schema in text form
-            Dim sm1 As New CRSimpleMessage(FilePath)
-            sm1.UDF1 = EDIFileText
+            Dim requestMsg As New CRSimpleMessage(FilePath)
+            requestMsg.UDF1 = EDIFileText
             cdo = New CRProcessCommand("FILEIO_WRITETEXTFILE", CRProcessCommand.CRCommandState.InputData)
-            cdo.ObjectToProcess = sm1
+            cdo.ObjectToProcess = requestMsg
 
             qf.SendObject = cdo
             qf.SendOnShowDialog = True
@@ -700,9 +700,9 @@ CanceledNow:
         Dim ReturnStatus As Boolean = True
         Try
             qf = New CRSendAndWaitForm(svr, WaitTime)
-            Dim sm1 As New CRSimpleMessage(ParameterFileName)
+            Dim requestMsg As New CRSimpleMessage(ParameterFileName)
             cdo = New CRProcessCommand("ADMIN_REQUESTJOBPARAMETERS", CRProcessCommand.CRCommandState.InputData)
-            cdo.ObjectToProcess = sm1
+            cdo.ObjectToProcess = requestMsg
 
             qf.SendObject = cdo
             qf.SendOnShowDialog = True
@@ -743,11 +743,11 @@ CanceledNow:
         Dim ReturnStatus As Boolean = True
         Try
             qf = New CRSendAndWaitForm(svr, WaitTime)
-            Dim sm1 As New CRSimpleMessage(ParameterFileName)
+            Dim requestMsg As New CRSimpleMessage(ParameterFileName)
             'the obj property will contain the paramcollection...
-            sm1.Obj = pc
+            requestMsg.Obj = pc
             cdo = New CRProcessCommand("ADMIN_SAVEJOBPARAMETERS", CRProcessCommand.CRCommandState.InputData)
-            cdo.ObjectToProcess = sm1
+            cdo.ObjectToProcess = requestMsg
 
             qf.SendObject = cdo
             qf.SendOnShowDialog = True

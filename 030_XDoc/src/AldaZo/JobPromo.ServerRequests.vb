@@ -54,8 +54,8 @@ Partial Public Class JobPromo
     ''' and destination {b, C} become {b, A}, and b keeps its destination value.
     ''' </summary>
     Public Sub SyncParams(ByVal SrcParams As CRParametersCollection, ByRef DestParams As CRParametersCollection)
-        Dim al1 As New ArrayList
-        Dim al2 As New ArrayList
+        Dim toAdd As New ArrayList
+        Dim toRemove As New ArrayList
         Dim Match As Boolean = False
 
         Try
@@ -82,13 +82,13 @@ Partial Public Class JobPromo
                     End If
                 Next
                 If Match = False Then
-                    al1.Add(srcPrm)
+                    toAdd.Add(srcPrm)
                 End If
             Next
 
             ' Additions are new CRParameter objects built from the source name and value, so
             ' DestParams does not share parameter objects with SrcParams.
-            For Each srcPrm In al1
+            For Each srcPrm In toAdd
                 Dim np As New CRParameter(srcPrm.pName, srcPrm.pValue)
                 DestParams.Add(np)
             Next
@@ -104,13 +104,13 @@ Partial Public Class JobPromo
                     End If
                 Next
                 If Match = False Then
-                    al2.Add(destPrm)
+                    toRemove.Add(destPrm)
                 End If
             Next
 
-            ' Removals are collected in al2 first, so DestParams is not changed while it is being
-            ' enumerated.
-            For Each destPrm In al2
+            ' Removals are collected in toRemove first, so DestParams is not changed while it is
+            ' being enumerated.
+            For Each destPrm In toRemove
                 DestParams.Remove(destPrm)
             Next
 
@@ -153,8 +153,8 @@ Partial Public Class JobPromo
     ''' </summary>
     Public Function IsSameServers(ByVal srcDNS As String, ByVal destDNS As String) As Boolean
         Dim bFlag As Boolean = False
-        Dim i1 As Integer = 0
-        Dim i2 As Integer = 0
+        Dim addrIdx As Integer = 0
+        Dim ipv4Idx As Integer = 0
 
         Try
             If srcDNS Is Nothing Then
@@ -173,19 +173,19 @@ Partial Public Class JobPromo
 
             Dim ipa As System.Net.IPAddress
             Dim ipstring As String()
-            Dim thisid1 As String
-            Dim thisid2 As String
+            Dim srcAddress As String
+            Dim destAddress As String
 
             ' Picks the first address whose text splits into four dot-separated parts, which is
-            ' the IPv4 form. If there is none, i2 stays 0 and the first address in the list is
+            ' the IPv4 form. If there is none, ipv4Idx stays 0 and the first address in the list is
             ' used. Each pass resolves the name again.
-            For i1 = 0 To System.Net.Dns.GetHostEntry(srcDNS).AddressList.GetUpperBound(0)
-                ipa = System.Net.Dns.GetHostEntry(srcDNS).AddressList(i1)
+            For addrIdx = 0 To System.Net.Dns.GetHostEntry(srcDNS).AddressList.GetUpperBound(0)
+                ipa = System.Net.Dns.GetHostEntry(srcDNS).AddressList(addrIdx)
                 If Not ipa Is Nothing Then
                     ipstring = ipa.ToString.Split(CChar("."))
                     If Not ipstring Is Nothing Then
                         If ipstring.GetUpperBound(0) = 3 Then
-                            i2 = i1
+                            ipv4Idx = addrIdx
                             Exit For
                         End If
                     End If
@@ -194,43 +194,43 @@ Partial Public Class JobPromo
             ' Used when the chosen index is not in the list. It falls back to the first address
             ' when the list is not empty.
             Try
-                thisid1 = System.Net.Dns.GetHostEntry(srcDNS).AddressList(i2).ToString()
+                srcAddress = System.Net.Dns.GetHostEntry(srcDNS).AddressList(ipv4Idx).ToString()
             Catch ex As Exception
                 If System.Net.Dns.GetHostEntry(srcDNS).AddressList.GetUpperBound(0) >= 0 Then
-                    thisid1 = System.Net.Dns.GetHostEntry(srcDNS).AddressList(0).ToString()
+                    srcAddress = System.Net.Dns.GetHostEntry(srcDNS).AddressList(0).ToString()
                 End If
             End Try
 
-            ' i2 is reset so the destination search starts from index 0 and does not reuse the
+            ' ipv4Idx is reset so the destination search starts from index 0 and does not reuse the
             ' source index.
             ipa = Nothing
             ipstring = Nothing
-            i2 = 0
+            ipv4Idx = 0
 
-            For i1 = 0 To System.Net.Dns.GetHostEntry(destDNS).AddressList.GetUpperBound(0)
-                ipa = System.Net.Dns.GetHostEntry(destDNS).AddressList(i1)
+            For addrIdx = 0 To System.Net.Dns.GetHostEntry(destDNS).AddressList.GetUpperBound(0)
+                ipa = System.Net.Dns.GetHostEntry(destDNS).AddressList(addrIdx)
                 If Not ipa Is Nothing Then
                     ipstring = ipa.ToString.Split(CChar("."))
                     If Not ipstring Is Nothing Then
                         If ipstring.GetUpperBound(0) = 3 Then
-                            i2 = i1
+                            ipv4Idx = addrIdx
                             Exit For
                         End If
                     End If
                 End If
             Next
             Try
-                thisid2 = System.Net.Dns.GetHostEntry(destDNS).AddressList(i2).ToString()
+                destAddress = System.Net.Dns.GetHostEntry(destDNS).AddressList(ipv4Idx).ToString()
             Catch ex As Exception
                 If System.Net.Dns.GetHostEntry(destDNS).AddressList.GetUpperBound(0) >= 0 Then
-                    thisid2 = System.Net.Dns.GetHostEntry(destDNS).AddressList(0).ToString()
+                    destAddress = System.Net.Dns.GetHostEntry(destDNS).AddressList(0).ToString()
                 End If
             End Try
 
 
             ' Only one address per host is compared. Hosts sharing some but not all addresses can
             ' still differ here.
-            If thisid1 = thisid2 Then
+            If srcAddress = destAddress Then
                 bFlag = True
             End If
 
