@@ -147,13 +147,13 @@ Partial Public Class XDocument
 
                 ' The save round trip happens only when at least one default was added.
                 If SendIt Then
-                    Dim MSG1 As CRSimpleMessage
+                    Dim msg As CRSimpleMessage
                     Try
-                        MSG1 = New CRSimpleMessage(ParamFileName)
-                        MSG1.Obj = Params
+                        msg = New CRSimpleMessage(ParamFileName)
+                        msg.Obj = Params
                         CRSender = New CRSendAndWaitForm(ConnectionPointer, ServerWaitTime)
                         Command = New CRProcessCommand("ADMIN_SAVEJOBPARAMETERS", CRProcessCommand.CRCommandState.REQUEST)
-                        Command.ObjectToProcess = MSG1
+                        Command.ObjectToProcess = msg
                         CRSender.SendObject = Command
                         CRSender.SendOnShowDialog = True
                         CRSender.ExpectedReturnCommand = "PROCESSSAVEJOBPARAMETERS"

@@ -23,8 +23,8 @@ Namespace AldaZo
 #Region "Public Methods, Properties, and Functions"
         Public Function AddCRObjectIcon(ByVal LargeImages As ImageList, ByVal SmallImages As ImageList, ByVal tbIconSize As Boolean, ByVal DragType As String, ByVal pX As Integer, ByVal pY As Integer) As CRObjectIcon
             Dim pt As System.Drawing.Point
-            Dim pt2 As System.Drawing.Point
-            pt2 = New System.Drawing.Point
+            Dim screenPt As System.Drawing.Point
+            screenPt = New System.Drawing.Point
             pt = New System.Drawing.Point
             Dim iX, iY As Integer
             Dim pCRObjectIcon As CRObjectIcon
@@ -203,11 +203,11 @@ Namespace AldaZo
             pCRObjectIcon.AddToParent(DragType)
 
             pCRObjectIcon.GridSize = m_GridSize
-            pt2.X = pX
-            pt2.Y = pY
+            screenPt.X = pX
+            screenPt.Y = pY
             ' pX and pY are screen coordinates from the drop. They must be converted to container
             ' client coordinates before snapping, because Left and Top are client-relative.
-            pt = m_Container.PointToClient(pt2)
+            pt = m_Container.PointToClient(screenPt)
             ' put the icon in the grid
             iX = pt.X Mod m_GridSize
             ' Snap to the nearest grid line. The halfway point is compared with /, which gives a
