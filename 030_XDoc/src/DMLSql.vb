@@ -401,11 +401,10 @@ Public Class DMLSql
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
-            Dim frm As System.Windows.Forms.Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 
-            Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "HOWTOPrePostDML.htm")
+            Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "HOWTOPrePostDML.htm")
         Catch ex As Exception
         End Try
     End Sub

@@ -445,11 +445,10 @@ Public Class CodeStoreAdmin
 
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim ctrl As Form = helpOwnerFrm
 
-            ctrl.CreateControl()
-            ctrl.FormBorderStyle = FormBorderStyle.Sizable
-            Help.ShowHelp(ctrl, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "CodeStore.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "CodeStore.htm")
         Catch ex As Exception
 
         End Try

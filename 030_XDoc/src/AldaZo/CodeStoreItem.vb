@@ -1405,11 +1405,10 @@ Public Class CodeStoreItem
 
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
-            Dim hform As System.Windows.Forms.Form = helpOwnerFrm
-            hform.CreateControl()
-            hform.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
 
-            System.Windows.Forms.Help.ShowHelp(hform, HelpPath & "VISHelp.chm", System.Windows.Forms.HelpNavigator.Topic, "CodeStore.htm")
+            System.Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", System.Windows.Forms.HelpNavigator.Topic, "CodeStore.htm")
 
         Catch ex As Exception
 

@@ -143,10 +143,9 @@ Public Class DateFormatBuilder
             ' The help owner is a separate form that is never shown; CreateControl gives it a
             ' handle. Any failure, such as a missing file, is ignored.
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frmHere As Form = helpOwnerFrm
-            frmHere.CreateControl()
-            frmHere.FormBorderStyle = FormBorderStyle.Sizable
-            Help.ShowHelp(frmHere, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "index.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "index.htm")
         Catch ex As Exception
 
         End Try

@@ -1345,10 +1345,9 @@ Public Class FSMetaData
             ' Help.ShowHelp needs a parent control, so a form made on the first click, reused and
             ' disposed when this window closes, serves as one. Any failure opening help is ignored.
             If m_HelpForm Is Nothing Then m_HelpForm = New Form
-            Dim fooBar As Form = m_HelpForm
-            fooBar.CreateControl()
-            fooBar.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
-            Help.ShowHelp(fooBar, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
+            m_HelpForm.CreateControl()
+            m_HelpForm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+            Help.ShowHelp(m_HelpForm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
         Catch ex As Exception
         End Try
     End Sub

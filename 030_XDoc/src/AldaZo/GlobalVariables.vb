@@ -115,14 +115,13 @@ Public Class GlobalVariables
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then
                 helpOwnerFrm = New System.Windows.Forms.Form
             End If
-            Dim scheduleFrm As System.Windows.Forms.Form = helpOwnerFrm
-            scheduleFrm.CreateControl()
+            helpOwnerFrm.CreateControl()
 
-            scheduleFrm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+            helpOwnerFrm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 
             ' Opens one topic inside VISHelp.chm. Any failure, such as a missing file, is
             ' swallowed.
-            System.Windows.Forms.Help.ShowHelp(scheduleFrm, HelpPath & "VISHelp.chm", System.Windows.Forms.HelpNavigator.Topic, "Global_Variables_and_Objects.htm")
+            System.Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", System.Windows.Forms.HelpNavigator.Topic, "Global_Variables_and_Objects.htm")
 
         Catch ex As Exception
 

@@ -979,10 +979,9 @@ Partial Public Class JobMaintenance
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.TableOfContents)
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.TableOfContents)
         Catch exp As Exception
             'shh...
         End Try

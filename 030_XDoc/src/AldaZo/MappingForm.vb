@@ -1001,10 +1001,9 @@ Public Class MappingForm
 
         Try
             If m_HelpForm Is Nothing Then m_HelpForm = New Form
-            Dim h As Form = m_HelpForm
-            h.CreateControl()
-            h.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
-            Help.ShowHelp(h, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Mapping.htm")
+            m_HelpForm.CreateControl()
+            m_HelpForm.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
+            Help.ShowHelp(m_HelpForm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Mapping.htm")
 
         Catch ex As Exception
 

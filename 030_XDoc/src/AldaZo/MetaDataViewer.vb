@@ -269,10 +269,9 @@ Public Class MetaDataViewer
         ' Any exception while showing help is ignored, so a failure shows nothing.
         Try
             If m_HelpForm Is Nothing Then m_HelpForm = New Form
-            Dim frm As Form = m_HelpForm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Help.ShowHelp(frm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
+            m_HelpForm.CreateControl()
+            m_HelpForm.FormBorderStyle = FormBorderStyle.Sizable
+            Help.ShowHelp(m_HelpForm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
         Catch ex As Exception
         End Try
     End Sub

@@ -892,13 +892,10 @@ Public Class ParametersInterface
 
 		Try
 
-			Dim frmTemp As Form
-
 			If m_HelpForm Is Nothing Then m_HelpForm = New Form
-			frmTemp = m_HelpForm
-			frmTemp.CreateControl()
-			frmTemp.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
-			Windows.Forms.Help.ShowHelp(frmTemp, HelpPath & "VISHelp.chm", Windows.Forms.HelpNavigator.Topic, "Parameters.htm")
+			m_HelpForm.CreateControl()
+			m_HelpForm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+			Windows.Forms.Help.ShowHelp(m_HelpForm, HelpPath & "VISHelp.chm", Windows.Forms.HelpNavigator.Topic, "Parameters.htm")
 
 		Catch ex As Exception
 

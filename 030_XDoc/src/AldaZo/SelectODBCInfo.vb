@@ -477,10 +477,9 @@ Public Class SelectODBCInfo
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             If m_HelpOwner Is Nothing Then m_HelpOwner = New Form
-            Dim x As Form = m_HelpOwner
-            x.CreateControl()
-            x.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
-            System.Windows.Forms.Help.ShowHelp(x, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
+            m_HelpOwner.CreateControl()
+            m_HelpOwner.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
+            System.Windows.Forms.Help.ShowHelp(m_HelpOwner, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Metadata_Manager.htm")
         Catch ex As Exception
         End Try
     End Sub
