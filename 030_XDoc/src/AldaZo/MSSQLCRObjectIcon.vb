@@ -849,7 +849,7 @@ Namespace AldaZo
                 Return ServerWaitTime
             End Get
             Set(ByVal Value As Integer)
-                ServerWaitTime = CInt(Value)
+                ServerWaitTime = Value
             End Set
         End Property
         <XmlIgnore()> _
