@@ -19,8 +19,8 @@ Namespace AldaZo
         ''' provider are ignored; the current SQL comes from the icon itself.
         ''' </summary>
         Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
-            Dim temp As String = ""
-            Dim temp1 As String = ""
+            Dim resultSQL As String = ""
+            Dim currentSQL As String = ""
             ' CreateTable carries the instance's DropTable flag into the dialog and is written
             ' back from m.DropTable on OK.
             Dim CreateTable As Boolean
@@ -28,44 +28,44 @@ Namespace AldaZo
             Dim m As DMLSql
             Dim SSGT As String = ""
             ' These are separate If blocks, not ElseIf. An instance matching several checks keeps
-            ' the values from the last matching block. An instance matching none leaves temp1 and
+            ' the values from the last matching block. An instance matching none leaves currentSQL and
             ' SSGT empty, CreateTable False and CFS Nothing, and the dialog still opens with that
             ' empty state.
             If TypeOf context.Instance Is ODBCCRObjectIcon Then
-                temp1 = CType(context.Instance, ODBCCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, ODBCCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, ODBCCRObjectIcon).DropTable
                 CFS = CType(context.Instance, ODBCCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, ODBCCRObjectIcon).TableName
             End If
             If TypeOf context.Instance Is MSSQLCRObjectIcon Then
-                temp1 = CType(context.Instance, MSSQLCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, MSSQLCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, MSSQLCRObjectIcon).DropTable
                 CFS = CType(context.Instance, MSSQLCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, MSSQLCRObjectIcon).TableName
             End If
             If TypeOf context.Instance Is MySQLCRObjectIcon Then
-                temp1 = CType(context.Instance, MySQLCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, MySQLCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, MySQLCRObjectIcon).DropTable
                 CFS = CType(context.Instance, MySQLCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, MySQLCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is MSSQLBULKCRObjectIcon Then
-                temp1 = CType(context.Instance, MSSQLBULKCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, MSSQLBULKCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, MSSQLBULKCRObjectIcon).DropTable
                 CFS = CType(context.Instance, MSSQLBULKCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, MSSQLBULKCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is DB2CRObjectIcon Then
-                temp1 = CType(context.Instance, DB2CRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, DB2CRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, DB2CRObjectIcon).DropTable
                 CFS = CType(context.Instance, DB2CRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, DB2CRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is DB2BulkCRObjectIcon Then
-                temp1 = CType(context.Instance, DB2BulkCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, DB2BulkCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, DB2BulkCRObjectIcon).DropTable
                 CFS = CType(context.Instance, DB2BulkCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, DB2BulkCRObjectIcon).TableName
@@ -73,105 +73,105 @@ Namespace AldaZo
 
 
             If TypeOf context.Instance Is TDDNCRObjectIcon Then
-                temp1 = CType(context.Instance, TDDNCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, TDDNCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, TDDNCRObjectIcon).DropTable
                 CFS = CType(context.Instance, TDDNCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, TDDNCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is BSDBCRObjectIcon Then
-                temp1 = CType(context.Instance, BSDBCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, BSDBCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, BSDBCRObjectIcon).DropTable
                 CFS = CType(context.Instance, BSDBCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, BSDBCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is PGDBCRObjectIcon Then
-                temp1 = CType(context.Instance, PGDBCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, PGDBCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, PGDBCRObjectIcon).DropTable
                 CFS = CType(context.Instance, PGDBCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, PGDBCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is PGCPCRObjectIcon Then
-                temp1 = CType(context.Instance, PGCPCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, PGCPCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, PGCPCRObjectIcon).DropTable
                 CFS = CType(context.Instance, PGCPCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, PGCPCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is TDFLCRObjectIcon Then
-                temp1 = CType(context.Instance, TDFLCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, TDFLCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, TDFLCRObjectIcon).DropTable
                 CFS = CType(context.Instance, TDFLCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, TDFLCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is TDMLCRObjectIcon Then
-                temp1 = CType(context.Instance, TDMLCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, TDMLCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, TDMLCRObjectIcon).DropTable
                 CFS = CType(context.Instance, TDMLCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, TDMLCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is TDFLSACRObjectIcon Then
-                temp1 = CType(context.Instance, TDFLSACRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, TDFLSACRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, TDFLSACRObjectIcon).DropTable
                 CFS = CType(context.Instance, TDFLSACRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, TDFLSACRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is TDMLSACRObjectIcon Then
-                temp1 = CType(context.Instance, TDMLSACRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, TDMLSACRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, TDMLSACRObjectIcon).DropTable
                 CFS = CType(context.Instance, TDMLSACRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, TDMLSACRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is PROVCRObjectIcon Then
-                temp1 = CType(context.Instance, PROVCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, PROVCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, PROVCRObjectIcon).DropTable
                 CFS = CType(context.Instance, PROVCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, PROVCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is ODPNETCRObjectIcon Then
-                temp1 = CType(context.Instance, ODPNETCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, ODPNETCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, ODPNETCRObjectIcon).DropTable
                 CFS = CType(context.Instance, ODPNETCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, ODPNETCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is OLEDBCRObjectIcon Then
-                temp1 = CType(context.Instance, OLEDBCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, OLEDBCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, OLEDBCRObjectIcon).DropTable
                 CFS = CType(context.Instance, OLEDBCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, OLEDBCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is ExcelCRObjectIcon Then
-                temp1 = CType(context.Instance, ExcelCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, ExcelCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, ExcelCRObjectIcon).DropTable
                 CFS = CType(context.Instance, ExcelCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, ExcelCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is AccessCRObjectIcon Then
-                temp1 = CType(context.Instance, AccessCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, AccessCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, AccessCRObjectIcon).DropTable
                 CFS = CType(context.Instance, AccessCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, AccessCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is DBSwitchCRObjectIcon Then
-                temp1 = CType(context.Instance, DBSwitchCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, DBSwitchCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, DBSwitchCRObjectIcon).DropTable
                 CFS = CType(context.Instance, DBSwitchCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, DBSwitchCRObjectIcon).TableName
             End If
 
             If TypeOf context.Instance Is DBSwitcherCRObjectIcon Then
-                temp1 = CType(context.Instance, DBSwitcherCRObjectIcon).CreateTable
+                currentSQL = CType(context.Instance, DBSwitcherCRObjectIcon).CreateTable
                 CreateTable = CType(context.Instance, DBSwitcherCRObjectIcon).DropTable
                 CFS = CType(context.Instance, DBSwitcherCRObjectIcon).ColumnLayout
                 SSGT = CType(context.Instance, DBSwitcherCRObjectIcon).TableName
@@ -179,7 +179,7 @@ Namespace AldaZo
 
             ' All settings must be applied before ShowDialog. ShowDialog blocks until the modal
             ' dialog closes, so anything set afterwards would not be seen while the user edits.
-            m = New DMLSql(temp1)
+            m = New DMLSql(currentSQL)
             m.InitializeIntellisense()
             m.ConfigureSyntaxEditorForSQL()
             m.ForCreateTable = True
@@ -190,110 +190,110 @@ Namespace AldaZo
             ' On OK, both the SQL and the DropTable flag are copied back, because the dialog can
             ' change either. On cancel, neither is touched.
             If m.Status = True Then
-                temp = m.SQL
+                resultSQL = m.SQL
                 ' The same list of target types as above must be kept in all three chains. A type
                 ' added to only the read chain would have its edits discarded on OK.
                 If TypeOf context.Instance Is ODBCCRObjectIcon Then
-                    CType(context.Instance, ODBCCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, ODBCCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, ODBCCRObjectIcon).DropTable = m.DropTable
                 End If
                 If TypeOf context.Instance Is MSSQLCRObjectIcon Then
-                    CType(context.Instance, MSSQLCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, MSSQLCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, MSSQLCRObjectIcon).DropTable = m.DropTable
                 End If
                 If TypeOf context.Instance Is MySQLCRObjectIcon Then
-                    CType(context.Instance, MySQLCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, MySQLCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, MySQLCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is MSSQLBULKCRObjectIcon Then
-                    CType(context.Instance, MSSQLBULKCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, MSSQLBULKCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, MSSQLBULKCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is DB2CRObjectIcon Then
-                    CType(context.Instance, DB2CRObjectIcon).CreateTable = temp
+                    CType(context.Instance, DB2CRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, DB2CRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is DB2BulkCRObjectIcon Then
-                    CType(context.Instance, DB2BulkCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, DB2BulkCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, DB2BulkCRObjectIcon).DropTable = m.DropTable
                 End If
 
 
                 If TypeOf context.Instance Is TDDNCRObjectIcon Then
-                    CType(context.Instance, TDDNCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, TDDNCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, TDDNCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is BSDBCRObjectIcon Then
-                    CType(context.Instance, BSDBCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, BSDBCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, BSDBCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is PGDBCRObjectIcon Then
-                    CType(context.Instance, PGDBCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, PGDBCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, PGDBCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is PGCPCRObjectIcon Then
-                    CType(context.Instance, PGCPCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, PGCPCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, PGCPCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is TDFLCRObjectIcon Then
-                    CType(context.Instance, TDFLCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, TDFLCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, TDFLCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is TDMLCRObjectIcon Then
-                    CType(context.Instance, TDMLCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, TDMLCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, TDMLCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is TDFLSACRObjectIcon Then
-                    CType(context.Instance, TDFLSACRObjectIcon).CreateTable = temp
+                    CType(context.Instance, TDFLSACRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, TDFLSACRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is TDMLSACRObjectIcon Then
-                    CType(context.Instance, TDMLSACRObjectIcon).CreateTable = temp
+                    CType(context.Instance, TDMLSACRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, TDMLSACRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is PROVCRObjectIcon Then
-                    CType(context.Instance, PROVCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, PROVCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, PROVCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is ODPNETCRObjectIcon Then
-                    CType(context.Instance, ODPNETCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, ODPNETCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, ODPNETCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is OLEDBCRObjectIcon Then
-                    CType(context.Instance, OLEDBCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, OLEDBCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, OLEDBCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is ExcelCRObjectIcon Then
-                    CType(context.Instance, ExcelCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, ExcelCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, ExcelCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is AccessCRObjectIcon Then
-                    CType(context.Instance, AccessCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, AccessCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, AccessCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is DBSwitchCRObjectIcon Then
-                    CType(context.Instance, DBSwitchCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, DBSwitchCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, DBSwitchCRObjectIcon).DropTable = m.DropTable
                 End If
 
                 If TypeOf context.Instance Is DBSwitcherCRObjectIcon Then
-                    CType(context.Instance, DBSwitcherCRObjectIcon).CreateTable = temp
+                    CType(context.Instance, DBSwitcherCRObjectIcon).CreateTable = resultSQL
                     CType(context.Instance, DBSwitcherCRObjectIcon).DropTable = m.DropTable
                 End If
 
@@ -302,92 +302,92 @@ Namespace AldaZo
                 ' property grid matches what the icon already holds. An unmatched instance returns
                 ' an empty string here.
                 If TypeOf context.Instance Is ODBCCRObjectIcon Then
-                    temp = CType(context.Instance, ODBCCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, ODBCCRObjectIcon).CreateTable
                 End If
                 If TypeOf context.Instance Is MSSQLCRObjectIcon Then
-                    temp = CType(context.Instance, MSSQLCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, MSSQLCRObjectIcon).CreateTable
                 End If
                 If TypeOf context.Instance Is MySQLCRObjectIcon Then
-                    temp = CType(context.Instance, MySQLCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, MySQLCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is MSSQLBULKCRObjectIcon Then
-                    temp = CType(context.Instance, MSSQLBULKCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, MSSQLBULKCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is DB2CRObjectIcon Then
-                    temp = CType(context.Instance, DB2CRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, DB2CRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is DB2BulkCRObjectIcon Then
-                    temp = CType(context.Instance, DB2BulkCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, DB2BulkCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is TDDNCRObjectIcon Then
-                    temp = CType(context.Instance, TDDNCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, TDDNCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is BSDBCRObjectIcon Then
-                    temp = CType(context.Instance, BSDBCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, BSDBCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is PGDBCRObjectIcon Then
-                    temp = CType(context.Instance, PGDBCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, PGDBCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is PGCPCRObjectIcon Then
-                    temp = CType(context.Instance, PGCPCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, PGCPCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is TDFLCRObjectIcon Then
-                    temp = CType(context.Instance, TDFLCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, TDFLCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is TDMLCRObjectIcon Then
-                    temp = CType(context.Instance, TDMLCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, TDMLCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is TDFLSACRObjectIcon Then
-                    temp = CType(context.Instance, TDFLSACRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, TDFLSACRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is TDMLSACRObjectIcon Then
-                    temp = CType(context.Instance, TDMLSACRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, TDMLSACRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is PROVCRObjectIcon Then
-                    temp = CType(context.Instance, PROVCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, PROVCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is ODPNETCRObjectIcon Then
-                    temp = CType(context.Instance, ODPNETCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, ODPNETCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is OLEDBCRObjectIcon Then
-                    temp = CType(context.Instance, OLEDBCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, OLEDBCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is ExcelCRObjectIcon Then
-                    temp = CType(context.Instance, ExcelCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, ExcelCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is AccessCRObjectIcon Then
-                    temp = CType(context.Instance, AccessCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, AccessCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is DBSwitchCRObjectIcon Then
-                    temp = CType(context.Instance, DBSwitchCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, DBSwitchCRObjectIcon).CreateTable
                 End If
 
                 If TypeOf context.Instance Is DBSwitcherCRObjectIcon Then
-                    temp = CType(context.Instance, DBSwitcherCRObjectIcon).CreateTable
+                    resultSQL = CType(context.Instance, DBSwitcherCRObjectIcon).CreateTable
                 End If
 
             End If
             m.Dispose()
             ' The property grid assigns the returned value to the edited property. Returning the
             ' same text that was written directly to the icon keeps the two in step.
-            Return temp
+            Return resultSQL
         End Function
 
         Public Overrides Function GetPaintValueSupported(ByVal context As System.ComponentModel.ITypeDescriptorContext) As Boolean
