@@ -94,12 +94,12 @@ Public Class VISEnterpriseServer
             End If
 
             Dim str1 As String
-            Dim str2 As String
-            str2 = strAppPath & "Temp\"
+            Dim strTempPath As String
+            strTempPath = strAppPath & "Temp\"
             str1 = strAppPath & "Cache\"
 
-            If Not Directory.Exists(str2) Then
-                System.IO.Directory.CreateDirectory(str2)
+            If Not Directory.Exists(strTempPath) Then
+                System.IO.Directory.CreateDirectory(strTempPath)
             End If
             If Not System.IO.Directory.Exists(str1) Then
                 System.IO.Directory.CreateDirectory(str1)
@@ -147,7 +147,7 @@ Public Class VISEnterpriseServer
             End If
 
             Dim pDirInfo As PelreTo.PririRia.CRServerDirectoryInfo
-            pDirInfo = New PelreTo.PririRia.CRServerDirectoryInfo(str2)
+            pDirInfo = New PelreTo.PririRia.CRServerDirectoryInfo(strTempPath)
             If (Not pDirInfo Is Nothing) AndAlso (Not pDirInfo.ServerFiles Is Nothing) Then
                 ' Only files in the Temp folder are removed at start. A delete that fails, such as
                 ' on a locked file, is skipped so the remaining files are still tried.
