@@ -477,7 +477,7 @@ Public Class EDITextParser
             Case DelimiterTypes.Comma
                 Return ","c
             Case DelimiterTypes.Other
-                Return Chr(CInt(m_delimiterother))
+                Return Chr(m_delimiterother)
             Case DelimiterTypes.Space
                 Return " "c
             Case DelimiterTypes.Star

@@ -24,7 +24,7 @@ namespace Infragistics.UltraChart.Core.Primitives
 		protected Pen CreatePen()
 		{
 			Pen pen = new Pen(this.drawColor, this.drawThickness);
-			pen.DashStyle = (DashStyle)(int)this.lineStyle.DrawStyle;
+			pen.DashStyle = (DashStyle)this.lineStyle.DrawStyle;
 			return pen;
 		}
 	}

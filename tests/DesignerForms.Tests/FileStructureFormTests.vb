@@ -14,7 +14,7 @@ Public Class FileStructureFormTests
         icon.ChangeDocument = New XDocument()
         Using f As New FileStructureForm(icon, New ArrayList)
             f.Show()
-            Dim grid As FsGrid = CType(Find(Of Control)(f, "MainPanel").Controls.OfType(Of FsGrid)().Single(), FsGrid)
+            Dim grid As FsGrid = Find(Of Control)(f, "MainPanel").Controls.OfType(Of FsGrid)().Single()
             Dim built As CRFileStructure = grid.FileStructure
             Assert.Equal(2, built.Count)
             Assert.True(built(0).IsKey)

@@ -8,7 +8,7 @@ Public Class SystemInfoTests
         Assert.NotNull(own)
         Assert.True(own.processBytes > 0)
         Assert.Contains("Computer Name: " & Environment.MachineName, info.SystemInformation)
-        Assert.Equal("Server Processes", CType(info.ActiveProcessDataTable, DataTable).Rows(0)("Processes"))
+        Assert.Equal("Server Processes", info.ActiveProcessDataTable.Rows(0)("Processes"))
     End Sub
 
     <Fact>
