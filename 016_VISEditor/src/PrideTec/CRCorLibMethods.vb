@@ -1437,9 +1437,9 @@ Namespace PrideTec
             M.ShortName = cls & "." & Prop
             M.Name = Prop
             If Dynamic Then
-                M.VISType = 20
+                M.VISType = Method.VISTYPE_FIELD
             Else
-                M.VISType = 10
+                M.VISType = Method.VISTYPE_CODEVAR
             End If
 
             M.TriggerIcon = 6
@@ -1448,9 +1448,9 @@ Namespace PrideTec
             End If
 
             If Dynamic Then
-                Call CreateCodeVar(cls & "." & Prop, RetType, 20)
+                Call CreateCodeVar(cls & "." & Prop, RetType, Method.VISTYPE_FIELD)
             Else
-                Call CreateCodeVar(cls & "." & Prop, RetType, 10)
+                Call CreateCodeVar(cls & "." & Prop, RetType, Method.VISTYPE_CODEVAR)
             End If
         End Sub
 
@@ -1585,7 +1585,7 @@ Namespace PrideTec
 
             ' This overload always uses VISType 10, so every call clears the previous VISType 10
             ' variables before adding new ones.
-            Dim thread2 As New Threading.Thread(New ThreadStart(Sub() RunParse(Code, LineDelimiter, 10)))
+            Dim thread2 As New Threading.Thread(New ThreadStart(Sub() RunParse(Code, LineDelimiter, Method.VISTYPE_CODEVAR)))
             thread2.Start()
 
         End Sub
@@ -1632,7 +1632,7 @@ Namespace PrideTec
                     ' Blank code removes the VISType 10 variables from the previous parse and then
                     ' leaves. Code that is Nothing reaches the removal below.
                     If s.Trim = "" Then
-                        If m_ThreadVISType = 10 Then
+                        If m_ThreadVISType = Method.VISTYPE_CODEVAR Then
                             Call MethodList.RemoveCodeVars(False)
                         End If
                         Exit Sub
@@ -1717,7 +1717,7 @@ Namespace PrideTec
 
                 ' RemoveCodeVars runs only when the block is of VISType 10. Variables of other
                 ' types accumulate across calls.
-                If m_ThreadVISType = 10 Then
+                If m_ThreadVISType = Method.VISTYPE_CODEVAR Then
                     Call MethodList.RemoveCodeVars(False)
                 End If
                 Dim v As String
