@@ -618,8 +618,8 @@ Namespace ValteTia
             Dim word As String
             Dim a As ArrayList, b As ArrayList, show As Boolean
             Dim loc As PopupListLocations
-            Dim xx As String
-            Dim [cstr] As String
+            Dim sReturnType As String
+            Dim sKeyword As String
             Dim lstItem As TriggerListItem
             Dim ar As New ArrayList
 
@@ -664,8 +664,8 @@ Namespace ValteTia
                     'first check if the only trigger is CType, in which case we want to...
                     If a.Count = 1 Then
                         If DirectCast(a(0), TriggerListItem).Display = "CType" Then
-                            xx = RecursiveParseReturnType(word)
-                            If _corlib IsNot Nothing Then b = _corlib.GetTriggerList(xx)
+                            sReturnType = RecursiveParseReturnType(word)
+                            If _corlib IsNot Nothing Then b = _corlib.GetTriggerList(sReturnType)
 
                             'first, check if it is NULL
                             If Not b Is Nothing Then If b.Count > 0 Then a = b
@@ -743,12 +743,12 @@ Namespace ValteTia
                 If Me._IncludeLeadingSpace = True Then word = " " & word
 
                 For Each tmp As TriggerItem In Me._triggers
-                    [cstr] = tmp.Keyword
+                    sKeyword = tmp.Keyword
 
-                    If Me._IncludeTrailingSpace = True Then [cstr] = [cstr] & " "
-                    If Me._IncludeLeadingSpace = True AndAlso rtf.MotherTextEditorControl.Text.Length > [cstr].Length Then [cstr] = " " & [cstr]
+                    If Me._IncludeTrailingSpace = True Then sKeyword = sKeyword & " "
+                    If Me._IncludeLeadingSpace = True AndAlso rtf.MotherTextEditorControl.Text.Length > sKeyword.Length Then sKeyword = " " & sKeyword
 
-                    If word = [cstr] Then
+                    If word = sKeyword Then
                         _list.Items.Clear()
                         _list.Items.AddRange(tmp.List.ToArray)
 
