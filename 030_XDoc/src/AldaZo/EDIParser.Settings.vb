@@ -497,10 +497,9 @@ Partial Public Class EDIParser
             ' One shared hidden form is passed as the owner of the help window. Any failure while
             ' showing help is ignored, so the dialog keeps running.
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
         Catch ex As Exception
 
         End Try
@@ -508,10 +507,9 @@ Partial Public Class EDIParser
     Private Sub btnHelp2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp2.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
         Catch ex As Exception
 
         End Try
@@ -519,10 +517,9 @@ Partial Public Class EDIParser
     Private Sub btnHelp3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp3.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
         Catch ex As Exception
 
         End Try
@@ -530,10 +527,9 @@ Partial Public Class EDIParser
     Private Sub btnHelp4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp4.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
         Catch ex As Exception
 
         End Try
@@ -541,10 +537,9 @@ Partial Public Class EDIParser
     Private Sub btnHelp5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp5.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Windows.Forms.Help.ShowHelp(frm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Using_the_EDI_Data_Object.htm")
         Catch ex As Exception
 
         End Try

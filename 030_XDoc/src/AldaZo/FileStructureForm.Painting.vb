@@ -105,11 +105,10 @@ Partial Public Class FileStructureForm
     Private Sub lblHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblHelp.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim dummyForm As Form = helpOwnerFrm
-            dummyForm.CreateControl()
-            dummyForm.FormBorderStyle = FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
             ' HelpPath is joined directly to the file name, so it must end with a backslash.
-            Help.ShowHelp(dummyForm, HelpPath & "VISHelp.chm", System.Windows.Forms.HelpNavigator.Topic, _
+            Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", System.Windows.Forms.HelpNavigator.Topic, _
             "Column_Layout_Options.htm")
         Catch ex As Exception
         End Try

@@ -39,11 +39,10 @@ Partial Public Class JobPromo
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
 
-            Help.ShowHelp(frm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Promotion_Manager.htm")
+            Help.ShowHelp(helpOwnerFrm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Promotion_Manager.htm")
         Catch ex As Exception
             'If an error occurs, do not display the error.  This error is not crucial.
         End Try
