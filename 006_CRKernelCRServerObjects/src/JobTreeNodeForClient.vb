@@ -3,8 +3,9 @@ Imports System.Runtime.Serialization
 ''' <summary>
 ''' Carries a tree of TreeNodes (the job folders of FILEIO_GETJOBSTREENODES) to the client as a
 ''' TreeNode. Mono writes a TreeNode's children under names that its own reader and .NET's don't
-''' read, so a Linux server's tree reached the client without its folders and jobs; this writes
-''' each node under the names both read (the tag as "Tag" for Mono, "UserData" for .NET).
+''' read, so a tree written by Mono as it stands would reach the client without its folders and
+''' jobs; this writes each node under the names both read (the tag as "Tag" for Mono, "UserData"
+''' for .NET).
 ''' </summary>
 <Serializable()> Friend Class JobTreeNodeForClient
     Implements ISerializable

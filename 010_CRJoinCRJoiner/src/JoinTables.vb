@@ -264,8 +264,8 @@ Public Class JoinTables
             Dim f As Form = helpOwnerFrm
             f.CreateControl()
             f.FormBorderStyle = FormBorderStyle.Sizable
-            ' The help file is opened with a new blank form as owner, and any failure to open it
-            ' is ignored.
+            ' The help file is opened with one shared hidden form as owner, and any failure to open
+            ' it is ignored.
             Help.ShowHelp(f, Me.HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Mapping.htm")
         Catch ex As Exception
         End Try
