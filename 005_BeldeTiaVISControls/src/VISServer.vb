@@ -1082,7 +1082,7 @@ Public Class VISServer
         Dim pExists As Boolean = False
         Dim pADS As LanraTor.LanraTor.CRApplicationDomain
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
-        Dim js2 As LanraTor.LanraTor.CRJobStatus
+        Dim jobStatusItem As LanraTor.LanraTor.CRJobStatus
         Dim TheFilePath As String
         Dim jw As LanraTor.LanraTor.CRJobWorld
         Dim myAD As LanraTor.LanraTor.CRApplicationDomain
@@ -1121,7 +1121,7 @@ Public Class VISServer
                         If Not (.ReturnObject Is Nothing) Then
                             If TypeOf (.ReturnObject) Is PelreTo.PririRia.CRProcessCommand Then
                                 If TypeOf (CType(.ReturnObject, PelreTo.PririRia.CRProcessCommand).ObjectToProcess) Is LanraTor.LanraTor.CRJobStatusCollection Then
-                                    js2 = Me._GetJobStatus(JobName, CType(CType(.ReturnObject, PelreTo.PririRia.CRProcessCommand).ObjectToProcess, LanraTor.LanraTor.CRJobStatusCollection))
+                                    jobStatusItem = Me._GetJobStatus(JobName, CType(CType(.ReturnObject, PelreTo.PririRia.CRProcessCommand).ObjectToProcess, LanraTor.LanraTor.CRJobStatusCollection))
                                 End If
                             End If
                         End If
@@ -1129,8 +1129,8 @@ Public Class VISServer
                     .Reset(.ConnectionObject, m_ServerTimeout)
                 End With
 
-                If Not (js2 Is Nothing) Then
-                    jw = New LanraTor.LanraTor.CRJobWorld(JobName, js2.JobPath, AppDomainName, myAD.m_FilePath)
+                If Not (jobStatusItem Is Nothing) Then
+                    jw = New LanraTor.LanraTor.CRJobWorld(JobName, jobStatusItem.JobPath, AppDomainName, myAD.m_FilePath)
                     ' Now determine if the job statistic file exists for this job
                     ' If so, then return the object, if not return nothing.
                     TheStatsFileExists = jw.StatsFileName
@@ -1271,7 +1271,7 @@ Public Class VISServer
         Finally
             js = Nothing
             CollectionToProcess = Nothing
-            js2 = Nothing
+            jobStatusItem = Nothing
         End Try
 
         Return jobstats
@@ -2116,15 +2116,15 @@ Public Class VISServer
 
     Private Sub RecurseNodes(ByRef nodeData As VISDirectoryInfo, ByVal root As System.Windows.Forms.TreeNode)
         Dim node As System.Windows.Forms.TreeNode
-        Dim temp As VISDirectoryInfo
+        Dim childData As VISDirectoryInfo
 
         For Each node In root.Nodes
-            temp = New VISDirectoryInfo
-            temp.Node = node.Text
-            temp.Tag = CStr(node.Tag)
-            nodeData.Nodes.Add(temp)
+            childData = New VISDirectoryInfo
+            childData.Node = node.Text
+            childData.Tag = CStr(node.Tag)
+            nodeData.Nodes.Add(childData)
 
-            RecurseNodes(temp, node)
+            RecurseNodes(childData, node)
         Next
     End Sub
 

@@ -347,23 +347,23 @@ Public Class CRCacheWorker
 
         Dim fs As FileStream
         Dim retnumrecs As Long = 0
-        Dim f1 As Long = 0
+        Dim reclen As Long = 0
 
         ' The count is reset to 0 first, so a failed or empty read leaves CurrentNumRecords at
         ' zero.
         CurrentNumRecords = retnumrecs
         LastError = ""
         Try
-            f1 = GetRecordLength()
-            f1 = f1 + 2
+            reclen = GetRecordLength()
+            reclen = reclen + 2
             fs = GetFileHandle(FileMode.Open, FileAccess.ReadWrite)
             If Not fs Is Nothing Then
                 ' An empty cache file reports 0 records.
-                If fs.Length > 0 And f1 > 0 Then
+                If fs.Length > 0 And reclen > 0 Then
                     ' The file's last record has no trailing line break, so 2 bytes are added back
                     ' before dividing. Three 98-character records make 3 * 100 - 2 = 298 bytes,
                     ' and (298 + 2) / 100 = 3.
-                    retnumrecs = CLng((fs.Length + 2) / f1)
+                    retnumrecs = CLng((fs.Length + 2) / reclen)
                     CurrentNumRecords = retnumrecs
                 End If
             End If

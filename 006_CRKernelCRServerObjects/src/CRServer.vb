@@ -343,10 +343,10 @@ Partial Public Class CRServer
       Dim i As Integer
       Dim FS As FileStructure
       Dim metaData As Server_FileStructureMetaDataFunctions
-      Dim metadata2 As CRFileStructureMetaData
+      Dim TableMetaData As CRFileStructureMetaData
       Dim TableData As CRImportTableMetaDataList
       Dim Progress As CRUpdateProgress
-      Dim Progress2 As CRProcessCommand
+      Dim ProgressCommand As CRProcessCommand
       Dim PercentDone As Integer
       Dim Flag As Boolean
 
@@ -363,7 +363,7 @@ Partial Public Class CRServer
       Else
          Try
             Progress = New CRUpdateProgress
-            Progress2 = New CRProcessCommand("UPDATEPROGRESS", CRProcessCommand.CRCommandState.Complete)
+            ProgressCommand = New CRProcessCommand("UPDATEPROGRESS", CRProcessCommand.CRCommandState.Complete)
 
             TableData = CType(obj, CRImportTableMetaDataList)
             metaData = New Server_FileStructureMetaDataFunctions(TableData.AppDomainName)
@@ -387,21 +387,21 @@ Partial Public Class CRServer
                Progress.ProgressPercent = PercentDone
 
                Progress.StatusType = CRUpdateProgress.StatusTypes.Running
-               Progress2.ObjectToProcess = Progress
-               Me.Send(Progress2)
+               ProgressCommand.ObjectToProcess = Progress
+               Me.Send(ProgressCommand)
 
                'Do batch stuff here
-               metadata2 = New CRFileStructureMetaData
-               metadata2.ApplicationDomain = TableData.AppDomainName
+               TableMetaData = New CRFileStructureMetaData
+               TableMetaData.ApplicationDomain = TableData.AppDomainName
                Dim VarConnString As String = TableData.ConnString
                Dim SepConnString() As String = VarConnString.Split(";")
                If SepConnString(0).Substring(0, 4) = "DSN=" Then
-                  metadata2.DSN = SepConnString(0).Substring(4)
+                  TableMetaData.DSN = SepConnString(0).Substring(4)
                Else
-                  metadata2.DSN = SepConnString(0)
+                  TableMetaData.DSN = SepConnString(0)
                End If
                Erase SepConnString
-               metadata2.DataType = TableData.DataType
+               TableMetaData.DataType = TableData.DataType
                Dim ImportTableDetails() As String = (TableData.TableList.Item(i)).Split(".")
                Dim VarCatalog As String
                Dim VarSchema As String
@@ -421,13 +421,13 @@ Partial Public Class CRServer
                   VarSchema = ""
                   VarName = ImportTableDetails(0)
                End If
-               metadata2.Catalog = VarCatalog
-               metadata2.Schema = VarSchema
-               metadata2.Tablename = VarName
-               metadata2.CreatedOn = CStr(Now)
-               metadata2.CurrentVersion = metaData.Version
-               metadata2.UserWhoCreated = "Administrator"
-               metadata2.Name = CType(TableData.TableList.Item(i), String)
+               TableMetaData.Catalog = VarCatalog
+               TableMetaData.Schema = VarSchema
+               TableMetaData.Tablename = VarName
+               TableMetaData.CreatedOn = CStr(Now)
+               TableMetaData.CurrentVersion = metaData.Version
+               TableMetaData.UserWhoCreated = "Administrator"
+               TableMetaData.Name = CType(TableData.TableList.Item(i), String)
                ImportTableDetails = Nothing
 
                If TableData.DataType = "ODBC" Then
@@ -474,11 +474,11 @@ Partial Public Class CRServer
                      If FS.Datatype = "BigInt" Then
                         FS.ColumnDecs = 0
                      End If
-                     metadata2.AddFileStructure(FS)
+                     TableMetaData.AddFileStructure(FS)
                   Next
                End If
 
-               If Not metaData.SaveFileStructureMetaData(metadata2, TableData.SaveToPath) Then
+               If Not metaData.SaveFileStructureMetaData(TableMetaData, TableData.SaveToPath) Then
                   If Not TableData Is Nothing Then
                      Flag = False
                      If Not TableData.TableList Is Nothing Then
@@ -490,7 +490,7 @@ Partial Public Class CRServer
                   End If
                   If Flag = False Then CRServer_SendError(metaData.CurrentErrorMsg, 0, "ProcessImportTables", "b. Importing table schemas", "Table: Nothing")
                End If
-               metadata2 = Nothing
+               TableMetaData = Nothing
                FS = Nothing
                table = Nothing
             Next
@@ -509,13 +509,13 @@ Partial Public Class CRServer
             Progress.StatusType = CRUpdateProgress.StatusTypes.Complete
 
 
-            Progress2.ObjectToProcess = Progress
-            Me.Send(Progress2)
+            ProgressCommand.ObjectToProcess = Progress
+            Me.Send(ProgressCommand)
 
             metaData = Nothing
             OLEDBHelper = Nothing
             ODBCHelper = Nothing
-            Progress2 = Nothing
+            ProgressCommand = Nothing
             Progress = Nothing
          End Try
       End If

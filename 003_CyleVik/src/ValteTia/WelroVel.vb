@@ -456,8 +456,8 @@ Public Class WelroVel
                         Dim ParenLines As Integer
                         Dim len As Integer
                         Dim st As Integer
-                        Dim i2 As Integer
-                        Dim llen As Integer
+                        Dim prevStart As Integer
+                        Dim prevLength As Integer
 
                         ' The word before "(" is the method name. The word before that is checked
                         ' for "New" so the list offers constructors instead.
@@ -465,10 +465,10 @@ Public Class WelroVel
                         Dim method As String = Me.Text.Substring(st, len)
 
                         Try
-                            Me.GetLastWord(Me.Text, st, i2, llen)
-                            Dim txt2 As String = Me.Text.Substring(i2, llen)
+                            Me.GetLastWord(Me.Text, st, prevStart, prevLength)
+                            Dim prevWord As String = Me.Text.Substring(prevStart, prevLength)
 
-                            If txt2.Trim.ToUpper = "NEW" Then
+                            If prevWord.Trim.ToUpper = "NEW" Then
                                 NewKey = True
                             Else
                                 NewKey = False
@@ -1175,7 +1175,7 @@ Public Class WelroVel
     ''' 0/3 ("Dim") and searchPosition 4 gives 4/1 ("x").
     ''' </summary>
     Public Sub FindWord(ByVal searchPosition As Integer, ByRef position As Integer, ByRef length As Integer, ByVal sText As String)
-        Dim position1 As Integer
+        Dim wordEnd As Integer
 
         If searchPosition <> 0 Then
             position = (sText.LastIndexOfAny(Me.wordSeparators, (searchPosition - 1))) + 1
@@ -1187,15 +1187,15 @@ Public Class WelroVel
         End If
 
         If searchPosition <> sText.Length Then
-            position1 = sText.IndexOfAny(Me.wordSeparators, searchPosition)
-            If position1 = -1 Then
-                position1 = sText.Length
+            wordEnd = sText.IndexOfAny(Me.wordSeparators, searchPosition)
+            If wordEnd = -1 Then
+                wordEnd = sText.Length
             End If
         Else
-            position1 = sText.Length
+            wordEnd = sText.Length
         End If
 
-        length = position1 - position
+        length = wordEnd - position
     End Sub
 
     ''' <summary>
