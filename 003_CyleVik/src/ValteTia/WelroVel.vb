@@ -500,11 +500,11 @@ Public Class WelroVel
     ''' cwKeyPress and the paste in cwKeyUp.
     ''' </summary>
     Private Sub cwKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.Control And e.KeyCode = 86 Then
+        If e.Control And e.KeyCode = Keys.V Then
             m_IsPasting = True
             m_PastingPos = Me.SelectionStart
         End If
-        If e.Control And e.KeyCode = 67 Then
+        If e.Control And e.KeyCode = Keys.C Then
             m_IsCopying = True
             m_PastingPos = Me.SelectionStart
         End If
@@ -622,9 +622,10 @@ Public Class WelroVel
                 epprt.Y = Me.Top + Me.Height
 
 
-                ' Up and down arrows (38, 40) reparse declarations, except straight after "&" or
-                ' "(". LastChar is then set to the arrow's key code.
-                If e.KeyCode = 38 Or e.KeyCode = 40 Then
+                ' Up and down arrows reparse declarations, except straight after "&" or "(" (the
+                ' characters of their key codes, 38 and 40). LastChar is then set to the arrow's key
+                ' code.
+                If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then
                     If LastChar <> "&"c And LastChar <> "(" Then
                         ParseCode()
                         LastChar = Chr(e.KeyCode)
@@ -632,12 +633,12 @@ Public Class WelroVel
                 End If
 
 
-                ' Arrow keys (37 to 40) and the Control key itself never reformat. A released C is
+                ' Arrow keys and the Control key itself never reformat. A released C is
                 ' reformatted only if the previous key released was not Control.
-                If (e.KeyCode <> 40) Then
-                    If Not (e.KeyCode = 37) Then
-                        If Not (e.KeyCode = 39) Then
-                            If Not (e.KeyCode = 38) Then
+                If (e.KeyCode <> Keys.Down) Then
+                    If Not (e.KeyCode = Keys.Left) Then
+                        If Not (e.KeyCode = Keys.Right) Then
+                            If Not (e.KeyCode = Keys.Up) Then
                                 If e.KeyCode = Keys.ControlKey Then Exit Sub
                                 If e.KeyCode = Keys.C Then
                                     If LastKeyUp <> Keys.ControlKey Then
