@@ -609,12 +609,11 @@ Public Class CRSelectJob
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
-            Dim dummyform As System.Windows.Forms.Form = helpOwnerFrm
-            dummyform.CreateControl()
-            dummyform.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
 
 
-            System.Windows.Forms.Help.ShowHelp(dummyform, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Creating_a_batch_job.htm")
+            System.Windows.Forms.Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Creating_a_batch_job.htm")
 
         Catch ex As Exception
         End Try

@@ -395,11 +395,10 @@ Public Class GetParametersForm
             'Pass the HelpProvider's component name or the name of the top level
             'parent of linked control
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Windows.Forms.Form
-            Dim frm As Windows.Forms.Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
 
-            Help.ShowHelp(frm, Me.HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Parameters.htm")
+            Help.ShowHelp(helpOwnerFrm, Me.HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Parameters.htm")
         Catch ex As Exception
         End Try
     End Sub

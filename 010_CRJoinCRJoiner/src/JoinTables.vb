@@ -261,12 +261,11 @@ Public Class JoinTables
 
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim f As Form = helpOwnerFrm
-            f.CreateControl()
-            f.FormBorderStyle = FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
             ' The help file is opened with one shared hidden form as owner, and any failure to open
             ' it is ignored.
-            Help.ShowHelp(f, Me.HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Mapping.htm")
+            Help.ShowHelp(helpOwnerFrm, Me.HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Mapping.htm")
         Catch ex As Exception
         End Try
 
