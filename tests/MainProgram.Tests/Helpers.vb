@@ -130,9 +130,10 @@ Friend Module Helpers
     End Function
 
     ''' <summary>
-    ''' The part of MainForm.ReConnect that runs after the licence check (MainForm.3.vb, from the
-    ''' Logon dialog on): the dialog is filled and confirmed from a timer, its values go into Globals
-    ''' and CRCurrentConnection.xml, and MyConnection connects with MainForm's DataReceived handler.
+    ''' The part of MainForm.ReConnect that runs after the licence check (MainForm.Reconnect.vb,
+    ''' from the Logon dialog on): the dialog is filled and confirmed from a timer, its values go into
+    ''' Globals and CRCurrentConnection.xml, and MyConnection connects with MainForm's DataReceived
+    ''' handler.
     ''' </summary>
     Friend Sub LogOn(ByVal main As MainForm, ByVal port As Integer, ByVal user As String, ByVal pwd As String)
         Dim sAppPath As String = AppPath()
