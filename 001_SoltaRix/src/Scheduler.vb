@@ -913,8 +913,7 @@ Public Class Scheduler
                 m_HelpForm.CreateControl()
                 m_HelpForm.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
             End If
-            Dim f As System.Windows.Forms.Form = m_HelpForm
-            System.Windows.Forms.Help.ShowHelp(f, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Scheduling_Jobs.htm")
+            System.Windows.Forms.Help.ShowHelp(m_HelpForm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "Scheduling_Jobs.htm")
 
         Catch ex As Exception
 
