@@ -156,39 +156,39 @@ Partial Public Class MainForm
             End If
 
             With Me.UltraToolbarsManager1.Tools
-                .Item(1).SharedProps.Enabled = ShowMenu
-                .Item(2).SharedProps.Enabled = ShowMenu
-                .Item(3).SharedProps.Enabled = ShowMenu
-                .Item(4).SharedProps.Enabled = ShowMenu
-                .Item(5).SharedProps.Enabled = ShowMenu
-                .Item(6).SharedProps.Enabled = ShowMenu
-                .Item(7).SharedProps.Enabled = ShowMenu
-                .Item(11).SharedProps.Enabled = ShowMenu
-                .Item(13).SharedProps.Enabled = ShowMenu
-                .Item(15).SharedProps.Enabled = ShowMenu
-                .Item(16).SharedProps.Enabled = ShowMenu
-                .Item(17).SharedProps.Enabled = ShowMenu
-                .Item(18).SharedProps.Enabled = ShowMenu
-                .Item(30).SharedProps.Enabled = ShowMenu
-                .Item(31).SharedProps.Enabled = ShowMenu
+                .Item(FILE_NEW).SharedProps.Enabled = ShowMenu
+                .Item(FILE_OPEN).SharedProps.Enabled = ShowMenu
+                .Item(FILE_SAVE).SharedProps.Enabled = ShowMenu
+                .Item(FILE_SAVEAS).SharedProps.Enabled = ShowMenu
+                .Item(FILE_CLOSE).SharedProps.Enabled = ShowMenu
+                .Item(FILE_EXPORT).SharedProps.Enabled = ShowMenu
+                .Item(FILE_IMPORT).SharedProps.Enabled = ShowMenu
+                .Item(VIEW_DESIGNER).SharedProps.Enabled = ShowMenu
+                .Item(VIEW_PROPERTIES).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_PRECOMPILE).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_EXECUTABLE).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_COMPONENT).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_SOURCECODE).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_REFERENCES).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_IMPORTS).SharedProps.Enabled = ShowMenu
             End With
 
             With Me.UltraToolbarsManager1.Tools
-                .Item(48).SharedProps.Enabled = ShowMenu
-                .Item(49).SharedProps.Enabled = ShowMenu
-                .Item(50).SharedProps.Enabled = ShowMenu
-                .Item(53).SharedProps.Enabled = ShowMenu
-                .Item(54).SharedProps.Enabled = ShowMenu
-                .Item(55).SharedProps.Enabled = ShowMenu
-                .Item(56).SharedProps.Enabled = ShowMenu
-                .Item(57).SharedProps.Enabled = ShowMenu
-                .Item(59).SharedProps.Enabled = ShowMenu
-                .Item(60).SharedProps.Enabled = ShowMenu
-                .Item(61).SharedProps.Enabled = ShowMenu
-                .Item(62).SharedProps.Enabled = ShowMenu
-                .Item(63).SharedProps.Enabled = ShowMenu
-                .Item(64).SharedProps.Enabled = ShowMenu
-                .Item(65).SharedProps.Enabled = ShowMenu
+                .Item(TB_NEW).SharedProps.Enabled = ShowMenu
+                .Item(TB_OPEN).SharedProps.Enabled = ShowMenu
+                .Item(TB_SAVE).SharedProps.Enabled = ShowMenu
+                .Item(TB_DESIGNER).SharedProps.Enabled = ShowMenu
+                .Item(TB_LINE).SharedProps.Enabled = ShowMenu
+                .Item(TB_ZOOM).SharedProps.Enabled = ShowMenu
+                .Item(TB_GRIDSIZE).SharedProps.Enabled = ShowMenu
+                .Item(TB_PROPERTIES).SharedProps.Enabled = ShowMenu
+                .Item(TB_PRECOMPILE).SharedProps.Enabled = ShowMenu
+                .Item(TB_BUILDEXECUTABLE).SharedProps.Enabled = ShowMenu
+                .Item(TB_BUILDCOMPONENT).SharedProps.Enabled = ShowMenu
+                .Item(TB_BUILDSOURCE).SharedProps.Enabled = ShowMenu
+                .Item(TB_BUILDEXECUTIONPATH).SharedProps.Enabled = ShowMenu
+                .Item(TB_REFERENCES).SharedProps.Enabled = ShowMenu
+                .Item(TB_IMPORTS).SharedProps.Enabled = ShowMenu
             End With
 
         Catch ex As Exception
@@ -199,10 +199,10 @@ Partial Public Class MainForm
     Public Sub EnableJobControlRelatedMenus(ByVal ShowMenu As Boolean)
         Try
             With Me.UltraToolbarsManager1.Tools
-                .Item(29).SharedProps.Enabled = ShowMenu
+                .Item(VIEW_JOBCONTROL).SharedProps.Enabled = ShowMenu
             End With
             With Me.UltraToolbarsManager1.Tools
-                .Item(52).SharedProps.Enabled = ShowMenu
+                .Item(TB_JOBCONTROL).SharedProps.Enabled = ShowMenu
             End With
         Catch ex As Exception
             ProcessException(ex, "EnableJobControlRelatedMenus")
@@ -215,13 +215,13 @@ Partial Public Class MainForm
             End If
 
             With Me.UltraToolbarsManager1.Tools
-                .Item(30).SharedProps.Enabled = ShowMenu
-                .Item(31).SharedProps.Enabled = ShowMenu
-                .Item(32).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_REFERENCES).SharedProps.Enabled = ShowMenu
+                .Item(BUILD_IMPORTS).SharedProps.Enabled = ShowMenu
+                .Item(SERVER_BACKUPREPORT).SharedProps.Enabled = ShowMenu
             End With
             With Me.UltraToolbarsManager1.Tools
-                .Item(64).SharedProps.Enabled = ShowMenu
-                .Item(65).SharedProps.Enabled = ShowMenu
+                .Item(TB_REFERENCES).SharedProps.Enabled = ShowMenu
+                .Item(TB_IMPORTS).SharedProps.Enabled = ShowMenu
                 .Item(79).SharedProps.Enabled = ShowMenu
             End With
         Catch ex As Exception

@@ -229,13 +229,13 @@ Partial Public Class MainForm
                     If ValidateDesigner() Then
                         ' The checked state is read from the tool at a fixed index in Tools.
                         ' Reordering the toolbar tools changes which button this reads.
-                        fDesigner.XDoc.LineButtonStatus = CType(Me.UltraToolbarsManager1.Tools(54), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked
+                        fDesigner.XDoc.LineButtonStatus = CType(Me.UltraToolbarsManager1.Tools(TB_LINE), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked
                     End If
                 Case "tbZoom"
                     If ValidateDesigner() Then
                         ' Same fixed-index rule as the line button. Here the index selects the
                         ' zoom state button.
-                        fDesigner.XDoc.ResizeIcons(CType(Me.UltraToolbarsManager1.Tools(55), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked)
+                        fDesigner.XDoc.ResizeIcons(CType(Me.UltraToolbarsManager1.Tools(TB_ZOOM), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked)
                     End If
                 Case "ViewSampleData", "tbViewData"
                     ViewSampleData()

@@ -77,7 +77,7 @@ Public Class XFormDoc
         XDoc.GridSize = 20
         ' Toolbar tools are looked up by position in the shared toolbar, so reordering its tools
         ' changes which button this reads.
-        CType(MainToolBar.Tools(55), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
+        CType(MainToolBar.Tools(Globals.TB_ZOOM), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = True
         ' The handlers on the global connection are removed again in Closing and in
         ' ServerConnectionClosed.
         AddHandler Globals.MyConnection.DataReceived, AddressOf MyConnection_DataReceived
@@ -256,8 +256,8 @@ Public Class XFormDoc
 
     Private Sub WorkArea_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         Dim icon As XDoc.AldaZo.CRObjectIcon
-        ' The checked state of tool 55 is passed to AddCRObjectIcon as its third argument.
-        Dim LineButtonStatus As Boolean = CType(MainToolBar.Tools(55), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked
+        ' The checked state of the TB_ZOOM tool is passed to AddCRObjectIcon as its third argument.
+        Dim LineButtonStatus As Boolean = CType(MainToolBar.Tools(Globals.TB_ZOOM), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked
         Dim objType As String = e.Data.GetData(DataFormats.Text).ToString
 
         ' Any text not in this list, other than STICKY, is dropped without effect. DragEventArgs X
@@ -279,10 +279,10 @@ Public Class XFormDoc
     End Sub
 
     Private Sub xDoc_ConnectorAttached() Handles XDoc.ConnectorAttached
-        ' When a connector attaches, tool 54 is unchecked and its new state is copied to the
-        ' document.
-        CType(MainToolBar.Tools(54), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
-        XDoc.LineButtonStatus = CType(MainToolBar.Tools(54), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked
+        ' When a connector attaches, the TB_LINE tool is unchecked and its new state is copied to
+        ' the document.
+        CType(MainToolBar.Tools(Globals.TB_LINE), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked = False
+        XDoc.LineButtonStatus = CType(MainToolBar.Tools(Globals.TB_LINE), Infragistics.Win.UltraWinToolbars.StateButtonTool).Checked
     End Sub
 
     Private Sub xDoc_Invalidate() Handles XDoc.Invalidate
