@@ -63,14 +63,14 @@ Partial Public Class MainForm
 
         Try
             '' -- Turn off Input
-            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(2).Items
+            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(TOOLBAR_DATA_GROUP).Items
                 ' 70 is the dimmed level and TurnOnETLObjects puts it back to 0, so change both
                 ' values together.
                 smenu.Appearance.AlphaLevel = 70
             Next
 
             'if any of these items that are being disable are selected then make sure they are reset
-            If UltraListBar1.Groups(2).Selected = True Then UltraListBar1.Groups(0).Selected = True
+            If UltraListBar1.Groups(TOOLBAR_DATA_GROUP).Selected = True Then UltraListBar1.Groups(TOOLBAR_SEQUENCE_GROUP).Selected = True
 
         Catch ex As Exception
 
@@ -83,12 +83,12 @@ Partial Public Class MainForm
 
         Try
             '' -- Turn on Input
-            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(2).Items
+            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(TOOLBAR_DATA_GROUP).Items
                 smenu.Appearance.AlphaLevel = 0
             Next
             ' Selection only moves between groups 0 and 2. A selection on any other group stays
             ' put.
-            If UltraListBar1.Groups(0).Selected = True Then UltraListBar1.Groups(2).Selected = True
+            If UltraListBar1.Groups(TOOLBAR_SEQUENCE_GROUP).Selected = True Then UltraListBar1.Groups(TOOLBAR_DATA_GROUP).Selected = True
 
         Catch ex As Exception
 
@@ -99,14 +99,14 @@ Partial Public Class MainForm
     Private Sub TurnOffSequenceObjects()
 
         Try    ' -- Turn off Sequencing
-            ' This group index is hard-coded in all four Turn methods, so reordering the list bar
-            ' groups means changing each of them.
-            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(0).Items
+            ' All four Turn methods find their groups by the TOOLBAR_*_GROUP constants, so
+            ' reordering the list bar groups means changing those constants.
+            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(TOOLBAR_SEQUENCE_GROUP).Items
                 smenu.Appearance.AlphaLevel = 70
             Next
 
             'if any of these items that are being disable are selected then make sure they are reset
-            If UltraListBar1.Groups(0).Selected = True Then UltraListBar1.Groups(2).Selected = True
+            If UltraListBar1.Groups(TOOLBAR_SEQUENCE_GROUP).Selected = True Then UltraListBar1.Groups(TOOLBAR_DATA_GROUP).Selected = True
 
         Catch ex As Exception
 
@@ -119,10 +119,10 @@ Partial Public Class MainForm
 
         Try
             ' -- Turn on Sequencing
-            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(0).Items
+            For Each smenu As Infragistics.Win.UltraWinListBar.Item In UltraListBar1.Groups(TOOLBAR_SEQUENCE_GROUP).Items
                 smenu.Appearance.AlphaLevel = 0
             Next
-            If UltraListBar1.Groups(2).Selected = True Then UltraListBar1.Groups(0).Selected = True
+            If UltraListBar1.Groups(TOOLBAR_DATA_GROUP).Selected = True Then UltraListBar1.Groups(TOOLBAR_SEQUENCE_GROUP).Selected = True
         Catch ex As Exception
 
         End Try
