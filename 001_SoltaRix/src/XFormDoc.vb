@@ -313,14 +313,14 @@ Public Class XFormDoc
             For Each myLine In XDoc.ConnectionArray
                 If myLine.InHotSpot(mx, my) Then
                     myLine.ShowGrabHandles = True
-                    If XDoc.JobType = 1 Then
+                    If XDoc.JobType = Global.XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                         myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForBatch)
                     Else
                         myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForJob)
                     End If
                 Else
                     myLine.ShowGrabHandles = False
-                    If XDoc.JobType = 1 Then
+                    If XDoc.JobType = Global.XDoc.AldaZo.XDocument.JobTypes.BatchProcess Then
                         myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForBatch)
                     Else
                         myLine.DrawArrow(myLine.LastQuadrant, Global.XDoc.AldaZo.cLine.Strategies.ForJob)
@@ -652,7 +652,7 @@ Public Class XFormDoc
                 FindProperties(True)
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "Error")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Error")
         Finally
             icon = Nothing
             cIcon = Nothing
@@ -700,8 +700,7 @@ Public Class XFormDoc
 
     ''' <summary>
     ''' Answering Yes raises OnClosingSave so the owner can save. Answering No goes on to close
-    ''' without saving. MsgBox style 4 is Yes/No, and the prompt appears only when DocumentChanged
-    ''' is set.
+    ''' without saving. The prompt appears only when DocumentChanged is set.
     ''' </summary>
     Private Sub XFormDoc_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim gFuncs As New PelreTo.PririRia.CRGlobalFunctions
@@ -710,7 +709,7 @@ Public Class XFormDoc
         Try
             If Not XDoc Is Nothing Then
                 If XDoc.DocumentChanged = True Then
-                    If MsgBox("Save Changes to " & XDoc.DesignName & "?", 4, "Save Changes?") = MsgBoxResult.Yes Then
+                    If MsgBox("Save Changes to " & XDoc.DesignName & "?", MsgBoxStyle.YesNo, "Save Changes?") = MsgBoxResult.Yes Then
                         RaiseEvent OnClosingSave(Me)
                         ' The window stays open while the design is still unsaved, e.g. after a
                         ' cancelled save.
