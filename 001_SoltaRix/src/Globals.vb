@@ -727,7 +727,7 @@ Public Module Globals
     Dim Catalog As String
     Dim TableName As String
     Dim UId As String
-    Dim nothing1 As String
+    Dim Password As String
 
     sEOL = ControlChars.CrLf
 
@@ -775,7 +775,7 @@ Public Module Globals
       ' This call is late bound, and the string variables are passed ByRef to receive the
       ' connection details. Each of them is read later with Trim, so every one must come back as a
       ' non-Nothing string, even when it is empty.
-      objDBSwitch.GetConnectionInfo(TableName, Data_Source, UId, nothing1, Catalog, Other, Server)
+      objDBSwitch.GetConnectionInfo(TableName, Data_Source, UId, Password, Catalog, Other, Server)
 
 
       ' DBSWITCH shows its own connect string and database type instead of data source, server and

@@ -527,7 +527,7 @@ Public Class JobControlForm
         Dim i As Integer
         Dim AL() As ListViewItem
         Dim Tli As ListViewItem
-        Dim i2 As Integer
+        Dim StaleCount As Integer
         Dim msg As String
         Dim bValid As Boolean
         Dim ex As Exception
@@ -692,12 +692,12 @@ Public Class JobControlForm
             'Now remove items that are no longer present
             Try
                 ReDim AL(0)
-                i2 = 0
+                StaleCount = 0
                 For Each LI In JobsList.Items
                     If JobStatusInfo.IndexOf(LI.Text) = -1 Then
-                        ReDim Preserve AL(i2)
-                        AL(i2) = LI
-                        i2 = i2 + 1
+                        ReDim Preserve AL(StaleCount)
+                        AL(StaleCount) = LI
+                        StaleCount = StaleCount + 1
                     End If
                 Next
                 If Not (AL Is Nothing) Then

@@ -273,20 +273,20 @@ Partial Public Class JobMonitorForm
                                 lstJobItem.SubItems(4).Text = h & ":" & m & ":" & s
                             End If
 
-                            Dim tmp As String
+                            Dim RecsPerMinuteText As String
 
-                            Dim tmpMinutes As Long
+                            Dim RecsPerMinute As Long
                             If js.JobObjRecsPerSecond > 0 Then
                                 ' For example, 12 records per second shows as 720 per minute. A
                                 ' zero or negative rate shows 0 per minute, but the per-second
                                 ' column still shows the raw value.
-                                tmpMinutes = js.JobObjRecsPerSecond * 60
-                                tmp = tmpMinutes
+                                RecsPerMinute = js.JobObjRecsPerSecond * 60
+                                RecsPerMinuteText = RecsPerMinute
                             Else
-                                tmp = 0
+                                RecsPerMinuteText = 0
                             End If
 
-                            lstJobItem.SubItems(5).Text = tmp.ToString
+                            lstJobItem.SubItems(5).Text = RecsPerMinuteText.ToString
                             lstJobItem.SubItems(6).Text = js.JobObjRecsPerSecond.ToString
                         End With
 
@@ -362,18 +362,18 @@ Partial Public Class JobMonitorForm
                         End If
                     End With
 
-                    Dim tmp As String
+                    Dim RecsPerMinuteText As String
 
 
-                    Dim tmpMinutes As Long
+                    Dim RecsPerMinute As Long
                     If js.JobObjRecsPerSecond > 0 Then
-                        tmpMinutes = js.JobObjRecsPerSecond * 60
-                        tmp = tmpMinutes
+                        RecsPerMinute = js.JobObjRecsPerSecond * 60
+                        RecsPerMinuteText = RecsPerMinute
                     Else
-                        tmp = 0
+                        RecsPerMinuteText = 0
                     End If
 
-                    Xa.SubItems.Add(tmp.ToString)
+                    Xa.SubItems.Add(RecsPerMinuteText.ToString)
 
                     Xa.SubItems.Add(js.JobObjRecsPerSecond.ToString)
 
