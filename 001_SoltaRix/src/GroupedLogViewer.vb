@@ -411,10 +411,9 @@ Public Class GroupedLogViewer
         ' Help display handler
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New System.Windows.Forms.Form
-            Dim frmTemp As System.Windows.Forms.Form = helpOwnerFrm
-            frmTemp.CreateControl()
-            frmTemp.FormBorderStyle = FormBorderStyle.Sizable
-            System.Windows.Forms.Help.ShowHelp(frmTemp, ThePath & "VISHelp.chm", HelpNavigator.TopicId, "Job_Control.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            System.Windows.Forms.Help.ShowHelp(helpOwnerFrm, ThePath & "VISHelp.chm", HelpNavigator.TopicId, "Job_Control.htm")
         Catch ex As Exception
         End Try
     End Sub

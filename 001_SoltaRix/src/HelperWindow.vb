@@ -149,11 +149,10 @@ Public Class HelperWindow
     Private Sub llHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim aForm As Form = helpOwnerFrm
-            aForm.CreateControl()
-            aForm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 
-            Help.ShowHelp(aForm, ThePath & "VISHelp.chm", HelpNavigator.TableOfContents)
+            Help.ShowHelp(helpOwnerFrm, ThePath & "VISHelp.chm", HelpNavigator.TableOfContents)
         Catch ex As Exception
         End Try
     End Sub

@@ -2042,10 +2042,9 @@ Public Class JobControlForm
         Try
             ' The hidden form serves only as the owner of the help window.
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim fsHidden As Form = helpOwnerFrm
-            fsHidden.CreateControl()
-            fsHidden.FormBorderStyle = FormBorderStyle.Sizable
-            Help.ShowHelp(fsHidden, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Help.ShowHelp(helpOwnerFrm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")
         Catch ex As Exception
 
         End Try

@@ -735,10 +735,9 @@ Partial Public Class JobMonitorForm
             ' A shared hidden form serves as the owner window for the help viewer. Help errors are
             ' ignored.
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim frm As Form = helpOwnerFrm
-            frm.CreateControl()
-            frm.FormBorderStyle = FormBorderStyle.Sizable
-            Help.ShowHelp(frm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Help.ShowHelp(helpOwnerFrm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")
         Catch ex As Exception
 
         End Try

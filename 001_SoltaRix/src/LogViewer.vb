@@ -307,10 +307,9 @@ Public Class LogViewer
             ' The shared hidden form serves as the parent for the help window. Any failure to open
             ' help is ignored.
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim f As Form = helpOwnerFrm
-            f.CreateControl()
-            f.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
-            System.Windows.Forms.Help.ShowHelp(f, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
+            System.Windows.Forms.Help.ShowHelp(helpOwnerFrm, ThePath & "VISHelp.chm", HelpNavigator.Topic, "Job_Control.htm")
         Catch ex As Exception
         End Try
     End Sub

@@ -278,31 +278,28 @@ Partial Public Class MainForm
                 Case "HelpContents"
                     Try
                         If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-                        Dim tmpForm As Form = helpOwnerFrm
                         ' A shared hidden form with a created handle serves as the help window's
                         ' parent. Errors are swallowed, so a missing help file simply shows
                         ' nothing.
-                        tmpForm.CreateControl()
-                        tmpForm.FormBorderStyle = FormBorderStyle.Sizable
-                        Help.ShowHelp(tmpForm, myAppPath & "VISHelp.chm", HelpNavigator.TableOfContents)
+                        helpOwnerFrm.CreateControl()
+                        helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+                        Help.ShowHelp(helpOwnerFrm, myAppPath & "VISHelp.chm", HelpNavigator.TableOfContents)
                     Catch ex As Exception
                     End Try
                 Case "HelpIndex"
                     Try
                         If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-                        Dim tmpForm As Form = helpOwnerFrm
-                        tmpForm.CreateControl()
-                        tmpForm.FormBorderStyle = FormBorderStyle.Sizable
-                        Help.ShowHelp(tmpForm, myAppPath & "VISHelp.chm", HelpNavigator.Index)
+                        helpOwnerFrm.CreateControl()
+                        helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+                        Help.ShowHelp(helpOwnerFrm, myAppPath & "VISHelp.chm", HelpNavigator.Index)
                     Catch ex As Exception
                     End Try
                 Case "HelpQuickStartGuide"
                     Try
                         If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-                        Dim tmpForm As Form = helpOwnerFrm
-                        tmpForm.CreateControl()
-                        tmpForm.FormBorderStyle = FormBorderStyle.Sizable
-                        Help.ShowHelp(tmpForm, myAppPath & "VISHelp.chm", HelpNavigator.Topic, "Quick_Start_Guide.htm")
+                        helpOwnerFrm.CreateControl()
+                        helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+                        Help.ShowHelp(helpOwnerFrm, myAppPath & "VISHelp.chm", HelpNavigator.Topic, "Quick_Start_Guide.htm")
                     Catch ex As Exception
                     End Try
                 Case "PeldeVikWebsite"

@@ -863,10 +863,9 @@ Public Class UserRoles
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
             If helpOwnerFrm Is Nothing OrElse helpOwnerFrm.IsDisposed Then helpOwnerFrm = New Form
-            Dim ThisForm As Form = helpOwnerFrm
-            ThisForm.CreateControl()
-            ThisForm.FormBorderStyle = FormBorderStyle.Sizable
-            Call Help.ShowHelp(ThisForm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "User_Administration.htm")
+            helpOwnerFrm.CreateControl()
+            helpOwnerFrm.FormBorderStyle = FormBorderStyle.Sizable
+            Call Help.ShowHelp(helpOwnerFrm, HelpPath & "VISHelp.chm", HelpNavigator.Topic, "User_Administration.htm")
         Catch ex As Exception
         End Try
     End Sub
