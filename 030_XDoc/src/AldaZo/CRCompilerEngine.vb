@@ -253,7 +253,7 @@ Partial Public Class CRCompiler
             ps.Add(New LanraTor.LanraTor.CRParameter("DEFAULTTO", fstruct.MapDataTypeToDefaultValue))
             ' Fields whose MapDataTypeToIndex is 0 get a VB "Is" comparison in the generated code,
             ' and every other field gets "=".
-            If fstruct.MapDataTypeToIndex = 0 Then
+            If fstruct.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 ps.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "Is"))
             Else
                 ps.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "="))
@@ -319,7 +319,7 @@ Partial Public Class CRCompiler
             ci = cs.ItemData("HASHClassGetFieldCode")
             ps.Add(New LanraTor.LanraTor.CRParameter("FLDNAME", fstruct.AliasColumnName))
             ps.Add(New LanraTor.LanraTor.CRParameter("DEFAULTTO", fstruct.MapDataTypeToDefaultValue))
-            If fstruct.MapDataTypeToIndex = 0 Then
+            If fstruct.MapDataTypeToIndex = eDataTypeIndex.iStringDataType Then
                 ps.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "Is"))
             Else
                 ps.Add(New LanraTor.LanraTor.CRParameter("COMPARETYPE", "="))
