@@ -223,4 +223,21 @@ Public Class DesignerTests
         Assert.Equal("C:\cubes.2024\sales.cb4", beacon.GetCubeFilename())
     End Sub
 
+    <Fact>
+    Public Sub CacheAndSelectionChoicesKeptThroughABinarySave()
+        Dim cache As New CacheObject
+        cache.CacheWizardType = CacheWizardTypes.Custom
+        Dim sel As New SAPSelectionParameter("MATNR", False, "C", SAPSelectionParameter.SAPSelectionParameterSigns.Exclude, SAPSelectionParameter.SAPSelectionParameterOperators.Between, "1", "9")
+        Dim f As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        Dim back() As Object
+        Using m As New MemoryStream
+            f.Serialize(m, New Object() {cache, sel})
+            m.Position = 0
+            back = f.Deserialize(m)
+        End Using
+        Assert.Equal(CacheWizardTypes.Custom, CType(back(0), CacheObject).CacheWizardType)
+        Assert.Equal(SAPSelectionParameter.SAPSelectionParameterSigns.Exclude, CType(back(1), SAPSelectionParameter).Sign)
+        Assert.Equal(SAPSelectionParameter.SAPSelectionParameterOperators.Between, CType(back(1), SAPSelectionParameter).Operator)
+    End Sub
+
 End Class

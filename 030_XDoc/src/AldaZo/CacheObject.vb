@@ -26,7 +26,7 @@ Public Class CacheObject
     Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
 
         Try
-            CacheWizardType = CType(info.GetValue("CacheWizardType", GetType(CacheWizardTypes)), CacheWizardTypes)
+            CacheWizardType = CType(info.GetValue("CacheWizardType", GetType(Integer)), CacheWizardTypes)
         Catch ex As Exception
             CacheWizardType = CacheWizardTypes.Express
         End Try

@@ -68,8 +68,8 @@ Namespace AldaZo
             ' False.
             Try : m_IsRequired = CType(info.GetValue("m_IsRequired", GetType(Boolean)), Boolean) : Catch ex As Exception : m_IsRequired = True : End Try
             Try : m_Type = CType(info.GetValue("m_Type", GetType(String)), String) : Catch ex As Exception : m_Type = "" : End Try
-            Try : m_Sign = CType(info.GetValue("m_Sign", GetType(SAPSelectionParameterSigns)), SAPSelectionParameterSigns) : Catch ex As Exception : m_Sign = SAPSelectionParameterSigns.Include : End Try
-            Try : m_Operator = CType(info.GetValue("m_Operator", GetType(SAPSelectionParameterOperators)), SAPSelectionParameterOperators) : Catch ex As Exception : m_Operator = SAPSelectionParameterOperators.Equals : End Try
+            Try : m_Sign = CType(info.GetValue("m_Sign", GetType(Integer)), SAPSelectionParameterSigns) : Catch ex As Exception : m_Sign = SAPSelectionParameterSigns.Include : End Try
+            Try : m_Operator = CType(info.GetValue("m_Operator", GetType(Integer)), SAPSelectionParameterOperators) : Catch ex As Exception : m_Operator = SAPSelectionParameterOperators.Equals : End Try
             Try : m_Value1 = CType(info.GetValue("m_Value1", GetType(String)), String) : Catch ex As Exception : m_Value1 = "" : End Try
             Try : m_Value2 = CType(info.GetValue("m_Value2", GetType(String)), String) : Catch ex As Exception : m_Value2 = "" : End Try
         End Sub
