@@ -28,7 +28,7 @@ Imports System.Runtime.Serialization
             m_HeaderText = ""
         End Try
         Try
-            m_Skin = info.GetValue("m_Skin", GetType(StickyNote.SkinTypes))
+            m_Skin = CType(info.GetValue("m_Skin", GetType(Integer)), StickyNote.SkinTypes)
         Catch ex As Exception
             m_Skin = StickyNote.SkinTypes.StickyNote
         End Try

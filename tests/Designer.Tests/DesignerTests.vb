@@ -224,20 +224,21 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
-    Public Sub CacheAndSelectionChoicesKeptThroughABinarySave()
+    Public Sub CacheSelectionAndNoteSkinChoicesKeptThroughABinarySave()
         Dim cache As New CacheObject
         cache.CacheWizardType = CacheWizardTypes.Custom
         Dim sel As New SAPSelectionParameter("MATNR", False, "C", SAPSelectionParameter.SAPSelectionParameterSigns.Exclude, SAPSelectionParameter.SAPSelectionParameterOperators.Between, "1", "9")
         Dim f As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
         Dim back() As Object
         Using m As New MemoryStream
-            f.Serialize(m, New Object() {cache, sel})
+            f.Serialize(m, New Object() {cache, sel, New StickyNotes.Controls.xmlStickyNoteObject With {.m_Skin = StickyNotes.Controls.StickyNote.SkinTypes.Sky}})
             m.Position = 0
             back = f.Deserialize(m)
         End Using
         Assert.Equal(CacheWizardTypes.Custom, CType(back(0), CacheObject).CacheWizardType)
         Assert.Equal(SAPSelectionParameter.SAPSelectionParameterSigns.Exclude, CType(back(1), SAPSelectionParameter).Sign)
         Assert.Equal(SAPSelectionParameter.SAPSelectionParameterOperators.Between, CType(back(1), SAPSelectionParameter).Operator)
+        Assert.Equal(StickyNotes.Controls.StickyNote.SkinTypes.Sky, CType(back(2), StickyNotes.Controls.xmlStickyNoteObject).m_Skin)
     End Sub
 
 End Class
