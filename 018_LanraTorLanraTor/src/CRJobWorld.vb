@@ -19,7 +19,7 @@ Public Class CRJobWorld
   Private m_ControlFileName As String
   Private m_JobStatusFileName As String
   Private m_ParameterFileName As String
-  Private m_RelativePath As String              ' Appended to Jobs path specifies subdirectories within the main Jobs area
+  Private m_RelativePath As String = "\"        ' Appended to Jobs path specifies subdirectories within the main Jobs area
   Private m_AppDomainName As String             ' Name of the running appdomain
   Private m_AppDomainPath As String             ' High level path - passed on by CRScheduler or UI
   Private m_SchedulerPath As String             ' Path to the CRScheduler XML file used by CRScheduler

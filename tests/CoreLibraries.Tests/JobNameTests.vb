@@ -11,4 +11,11 @@ Public Class JobNameTests
         Assert.Equal("Pay", New CRJobWorld("/srv/cr.v2/Dom\Jobs\Pay.xml", "Dom", "/srv/cr.v2").JobName)
         Assert.Equal("Pay", New CRJobWorld("/srv/cr/Dom/Jobs/Pay.xml", "Dom", "/srv/cr").JobName)
     End Sub
+
+    <Fact>
+    Public Sub JobFileOutsideAJobsFolderSitsStraightUnderJobs()
+        Dim jw As New CRJobWorld("C:\CR\Dom\Pay.xml", "Dom", "C:\CR")
+        Assert.Equal("\", jw.RelativePath)
+        Assert.Equal("C:\CR\Dom\Jobs\crj_Pay\Pay.exe", jw.JobPath)
+    End Sub
 End Class
