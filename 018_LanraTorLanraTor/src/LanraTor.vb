@@ -445,12 +445,13 @@ Public Class CRProcess
 				RetVal = OutputStream.ReadToEnd
 				cmd.WaitForExit()
 			Else
-				' m_Timeout is in seconds. Output is read only after the process exits. On timeout
-				' the result is a message, not output.
+				' m_Timeout is in seconds. Output is read while the process runs, so a full pipe
+				' does not stall it. On timeout the result is a message, not output.
+				OutputStream = cmd.StandardOutput
+				Dim Reading As System.Threading.Tasks.Task(Of String) = OutputStream.ReadToEndAsync
 				b = cmd.WaitForExit(CType(m_Timeout * 1000, Integer))
 				If b = True Then
-					OutputStream = cmd.StandardOutput
-					RetVal = OutputStream.ReadToEnd
+					RetVal = Reading.Result
 				Else
 					RetVal = "Timed out at " & m_Timeout & " seconds waiting for " & m_Command & " " & m_CommandLineArgs & " to exit."
 				End If

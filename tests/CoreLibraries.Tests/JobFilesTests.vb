@@ -25,6 +25,13 @@ Public Class JobFilesTests
     End Sub
 
     <Fact>
+    Public Sub RunWithTimeoutReturnsOutputLargerThanThePipe()
+        Dim run As New CRProcess("/bin/sh", "-c ""head -c 200000 /dev/zero | tr '\0' x""")
+        run.Timeout = 5
+        Assert.Equal(200000, run.RunAndWait().Length)
+    End Sub
+
+    <Fact>
     Public Sub LogEventsAreWrittenAndReadBack()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Log_" & Guid.NewGuid.ToString("N") & ".crf")
         Try
