@@ -253,19 +253,14 @@ Public Class CylaVo
             End If
         End If
 
-        ' Exit lines are written one level out, and the lower depth carries on to the lines after
-        ' them.
+        ' Exit lines close no block, so they keep the depth.
         If Trim(line) = "Exit Sub" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Exit Function" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Exit For" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Exit Do" Then
-            NumTabs -= 1
         End If
         If Trim(line) = "Finally" Then NumTabs -= 1
         If Trim(line) = "Loop" Then
