@@ -338,17 +338,15 @@ Partial Public Class VISEditorControl
     ''' <param name="e">The argument</param>
     ''' <remarks>Attaches KeyDown to the TextArea</remarks>
     Private Sub tacKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tac.KeyDown
-        ' The read-only check comes after this test, so keys are blocked only while popup lists
-        ' are enabled.
-        If Not m_PopupListEnabled = True Then
-            Return
-        End If
-
         If Not m_Editable Then
             ' Marking the key handled keeps it from editing the text.
             e.Handled = True
             Exit Sub
         End If
+        If Not m_PopupListEnabled = True Then
+            Return
+        End If
+
         ' Any Ctrl combination, such as a paste, marks the whole text for reparsing on the next
         ' key release.
         If e.Control Then

@@ -39,6 +39,19 @@ Public Class VISEditorTests
     End Sub
 
     <Fact>
+    Public Sub ReadOnlyEditorIgnoresTypingWithPopupListsOff()
+        Using f As New Form, ed As New VISEditorControl
+            f.Controls.Add(ed)
+            f.Show()
+            ed.Text = "Dim a"
+            ed.PopupListsEnabled = False
+            ed.Editable = False
+            Type(ed.ActiveTextAreaControl.TextArea, "b")
+            Assert.Equal("Dim a", ed.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PrettyCodeKeepsMembersAtClassDepthAfterReturnAndEndSub()
         Dim pc As New CylaVo
         pc.TextIn = String.Join(vbLf, "Public Class A", "Public Enum E", "Red", "End Enum",
