@@ -78,6 +78,15 @@ Partial Public Class JobCompilerTests
         Assert.False(cd.Errors.HasErrors, errors)
     End Sub
 
+    ' A DB2 bulk load left with no working directory compiles.
+    <Fact>
+    Public Sub DB2BulkLoadWithNoWorkingDirectoryCompiles()
+        Directory.CreateDirectory(m_Dir)
+        Dim doc As XDocument = FamilyDesign("DB2")
+        doc.CRObjectArray.OfType(Of DB2BulkCRObjectIcon).Single().WorkingDirectory = ""
+        Assert.False(Compile(doc, "DB2Job").Errors.HasErrors)
+    End Sub
+
     ' A drive that can't be mapped (this system has no drive letters) with "continue on" is
     ' logged and the job goes on.
     <Fact>

@@ -166,6 +166,28 @@ Partial Public Class JobCompilerTests
         Assert.Contains("FastLoad tdfl ended with exit code", File.ReadAllText(Path.Combine(m_Dir, "FastLoadJobLog.crf")))
     End Sub
 
+    ' FastLoad and MultiLoad targets left with no working directory write their files in the job's
+    ' folder.
+    <Fact>
+    Public Sub LoadTargetsWithNoWorkingDirectoryUseTheJobFolder()
+        Dim doc As XDocument = NewDesign("NoDirJob")
+        File.WriteAllText(Path.Combine(m_Dir, "src.csv"), "7,Ann" & vbLf)
+        Dim fl As TDFLCRObjectIcon = Place(Of TDFLCRObjectIcon)(doc, "tdfl", CRObjectIcon.DataTypes.TDFL, CRObjectIcon.IOTypes.Output)
+        fl.LoadFile = "fl.txt"
+        Dim ml As TDMLCRObjectIcon = Place(Of TDMLCRObjectIcon)(doc, "tdml", CRObjectIcon.DataTypes.TDML, CRObjectIcon.IOTypes.Output)
+        ml.LoadFile = "ml.txt"
+        Join(doc, "J1", TextSource(doc), fl, ml)
+        Compile(doc, "NoDirJob")
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(m_Dir, "NoDirJob.exe") & """")
+        psi.UseShellExecute = False
+        psi.WorkingDirectory = m_Dir
+        Using p As Process = Process.Start(psi)
+            Assert.True(p.WaitForExit(120000))
+        End Using
+        Assert.Equal(New String() {"7|Ann"}, File.ReadAllLines(Path.Combine(m_Dir, "fl.txt")))
+        Assert.Equal(New String() {"7|Ann"}, File.ReadAllLines(Path.Combine(m_Dir, "ml.txt")))
+    End Sub
+
     ' An X12-like purchase order (segments end with ~, elements are split by *) converted by its
     ' schema into rows, joined into a text file with the line totals.
     <Fact>

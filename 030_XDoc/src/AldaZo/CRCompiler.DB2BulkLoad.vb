@@ -176,10 +176,9 @@ Partial Public Class CRCompiler
 
         Params.Add(New CRParameter("Action", ObjDB2BulkLoad.Action.ToString))
         'CQ16368.3: if working directory does not end with \ then add one
-        If ObjDB2BulkLoad.WorkingDirectory(ObjDB2BulkLoad.WorkingDirectory.Length - 1) <> "\" Then
+        If ObjDB2BulkLoad.WorkingDirectory <> "" AndAlso ObjDB2BulkLoad.WorkingDirectory(ObjDB2BulkLoad.WorkingDirectory.Length - 1) <> "\" Then
             ' This changes the design object itself, so the added backslash stays on the icon
-            ' after this call. WorkingDirectory must be non-empty, because the check above reads
-            ' its last character.
+            ' after this call. An empty WorkingDirectory is left empty.
             ObjDB2BulkLoad.WorkingDirectory = ObjDB2BulkLoad.WorkingDirectory & "\"
         End If
         Params.Add(New CRParameter("WORKINGDIRECTORY", ObjDB2BulkLoad.WorkingDirectory))

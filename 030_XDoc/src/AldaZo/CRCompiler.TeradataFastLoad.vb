@@ -166,10 +166,9 @@ Namespace AldaZo
       PP.Add(New CRParameter("DataEncryption", tdflm.DataEncryption.ToString))
       PP.Add(New CRParameter("ErrorTable1", tdflm.ErrorTable1))
       PP.Add(New CRParameter("ErrorTable2", tdflm.ErrorTable2))
-      ' WorkingDirectory must not be empty, because Chars(Length - 1) throws on an empty string.
-      ' The trailing backslash is written back onto tdflm itself, and the check leaves an existing
-      ' backslash alone.
-      If CStr(tdflm.WorkingDirectory.Chars(tdflm.WorkingDirectory.Length - 1)) <> "\" Then
+      ' An empty WorkingDirectory is left empty. The trailing backslash is written back onto tdflm
+      ' itself, and the check leaves an existing backslash alone.
+      If tdflm.WorkingDirectory <> "" AndAlso CStr(tdflm.WorkingDirectory.Chars(tdflm.WorkingDirectory.Length - 1)) <> "\" Then
         tdflm.WorkingDirectory &= "\"
       End If
       PP.Add(New CRParameter("WORKINGDIRECTORY", tdflm.WorkingDirectory))

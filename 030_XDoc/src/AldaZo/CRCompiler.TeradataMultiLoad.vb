@@ -171,9 +171,9 @@ Partial Public Class CRCompiler
         p.Add(New CRParameter("ErrorTable1", o.ErrorTable1))
         p.Add(New CRParameter("ErrorTable2", o.ErrorTable2))
         ' Mutates the icon itself, so the trailing backslash stays on o.WorkingDirectory after
-        ' this call. For example, "C:\Jobs" becomes "C:\Jobs\". WorkingDirectory must not be
-        ' empty, because index Length - 1 would be -1 and throw.
-        If o.WorkingDirectory(o.WorkingDirectory.Length - 1) <> "\"c Then o.WorkingDirectory = o.WorkingDirectory & "\"
+        ' this call. For example, "C:\Jobs" becomes "C:\Jobs\". An empty WorkingDirectory is left
+        ' empty.
+        If o.WorkingDirectory <> "" AndAlso o.WorkingDirectory(o.WorkingDirectory.Length - 1) <> "\"c Then o.WorkingDirectory = o.WorkingDirectory & "\"
         p.Add(New CRParameter("WORKINGDIRECTORY", o.WorkingDirectory))
         p.Add(New CRParameter("AMPCheck", o.AMPCheck.ToString))
         p.Add(New CRParameter("DateForm", o.DateForm.ToString))
