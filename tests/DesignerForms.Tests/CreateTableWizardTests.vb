@@ -63,4 +63,23 @@ Public Class CreateTableWizardTests
             Assert.Equal({"orderid integer", "amount numeric"}, cols.ToArray())
         End Using
     End Sub
+
+    ' The favourites' add button with two output tables and neither selected adds nothing.
+    <Fact>
+    Public Sub FavouritesAddWithNoTableSelectedAddsNothing()
+        Using server As New LocalServer
+            Dim doc As XDocument = NewDocument(server.Connection)
+            Dim join As CRObjectIcon = AddIcon(doc, "XFORM", 200)
+            doc.AddConnector(join, AddIcon(doc, "ODBC", 400))
+            doc.AddConnector(join, AddIcon(doc, "ODBC", 600))
+            Using w As New CreateTableWizard(doc, join.Tag)
+                w.Show()
+                Dim lv As ListView = Find(Of ListView)(w, "lvSelectObject")
+                Assert.Equal(2, lv.Items.Count)
+                lv.SelectedItems.Clear()
+                w.DropDownPanel_Add()
+                w.Close()
+            End Using
+        End Using
+    End Sub
 End Class

@@ -110,7 +110,7 @@ Partial Public Class CreateTableWizard
     ''' <summary>
     ''' Builds a ConnectionObject from the fields on screen, asks for a name, and adds it to the
     ''' favourites. It needs a selected item. When nothing is selected it picks the item itself only
-    ''' if the list holds exactly one.
+    ''' if the list holds exactly one, and otherwise adds nothing.
     ''' </summary>
     Sub DropDownPanel_Add()
         Dim co As New DBFavoritesBookshelf.DBFavoritesObjects.ConnectionObject
@@ -118,6 +118,8 @@ Partial Public Class CreateTableWizard
         If lvSelectObject.SelectedItems.Count = 0 Then
             If lvSelectObject.Items.Count = 1 Then
                 lvSelectObject.Items(0).Selected = True
+            Else
+                Exit Sub
             End If
         End If
         Dim selectedAlias As String = lvSelectObject.SelectedItems(0).Tag
