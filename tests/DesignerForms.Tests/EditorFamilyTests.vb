@@ -18,6 +18,16 @@ Public Class EditorFamilyTests
     End Sub
 
     <Fact>
+    Public Sub DateCompareBuilderKeepsTimeWhenNotStripped()
+        Using f As New DateCompareBuilder
+            f.Show()
+            Find(Of CheckBox)(f, "chkTime").Checked = False
+            Find(Of Button)(f, "btnOK").PerformClick()
+            Assert.Equal("Now.AddDays(1)", f.DateCalc)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TextEditorWindowEditsFtpFiles()
         Dim icon As New FTPCRObjectIcon With {.Files = "orders.csv"}
         Dim shown As String = Nothing

@@ -36,13 +36,14 @@ Public Class DateCompareBuilder
 			PMval = "-"
 		End If
 
-		' For Minus, 3 and Months, the result is "Now.Date.AddMonths(-3)". Now.Date starts at
-		' midnight, so hours, minutes and seconds count from midnight.
+		' For Minus, 3 and Months, the result is "Now.Date.AddMonths(-3)". With Strip out Time,
+		' Now.Date starts at midnight, so hours, minutes and seconds count from midnight; without it,
+		' they count from Now.
 		If txtNumber.Text.Trim = "" Then
 			txtNumber.Focus()
 			Exit Sub
 		End If
-		dtPost = "Now.Date."
+		dtPost = If(chkTime.Checked, "Now.Date.", "Now.")
 		Select Case cboIncrement.SelectedIndex
 			Case 0
 				dtPost &= "AddDays(" & PMval & txtNumber.Text.ToString.Trim & ")"
