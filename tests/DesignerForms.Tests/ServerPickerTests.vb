@@ -30,6 +30,39 @@ Public Class ServerPickerTests
         Assert.Equal(picked, icon.DatabaseFileName)
     End Sub
 
+    ' A folder that can't be listed when it is expanded asks the server again on its next expand.
+    <Fact>
+    Public Sub FileDialogFolderAsksAgainAfterFailedListing()
+        Dim subDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "crtest_again_" & Guid.NewGuid.ToString("N"), "sub")
+        Directory.CreateDirectory(subDir)
+        Dim messages As New List(Of String)
+        Using server As New LocalServer, boxes As Timer = AnswerMessages(messages), f As New ServerFileDialog(server.Connection)
+            f.Show()
+            Try
+                Dim tree As TreeView = Find(Of TreeView)(f, "TreeView1")
+                Assert.True(WaitUntil(Function() tree.Nodes(0).Text = "/"))
+                Dim node As TreeNode = tree.Nodes(0)
+                For Each part As String In subDir.Split("/"c).Skip(1)
+                    node.Expand()
+                    Dim folder As TreeNode = node
+                    Assert.True(WaitUntil(Function() folder.Nodes.Count > 0 AndAlso folder.Nodes(0).Text <> ""))
+                    node = folder.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = part)
+                Next
+                Directory.Delete(subDir)
+                node.Expand()
+                Assert.True(WaitUntil(Function() messages.Contains("Drive is not ready")))
+                Directory.CreateDirectory(subDir)
+                File.WriteAllText(Path.Combine(subDir, "a.txt"), "")
+                node.Collapse()
+                node.Expand()
+                Assert.True(WaitUntil(Function() node.Nodes.Count > 0 AndAlso node.Nodes(0).Text = "a.txt"))
+            Finally
+                f.Close()
+            End Try
+        End Using
+        Directory.Delete(Path.GetDirectoryName(subDir), True)
+    End Sub
+
     <Fact>
     Public Sub JobPickerReturnsSavedJob()
         Dim domainPath As String = AppDomain.CurrentDomain.BaseDirectory

@@ -122,6 +122,8 @@ Public Class ServerFileDialog
 
             Me.Cursor = Cursors.Default
             MsgBox("Timed out waiting for Server")
+            ' The placeholder comes back so the folder can ask again on its next expand.
+            LastFullPathRequestNode.Nodes.Add("")
             m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
         Catch ex As Exception
         End Try
@@ -148,6 +150,7 @@ Public Class ServerFileDialog
                         ' The cursor is reset here because ProcessDirectoryInfo, which normally
                         ' restores it, does not run for an error reply.
                         Me.Cursor = Cursors.Default
+                        LastFullPathRequestNode.Nodes.Add("")
                         BuildServerErrorMessage(pCmd.ObjectToProcess)
                 End Select
             End If
@@ -166,6 +169,7 @@ Public Class ServerFileDialog
                 ' still enumerate.
                 If DirInfo.ServerDirectories Is Nothing And DirInfo.ServerFiles Is Nothing Then
                     Me.Cursor = Cursors.Default
+                    LastFullPathRequestNode.Nodes.Add("")
                     ' A server without "C:\" (a Linux server has "/") finds nothing for the first
                     ' request; the tree then moves to its first drive below.
                     If m_LoadedDrives OrElse Array.IndexOf(DirInfo.ServerDrives, "C:\") >= 0 Then MsgBox("Drive is not ready")
