@@ -31,12 +31,14 @@ Public Class ServerPickerTests
     End Sub
 
     ' A folder that can't be listed when it is expanded asks the server again on its next expand.
-    <Fact>
-    Public Sub FileDialogFolderAsksAgainAfterFailedListing()
+    <Theory>
+    <InlineData(GetType(ServerFileDialog))>
+    <InlineData(GetType(ServerFileSelect))>
+    Public Sub FileDialogFolderAsksAgainAfterFailedListing(ByVal dialog As Type)
         Dim subDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "crtest_again_" & Guid.NewGuid.ToString("N"), "sub")
         Directory.CreateDirectory(subDir)
         Dim messages As New List(Of String)
-        Using server As New LocalServer, boxes As Timer = AnswerMessages(messages), f As New ServerFileDialog(server.Connection)
+        Using server As New LocalServer, boxes As Timer = AnswerMessages(messages), f As Form = Activator.CreateInstance(dialog, server.Connection)
             f.Show()
             Try
                 Dim tree As TreeView = Find(Of TreeView)(f, "TreeView1")

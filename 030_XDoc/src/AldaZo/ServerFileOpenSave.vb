@@ -332,6 +332,8 @@ Public Class ServerFileOpenSave
         If DirInfo.ServerDirectories Is Nothing And DirInfo.ServerFiles Is Nothing Then
             ' Drive not ready... user cancelled out of diskette insertion
             Cursor = Cursors.Default
+            ' The placeholder comes back so the folder asks again on its next expand.
+            LastFullPathRequestNode.Nodes.Add("")
             msg = "Drive is not ready"
             MsgBox(msg)
             m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)

@@ -100,7 +100,9 @@ Public Class ServerFileSelect
         Try
             Me.Cursor = Cursors.Default
             MsgBox("Timed out waiting for Server")
-            ' Resetting lets the next expansion send a new request after the timeout.
+            ' The placeholder comes back and resetting lets the next expansion send a new request
+            ' after the timeout.
+            LastFullPathRequestNode.Nodes.Add("")
             m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
         Catch ex As Exception
         End Try
@@ -122,6 +124,7 @@ Public Class ServerFileSelect
                         Me.ProcessDirectoryInfo(cmd.ObjectToProcess)
                     Case "PROCESSSERVERERROR"
                         Me.Cursor = Cursors.Default
+                        LastFullPathRequestNode.Nodes.Add("")
                         Call xDocGlobals.BuildServerErrorMessage(cmd.ObjectToProcess)
                 End Select
             End If
@@ -141,6 +144,7 @@ Public Class ServerFileSelect
                 ' still loaded.
                 If (DirInfo.ServerDirectories Is Nothing And DirInfo.ServerFiles Is Nothing) Then
                     Me.Cursor = Cursors.Default
+                    LastFullPathRequestNode.Nodes.Add("")
                     ' Not for the first request on a server without "C:\" (Linux): the tree moves
                     ' to the server's first drive below.
                     If m_LoadedDrives Or Array.IndexOf(DirInfo.ServerDrives, "C:\") >= 0 Then MsgBox("Drive is not ready")
