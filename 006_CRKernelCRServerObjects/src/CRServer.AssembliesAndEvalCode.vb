@@ -23,6 +23,11 @@ Partial Public Class CRServer
         Try
             'read the object to get the File Path and AssemblyName
             ujac = CType(obj, PelreTo.PririRia.UploadCompiledJob)
+            'the assembly goes only into the server's own folder, beside its libraries ("\" read as a separator, as Mono's file calls do)
+            If Not IsPathInsideFolder(System.AppDomain.CurrentDomain.BaseDirectory, ujac.FilePath.Replace("\"c, Path.DirectorySeparatorChar)) Then
+                CRServer_SendError("File path is outside the server's folder", 0, "ProcessUploadAssembly", "b. Checking the file path in ProcessUploadAssembly", ujac.FilePath)
+                Exit Sub
+            End If
             'delete any existing file
             If System.IO.File.Exists(ujac.FilePath) Then
                 System.IO.File.Delete(ujac.FilePath)

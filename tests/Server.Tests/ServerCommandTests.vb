@@ -208,6 +208,25 @@ Public Class ServerCommandTests
     End Sub
 
     <Fact>
+    Public Sub UploadAssembly_IsWrittenIntoTheServerFolderOnly()
+        Using c As New TestClient(S.Port)
+            Dim up As New UploadCompiledJob
+            up.MemStream = New MemoryStream(New Byte() {1, 2, 3})
+            up.FilePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Uploaded.dll")
+            c.Request("FILEIO_UPLOADASSEMBLY", up, "PROCESSUPLOADASSEMBLY")
+            Assert.Equal(3, File.ReadAllBytes(up.FilePath).Length)
+            File.Delete(up.FilePath)
+
+            up.FilePath = Path.Combine(S.RootDir, "Uploaded.dll")
+            Dim cmd As New CRProcessCommand("FILEIO_UPLOADASSEMBLY", CRProcessCommand.CRCommandState.Request)
+            cmd.ObjectToProcess = up
+            c.Conn.Send(cmd)
+            Assert.Equal("PROCESSSERVERERROR", c.WaitFor("PROCESSUPLOADASSEMBLY").Command)
+            Assert.False(File.Exists(up.FilePath))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CacheBlock_ReturnsTheRecordsAndNothingMore()
         Dim cacheFile As String = Path.Combine(S.RootDir, "Block.cache")
         File.WriteAllText(cacheFile, "AB" & vbCrLf & "CD" & vbCrLf & "EF")
