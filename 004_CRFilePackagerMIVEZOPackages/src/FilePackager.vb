@@ -87,6 +87,7 @@ Public Class VISFilePackager
         Try
             fs = New FileStream(sFileName, FileMode.Open)
             bnf = New BinaryFormatter()
+            bnf.Binder = New VISFilePackageBinder
             coll = CType(bnf.Deserialize(fs), VISFilePieceCollection)
             fs.Close()
         Catch ex As Exception
@@ -226,6 +227,19 @@ Public Class VISFilePackager
 
     End Function
 
+End Class
+
+' Lets a package file build only what WriteCollection puts in it: the piece collection with its
+' list, the pieces with their type, and their streams. Any other type is refused, so the read fails
+Friend Class VISFilePackageBinder
+    Inherits SerializationBinder
+
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        For Each t As Type In New Type() {GetType(VISFilePieceCollection), GetType(ArrayList), GetType(VISFilePiece), GetType(VISFilePiece.FilePieceTypes), GetType(MemoryStream)}
+            If t.FullName = typeName AndAlso t.Assembly.GetName().Name = New System.Reflection.AssemblyName(assemblyName).Name Then Return t
+        Next
+        Throw New SerializationException("A file package does not hold " & typeName)
+    End Function
 End Class
 
 ' Transport class for packages

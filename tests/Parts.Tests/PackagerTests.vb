@@ -24,4 +24,25 @@ Public Class PackagerTests
         Assert.Equal(VISFilePiece.FilePieceTypes.JOBNODE, back.FileCollection(0).PieceType)
         Directory.Delete(dir, True)
     End Sub
+
+    <Serializable>
+    Public Class NotAPiece
+        Public Shared Built As Boolean
+        <Runtime.Serialization.OnDeserialized>
+        Private Sub OnBuilt(ByVal context As Runtime.Serialization.StreamingContext)
+            Built = True
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub PackageOfAnotherType_IsRefusedWithoutBuildingIt()
+        Dim file As String = IO.Path.GetTempFileName()
+        Using fs As New FileStream(file, FileMode.Create)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(fs, New NotAPiece)
+        End Using
+        Dim pack As New VISFilePackager(file)
+        Assert.False(pack.ReadCollection())
+        Assert.False(NotAPiece.Built)
+        IO.File.Delete(file)
+    End Sub
 End Class
