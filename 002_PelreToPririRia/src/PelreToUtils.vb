@@ -2,6 +2,7 @@ Option Strict On
 
 Imports System.Threading
 Imports System.IO
+Imports System.Runtime.Serialization
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Net
 Imports System.Net.Sockets
@@ -111,6 +112,7 @@ Public Module StreamHelper
         Dim Obj As Object = Nothing, Buffer() As Byte, LSize As Long
         Dim Formatter As New BinaryFormatter()
 
+        Formatter.Binder = New MessageBinder()
         LSize = ReadLong(source)
         ReDim Buffer(CInt(LSize - 1))
         source.Read(Buffer, 0, CInt(LSize))
@@ -141,6 +143,28 @@ Public Module StreamHelper
         Return Text
     End Function
 End Module
+
+''' <summary>
+''' Lets ReadObject build only the types that messages carry: those of the project's libraries that
+''' hold the message classes, and the system types these hold (lists, streams, file and folder
+''' information, tables, tree nodes, text encodings). Any other type is refused, and ReadObject
+''' returns Nothing for that message as for any payload that does not read.
+''' </summary>
+Friend Class MessageBinder
+    Inherits SerializationBinder
+
+    Private Shared ReadOnly MessageLibraries() As String = {"PelreToPririRia", "LanraTorLanraTor", "DralaVioLanraTor", "CRSchedulerCRServerObjects", "ValviNorValviNorTools", "CRTextCRTextFiles", "CRHashCRHashTables", "CRFilePackagerMIVEZOPackages", "CREvaluatorCREvaluationCode", "CRFsCRStructure"}
+    Private Shared ReadOnly SystemTypes() As Type = {GetType(Object), GetType(ArrayList), GetType(MemoryStream), GetType(DirectoryInfo), GetType(FileInfo), GetType(Version), GetType(DataTable), GetType(TreeNode)}
+
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        Dim Found As Type = Type.GetType(typeName & ", " & assemblyName, False)
+        If Found IsNot Nothing AndAlso (Array.IndexOf(MessageLibraries, Found.Assembly.GetName().Name) >= 0 OrElse Array.IndexOf(SystemTypes, Found) >= 0 _
+            OrElse GetType(Encoding).IsAssignableFrom(Found) OrElse GetType(EncoderFallback).IsAssignableFrom(Found) OrElse GetType(DecoderFallback).IsAssignableFrom(Found)) Then
+            Return Found
+        End If
+        Throw New SerializationException("Messages do not carry " & typeName)
+    End Function
+End Class
 
 Public Class SmartConnection
     'Public Events
