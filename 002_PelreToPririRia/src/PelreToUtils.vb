@@ -84,6 +84,8 @@ Public Module StreamHelper
         Dim Result As Long
 
         source.Read(Buffer, 0, 8)
+        'No stream holds 2^56 bytes, and the sum below overflows near 2^63: such a size reads as -1, which the callers refuse
+        If Buffer(7) <> 0 Then Return -1
         Result = 0
         Result = CLng(Result + CDbl(Buffer(0)) * &H1L)
         Result = CLng(Result + CDbl(Buffer(1)) * &H100L)
@@ -114,6 +116,8 @@ Public Module StreamHelper
 
         Formatter.Binder = New MessageBinder()
         LSize = ReadLong(source)
+        'A size that is not a whole message in the stream is refused, as a message that does not read is
+        If LSize < 1 OrElse LSize > source.Length - source.Position Then Return Nothing
         ReDim Buffer(CInt(LSize - 1))
         source.Read(Buffer, 0, CInt(LSize))
         Dim TempStream As New MemoryStream(Buffer)
@@ -286,7 +290,10 @@ Public Class SmartConnection
             _BufferStream.Write(_ClientBuffer, 0, count)
             If _BufferStream.Length >= 8 Then
                 _BufferStream.Position = 0
-                _DataLength = ReadLong(_BufferStream) + 8 'Add 1 long to the count for the dataLength
+                _DataLength = ReadLong(_BufferStream)
+                'A size no message has (below 1, or past what the buffer stream holds) is refused by ReadObject, which drops only its 8 bytes
+                If _DataLength < 1 OrElse _DataLength > Integer.MaxValue - 8 Then _DataLength = 0
+                _DataLength += 8 'Add 1 long to the count for the dataLength
                 _BufferStream.Seek(0, SeekOrigin.End)
                 _State = 2
             End If
