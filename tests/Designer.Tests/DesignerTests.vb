@@ -202,6 +202,31 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub MultiLoadAmpCheckAndDateFormSavedAndReadBack()
+        Dim doc As XDocument = NewDesign()
+        Dim ml As TDMLCRObjectIcon = Drop(doc, "TDML", 20)
+        ml.AMPCheck = TDMLCRObjectIcon.AMPCheckTypes.ALL
+        ml.DateForm = TDMLCRObjectIcon.DateFormTypes.ANSIDATE
+        Dim sa As TDMLSACRObjectIcon = Drop(doc, "TDMLSA", 200)
+        sa.AMPCheck = TDMLSACRObjectIcon.TDMLSAAMPCheckTypes.NONE
+        sa.DateForm = TDMLSACRObjectIcon.TDMLSADateFormTypes.INTEGERDATE
+
+        Dim file As String = Path.Combine(m_Dir, "MultiLoad.xml")
+        doc.SyncronizeSerializedMembers()
+        Using s As New FileStream(file, FileMode.Create)
+            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
+        End Using
+        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+
+        Dim ml2 As TDMLCRObjectIcon = back.CRObjectArray.ItemData(ml.Tag)
+        Assert.Equal(TDMLCRObjectIcon.AMPCheckTypes.ALL, ml2.AMPCheck)
+        Assert.Equal(TDMLCRObjectIcon.DateFormTypes.ANSIDATE, ml2.DateForm)
+        Dim sa2 As TDMLSACRObjectIcon = back.CRObjectArray.ItemData(sa.Tag)
+        Assert.Equal(TDMLSACRObjectIcon.TDMLSAAMPCheckTypes.NONE, sa2.AMPCheck)
+        Assert.Equal(TDMLSACRObjectIcon.TDMLSADateFormTypes.INTEGERDATE, sa2.DateForm)
+    End Sub
+
+    <Fact>
     Public Sub NewRunSqlStepFailsJobValidationForMissingSql()
         Dim doc As XDocument = NewDesign()
         Drop(doc, "RUNSQL", 20)

@@ -392,6 +392,8 @@ Namespace AldaZo
         xmlTDMLCRObject.m_SCRIPTInsertStmt = m_SCRIPTInsertStmt
         xmlTDMLCRObject.m_TeradataDateFormat = m_TeradataDateFormat
         xmlTDMLCRObject.m_VBNetDateFormat = m_VBNetDateFormat
+        xmlTDMLCRObject.m_AMPCheck = m_AMPCheck
+        xmlTDMLCRObject.m_DateForm = m_DateForm
         xmlTDMLCRObject.m_WorkingDirectory = m_WorkingDirectory
         xmlTDMLCRObject.m_WorkTable = m_WorkTable
         xmlTDMLCRObject.m_LogTable = m_LogTable
@@ -454,6 +456,8 @@ Namespace AldaZo
         m_SCRIPTInsertStmt = xmlTDMLCRObject.m_SCRIPTInsertStmt
         m_TeradataDateFormat = xmlTDMLCRObject.m_TeradataDateFormat
         m_VBNetDateFormat = xmlTDMLCRObject.m_VBNetDateFormat
+        m_AMPCheck = xmlTDMLCRObject.m_AMPCheck
+        m_DateForm = xmlTDMLCRObject.m_DateForm
         m_WorkingDirectory = xmlTDMLCRObject.m_WorkingDirectory
         m_WorkTable = xmlTDMLCRObject.m_WorkTable
         m_LogTable = xmlTDMLCRObject.m_LogTable

@@ -493,6 +493,8 @@ Namespace AldaZo
             Me.xmlTDMLSACRObject.m_DEFINELayout = m_DEFINELayout
             Me.xmlTDMLSACRObject.m_SCRIPTInsertStmt = m_SCRIPTInsertStmt
             Me.xmlTDMLSACRObject.m_TeradataDateFormat = m_TeradataDateFormat
+            Me.xmlTDMLSACRObject.m_AMPCheck = m_AMPCheck
+            Me.xmlTDMLSACRObject.m_DateForm = m_DateForm
             Me.xmlTDMLSACRObject.m_WorkingDirectory = m_WorkingDirectory
 
             Me.xmlTDMLSACRObject.m_WorkTable = m_WorkTable
@@ -561,6 +563,8 @@ Namespace AldaZo
             m_DEFINELayout = Me.xmlTDMLSACRObject.m_DEFINELayout
             m_SCRIPTInsertStmt = Me.xmlTDMLSACRObject.m_SCRIPTInsertStmt
             m_TeradataDateFormat = Me.xmlTDMLSACRObject.m_TeradataDateFormat
+            m_AMPCheck = Me.xmlTDMLSACRObject.m_AMPCheck
+            m_DateForm = Me.xmlTDMLSACRObject.m_DateForm
             m_WorkingDirectory = Me.xmlTDMLSACRObject.m_WorkingDirectory
 
             m_WorkTable = Me.xmlTDMLSACRObject.m_WorkTable
