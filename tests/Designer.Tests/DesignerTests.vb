@@ -266,4 +266,25 @@ Public Class DesignerTests
         Assert.Equal(StickyNotes.Controls.StickyNote.SkinTypes.Sky, CType(back(2), StickyNotes.Controls.xmlStickyNoteObject).m_Skin)
     End Sub
 
+    ' Icons copied through the binary form still show their properties from the context menu.
+    <Fact>
+    Public Sub LoaderIconsCopiedThroughABinarySaveShowTheirProperties()
+        Dim doc As XDocument = NewDesign()
+        For Each kind As String In {"ORCL", "TDML", "TDMLSA"}
+            Drop(doc, kind, 20)
+        Next
+        doc.SyncronizeSerializedMembers()
+        Dim shown As New List(Of Object)
+        AddHandler doc.RefreshProperties, Sub(obj As Object, down As Boolean, name As String) shown.Add(obj)
+        Dim canvas As New UserControl
+        m_Form.Controls.Add(canvas)
+        For Each copy As CRObjectIcon In doc.CRObjectArray.Clone()
+            copy.InitializeSerializedMembers()
+            copy.SetExternalMembers(doc, canvas, New ImageList, New ImageList)
+            copy.AddToParent(copy.Tag)
+            CType(canvas.Controls(canvas.Controls.Count - 3), Label).ContextMenuStrip.Items(0).PerformClick()
+            Assert.Contains(copy, shown)
+        Next
+    End Sub
+
 End Class

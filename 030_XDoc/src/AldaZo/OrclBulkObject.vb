@@ -95,9 +95,11 @@ Namespace AldaZo
         Catch ex As Exception
             xmlORCLCRObject = Nothing
         End Try
-        ' This constructor does not call Initialize, so defaults and the F4/Selected handlers are
-        ' not set up on this path.
+        ' This constructor does not call Initialize, so defaults are not set up on this path; the
+        ' F4/Selected handlers are attached here.
         Deserialize(info, context)
+        AddHandler MyBase.CRObjectF4, AddressOf ORCLCRObjectIcon_F4
+        AddHandler MyBase.CRObjectSelected, AddressOf ORCLCRObjectIcon_Selected
     End Sub
 
     ''' <summary>Custom serialization Routine</summary>

@@ -167,6 +167,8 @@ Namespace AldaZo
         Catch ex As Exception
             xmlCRObjectIconObject = Nothing
         End Try
+        AddHandler CRObjectF4, AddressOf TDMLCRObjectIcon_F4
+        AddHandler CRObjectSelected, AddressOf TDMLCRObjectIcon_Selected
     End Sub
     Public Shadows Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
         ' The key "xmlTDMLCRObject" must match the name read back in the deserialising

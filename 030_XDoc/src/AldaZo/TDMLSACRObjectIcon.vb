@@ -188,8 +188,8 @@ Namespace AldaZo
         End Sub
 
         ''' <summary>
-        ''' Runtime serialization constructor. It does not call Initialize, so the F4 and Selected
-        ''' handlers are not attached on this path. The m_ fields keep Nothing or 0 until
+        ''' Runtime serialization constructor. It does not call Initialize, so it attaches the F4 and
+        ''' Selected handlers itself. The m_ fields keep Nothing or 0 until
         ''' InitializeSerializedMembers copies the holder's values in.
         ''' </summary>
         Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
@@ -211,6 +211,8 @@ Namespace AldaZo
                 Me.xmlCRObjectIconObject = Nothing
             End Try
 
+            AddHandler Me.CRObjectF4, AddressOf Me.TDMLSACRObjectIcon_F4
+            AddHandler Me.CRObjectSelected, AddressOf Me.TDMLSACRObjectIcon_Selected
         End Sub
 
         ''' <summary>
