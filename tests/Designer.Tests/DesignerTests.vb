@@ -249,6 +249,15 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub OracleLoaderOptionsWrittenAheadOfLoadData()
+        Dim doc As XDocument = NewDesign()
+        Dim ora As ORCLCRObjectIcon = Drop(doc, "ORCL", 20)
+        ora.OPTIONS = "OPTIONS (DIRECT=TRUE)"
+        Dim lines As ArrayList = ora.BuildControlFileHeader()
+        Assert.Equal("tc.Write(""OPTIONS (DIRECT=TRUE)"")", lines(0))
+    End Sub
+
+    <Fact>
     Public Sub CacheSelectionAndNoteSkinChoicesKeptThroughABinarySave()
         Dim cache As New CacheObject
         cache.CacheWizardType = CacheWizardTypes.Custom

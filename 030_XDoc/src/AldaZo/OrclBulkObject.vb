@@ -379,8 +379,9 @@ Namespace AldaZo
             ''Assumes that there isn't many delimter problems.  BEWARE: Workaround for dynamic schema
             files = New ArrayList
             ' Each header entry is a line of VB code, not control file text. The doubled quotes
-            ' leave the text inside a tc.Write("...") call. The first line is a comment that
-            ' stamps the build time, so the output differs on every run.
+            ' leave the text inside a tc.Write("...") call. The first line, or the second after an
+            ' OPTIONS line, is a comment that stamps the build time, so the output differs on every
+            ' run.
             files.Add("tc.Write(""-- Bulk Loader control file built by ValtaTec Integration Studio(tm) on " & DateAndTime.Now.ToLongDateString & " " & DateAndTime.Now.ToLongTimeString & """)")
             files.Add("tc.Write(""LOAD DATA"")")
             files.Add("tc.Write(""INFILE *"")")
@@ -393,9 +394,10 @@ Namespace AldaZo
             If Not m_Options Is Nothing Then
                 If m_Options.Length > 0 Then
                     ' OPTIONS text is written only if it contains "OPTIONS". Any other non-empty
-                    ' value is left out of the header.
+                    ' value is left out of the header. The loader takes OPTIONS only ahead of LOAD
+                    ' DATA, so it goes first in the file.
                     If InStr(m_Options, "OPTIONS") > 0 Then
-                        files.Add("tc.Write(""" & m_Options & """)")
+                        files.Insert(0, "tc.Write(""" & m_Options & """)")
                     End If
                 End If
             End If
