@@ -219,7 +219,7 @@ Private Function LoadFile() As Boolean
 	Cleanup()
 	Try
 
-		If GetLockedFileHandle(FileMode.Open, FileAccess.Read) = True Then
+		If GetLockedFileHandle(FileMode.Open, FileAccess.ReadWrite) = True Then
 			If infile_stream Is Nothing = False Then
 				Dim infile_xml As New XmlSerializer(GetType(UniqueIdObject))
 				m_Object = CType(infile_xml.Deserialize(infile_stream), UniqueIdObject)
@@ -250,8 +250,9 @@ Private Function WriteFile() As Boolean
 	Dim RetVal As Boolean = False
 
 	Try
-		Cleanup()
-		If GetLockedFileHandle(FileMode.Create, FileAccess.Write) = True Then
+		' NextVal writes through the stream LoadFile opened, so no other caller reads between.
+		If infile_stream Is Nothing = False Then infile_stream.SetLength(0)
+		If infile_stream Is Nothing = False OrElse GetLockedFileHandle(FileMode.Create, FileAccess.Write) = True Then
 			Dim outfile_xml As New XmlSerializer(GetType(UniqueIdObject))
 			outfile_xml.Serialize(infile_stream, m_Object)
 			RetVal = True
