@@ -697,10 +697,10 @@ Public Class CRParameterFunctions
 		Try
 			RetVal = True
 			If System.IO.File.Exists(m_Filename) = True Then
-				' A file that exists but can't be loaded is overwritten with a list holding only
-				' this parameter.
+				' A file that exists but can't be loaded is left as it is and the call fails, so its
+				' stored parameters are not lost.
 				If LoadParameterList() = False Then
-					m_Parameter = New CRParametersCollection
+					RetVal = False
 				End If
 			Else
 				m_Parameter = New CRParametersCollection

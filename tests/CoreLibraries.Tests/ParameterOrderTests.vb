@@ -19,6 +19,19 @@ Public Class ParameterOrderTests
     End Sub
 
     <Fact>
+    Public Sub AddingToAnUnreadableFileKeepsIt()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Params_" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            ' A parameter file cut short, as an interrupted write leaves it.
+            File.WriteAllText(path, "<?xml version=""1.0""?><CRParametersCollection><CRParameter><pName>A</pName>")
+            Assert.False(New CRParameterFunctions(path, 30).AddParameter("B", "2"))
+            Assert.Contains("<pName>A</pName>", File.ReadAllText(path))
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ToolTipShowsTheTitleOfItsControl()
         Using f As New Form, tip As New LanraTor.ToolTip
             Dim titled As New Label, plain As New Label
