@@ -117,7 +117,7 @@ Public Class CRJobStatusFunctions
     If File.Exists(m_Filename) Then
       ' A load failure, from a lock held past the timeout or unreadable XML, returns False before
       ' anything is written. A missing file starts an empty list.
-      If LoadJobStatusList() = False Then
+      If LoadJobStatusList(True) = False Then
         Return False  ' Failed to load the Job Status...signal an error
       End If
     Else
@@ -192,7 +192,7 @@ Public Class CRJobStatusFunctions
     ' Load the job status collection
     '-------------------------------
     If File.Exists(m_Filename) Then
-      If LoadJobStatusList() = False Then
+      If LoadJobStatusList(True) = False Then
         Return False  ' Failed to load the Job Status...signal an error
       End If
     Else
@@ -274,7 +274,7 @@ Public Class CRJobStatusFunctions
     ' Load the job status collection
     '-------------------------------
     If File.Exists(m_Filename) Then
-      If LoadJobStatusList() = False Then
+      If LoadJobStatusList(True) = False Then
         Return False  ' Failed to load the Job Status...signal an error
       End If
     Else
@@ -304,16 +304,18 @@ Public Class CRJobStatusFunctions
   End Function
   ''' <summary>
   ''' The file is opened for reading with FileShare.ReadWrite, so other processes may still open it
-  ''' for writing. The Finally block bases the result only on whether a list was deserialized.
+  ''' for writing. ForUpdate opens it for writing too and lets others only read, and the write that
+  ''' follows goes through the same stream, so no other update comes between the read and the write.
+  ''' The Finally block bases the result only on whether a list was deserialized.
   ''' </summary>
-  Public Function LoadJobStatusList() As Boolean
+  Public Function LoadJobStatusList(Optional ByVal ForUpdate As Boolean = False) As Boolean
     LoadJobStatusList = True
     m_JobStatus = Nothing
     Cleanup()
 
     Try
 
-      If GetLockedFileHandle(FileMode.Open, FileAccess.Read, FileShare.ReadWrite) Then
+      If GetLockedFileHandle(FileMode.Open, If(ForUpdate, FileAccess.ReadWrite, FileAccess.Read), If(ForUpdate, FileShare.Read, FileShare.ReadWrite)) Then
         If Not infile_stream Is Nothing Then
           Dim serializer As XmlSerializer
           serializer = New XmlSerializer(GetType(CRJobStatusCollection))
@@ -348,10 +350,10 @@ Public Class CRJobStatusFunctions
     WriteJobStatusFile = False
 
     Try
-      Cleanup()
-      ' FileMode.Create replaces the whole file. FileShare.Read still lets readers open it during
-      ' the write.
-      If GetLockedFileHandle(FileMode.Create, FileAccess.Write, FileShare.Read) Then
+      ' A stream held from LoadJobStatusList(True) is emptied and written. Otherwise FileMode.Create
+      ' replaces the whole file. FileShare.Read still lets readers open it during the write.
+      If Not infile_stream Is Nothing AndAlso infile_stream.CanWrite Then infile_stream.SetLength(0) Else Cleanup()
+      If Not infile_stream Is Nothing OrElse GetLockedFileHandle(FileMode.Create, FileAccess.Write, FileShare.Read) Then
         Dim serializer As XmlSerializer
         serializer = New XmlSerializer(GetType(CRJobStatusCollection))
         serializer.Serialize(infile_stream, m_JobStatus)

@@ -25,6 +25,21 @@ Public Class JobFilesTests
     End Sub
 
     <Fact>
+    Public Sub StatusUpdatesFromTwoWritersAreAllKept()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "CRJobStatus_" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            Assert.Equal("OK", New CRJobStatusFunctions(path, 30).CreateNew())
+            ' Two writers at once, each adding its own 20 jobs to the one file.
+            Dim add = Function(prefix As String) Task.Run(Function() Enumerable.Range(0, 20).All(Function(i) New CRJobStatusFunctions(path, 30).AddOrUpdateStatus(prefix & i, CRJobStatus.StatusTypes.Running, CRJobStatus.JobTypes.Job, CRJobStatusFunctions.UpdateFromToFlag.UpdateBoth, "", "", "0", "")))
+            Dim a As Task(Of Boolean) = add("A"), b As Task(Of Boolean) = add("B")
+            Assert.True(a.Result AndAlso b.Result)
+            Assert.Equal(40, New CRJobStatusFunctions(path, 30).GetDataTable().Rows.Count)
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RunWithTimeoutReturnsOutputLargerThanThePipe()
         Dim run As New CRProcess("/bin/sh", "-c ""head -c 200000 /dev/zero | tr '\0' x""")
         run.Timeout = 5
