@@ -377,7 +377,7 @@ Public Class CRSchedulerFunctions
 
             If Not m_Schedule Is Nothing Then
                 m_Schedule.Add(js)
-                WriteScheduleFile()
+                success = WriteScheduleFile()
                 ' Drops the in-memory copy so later calls always read the file afresh.
                 m_Schedule = Nothing
             End If
@@ -410,7 +410,7 @@ Public Class CRSchedulerFunctions
             End If
             If Not m_Schedule Is Nothing Then
                 m_Schedule.Remove(JobName)
-                WriteScheduleFile()
+                success = WriteScheduleFile()
                 m_Schedule = Nothing
             End If
         Catch ex
