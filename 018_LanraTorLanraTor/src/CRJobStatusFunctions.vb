@@ -293,7 +293,10 @@ Public Class CRJobStatusFunctions
 
       If idx >= 0 Then
         m_JobStatus.Remove(idx)
-        WriteJobStatusFile()
+        If Not WriteJobStatusFile() Then
+          m_JobStatus = Nothing
+          Return False
+        End If
         m_JobStatus = Nothing
       End If
     End If
