@@ -163,7 +163,7 @@ Public Class VISFilePackager
 
         Dim sTemp As String
         Dim sPeriodIndex As String
-        Dim iSlashIndex As Integer
+        Dim iSlashIndex As Integer = -1
 
         If FullJobPathAndName Is Nothing Then Return ""
         If FullJobPathAndName = "" Then Return ""
@@ -203,7 +203,7 @@ Public Class VISFilePackager
         (ByVal FullJobPathAndName As String) As String
 
         Dim sTemp As String
-        Dim iSlashIndex As Integer
+        Dim iSlashIndex As Integer = -1
 
         If FullJobPathAndName Is Nothing Then Return ""
         If FullJobPathAndName = "" Then Return ""

@@ -25,6 +25,13 @@ Public Class PackagerTests
         Directory.Delete(dir, True)
     End Sub
 
+    <Fact>
+    Public Sub NamesWithoutADirectoryKeepTheirFirstCharacter()
+        Dim pack As New VISFilePackager("Orders.pkg")
+        Assert.Equal("Orders", pack.ExtractJobName("Orders.exe"))
+        Assert.Equal("Orders.exe", pack.ExtractFileName("Orders.exe"))
+    End Sub
+
     <Serializable>
     Public Class NotAPiece
         Public Shared Built As Boolean
