@@ -25,6 +25,23 @@ Public Class VISEditorTests
     End Sub
 
     <Fact>
+    Public Sub ParseWhileAnAssemblyLoadsKeepsOneSetOfCodeVariables()
+        Dim corlib As New CRCorLibMethods(Path.GetTempPath, False)
+        corlib.Initialize("mscorlib")
+        corlib.ParseVBCodeBlockNonThreaded("Dim sb As StringBuilder", vbLf, Method.VISTYPE_CODEVAR)
+        Dim once As Integer = corlib.GetTypesListFull("sb").Count
+        Dim counts As New List(Of Integer)
+        Dim load As New Threading.Thread(Sub() corlib.Initialize("System.Xml"))
+        load.Start()
+        While load.IsAlive
+            corlib.ParseVBCodeBlockNonThreaded("Dim sb As StringBuilder", vbLf, Method.VISTYPE_CODEVAR)
+            counts.Add(corlib.GetTypesListFull("sb").Count)
+        End While
+        Assert.True(once > 0)
+        Assert.All(counts, Sub(c) Assert.Equal(once, c))
+    End Sub
+
+    <Fact>
     Public Sub ReadOnlyEditorIgnoresTyping()
         Using f As New Form, ed As New VISEditorControl
             f.Controls.Add(ed)

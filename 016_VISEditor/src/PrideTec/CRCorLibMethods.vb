@@ -128,7 +128,9 @@ Namespace PrideTec
 
                 Dim v As String
                 Dim al As ArrayList
-                al = MethodList.GetNamespaces
+                SyncLock m_ParseLock
+                    al = MethodList.GetNamespaces
+                End SyncLock
                 If Not al Is Nothing Then
                     If al.Count > 0 Then
                         For Each v In al
@@ -207,7 +209,9 @@ Namespace PrideTec
                 Dim ser As New XmlSerializer(GetType(Methods))
                 fs = New FileStream(path, FileMode.Open)
                 m = ser.Deserialize(fs)
-                MethodList.AddRange(m)
+                SyncLock m_ParseLock
+                    MethodList.AddRange(m)
+                End SyncLock
 
             Catch ex As Exception
 
@@ -1032,6 +1036,7 @@ Namespace PrideTec
 
             If a Is Nothing Then Exit Sub
 
+            SyncLock m_ParseLock
             If MethodList Is Nothing Then
                 MethodList = New Methods
             End If
@@ -1145,6 +1150,7 @@ Namespace PrideTec
                 Next
 
             Next
+            End SyncLock
 
         End Sub
 
@@ -1202,7 +1208,9 @@ Namespace PrideTec
             parms.Add(CRp)
             M2 = BuildMethod("Microsoft.VisualBasic", "", "CType", False, "System.Type", 0, _
                         5, "", "", parms)
-            MethodList.Add(M2)
+            SyncLock m_ParseLock
+                MethodList.Add(M2)
+            End SyncLock
 
         End Sub
 
@@ -1513,7 +1521,9 @@ Namespace PrideTec
                         End If
                     Next
 
-                    MethodList.AddRange(m3)
+                    SyncLock m_ParseLock
+                        MethodList.AddRange(m3)
+                    End SyncLock
                 End If
             Catch ex As Exception
                 Throw ex
@@ -1560,7 +1570,9 @@ Namespace PrideTec
                         End If
                     Next
 
-                    MethodList.AddRange(m3)
+                    SyncLock m_ParseLock
+                        MethodList.AddRange(m3)
+                    End SyncLock
                 End If
             Catch ex As Exception
                 Throw ex
@@ -1590,6 +1602,8 @@ Namespace PrideTec
 
         End Sub
 
+        ' Parses, lookups and loads run on threads of their own; each holds this lock while it
+        ' reads or changes MethodList.
         Private ReadOnly m_ParseLock As New Object()
 
         Private Sub RunParse(ByVal Code As String, ByVal LineDelimiter As Char, ByVal sVISCodeType As Short)
