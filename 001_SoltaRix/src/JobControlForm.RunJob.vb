@@ -58,7 +58,7 @@ Partial Class JobControlForm
                 End If
             End If
         Catch ex As Exception
-            ProcessException(ex, "RunJob")
+            MsgBox(ProcessException(ex, "RunJob"), MsgBoxStyle.Exclamation, "Error")
         End Try
 
     End Sub

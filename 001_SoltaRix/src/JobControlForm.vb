@@ -224,7 +224,7 @@ Public Class JobControlForm
             End If
 
         Catch ex As Exception
-            ProcessException(ex, "Connect")
+            MsgBox(ProcessException(ex, "Connect"), MsgBoxStyle.Exclamation, "Error")
         Finally
 
         End Try
@@ -456,7 +456,7 @@ Public Class JobControlForm
                 m_CurRelativePath = "\"
 
             Catch ex
-                ProcessException(ex, "Cannot create initial node:" & ex.ToString)
+                MsgBox(ProcessException(ex, "Cannot create initial node:" & ex.ToString), MsgBoxStyle.Exclamation, "Error")
             End Try
         End If
     End Sub
@@ -740,7 +740,8 @@ Public Class JobControlForm
                 m_IsCollapsing = False
             End If
         Catch ex
-            ProcessException(ex, "ProcessJobStatusFile")
+            ' Each status poll comes back here, so the error goes to the status line, not a box.
+            ServerStatusChanged(ProcessException(ex, "ProcessJobStatusFile"))
         Finally
             Me.FreezePainting(Me.JobsList) = False
 
@@ -1163,15 +1164,15 @@ Public Class JobControlForm
             If Not (e Is Nothing) Then
                 If Not (e.Node Is Nothing) Then
                     If Not (e.Node.FullPath Is Nothing) Then
-                        ProcessException(ex, "Unable to expand node for " & e.Node.FullPath & ":" & ex.ToString)
+                        MsgBox(ProcessException(ex, "Unable to expand node for " & e.Node.FullPath & ":" & ex.ToString), MsgBoxStyle.Exclamation, "Error")
                     Else
-                        ProcessException(ex, "BeforeExpand")
+                        MsgBox(ProcessException(ex, "BeforeExpand"), MsgBoxStyle.Exclamation, "Error")
                     End If
                 Else
-                    ProcessException(ex, "BeforeExpand")
+                    MsgBox(ProcessException(ex, "BeforeExpand"), MsgBoxStyle.Exclamation, "Error")
                 End If
             Else
-                ProcessException(ex, "BeforeExpand")
+                MsgBox(ProcessException(ex, "BeforeExpand"), MsgBoxStyle.Exclamation, "Error")
             End If
         End Try
 
@@ -1229,7 +1230,7 @@ Public Class JobControlForm
                 End If
             Next
         Catch ex
-            ProcessException(ex, "EnumerateDirs")
+            MsgBox(ProcessException(ex, "EnumerateDirs"), MsgBoxStyle.Exclamation, "Error")
         End Try
 
         If m_ShowFiles Then
@@ -1252,7 +1253,7 @@ Public Class JobControlForm
                     End If
                 Next
             Catch ex
-                ProcessException(ex, "EnumerateDirs")
+                MsgBox(ProcessException(ex, "EnumerateDirs"), MsgBoxStyle.Exclamation, "Error")
             End Try
 
         End If
@@ -1351,7 +1352,7 @@ Public Class JobControlForm
             JobsTree.Nodes.Item(0).Expand()
 
         Catch ex
-            ProcessException(ex, "RefreshTree")
+            MsgBox(ProcessException(ex, "RefreshTree"), MsgBoxStyle.Exclamation, "Error")
         End Try
 
     End Sub
@@ -1590,7 +1591,7 @@ Public Class JobControlForm
         Try
             StopJob()
         Catch ex As Exception
-            ProcessException(ex, "btnStopJob")
+            MsgBox(ProcessException(ex, "btnStopJob"), MsgBoxStyle.Exclamation, "Error")
         End Try
 
     End Sub
@@ -1667,7 +1668,7 @@ Public Class JobControlForm
         Try
             ResetJob()
         Catch ex As Exception
-            ProcessException(ex, "btnReset")
+            MsgBox(ProcessException(ex, "btnReset"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -1827,7 +1828,7 @@ Public Class JobControlForm
         Try
             RequestLog()
         Catch ex As Exception
-            ProcessException(ex, "btnLogs")
+            MsgBox(ProcessException(ex, "btnLogs"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -1835,7 +1836,7 @@ Public Class JobControlForm
         Try
             ShowMonitor()
         Catch ex As Exception
-            ProcessException(ex, "btnMonitor")
+            MsgBox(ProcessException(ex, "btnMonitor"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -1910,7 +1911,7 @@ Public Class JobControlForm
         Try
             ShowScheduler()
         Catch ex As Exception
-            ProcessException(ex, "btnScheduler")
+            MsgBox(ProcessException(ex, "btnScheduler"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2079,7 +2080,7 @@ Public Class JobControlForm
         Try
             RunJob()
         Catch ex As Exception
-            ProcessException(ex, "mnuRun")
+            MsgBox(ProcessException(ex, "mnuRun"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2087,7 +2088,7 @@ Public Class JobControlForm
         Try
             StopJob()
         Catch ex As Exception
-            ProcessException(ex, "mnuStop")
+            MsgBox(ProcessException(ex, "mnuStop"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2095,7 +2096,7 @@ Public Class JobControlForm
         Try
             ResetJob()
         Catch ex As Exception
-            ProcessException(ex, "mnuReset")
+            MsgBox(ProcessException(ex, "mnuReset"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2103,7 +2104,7 @@ Public Class JobControlForm
         Try
             RequestLog()
         Catch ex As Exception
-            ProcessException(ex, "mnuLogs")
+            MsgBox(ProcessException(ex, "mnuLogs"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2111,7 +2112,7 @@ Public Class JobControlForm
         Try
             ShowScheduler()
         Catch ex As Exception
-            ProcessException(ex, "mnuScheduler")
+            MsgBox(ProcessException(ex, "mnuScheduler"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2119,7 +2120,7 @@ Public Class JobControlForm
         Try
             ShowMonitor()
         Catch ex As Exception
-            ProcessException(ex, "mnuMonitor")
+            MsgBox(ProcessException(ex, "mnuMonitor"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2127,7 +2128,7 @@ Public Class JobControlForm
         Try
             RefreshJobsView()
         Catch ex As Exception
-            ProcessException(ex, "mnuRefresh")
+            MsgBox(ProcessException(ex, "mnuRefresh"), MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 
@@ -2174,7 +2175,7 @@ Public Class JobControlForm
             End If
 
         Catch ex As Exception
-            ProcessException(ex, "mnuOpenDesign")
+            MsgBox(ProcessException(ex, "mnuOpenDesign"), MsgBoxStyle.Exclamation, "Error")
         End Try
 
 
