@@ -767,11 +767,9 @@ Public Class ValtaTecDirectory
     End Function
 
     ''' <summary>
-    ''' Fills the list with folders first and then files, each group sorted by Name through a
+    ''' Fills the list with folders first and then files, folders sorted by Name and files by
+    ''' FileName (so "a.doc" and "a.txt", which share the Name "a", both show) through a
     ''' SortedList. Returns the number of file nodes only; folders are not counted.
-    ''' SortedList.Add throws on a duplicate key, so two children with the same Name (for
-    ''' example "a.txt" and "a.doc", which both have Name "a") end in the empty catch and leave
-    ''' the list empty.
     ''' </summary>
     Public Function LoadListViewFromBSN(ByRef listViewControl As ListView, _
                                   ByVal DirectoryNode As ValtaTecDirectoryNode, _
@@ -833,7 +831,7 @@ Public Class ValtaTecDirectory
                 hList = New SortedList
                 For Each BSN In DirectoryNode.Nodes
                     If BSN.Type = ValtaTecDirectoryNode.NodeTypes.File Then
-                        hList.Add(BSN.Name, BSN)
+                        hList.Add(BSN.FileName, BSN)
                         nodeMax += 1
                     End If
 
@@ -978,9 +976,8 @@ Public Class ValtaTecDirectory
 
     ''' <summary>
     ''' Builds the same folders-then-files listing as a DataTable, with the node itself in the
-    ''' BSDirNode column. A DirectoryNode of Nothing returns a table with no columns. A
-    ''' duplicate Name or a Nothing Type stops filling in the empty catch, and the rows added up
-    ''' to that point are kept.
+    ''' BSDirNode column. A DirectoryNode of Nothing returns a table with no columns. A Nothing
+    ''' Type stops filling in the empty catch, and the rows added up to that point are kept.
     ''' </summary>
     Public Function LoadDataTableFromBSN(ByVal DirectoryNode As ValtaTecDirectoryNode, _
                                   ByVal Type As String) As DataTable
@@ -1036,7 +1033,7 @@ Public Class ValtaTecDirectory
                 hList = New SortedList
                 For Each BSN In DirectoryNode.Nodes
                     If BSN.Type = ValtaTecDirectoryNode.NodeTypes.File Then
-                        hList.Add(BSN.Name, BSN)
+                        hList.Add(BSN.FileName, BSN)
                         nodeMax += 1
                     End If
 

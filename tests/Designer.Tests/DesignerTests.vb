@@ -248,6 +248,20 @@ Public Class DesignerTests
         Assert.Equal("C:\cubes.2024\sales.cb4", beacon.GetCubeFilename())
     End Sub
 
+    ' Two files of one name with different extensions both show in the folder's list and table.
+    <Fact>
+    Public Sub FolderListingShowsFilesThatShareAName()
+        File.WriteAllText(Path.Combine(m_Dir, "a.txt"), "")
+        File.WriteAllText(Path.Combine(m_Dir, "a.doc"), "")
+        Dim dirs As New XDoc.ValtaTecDirectory
+        Dim folder As XDoc.ValtaTecDirectoryNode = dirs.GetDirectoryTreeNodesAndFiles(m_Dir)
+        Using list As New ListView
+            dirs.LoadListViewFromBSN(list, folder, "WORLD")
+            Assert.Equal({"a.doc", "a.txt"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+        End Using
+        Assert.Equal(2, dirs.LoadDataTableFromBSN(folder, "WORLD").Rows.Count)
+    End Sub
+
     <Fact>
     Public Sub OracleLoaderOptionsWrittenAheadOfLoadData()
         Dim doc As XDocument = NewDesign()
