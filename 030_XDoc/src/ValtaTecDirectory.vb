@@ -321,8 +321,7 @@ Public Class ValtaTecDirectory
     ''' <summary>
     ''' Walks one level and recurses depth first. Each subfolder node gets its own files first
     ''' and then its subfolders, so below the root every folder lists files before subfolders.
-    ''' An error while listing any subfolder's files ends this level's loop, so later siblings
-    ''' at this level are left out.
+    ''' A subfolder whose files cannot be listed stays in the tree without them.
     ''' </summary>
     Private Sub RecurseSubDirs(ByRef curNode As ValtaTecDirectoryNode, ByVal StartingDirectory As String, ByVal OriginalStartingDirectory As String)
         Dim strTempGetDir As String = ""
@@ -350,8 +349,13 @@ Public Class ValtaTecDirectory
 
                 curNode.Nodes.Add(SubBSDirNode)
 
-                ' Now add the files to the subdirectory nodes
-                fi = diSub(I).GetFiles(m_FileSearchPattern)
+                ' Now add the files to the subdirectory nodes (a subfolder whose files cannot be
+                ' listed keeps no files, and the walk goes on with its siblings)
+                Try
+                    fi = diSub(I).GetFiles(m_FileSearchPattern)
+                Catch ex As Exception
+                    fi = Nothing
+                End Try
                 If Not fi Is Nothing Then
                     For J = 0 To fi.Length - 1
                         Dim FileNode As New ValtaTecDirectoryNode
