@@ -191,6 +191,9 @@ Public Class ValtaTecDirectory
     ''' </summary>
     Public Function GetDirectoryTreeNodes(ByVal StartingDirectory As String) As ValtaTecDirectoryNode
         'Returns a Treenode hiearchy styled after directories on disk (only)
+        ' The folder is read by the path as given: a trimmed drive root "C:" would name the
+        ' drive's current folder.
+        Dim ListDirectory As String = StartingDirectory
         If Not StartingDirectory Is Nothing Then
             If StartingDirectory.EndsWith("\") Then
                 If StartingDirectory.Length > 0 Then
@@ -204,15 +207,15 @@ Public Class ValtaTecDirectory
         Try
             ' A Nothing or invalid path throws here. The catch swallows it, so the caller gets
             ' a node with no children and no error.
-            diBase = New System.IO.DirectoryInfo(StartingDirectory)
+            diBase = New System.IO.DirectoryInfo(ListDirectory)
             Directory.FullPath = StartingDirectory
             Directory.RelativePath = "\"
             Directory.Type = ValtaTecDirectoryNode.NodeTypes.Directory
-            Directory.Name = ExtractDirectoryName(StartingDirectory)
+            Directory.Name = ExtractDirectoryName(ListDirectory)
             Directory.DateStamp = diBase.LastWriteTime
 
             ' Start building subdirectory nodes (recursively)
-            RecurseSubDirsOnly(Directory, StartingDirectory, StartingDirectory)
+            RecurseSubDirsOnly(Directory, ListDirectory, StartingDirectory)
         Catch ex As Exception
             'do nothing
         End Try
@@ -229,6 +232,9 @@ Public Class ValtaTecDirectory
     Public Function GetDirectoryTreeNodesAndFiles(ByVal StartingDirectory As String) As ValtaTecDirectoryNode
         'Returns a Treenode hiearchy styled after directories and files on disk
         Dim strTempGetDir As String = ""
+        ' The folder is read by the path as given: a trimmed drive root "C:" would name the
+        ' drive's current folder.
+        Dim ListDirectory As String = StartingDirectory
         If Not StartingDirectory Is Nothing Then
             If StartingDirectory.EndsWith("\") Then
                 If StartingDirectory.Length > 0 Then
@@ -240,20 +246,20 @@ Public Class ValtaTecDirectory
         Dim Directory As New ValtaTecDirectoryNode
 
         Try
-            diBase = New System.IO.DirectoryInfo(StartingDirectory)
+            diBase = New System.IO.DirectoryInfo(ListDirectory)
             Directory.FullPath = StartingDirectory
             Directory.RelativePath = "\"
             Directory.Type = ValtaTecDirectoryNode.NodeTypes.Directory
-            Directory.Name = ExtractDirectoryName(StartingDirectory)
+            Directory.Name = ExtractDirectoryName(ListDirectory)
             Directory.DateStamp = diBase.LastWriteTime
 
             ' Start building subdirectory nodes (recursively)
-            RecurseSubDirs(Directory, StartingDirectory, StartingDirectory)
+            RecurseSubDirs(Directory, ListDirectory, StartingDirectory)
 
             ' Now add in the files in the starting directory as nodes
             Dim di As System.IO.DirectoryInfo
             Dim fi() As System.IO.FileInfo
-            di = New System.IO.DirectoryInfo(StartingDirectory)
+            di = New System.IO.DirectoryInfo(ListDirectory)
             fi = di.GetFiles(m_FileSearchPattern)
             Dim I As Integer
             If Not fi Is Nothing Then
