@@ -43,13 +43,7 @@ Public Class ServerPickerTests
             Try
                 Dim tree As TreeView = Find(Of TreeView)(f, "TreeView1")
                 Assert.True(WaitUntil(Function() tree.Nodes(0).Text = "/"))
-                Dim node As TreeNode = tree.Nodes(0)
-                For Each part As String In subDir.Split("/"c).Skip(1)
-                    node.Expand()
-                    Dim folder As TreeNode = node
-                    Assert.True(WaitUntil(Function() folder.Nodes.Count > 0 AndAlso folder.Nodes(0).Text <> ""))
-                    node = folder.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = part)
-                Next
+                Dim node As TreeNode = OpenFolder(tree, subDir)
                 Directory.Delete(subDir)
                 node.Expand()
                 Assert.True(WaitUntil(Function() messages.Contains("Drive is not ready")))
@@ -64,6 +58,46 @@ Public Class ServerPickerTests
         End Using
         Directory.Delete(Path.GetDirectoryName(subDir), True)
     End Sub
+
+    ' A folder expanded while another folder's listing is on its way waits, and each gets its own files.
+    <Theory>
+    <InlineData(GetType(ServerFileDialog))>
+    <InlineData(GetType(ServerFileSelect))>
+    Public Sub FileDialogFoldersExpandedTogetherGetTheirOwnFiles(ByVal dialog As Type)
+        Dim dir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "crtest_two_" & Guid.NewGuid.ToString("N"))
+        For Each name As String In {"a", "b"}
+            Directory.CreateDirectory(Path.Combine(dir, name))
+            File.WriteAllText(Path.Combine(dir, name, name & ".txt"), "")
+        Next
+        Using server As New LocalServer, boxes As Timer = AnswerMessages(New List(Of String)), f As Form = Activator.CreateInstance(dialog, server.Connection)
+            f.Show()
+            Try
+                Dim tree As TreeView = Find(Of TreeView)(f, "TreeView1")
+                Assert.True(WaitUntil(Function() tree.Nodes(0).Text = "/"))
+                Dim a As TreeNode = OpenFolder(tree, Path.Combine(dir, "a")), b As TreeNode = a.NextNode
+                a.Expand()
+                b.Expand()
+                Assert.True(WaitUntil(Function() a.Nodes.Count > 0 AndAlso a.Nodes(0).Text = "a.txt"))
+                b.Expand()
+                Assert.True(WaitUntil(Function() b.Nodes.Count > 0 AndAlso b.Nodes(0).Text = "b.txt"))
+            Finally
+                f.Close()
+            End Try
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
+    ' Expands the folders of folderPath from the tree's root "/", each once its listing has come.
+    Private Shared Function OpenFolder(ByVal tree As TreeView, ByVal folderPath As String) As TreeNode
+        Dim node As TreeNode = tree.Nodes(0)
+        For Each part As String In folderPath.Split("/"c).Skip(1)
+            node.Expand()
+            Dim folder As TreeNode = node
+            Assert.True(WaitUntil(Function() folder.Nodes.Count > 0 AndAlso folder.Nodes(0).Text <> ""))
+            node = folder.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = part)
+        Next
+        Return node
+    End Function
 
     <Fact>
     Public Sub JobPickerReturnsSavedJob()

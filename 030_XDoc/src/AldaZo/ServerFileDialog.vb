@@ -26,6 +26,7 @@ Public Class ServerFileDialog
     Private m_ServerWaitTime As Int32
     Private HelpPath As String
     Private m_Status As Boolean
+    Private m_ListingAsked As Boolean
 
     ' Initial load of the form.
     Private Sub ServerFileDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -121,6 +122,7 @@ Public Class ServerFileDialog
         Try
 
             Me.Cursor = Cursors.Default
+            m_ListingAsked = False
             MsgBox("Timed out waiting for Server")
             ' The placeholder comes back so the folder can ask again on its next expand.
             LastFullPathRequestNode.Nodes.Add("")
@@ -140,6 +142,8 @@ Public Class ServerFileDialog
 
     Private Sub ServerFileDialog_DataReceived(ByVal data As Object)
         Dim pCmd As PelreTo.PririRia.CRProcessCommand
+        ' The reply ends the wait, whatever it holds.
+        m_ListingAsked = False
         Try
             If TypeOf data Is PelreTo.PririRia.CRProcessCommand Then
                 pCmd = CType(data, PelreTo.PririRia.CRProcessCommand)
@@ -222,10 +226,15 @@ Public Class ServerFileDialog
             ' Only a node whose sole child is the placeholder sends a request, so re-expanding a
             ' loaded folder never asks the server again.
             If e.Node.GetNodeCount(False) = 1 And e.Node.Nodes.Item(0).Text = "" Then
+                ' The reply is added under whichever node was requested last, so while a folder
+                ' of the tree waits for its reply another folder stays closed with its placeholder.
+                If m_ListingAsked AndAlso LastFullPathRequestNode.TreeView IsNot Nothing Then
+                    e.Cancel = True
+                    Exit Sub
+                End If
                 e.Node.Nodes.Item(0).Remove()
-                ' The reply is added under whichever node was requested last, so a later expand
-                ' redirects a pending reply.
                 LastFullPathRequestNode = e.Node
+                m_ListingAsked = True
                 Me.Cursor = Cursors.WaitCursor
                 DirInfo = Nothing
                 RequestDirectoryInfo(e.Node.FullPath)

@@ -27,6 +27,7 @@ Public Class ServerFileOpenSave
     Private m_UserRoles As ArrayList
     Private m_NewFolderClicked As Boolean
     Private HelpPath As String
+    Private m_ListingAsked As Boolean
 
     ''' <summary>
     ''' Save and SaveAs run the same existence checks in btnOK_Click. Open runs neither.
@@ -186,6 +187,7 @@ Public Class ServerFileOpenSave
     End Sub
 
     Private Sub ServerFileDialog_TimedOut()
+        m_ListingAsked = False
         MsgBox("Timed out waiting for Server")
         ' Reset re-arms the waiter so later requests can still time out.
         m_SendAndWait.Reset(ptrConn, m_ServerWaitTime)
@@ -201,6 +203,8 @@ Public Class ServerFileOpenSave
     ''' without restoring the cursor.
     ''' </summary>
     Private Sub ServerFileDialog_DataReceived(ByVal data As Object)
+        ' The reply ends the wait, whatever it holds.
+        m_ListingAsked = False
         If TypeOf data Is PelreTo.PririRia.CRProcessCommand Then
             Dim cmd As PelreTo.PririRia.CRProcessCommand
 
@@ -507,10 +511,16 @@ Public Class ServerFileOpenSave
 
         Try
             If e.Node.GetNodeCount(False) = 1 And e.Node.Nodes(0).Text = "" Then
-                e.Node.Nodes(0).Remove()
                 ' The reply arrives asynchronously, so ProcessDirectoryInfo and EnumerateDirs add
-                ' the children to whichever node was recorded here last.
+                ' the children to whichever node was recorded here last; while a folder of the
+                ' tree waits for its reply, another folder stays closed with its placeholder.
+                If m_ListingAsked AndAlso LastFullPathRequestNode.TreeView IsNot Nothing Then
+                    e.Cancel = True
+                    Exit Sub
+                End If
+                e.Node.Nodes(0).Remove()
                 LastFullPathRequestNode = e.Node
+                m_ListingAsked = True
                 Cursor = Cursors.WaitCursor
                 DirInfo = Nothing
                 sFullPath = ADPath & cboAppDomain.Text

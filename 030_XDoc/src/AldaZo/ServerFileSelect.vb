@@ -23,6 +23,7 @@ Public Class ServerFileSelect
     Private m_ShowFiles As Boolean
     Private m_ServerWaitTime As Integer
     Private HelpPath As String
+    Private m_ListingAsked As Boolean
 #End Region
 
     Public Sub New(ByRef conn As SmartConnection)
@@ -99,6 +100,7 @@ Public Class ServerFileSelect
     Private Sub ServerFileDialog_TimedOut()
         Try
             Me.Cursor = Cursors.Default
+            m_ListingAsked = False
             MsgBox("Timed out waiting for Server")
             ' The placeholder comes back and resetting lets the next expansion send a new request
             ' after the timeout.
@@ -116,6 +118,8 @@ Public Class ServerFileSelect
     End Sub
 
     Private Sub ServerFileDialog_DataReceived(ByVal data As Object)
+        ' The reply ends the wait, whatever it holds.
+        m_ListingAsked = False
         Try
             If TypeOf (data) Is CRProcessCommand Then
                 Dim cmd As CRProcessCommand = DirectCast(data, CRProcessCommand)
@@ -187,10 +191,16 @@ Public Class ServerFileSelect
             ' removing the placeholder and requesting the contents means each folder loads once,
             ' on its first expansion.
             If e.Node.GetNodeCount(False) = 1 And e.Node.Nodes(0).Text = "" Then
-                e.Node.Nodes(0).Remove()
                 ' The reply arrives later and does not name a node, so its contents go under the
-                ' node expanded last; only one pending request is tracked.
+                ' node expanded last; while a folder of the tree waits for its reply, another
+                ' folder stays closed with its placeholder.
+                If m_ListingAsked AndAlso LastFullPathRequestNode.TreeView IsNot Nothing Then
+                    e.Cancel = True
+                    Exit Sub
+                End If
+                e.Node.Nodes(0).Remove()
                 LastFullPathRequestNode = e.Node
+                m_ListingAsked = True
                 Me.Cursor = Cursors.WaitCursor
                 DirInfo = Nothing
                 Call RequestDirectoryInfo(e.Node.FullPath)
