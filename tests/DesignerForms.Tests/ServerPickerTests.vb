@@ -87,6 +87,34 @@ Public Class ServerPickerTests
         Directory.Delete(dir, True)
     End Sub
 
+    ' A folder made in the design dialog under a folder not opened yet shows beside that folder's own subfolders.
+    <Fact>
+    Public Sub DesignDialogNewFolderInUnopenedFolderShowsItsOtherFolders()
+        Dim name As String = "crtestnf" & Guid.NewGuid.ToString("N")
+        Dim dir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SharedDomain", "Jobs", name)
+        Directory.CreateDirectory(Path.Combine(dir, "old"))
+        Dim roles As New ArrayList From {New DralaVio.LanraTor.DranoZo("crtest", "Design", "SharedDomain")}
+        Using server As New LocalServer, boxes As Timer = AnswerMessages(New List(Of String)), f As New ServerFileOpenSave(server.Connection, roles),
+              naming As Timer = WhenShown(Of FolderNameInfo)(Sub(d)
+                                                               Find(Of TextBox)(d, "txtFolderName").Text = "fresh"
+                                                               Find(Of Button)(d, "btnOK").PerformClick()
+                                                           End Sub)
+            f.Show()
+            Try
+                Dim tree As TreeView = Find(Of TreeView)(f, "TreeView1")
+                Assert.True(WaitUntil(Function() tree.Nodes.Count > 0 AndAlso tree.Nodes(0).Nodes.Cast(Of TreeNode).Any(Function(n) n.Text = name)))
+                Dim folder As TreeNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = name)
+                tree.SelectedNode = folder
+                Find(Of Button)(f, "btnNewFolder").PerformClick()
+                Assert.True(WaitUntil(Function() folder.Nodes.Count = 2))
+                Assert.Equal({"fresh", "old"}, folder.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+            Finally
+                f.Close()
+            End Try
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
     ' Expands the folders of folderPath from the tree's root "/", each once its listing has come.
     Private Shared Function OpenFolder(ByVal tree As TreeView, ByVal folderPath As String) As TreeNode
         Dim node As TreeNode = tree.Nodes(0)

@@ -361,10 +361,12 @@ Public Class ServerFileOpenSave
             smsg = CType(obj, PelreTo.PririRia.CRSimpleMessage)
 
             If smsg.Message = "OK" Then
-                ' The placeholder is removed first, so Expand below does not look unloaded and
-                ' sends no directory request. The new folder is then added as a real child.
+                ' A folder not loaded yet (only its placeholder) asks the server on Expand, and
+                ' that listing holds the new folder with the others. A loaded folder gets the new
+                ' folder added as a real child.
                 If ProcessDirParent.GetNodeCount(False) = 1 AndAlso ProcessDirParent.Nodes(0).Text = "" Then
-                    ProcessDirParent.Nodes(0).Remove()
+                    ProcessDirParent.Expand()
+                    Exit Sub
                 End If
 
                 ProcessDirParent.Expand()
