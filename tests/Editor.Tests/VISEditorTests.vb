@@ -84,4 +84,15 @@ Public Class VISEditorTests
         Assert.Equal(expected, pc.TextOut.ToString)
     End Sub
 
+    ' An If with its action after Then opens no block; one with only a comment there does.
+    <Fact>
+    Public Sub PrettyCodeKeepsDepthAfterASingleLineIf()
+        Dim pc As New CylaVo
+        pc.TextIn = String.Join(vbLf, "Public Sub One()", "If x Then y = 1", "If z Then ' note", "y = 2", "End If", "End Sub")
+        pc.PrettyCode()
+        Dim t As String = vbTab
+        Assert.Equal(String.Join(vbLf, "Public Sub One()", t & "If x Then y = 1", t & "If z Then ' note",
+                                 t & t & "y = 2", t & "End If", "End Sub") & vbLf, pc.TextOut.ToString)
+    End Sub
+
 End Class

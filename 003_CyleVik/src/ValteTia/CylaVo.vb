@@ -114,7 +114,11 @@ Public Class CylaVo
             If line.Length >= 3 Then
                 If line.Substring(0, 3) = "If " Then
                     ' A one-line "If ... End If" leaves the depth unchanged.
-                    If InStr(line, "End If") = 0 Then
+                    ' An If whose action follows Then on the same line opens no block.
+                    Dim afterThen As Integer = InStr(line, " Then ")
+                    Dim action As String = ""
+                    If afterThen > 0 Then action = line.Substring(afterThen + 5).Trim(" "c, ControlChars.Tab)
+                    If InStr(line, "End If") = 0 And (action = "" Or action.StartsWith("'")) Then
                         NumTabs += 1
                     End If
                 End If
