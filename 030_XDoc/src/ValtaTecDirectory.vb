@@ -419,6 +419,9 @@ Public Class ValtaTecDirectory
             DestParentPath = DestParentPath & "\"
         End If
 
+        ' A source folder that cannot be read throws here, as the tree below would be empty
+        System.IO.Directory.GetFileSystemEntries(FromDir)
+
         'Get full list of files and paths to copy
         Dim bsDirObj As New ValtaTecDirectory()
         Dim bsDirNode As ValtaTecDirectoryNode
@@ -429,8 +432,7 @@ Public Class ValtaTecDirectory
         Dim BsSubNode As ValtaTecDirectoryNode
         Dim fi As System.IO.FileInfo
         ' Only the top level of the built tree is walked. Subfolders are handled by calling
-        ' CopyFiles again, which rebuilds the tree for that folder. If FromDir cannot be read,
-        ' the tree is empty and nothing is copied, without an error.
+        ' CopyFiles again, which rebuilds the tree for that folder.
         For Each BsSubNode In bsDirNode.Nodes
             If BsSubNode.Type = ValtaTecDirectoryNode.NodeTypes.Directory Then
                 strTemp = BsSubNode.FullPath.Replace(SrcParentPath, DestParentPath)

@@ -262,6 +262,24 @@ Public Class DesignerTests
         Assert.Equal(2, dirs.LoadDataTableFromBSN(folder, "WORLD").Rows.Count)
     End Sub
 
+    ' Copying from a folder that is not there fails instead of copying nothing.
+    <Fact>
+    Public Sub CopyFilesFromAMissingFolderFails()
+        Dim dirs As New XDoc.ValtaTecDirectory
+        Dim missing As String = Path.Combine(m_Dir, "missing")
+        Assert.Throws(Of DirectoryNotFoundException)(Sub() dirs.CopyFiles(missing, m_Dir, missing, m_Dir))
+    End Sub
+
+    ' The code store's formatter keeps the depth after an If with its action after Then.
+    <Fact>
+    Public Sub FormatterKeepsDepthAfterASingleLineIf()
+        Dim pc As New XDoc.ValteTia.CylaVo
+        pc.TextIn = String.Join(vbLf, "Public Sub A()", "If x Then y = 1", "z = 2", "End Sub")
+        pc.PrettyCode()
+        Assert.Equal(String.Join(vbLf, "Public Sub A()", vbTab & "If x Then y = 1", vbTab & "z = 2", "End Sub") & vbLf,
+                     pc.TextOut.ToString)
+    End Sub
+
     <Fact>
     Public Sub OracleLoaderOptionsWrittenAheadOfLoadData()
         Dim doc As XDocument = NewDesign()
