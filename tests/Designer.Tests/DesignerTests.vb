@@ -43,6 +43,16 @@ Public Class DesignerTests
         Return doc
     End Function
 
+    ' Saves the design as the main form saves it and reads it back as a design is opened.
+    Private Function SaveAndOpen(ByVal doc As XDocument, ByVal FileName As String) As XDocument
+        Dim file As String = Path.Combine(m_Dir, FileName)
+        doc.SyncronizeSerializedMembers()
+        Using s As New FileStream(file, FileMode.Create)
+            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
+        End Using
+        Return New xDocumentIO().DeserializeDocFromFile(file)
+    End Function
+
     Private Function Drop(ByVal doc As XDocument, ByVal DragType As String, ByVal x As Integer) As CRObjectIcon
         Dim p As Drawing.Point = m_Canvas.PointToScreen(New Drawing.Point(x, 50))
         Return doc.AddCRObjectIcon(New ImageList, New ImageList, True, DragType, p.X, p.Y)
@@ -80,12 +90,7 @@ Public Class DesignerTests
         Assert.Equal(New String() {"J1>big:Output", "orders>J1:PrimaryInput"}, Links(doc).ToArray())
 
         ' Saved as the main form saves a design, read back as a design is opened.
-        Dim file As String = Path.Combine(m_Dir, "RoundTrip.xml")
-        doc.SyncronizeSerializedMembers()
-        Using s As New FileStream(file, FileMode.Create)
-            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
-        End Using
-        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+        Dim back As XDocument = SaveAndOpen(doc, "RoundTrip.xml")
 
         Assert.Equal("RoundTrip", back.DesignName)
         Assert.Equal(3, back.CRObjectArray.Count)
@@ -155,12 +160,7 @@ Public Class DesignerTests
             Dim p As Drawing.Point = m_Canvas.PointToScreen(New Drawing.Point(x, 50))
             doc.AddStickyNote("STICKY", p.X, p.Y)
         Next
-        Dim file As String = Path.Combine(m_Dir, "Notes.xml")
-        doc.SyncronizeSerializedMembers()
-        Using s As New FileStream(file, FileMode.Create)
-            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
-        End Using
-        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+        Dim back As XDocument = SaveAndOpen(doc, "Notes.xml")
         Dim canvas As New UserControl
         m_Form.Controls.Add(canvas)
         back.SetExternalMembers(canvas, Nothing, Nothing, 0, New ImageList, New ImageList)
@@ -189,12 +189,7 @@ Public Class DesignerTests
         sw.UseStoredProcedures = True
         sw.StoredProcedureName = "LOAD_ORDERS"
 
-        Dim file As String = Path.Combine(m_Dir, "Switcher.xml")
-        doc.SyncronizeSerializedMembers()
-        Using s As New FileStream(file, FileMode.Create)
-            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
-        End Using
-        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+        Dim back As XDocument = SaveAndOpen(doc, "Switcher.xml")
 
         Dim sw2 As DBSwitcherCRObjectIcon = back.CRObjectArray.ItemData(sw.Tag)
         Assert.True(sw2.UseStoredProcedures)
@@ -211,12 +206,7 @@ Public Class DesignerTests
         sa.AMPCheck = TDMLSACRObjectIcon.TDMLSAAMPCheckTypes.NONE
         sa.DateForm = TDMLSACRObjectIcon.TDMLSADateFormTypes.INTEGERDATE
 
-        Dim file As String = Path.Combine(m_Dir, "MultiLoad.xml")
-        doc.SyncronizeSerializedMembers()
-        Using s As New FileStream(file, FileMode.Create)
-            Call New XmlSerializer(GetType(XDocument)).Serialize(s, doc)
-        End Using
-        Dim back As XDocument = New xDocumentIO().DeserializeDocFromFile(file)
+        Dim back As XDocument = SaveAndOpen(doc, "MultiLoad.xml")
 
         Dim ml2 As TDMLCRObjectIcon = back.CRObjectArray.ItemData(ml.Tag)
         Assert.Equal(TDMLCRObjectIcon.AMPCheckTypes.ALL, ml2.AMPCheck)

@@ -154,13 +154,7 @@ Partial Public Class JobCompilerTests
         Join(doc, "J1", TextSource(doc), fl)
         Compile(doc, "FastLoadJob")
 
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(m_Dir, "FastLoadJob.exe") & """")
-        psi.UseShellExecute = False
-        psi.WorkingDirectory = m_Dir
-        Using p As Process = Process.Start(psi)
-            Assert.True(p.WaitForExit(120000))
-            Assert.NotEqual(0, p.ExitCode)
-        End Using
+        Assert.NotEqual(0, RunJobExe("FastLoadJob"))
         Assert.Equal(New String() {"7|Ann", "8|Bob"}, File.ReadAllLines(Path.Combine(m_Dir, fl.LoadFile)))
         Assert.Contains("BEGIN LOADING customers ", File.ReadAllText(Path.Combine(m_Dir, fl.ControlFile)))
         Assert.Contains("FastLoad tdfl ended with exit code", File.ReadAllText(Path.Combine(m_Dir, "FastLoadJobLog.crf")))
@@ -178,12 +172,7 @@ Partial Public Class JobCompilerTests
         ml.LoadFile = "ml.txt"
         Join(doc, "J1", TextSource(doc), fl, ml)
         Compile(doc, "NoDirJob")
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(m_Dir, "NoDirJob.exe") & """")
-        psi.UseShellExecute = False
-        psi.WorkingDirectory = m_Dir
-        Using p As Process = Process.Start(psi)
-            Assert.True(p.WaitForExit(120000))
-        End Using
+        RunJobExe("NoDirJob")
         Assert.Equal(New String() {"7|Ann"}, File.ReadAllLines(Path.Combine(m_Dir, "fl.txt")))
         Assert.Equal(New String() {"7|Ann"}, File.ReadAllLines(Path.Combine(m_Dir, "ml.txt")))
     End Sub

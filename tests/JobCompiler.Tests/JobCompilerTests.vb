@@ -119,15 +119,19 @@ Public Class JobCompilerTests
             output &= line & vbLf
         Next
         Assert.False(cd.Errors.HasErrors, output)
+        Assert.Equal(0, RunJobExe(JobName))
+    End Sub
 
+    ' Runs the built job under Mono in the job folder and gives its exit code.
+    Private Function RunJobExe(ByVal JobName As String) As Integer
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(m_Dir, JobName & ".exe") & """")
         psi.UseShellExecute = False
         psi.WorkingDirectory = m_Dir
         Using p As Process = Process.Start(psi)
             Assert.True(p.WaitForExit(120000))
-            Assert.Equal(0, p.ExitCode)
+            Return p.ExitCode
         End Using
-    End Sub
+    End Function
 
     <Fact>
     Public Sub TextJoinTextJobWritesRowsLogAndStatus()
